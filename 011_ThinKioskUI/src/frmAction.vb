@@ -1,0 +1,49 @@
+Friend Class frmAction
+
+    ''' <summary>
+    ''' Callable from a worker thread: Invoke blocks until the owning UI thread has set the caption.
+    ''' </summary>
+    Public Sub SetCaption(text As String)
+
+        If Me.ProgressPanel1.InvokeRequired Then
+
+            Me.ProgressPanel1.Invoke(Sub()
+                                         Me.ProgressPanel1.Caption = text
+                                     End Sub)
+
+        Else
+
+            Me.ProgressPanel1.Caption = text
+
+        End If
+
+    End Sub
+
+    Public Sub SetDescription(text As String)
+
+        If Me.ProgressPanel1.InvokeRequired Then
+
+            Me.ProgressPanel1.Invoke(Sub()
+                                         Me.ProgressPanel1.Description = text
+                                     End Sub)
+
+        Else
+
+            Me.ProgressPanel1.Description = text
+
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Forwards the designer's Cancel button click to the inherited cancel handler.
+    ''' </summary>
+    Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click
+        Me.btnCancel_Click(sender, e)
+    End Sub
+
+    Private Sub frmAction_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Hands the designer's button to the base dialog as its cancel button.
+        Me._btnCancel = Me.SimpleButton1
+    End Sub
+End Class

@@ -1,0 +1,5 @@
+Partial Class frmWindow
+    Inherits DevExpress.XtraBars.Ribbon.RibbonForm
+
+    Public WithEvents ribbonImageCollectionLarge As DevExpress.Utils.ImageCollection
+End Class

@@ -1,0 +1,10 @@
+namespace PrileRex.Authentication
+{
+    public enum WebAuthResult
+    {
+        None,
+        Cancel,
+        Close,
+        Navigate
+    }
+}

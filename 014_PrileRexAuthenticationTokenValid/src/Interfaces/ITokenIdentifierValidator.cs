@@ -1,0 +1,15 @@
+using System.Threading.Tasks;
+using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+
+namespace PrileRex.Authentication.TokenValidation.Interfaces
+{
+	/// <summary>
+	/// IsValidTokenIdentifier is asynchronous, so callers await it instead of reading a result
+	/// directly.
+	/// </summary>
+	public interface ITokenIdentifierValidator
+	{
+		AuthProviderType AuthProviderType { get; }
+		Task<bool> IsValidTokenIdentifier(string identifier);
+	}
+}

@@ -1,0 +1,138 @@
+using System;
+using System.Linq;
+
+namespace PrileRex.Core.DataModel
+{
+    /// <summary>
+    /// Matches text against wildcard patterns, where the delimiter stands for any run of
+    /// characters, for example "ab*yz" matches "abcxyz".
+    /// </summary>
+    public static class StringComparer
+    {
+        public static string DefaultWildcardDelimiter { get; set; } = "*";
+
+        public static bool Compare(string text, string[] filters)
+        {
+            return Compare(text, filters, DefaultWildcardDelimiter, StringComparison.CurrentCultureIgnoreCase);
+        }
+
+        public static bool Compare(string text, string[] filters, string wildcardDelimiter)
+        {
+            return Compare(text, filters, wildcardDelimiter, StringComparison.CurrentCultureIgnoreCase);
+        }
+
+        public static bool Compare(string text, string[] filters, StringComparison comparison)
+        {
+            return Compare(text, filters, DefaultWildcardDelimiter, comparison);
+        }
+
+        /// <summary>
+        /// Returns true when any filter matches; an empty array always gives false.
+        /// </summary>
+        public static bool Compare(string text, string[] filters, string wildcardDelimiter, StringComparison comparison)
+        {
+            foreach (string filter in filters)
+            {
+                if (Compare(text, filter, wildcardDelimiter, comparison))
+                {
+                    return true;
+                }
+            }
+            return false;
+        }
+
+        public static bool Compare(string text, string filter)
+        {
+            return Compare(text, filter, DefaultWildcardDelimiter, StringComparison.CurrentCultureIgnoreCase);
+        }
+
+        public static bool Compare(string text, string filter, string wildcardDelimiter)
+        {
+            return Compare(text, filter, wildcardDelimiter, StringComparison.CurrentCultureIgnoreCase);
+        }
+
+        public static bool Compare(string text, string filter, StringComparison comparison)
+        {
+            return Compare(text, filter, DefaultWildcardDelimiter, comparison);
+        }
+
+        public static bool Compare(string text, string filter, string wildcardDelimiter, StringComparison comparison)
+        {
+            // A filter without the delimiter is compared whole, with no trimming.
+            if (filter.Contains(wildcardDelimiter))
+            {
+                string[] simple_filters = filter.Split(new string[] { wildcardDelimiter }, StringSplitOptions.None);
+                bool[] simple_boolean_indicatior = new bool[simple_filters.Length];
+
+                int MaxPosition = simple_filters.Length - 1;
+                int SeekPosition = 0;
+
+                // The text and the middle pieces are trimmed, so outer whitespace is ignored.
+                text = text.Trim();
+
+                for (int i = 1; i < MaxPosition; i++)
+                {
+                    simple_filters[i] = simple_filters[i].Trim();
+                }
+
+                if (!string.IsNullOrWhiteSpace(simple_filters[0].Trim()))
+                {
+                    simple_boolean_indicatior[0] = text.StartsWith(simple_filters[0].Trim(), comparison);
+                    // Adds the untrimmed length of the first piece, so leading spaces in the
+                    // filter push the search start further along.
+                    SeekPosition += simple_filters[0].Length;
+                }
+                else
+                {
+                    simple_boolean_indicatior[0] = true;
+                }
+                if (MaxPosition > 0)
+                {
+                    for (int i = 1; i < MaxPosition; i++)
+                    {
+                        if (!string.IsNullOrWhiteSpace(simple_filters[i]))
+                        {
+                            int index = -1;
+                            // Always true here, because SeekPosition only takes values from
+                            // lengths and found indexes.
+                            if (SeekPosition >= 0)
+                            {
+                                index = text.IndexOf(simple_filters[i], SeekPosition, comparison);
+                            }
+                            simple_boolean_indicatior[i] = index >= 0;
+                            if (index >= 0)
+                            {
+                                // Moves to where the match starts, not where it ends, so the next
+                                // piece may overlap this one. For "a*bc*c", "abc" therefore
+                                // matches.
+                                SeekPosition = index;
+                            }
+                        }
+                        else 
+                        {
+                            simple_boolean_indicatior[i] = true;
+                        }
+
+                    }
+                    if (!string.IsNullOrWhiteSpace(simple_filters[MaxPosition]))
+                    {
+                        // The last piece is not trimmed and is not checked for overlap with
+                        // earlier pieces.
+                        simple_boolean_indicatior[MaxPosition] = text.EndsWith(simple_filters[MaxPosition], comparison);
+                    }
+                    else
+                    {
+                        simple_boolean_indicatior[MaxPosition] = true;
+                    }
+                }
+
+                // True only when every piece matched.
+                return simple_boolean_indicatior.Count(item => item == true) == simple_filters.Length;
+            }
+            else
+            {
+                return text.Equals(filter, comparison);
+            }
+        }
+    }
+}

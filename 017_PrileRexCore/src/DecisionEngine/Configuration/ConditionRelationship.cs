@@ -1,0 +1,11 @@
+namespace PrileRex.Core.DecisionEngine.Configuration
+{
+    /// <summary>
+    /// Implicit values 0 and 1; reordering swaps their numeric meaning.
+    /// </summary>
+    public enum ConditionRelationship
+    {
+        And,
+        Or
+    }
+}

@@ -1,0 +1,73 @@
+using System;
+using System.Net.NetworkInformation;
+using System.Threading;
+using PrileRex.Management.DataObjects;
+
+namespace PrileRex.Device.Analytics
+{
+	/// <summary>
+	/// Sends PingCount echo requests one after another, Delay ms apart. Only successful replies
+	/// count toward the average.
+	/// </summary>
+	internal class PingTest
+	{
+		private ManualResetEvent _manualResetEvent;
+		public string Host { get; set; } = "www.internet.net";
+		public string IpAddress { get; private set; }
+		public string PingLabel { get; set; } = string.Empty;
+		public int PingCount { get; set; } = 5;
+		public int Delay { get; set; } = 1000;
+		public double AvgResponse { get; private set; }
+		public int MinResponse { get; private set; }
+		public int MaxResponse { get; private set; }
+		public int PacketLoss { get; private set; }
+		public int ThresholdMs { get; set; }
+		public int ThresholdCount { get; set; }
+
+		public PingTest(ManualResetEvent manualResetEvent)
+		{
+			_manualResetEvent = manualResetEvent;
+		}
+		public void Start()
+		{
+			var ping = new System.Net.NetworkInformation.Ping();
+			var responseSum = 0L;
+			var pLoss = 0;
+			var pSuccess = 0;
+			for (var i = 1; i <= this.PingCount; i++)
+			{
+				try
+				{
+					// A non-success status counts as a lost packet. An exception ends the test and
+					// leaves AvgResponse and PacketLoss at 0.
+					var reply = ping.Send(this.Host);
+					if (reply.Status == IPStatus.Success)
+					{
+						IpAddress = reply.Address.ToString();
+						pSuccess++;
+						responseSum = responseSum + reply.RoundtripTime;
+					}
+					else
+					{
+						pLoss++;
+					}
+				}
+				catch (Exception ex)
+				{
+					DeviceAnalyticsService.Log(LogCat.Ping,ex.Message ?? "", DALogLevel.Critical);
+					return;
+				}
+
+				// Waits between pings. If the stop event is signalled, the test ends without
+				// setting any results.
+				bool wake = _manualResetEvent.WaitOne(Delay);
+				if (wake)
+					return;
+
+			}
+			// Rounded to whole milliseconds, e.g. replies of 20, 21, 22 and 25 ms average to 22.
+			AvgResponse = Math.Round((double)responseSum / pSuccess);
+			PacketLoss = pLoss;
+		}
+	}
+}

@@ -1,0 +1,13 @@
+using PrileRex.ExecutionProtection.AMP.Configuration;
+using PrileRex.Core.DecisionEngine.Configuration;
+
+namespace PrileRex.ExecutionProtection.AMP.Configuration
+{
+  public sealed class AMP : Configuration<AMPConditionType, AMPRuleAction>
+  {
+    /// <summary>
+    /// Extra switch on top of the base configuration, tied by name to a block result.
+    /// </summary>
+    public bool LogoutOnBlock { get; set; }
+  }
+}

@@ -1,0 +1,14 @@
+using PrileRex.Core.ComponentModel;
+using PrileRex.ExecutionProtection.PES.Configuration;
+using PrileRex.Core.DecisionEngine.Configuration;
+
+namespace PrileRex.ExecutionProtection.PES.Configuration
+{
+  /// <summary>
+  /// Adds nothing to the base configuration; all behaviour comes from PES condition types and PES
+  /// rule actions.
+  /// </summary>
+  public sealed class PES : Configuration<PESConditionType, PESRuleAction>
+  {
+  }
+}
