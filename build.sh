@@ -1,0 +1,12 @@
+#!/bin/bash
+# Restores, builds the whole solution into out/ and runs every test (non-zero exit on any failure).
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build ThinKiosk.sln -nologo -v q -clp:NoSummary
+test=(dotnet test ThinKiosk.sln --no-build -nologo -v q)
+if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then
+  xvfb-run -a "${test[@]}"
+else
+  "${test[@]}"
+fi
