@@ -9,7 +9,7 @@ namespace Shared.Comms
     /// Wraps a CommsClient so callers exchange JSON-serialized IPCData as little-endian UTF-16
     /// without a byte order mark, on both the send and the receive path.
     /// </summary>
-    sealed class ProcessComms
+    public sealed class ProcessComms
     {
         public delegate string ProcessCommsCallback(string data);
 
