@@ -1,0 +1,1264 @@
+// Stands in for DevExpress (XtraEditors): editors and containers built on WinForms controls, written from the parts' calls.
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+using DevExpress.LookAndFeel;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Controls;
+using DevExpress.XtraEditors.Repository;
+
+namespace DevExpress.XtraEditors
+{
+    public enum LabelAutoSizeMode { Default, None, Horizontal, Vertical }
+    public enum ImageAlignToText { None, LeftTop, LeftCenter, LeftBottom, RightTop, RightCenter, RightBottom, TopLeft, TopCenter, TopRight, BottomLeft, BottomCenter, BottomRight }
+    public enum LineLocation { Default, Top, Bottom, Left, Right, Center }
+    public enum FormBorderEffect { Default, None, Shadow, Glow }
+    public enum ShowTabs { All, RGBModel, HSBModel, ColorWheelMode }
+
+    /// <summary>Base of the editors and styled controls: a WinForms control with a tooltip and looks.</summary>
+    public class BaseControl : Control, ISupportInitialize
+    {
+        string toolTip = "";
+        SuperToolTip superTip;
+        public BaseControl() { SetStyle(ControlStyles.SupportsTransparentBackColor | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw, true); }
+        public string ToolTip { get => toolTip; set { toolTip = value ?? ""; ApplyToolTip(); } }
+        public SuperToolTip SuperTip { get => superTip; set { superTip = value; ApplyToolTip(); } }
+        public string ToolTipTitle { get; set; } = "";
+        public ToolTipIconType ToolTipIconType { get; set; }
+        public DefaultBoolean AllowHtmlTextInToolTip { get; set; }
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public virtual AppearanceObject Appearance { get; } = new AppearanceObject();
+        public virtual BorderStyles BorderStyle { get; set; }
+        protected virtual void ApplyToolTip()
+        {
+            var text = toolTip != "" ? toolTip : superTip?.ToString() ?? "";
+            ToolTipHelper.Set(this, text);
+            foreach (Control c in Controls) ToolTipHelper.Set(c, text);
+        }
+        public virtual void BeginInit() { }
+        public virtual void EndInit() { }
+    }
+
+    /// <summary>An editor: a BaseControl holding a plain WinForms editor, with EditValue kept in step with it.</summary>
+    public class BaseEdit : BaseControl
+    {
+        object editValue;
+        bool syncing;
+        protected Control Editor;
+        readonly RepositoryItem properties;
+
+        public BaseEdit()
+        {
+            properties = CreateRepositoryItem();
+            properties.OwnerEdit = this;
+            properties.Appearance.Changed += (s, e) => ApplyAppearance();
+            SetEditor(CreateEditor());
+        }
+
+        protected virtual RepositoryItem CreateRepositoryItem() => new RepositoryItem();
+        protected virtual Control CreateEditor() => null;
+        public RepositoryItem Properties => properties;
+        public virtual string EditorTypeName => GetType().Name;
+
+        protected void SetEditor(Control editor)
+        {
+            if (Editor != null) { Controls.Remove(Editor); Editor.Dispose(); }
+            Editor = editor;
+            if (editor == null) return;
+            editor.Dock = DockStyle.Fill;
+            editor.TextChanged += (s, e) => { if (!syncing) EditorChanged(); };
+            editor.KeyDown += (s, e) => OnKeyDown(e);
+            editor.KeyUp += (s, e) => OnKeyUp(e);
+            editor.KeyPress += (s, e) => OnKeyPress(e);
+            editor.Click += (s, e) => OnClick(e);
+            editor.DoubleClick += (s, e) => OnDoubleClick(e);
+            editor.MouseDown += (s, e) => OnMouseDown(e);
+            editor.MouseUp += (s, e) => OnMouseUp(e);
+            editor.MouseEnter += (s, e) => OnMouseEnter(e);
+            editor.MouseLeave += (s, e) => OnMouseLeave(e);
+            Controls.Add(editor);
+            ApplyToolTip();
+            ApplyAppearance();
+        }
+
+        /// <summary>The value: set it and the editor shows it; edit it and the value follows.</summary>
+        [Bindable(true)]
+        public virtual object EditValue { get => editValue; set => SetEditValue(value, true); }
+
+        public event EventHandler EditValueChanged;
+        public event ChangingEventHandler EditValueChanging;
+        public event ConvertEditValueEventHandler ParseEditValue;
+        public event ConvertEditValueEventHandler FormatEditValue;
+
+        protected bool SetEditValue(object value, bool showInEditor)
+        {
+            if (Equals(value, editValue) || (value is string s && s == "" && editValue == null && !showInEditor)) { if (showInEditor) ShowValue(); return true; }
+            var args = new ChangingEventArgs(editValue, value);
+            OnEditValueChanging(args);
+            if (args.Cancel) { ShowValue(); return false; }
+            editValue = args.NewValue;
+            if (showInEditor || !Equals(args.NewValue, value)) ShowValue();
+            OnEditValueChanged();
+            return true;
+        }
+
+        protected virtual void OnEditValueChanging(ChangingEventArgs e)
+        {
+            EditValueChanging?.Invoke(this, e);
+            properties.RaiseEditValueChanging(this, e);
+        }
+
+        protected virtual void OnEditValueChanged()
+        {
+            EditValueChanged?.Invoke(this, EventArgs.Empty);
+            properties.RaiseEditValueChanged(this, EventArgs.Empty);
+            base.OnTextChanged(EventArgs.Empty);
+        }
+
+        /// <summary>Puts the value into the editor without raising a change back.</summary>
+        protected void ShowValue()
+        {
+            syncing = true;
+            try { ShowValueInEditor(editValue); } finally { syncing = false; }
+        }
+
+        protected virtual void ShowValueInEditor(object value) { if (Editor != null) Editor.Text = FormatValue(value); }
+        protected virtual void EditorChanged() => SetEditValue(ParseText(Editor.Text), false);
+        protected bool Syncing { get => syncing; set => syncing = value; }
+
+        protected virtual string FormatValue(object value)
+        {
+            if (FormatEditValue != null) { var a = new ConvertEditValueEventArgs { Value = value }; FormatEditValue(this, a); if (a.Handled) return a.Value?.ToString() ?? ""; }
+            return properties.DisplayFormat.Format(value);
+        }
+
+        protected virtual object ParseText(string text)
+        {
+            if (ParseEditValue != null) { var a = new ConvertEditValueEventArgs { Value = text }; ParseEditValue(this, a); if (a.Handled) return a.Value; }
+            return text;
+        }
+
+        public override string Text { get => FormatValue(editValue); set => EditValue = value; }
+        public virtual bool IsModified { get; set; }
+        public bool ReadOnly { get => properties.ReadOnly; set => properties.ReadOnly = value; }
+        public bool InplaceType => false;
+        public virtual void Reset() => EditValue = null;
+        public bool DoValidate() => Validate();
+        public new bool Validate() { var c = new CancelEventArgs(); OnValidating(c); if (!c.Cancel) OnValidated(EventArgs.Empty); return !c.Cancel; }
+        public void SendKey(KeyEventArgs e) { }
+        public override bool Focused => ContainsFocus;
+
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); if (Editor != null && Editor.CanFocus) Editor.Focus(); }
+
+        /// <summary>Called when a setting of Properties changes.</summary>
+        internal void PropertiesChanged() { ApplyProperties(); ApplyAppearance(); }
+        protected virtual void ApplyProperties() { }
+
+        protected virtual void ApplyAppearance()
+        {
+            if (Editor != null && properties != null) properties.Appearance.ApplyTo(Editor);
+        }
+
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ApplyProperties(); ApplyAppearance(); }
+        public override void EndInit() { ApplyProperties(); ApplyAppearance(); }
+    }
+
+    public delegate void ConvertEditValueEventHandler(object sender, ConvertEditValueEventArgs e);
+
+    public class TextEdit : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
+        public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)base.Properties;
+        protected override Control CreateEditor() => new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D };
+        protected TextBox Box => Editor as TextBox;
+        public override string EditorTypeName => "TextEdit";
+
+        protected override void ApplyProperties()
+        {
+            if (Box == null) return;
+            Box.ReadOnly = Properties.ReadOnly;
+            Box.MaxLength = Properties.MaxLength > 0 ? Properties.MaxLength : 32767;
+            Box.PasswordChar = Properties.PasswordChar;
+            Box.UseSystemPasswordChar = Properties.UseSystemPasswordChar;
+            Box.CharacterCasing = Properties.CharacterCasing;
+            Box.BorderStyle = Properties.BorderStyle == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : System.Windows.Forms.BorderStyle.Fixed3D;
+            if (Properties.Appearance.Options.UseTextOptions || Properties.Appearance.TextOptions.HAlignment != HorzAlignment.Default)
+                Box.TextAlign = Properties.Appearance.TextOptions.HAlignment == HorzAlignment.Center ? HorizontalAlignment.Center
+                    : Properties.Appearance.TextOptions.HAlignment == HorzAlignment.Far ? HorizontalAlignment.Right : HorizontalAlignment.Left;
+        }
+
+        protected override void EditorChanged()
+        {
+            if (Box != null && !Properties.Mask.Accepts(Box.Text)) { ShowValue(); return; }
+            base.EditorChanged();
+        }
+
+        protected override void OnEnter(EventArgs e) { base.OnEnter(e); }
+        protected override void OnLeave(EventArgs e) { base.OnLeave(e); if (Properties.DisplayFormat.FormatString != "") ShowValue(); }
+
+        public int SelectionStart { get => Box?.SelectionStart ?? 0; set { if (Box != null) Box.SelectionStart = value; } }
+        public int SelectionLength { get => Box?.SelectionLength ?? 0; set { if (Box != null) Box.SelectionLength = value; } }
+        public string SelectedText { get => Box?.SelectedText ?? ""; set { if (Box != null) Box.SelectedText = value; } }
+        public void SelectAll() => Box?.SelectAll();
+        public void Select(int start, int length) => Box?.Select(start, length);
+        public void DeselectAll() => Box?.DeselectAll();
+        public void Copy() => Box?.Copy();
+        public void Paste() => Box?.Paste();
+        public void Cut() => Box?.Cut();
+        public void Undo() => Box?.Undo();
+        public void ScrollToCaret() => Box?.ScrollToCaret();
+        public int TextLength => Text.Length;
+    }
+
+    public class MemoEdit : TextEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoEdit();
+        public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)base.Properties;
+        protected override Control CreateEditor() => new TextBox { Multiline = true, ScrollBars = ScrollBars.Vertical, AcceptsReturn = true, WordWrap = true };
+        public override string EditorTypeName => "MemoEdit";
+
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (Box == null) return;
+            Box.ScrollBars = Properties.ScrollBars;
+            Box.WordWrap = Properties.WordWrap;
+            Box.AcceptsReturn = Properties.AcceptsReturn;
+            Box.AcceptsTab = Properties.AcceptsTab;
+        }
+
+        public string[] Lines
+        {
+            get => Box?.Lines ?? new string[0];
+            set => EditValue = string.Join(Environment.NewLine, value ?? new string[0]);
+        }
+    }
+
+    /// <summary>A text editor with buttons beside it (Properties.Buttons).</summary>
+    public class ButtonEdit : TextEdit
+    {
+        protected readonly FlowLayoutPanel ButtonPanel = new FlowLayoutPanel { Dock = DockStyle.Right, AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, WrapContents = false, Margin = Padding.Empty, Padding = Padding.Empty };
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemButtonEdit();
+        public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)base.Properties;
+        public override string EditorTypeName => "ButtonEdit";
+
+        public ButtonEdit()
+        {
+            Controls.Add(ButtonPanel);
+            ButtonPanel.SendToBack();
+            Properties.Buttons.CollectionChanged += (s, e) => BuildButtons();
+            BuildButtons();
+        }
+
+        protected virtual bool ShowsButtons => true;
+
+        void BuildButtons()
+        {
+            ButtonPanel.Controls.Clear();
+            if (!ShowsButtons) return;
+            foreach (var eb in Properties.Buttons)
+            {
+                if (!eb.Visible) continue;
+                var b = new Button { Text = ButtonText(eb), Width = eb.Width > 0 ? eb.Width : 20, Height = 20, Margin = Padding.Empty, Enabled = eb.Enabled, Tag = eb, FlatStyle = FlatStyle.System, Image = eb.ImageOptions.GetImage() };
+                if (b.Image != null) b.Text = "";
+                b.Click += (s, e) => PerformClick((EditorButton)((Control)s).Tag);
+                ButtonPanel.Controls.Add(b);
+            }
+        }
+
+        static string ButtonText(EditorButton b)
+        {
+            if (b.Caption != "") return b.Caption;
+            switch (b.Kind)
+            {
+                case ButtonPredefines.Combo: case ButtonPredefines.DropDown: case ButtonPredefines.Down: return "▾";
+                case ButtonPredefines.Ellipsis: return "…";
+                case ButtonPredefines.Plus: return "+";
+                case ButtonPredefines.Minus: return "-";
+                case ButtonPredefines.Close: case ButtonPredefines.Delete: case ButtonPredefines.Clear: return "×";
+                case ButtonPredefines.Search: return "⌕";
+                case ButtonPredefines.OK: return "OK";
+                case ButtonPredefines.Up: case ButtonPredefines.SpinUp: return "▴";
+                case ButtonPredefines.Left: return "◂";
+                case ButtonPredefines.Right: return "▸";
+                default: return "";
+            }
+        }
+
+        public event ButtonPressedEventHandler ButtonClick;
+        public event ButtonPressedEventHandler ButtonPressed;
+
+        public void PerformClick(EditorButton button)
+        {
+            var e = new ButtonPressedEventArgs(button);
+            ButtonPressed?.Invoke(this, e);
+            ButtonClick?.Invoke(this, e);
+            Properties.RaiseButtonClick(this, e);
+            OnButtonClick(button);
+        }
+
+        protected virtual void OnButtonClick(EditorButton button) { }
+
+        protected override void ApplyProperties()
+        {
+            base.ApplyProperties();
+            if (Box != null && Properties.TextEditStyle != TextEditStyles.Standard) Box.ReadOnly = true;
+        }
+    }
+
+    public class PopupBaseEdit : ButtonEdit
+    {
+        public new RepositoryItemPopupBase Properties => (RepositoryItemPopupBase)base.Properties;
+        public bool IsPopupOpen { get; protected set; }
+        public virtual void ShowPopup() { IsPopupOpen = true; Properties.RaisePopup(this); }
+        public virtual void ClosePopup() { IsPopupOpen = false; Properties.RaiseCloseUp(this); }
+        public void CancelPopup() => ClosePopup();
+        public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
+        public event EventHandler QueryPopUp { add => Properties.QueryPopUp += value; remove => Properties.QueryPopUp -= value; }
+        public event EventHandler Closed { add => Properties.CloseUp += value; remove => Properties.CloseUp -= value; }
+        protected override bool ShowsButtons => false;
+    }
+
+    /// <summary>A combo box: EditValue is the chosen item (or the typed text), SelectedIndex its place in Properties.Items.</summary>
+    public class ComboBoxEdit : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemComboBox();
+        public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)base.Properties;
+        protected override Control CreateEditor()
+        {
+            var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
+            c.SelectedIndexChanged += (s, e) => { if (!Syncing && c.SelectedIndex >= 0) SetEditValue(Properties.Items[c.SelectedIndex], false); };
+            c.DropDown += (s, e) => ShowPopup();
+            c.DropDownClosed += (s, e) => ClosePopup();
+            return c;
+        }
+        ComboBox Combo => Editor as ComboBox;
+        public override string EditorTypeName => "ComboBoxEdit";
+        int lastIndex = -1;
+
+        public ComboBoxEdit() { Properties.Items.CollectionChanged += (s, e) => FillItems(); }
+
+        void FillItems()
+        {
+            if (Combo == null) return;
+            Syncing = true;
+            try
+            {
+                Combo.BeginUpdate();
+                Combo.Items.Clear();
+                foreach (var i in Properties.Items) Combo.Items.Add(i ?? "");
+                Combo.EndUpdate();
+                ShowValueInEditor(EditValue);
+            }
+            finally { Syncing = false; }
+        }
+
+        protected override void ApplyProperties()
+        {
+            if (Combo == null) return;
+            Combo.DropDownStyle = Properties.TextEditStyle == TextEditStyles.Standard && !Properties.ReadOnly ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
+            Combo.MaxDropDownItems = Math.Max(1, Properties.DropDownRows);
+            if (Combo.Items.Count != Properties.Items.Count) FillItems();
+            else ShowValue();
+        }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Combo == null) return;
+            var i = Properties.Items.IndexOf(value);
+            if (i < 0 && value != null) i = Properties.Items.IndexOf(value.ToString());
+            if (i >= 0 && i < Combo.Items.Count) Combo.SelectedIndex = i;
+            else { Combo.SelectedIndex = -1; if (Combo.DropDownStyle == ComboBoxStyle.DropDown) Combo.Text = FormatValue(value); }
+        }
+
+        protected override void EditorChanged()
+        {
+            if (Combo.SelectedIndex >= 0 && Combo.Text == Combo.Items[Combo.SelectedIndex].ToString()) return;
+            base.EditorChanged();
+        }
+
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            var i = SelectedIndex;
+            if (i != lastIndex) { lastIndex = i; OnSelectedIndexChanged(); }
+        }
+
+        protected virtual void OnSelectedIndexChanged()
+        {
+            SelectedIndexChanged?.Invoke(this, EventArgs.Empty);
+            SelectedValueChanged?.Invoke(this, EventArgs.Empty);
+            Properties.RaiseSelectedIndexChanged(this);
+        }
+
+        public event EventHandler SelectedIndexChanged;
+        public event EventHandler SelectedValueChanged;
+
+        public int SelectedIndex
+        {
+            get => Properties.Items.IndexOf(EditValue);
+            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value] : null;
+        }
+
+        public object SelectedItem
+        {
+            get => SelectedIndex >= 0 ? Properties.Items[SelectedIndex] : EditValue;
+            set => EditValue = value;
+        }
+
+        public override void ShowPopup() { base.ShowPopup(); if (Combo != null && !Combo.DroppedDown && Combo.IsHandleCreated) Combo.DroppedDown = true; }
+        public override void ClosePopup() { if (Combo != null && Combo.DroppedDown) Combo.DroppedDown = false; base.ClosePopup(); }
+    }
+
+    public class ImageComboBoxEdit : ComboBoxEdit { }
+
+    /// <summary>A date picker: EditValue is a DateTime or null.</summary>
+    public class DateEdit : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemDateEdit();
+        public new RepositoryItemDateEdit Properties => (RepositoryItemDateEdit)base.Properties;
+        protected virtual DateTimePickerFormat PickerFormat => DateTimePickerFormat.Short;
+        protected override Control CreateEditor()
+        {
+            var p = new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " };
+            p.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(PickedValue(p.Value), false); ShowValue(); };
+            return p;
+        }
+        protected DateTimePicker Picker => Editor as DateTimePicker;
+        protected virtual object PickedValue(DateTime d) => d.Date;
+        protected override void EditorChanged() { }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Picker == null) return;
+            if (value is DateTime d && d >= Picker.MinDate && d <= Picker.MaxDate)
+            {
+                Picker.CustomFormat = Properties.DisplayFormat.FormatString != "" ? Properties.DisplayFormat.FormatString : PickerFormat == DateTimePickerFormat.Time ? System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongTimePattern : System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern;
+                Picker.Value = d;
+            }
+            else Picker.CustomFormat = " ";
+        }
+
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set => base.EditValue = value is string s ? (DateTime.TryParse(s, out var d) ? (object)d : null) : value;
+        }
+
+        public DateTime DateTime { get => EditValue is DateTime d ? d : DateTime.MinValue; set => EditValue = value; }
+        public DateTime? DateTimeOffset => EditValue as DateTime?;
+        public override string Text { get => EditValue is DateTime d ? d.ToString(Picker.CustomFormat.Trim() == "" ? "d" : Picker.CustomFormat) : ""; set => EditValue = value; }
+        public event EventHandler DateTimeChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
+    }
+
+    /// <summary>A time picker: EditValue is a DateTime whose time is edited.</summary>
+    public class TimeEdit : BaseSpinEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTimeEdit();
+        public new RepositoryItemTimeEdit Properties => (RepositoryItemTimeEdit)base.Properties;
+        protected override Control CreateEditor()
+        {
+            var p = new DateTimePicker { Format = DateTimePickerFormat.Time, ShowUpDown = true };
+            p.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(p.Value, false); };
+            return p;
+        }
+        DateTimePicker Picker => Editor as DateTimePicker;
+        protected override void EditorChanged() { }
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Picker != null && value is DateTime d && d >= Picker.MinDate && d <= Picker.MaxDate) Picker.Value = d;
+        }
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set => base.EditValue = value is string s ? (DateTime.TryParse(s, out var d) ? (object)d : null) : value is TimeSpan t ? DateTime.Today + t : value;
+        }
+        public DateTime Time { get => EditValue is DateTime d ? d : DateTime.MinValue; set => EditValue = value; }
+        public override string Text { get => EditValue is DateTime d ? d.ToString(Properties.DisplayFormat.FormatString != "" ? Properties.DisplayFormat.FormatString : "T") : ""; set => EditValue = value; }
+    }
+
+    public class BaseSpinEdit : ButtonEdit
+    {
+        protected override bool ShowsButtons => false;
+    }
+
+    /// <summary>A number editor: EditValue is a decimal.</summary>
+    public class SpinEdit : BaseSpinEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSpinEdit();
+        public new RepositoryItemSpinEdit Properties => (RepositoryItemSpinEdit)base.Properties;
+        protected override Control CreateEditor()
+        {
+            var n = new NumericUpDown { Minimum = decimal.MinValue, Maximum = decimal.MaxValue };
+            n.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(n.Value, false); };
+            return n;
+        }
+        NumericUpDown Spin => Editor as NumericUpDown;
+        public SpinEdit() { base.EditValue = 0m; }
+        protected override void EditorChanged() { if (decimal.TryParse(Spin.Text, out var d) && d >= Spin.Minimum && d <= Spin.Maximum) SetEditValue(d, false); }
+
+        protected override void ApplyProperties()
+        {
+            if (Spin == null) return;
+            var hasRange = Properties.MinValue != 0 || Properties.MaxValue != 0;
+            Spin.Minimum = hasRange ? Properties.MinValue : decimal.MinValue;
+            Spin.Maximum = hasRange ? Properties.MaxValue : decimal.MaxValue;
+            Spin.Increment = Properties.Increment;
+            Spin.DecimalPlaces = Properties.IsFloatValue ? 2 : 0;
+            Spin.ReadOnly = Properties.ReadOnly;
+            ShowValue();
+        }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Spin == null) return;
+            var d = Value;
+            Spin.Value = Math.Max(Spin.Minimum, Math.Min(Spin.Maximum, d));
+        }
+
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set => base.EditValue = value == null ? null : value is decimal ? value : decimal.TryParse(value.ToString(), out var d) ? d : value is IConvertible ? Convert.ToDecimal(value) : value;
+        }
+
+        public decimal Value
+        {
+            get { try { return EditValue == null ? 0 : Convert.ToDecimal(EditValue); } catch { return 0; } }
+            set => EditValue = value;
+        }
+
+        public event EventHandler ValueChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
+        public override string Text { get => EditValue == null ? "" : FormatValue(EditValue); set => EditValue = value; }
+    }
+
+    /// <summary>A colour editor: EditValue is a Color, picked with the colour dialog.</summary>
+    public class ColorEdit : PopupBaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemColorEdit();
+        public new RepositoryItemColorEdit Properties => (RepositoryItemColorEdit)base.Properties;
+        protected override Control CreateEditor()
+        {
+            var b = new Button { FlatStyle = FlatStyle.Flat, TextAlign = ContentAlignment.MiddleLeft };
+            b.Click += (s, e) => PickColor();
+            return b;
+        }
+        public ColorEdit() { base.EditValue = Color.Empty; ShowValue(); }
+        protected override void EditorChanged() { }
+
+        public void PickColor()
+        {
+            if (Properties.ReadOnly) return;
+            ShowPopup();
+            using (var d = new ColorDialog { Color = Color, FullOpen = true })
+                if (d.ShowDialog(FindForm()) == DialogResult.OK) Color = d.Color;
+            ClosePopup();
+        }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Editor == null) return;
+            var c = Color;
+            Editor.BackColor = c.IsEmpty || c.A == 0 ? SystemColors.Window : c;
+            Editor.ForeColor = c.GetBrightness() < 0.5 && c.A > 0 ? Color.White : Color.Black;
+            Editor.Text = c.IsEmpty ? "" : c.IsNamedColor ? c.Name : $"{c.R}, {c.G}, {c.B}";
+        }
+
+        public override object EditValue
+        {
+            get => Properties.StoreColorAsInteger ? (object)Color.ToArgb() : base.EditValue;
+            set => base.EditValue = value is int i ? Color.FromArgb(i) : value is string s ? ParseColor(s) : value ?? Color.Empty;
+        }
+
+        static Color ParseColor(string s)
+        {
+            var parts = s.Split(',');
+            if (parts.Length >= 3 && parts.All(p => int.TryParse(p.Trim(), out _)))
+            {
+                var n = parts.Select(p => int.Parse(p.Trim())).ToArray();
+                return n.Length == 4 ? Color.FromArgb(n[0], n[1], n[2], n[3]) : Color.FromArgb(n[0], n[1], n[2]);
+            }
+            return s == "" ? Color.Empty : Color.FromName(s);
+        }
+
+        public Color Color { get => base.EditValue is Color c ? c : Color.Empty; set => EditValue = value; }
+        public event EventHandler ColorChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
+        public override string Text { get => Editor?.Text ?? ""; set => EditValue = value; }
+    }
+
+    public class ColorPickEdit : ColorEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemColorPickEdit();
+        public new RepositoryItemColorPickEdit Properties => (RepositoryItemColorPickEdit)base.Properties;
+    }
+
+    /// <summary>A drop-down list of check boxes: EditValue is the checked values joined by the separator.</summary>
+    public class CheckedComboBoxEdit : PopupBaseEdit
+    {
+        ToolStripDropDown popup;
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
+        public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)base.Properties;
+        protected override Control CreateEditor()
+        {
+            var b = new Button { FlatStyle = FlatStyle.System, TextAlign = ContentAlignment.MiddleLeft };
+            b.Click += (s, e) => ShowPopup();
+            return b;
+        }
+        protected override void EditorChanged() { }
+        string Separator => Properties.SeparatorChar + " ";
+
+        public CheckedComboBoxEdit() { Properties.Items.CollectionChanged += (s, e) => { if (!Syncing) RefreshEditValue(); }; }
+
+        public override void ShowPopup()
+        {
+            base.ShowPopup();
+            var list = new CheckedListBox { CheckOnClick = true, BorderStyle = System.Windows.Forms.BorderStyle.None, Width = Math.Max(Width, 120) };
+            foreach (var i in Properties.Items) list.Items.Add(i, i.CheckState);
+            list.Height = Math.Min(300, Math.Max(1, list.Items.Count) * list.ItemHeight + 6);
+            list.ItemCheck += (s, e) =>
+            {
+                Properties.Items[e.Index].CheckState = e.NewValue;
+                Properties.RaiseItemCheck(this, e);
+                RefreshEditValue();
+            };
+            popup = new ToolStripDropDown { Padding = Padding.Empty };
+            popup.Items.Add(new ToolStripControlHost(list) { Padding = Padding.Empty, AutoSize = false, Size = list.Size });
+            popup.Closed += (s, e) => ClosePopup();
+            popup.Show(this, new Point(0, Height));
+        }
+
+        public override void ClosePopup() { if (popup != null && popup.Visible) popup.Close(); popup = null; base.ClosePopup(); }
+
+        void RefreshEditValue()
+        {
+            Syncing = true;
+            try { SetEditValue(string.Join(Separator, Properties.Items.Where(i => i.CheckState == CheckState.Checked).Select(i => i.Value?.ToString())), true); }
+            finally { Syncing = false; }
+        }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Editor != null) Editor.Text = string.Join(Separator, Properties.Items.Where(i => i.CheckState == CheckState.Checked).Select(i => i.ToString()));
+        }
+
+        public override object EditValue
+        {
+            get => base.EditValue;
+            set
+            {
+                if (!Syncing)
+                {
+                    var parts = (value?.ToString() ?? "").Split(Properties.SeparatorChar).Select(p => p.Trim()).ToList();
+                    foreach (var i in Properties.Items) i.CheckState = parts.Contains(i.Value?.ToString()) ? CheckState.Checked : CheckState.Unchecked;
+                }
+                base.EditValue = value;
+            }
+        }
+
+        public void SetEditValue(object value) => EditValue = value;
+        public void CheckAll() { foreach (var i in Properties.Items) i.CheckState = CheckState.Checked; RefreshEditValue(); }
+        public void SetItemChecked(int index, bool value) { Properties.Items[index].CheckState = value ? CheckState.Checked : CheckState.Unchecked; RefreshEditValue(); }
+        public override string Text { get => EditValue?.ToString() ?? ""; set => EditValue = value; }
+    }
+
+    /// <summary>A check box (or radio button when Properties.CheckStyle is Radio, or RadioGroupIndex is set).</summary>
+    public class CheckEdit : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckEdit();
+        public new RepositoryItemCheckEdit Properties => (RepositoryItemCheckEdit)base.Properties;
+        bool radio;
+        protected override Control CreateEditor()
+        {
+            ButtonBase b = radio ? (ButtonBase)new RadioButton { AutoCheck = false } : new CheckBox { AutoCheck = false };
+            b.Click += (s, e) => Toggle();
+            return b;
+        }
+        public CheckEdit() { base.EditValue = false; ShowValue(); }
+        protected override void EditorChanged() { }
+
+        void Toggle()
+        {
+            if (Properties.ReadOnly) return;
+            if (IsRadio && Checked) return;
+            if (Properties.AllowGrayed)
+                CheckState = CheckState == CheckState.Unchecked ? CheckState.Checked : CheckState == CheckState.Checked ? CheckState.Indeterminate : CheckState.Unchecked;
+            else Checked = !Checked;
+        }
+
+        bool IsRadio => Properties.CheckStyle == CheckStyles.Radio || Properties.CheckBoxOptions.Style == CheckBoxStyle.Radio || Properties.RadioGroupIndex >= 0;
+
+        protected override void ApplyProperties()
+        {
+            if (Properties.CheckStyle == CheckStyles.Radio || Properties.CheckBoxOptions.Style == CheckBoxStyle.Radio) { if (!radio) { radio = true; SetEditor(CreateEditor()); } }
+            else if (radio) { radio = false; SetEditor(CreateEditor()); }
+            if (Editor != null) Editor.Text = Properties.Caption;
+            ShowValue();
+            if (Properties.AutoWidth && Editor != null && IsHandleCreated) Width = TextRenderer.MeasureText(Properties.Caption, Font).Width + 24;
+        }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            if (Editor is CheckBox cb) { cb.CheckState = CheckState; cb.Text = Properties.Caption; }
+            else if (Editor is RadioButton rb) { rb.Checked = Checked; rb.Text = Properties.Caption; }
+        }
+
+        public override string Text { get => Properties.Caption; set { Properties.Caption = value; base.OnTextChanged(EventArgs.Empty); } }
+
+        public bool Checked
+        {
+            get => CheckState == CheckState.Checked;
+            set => EditValue = value ? Properties.ValueChecked : Properties.ValueUnchecked;
+        }
+
+        public CheckState CheckState
+        {
+            get => Equals(EditValue, Properties.ValueChecked) || (EditValue is bool b && b && Properties.ValueChecked is bool) ? CheckState.Checked
+                 : Equals(EditValue, Properties.ValueUnchecked) || Equals(EditValue, false) ? CheckState.Unchecked : CheckState.Indeterminate;
+            set => EditValue = value == CheckState.Checked ? Properties.ValueChecked : value == CheckState.Unchecked ? Properties.ValueUnchecked : Properties.ValueGrayed;
+        }
+
+        public event EventHandler CheckedChanged;
+        public event EventHandler CheckStateChanged;
+
+        protected override void OnEditValueChanged()
+        {
+            if (Checked && Properties.RadioGroupIndex >= 0 && Parent != null)
+                foreach (var other in Parent.Controls.OfType<CheckEdit>())
+                    if (other != this && other.Properties.RadioGroupIndex == Properties.RadioGroupIndex && other.Checked) other.Checked = false;
+            base.OnEditValueChanged();
+            CheckedChanged?.Invoke(this, EventArgs.Empty);
+            CheckStateChanged?.Invoke(this, EventArgs.Empty);
+            Properties.RaiseCheckedChanged(this);
+        }
+
+        public void Toggle(bool value) => Checked = value;
+    }
+
+    /// <summary>A set of radio buttons from Properties.Items: EditValue is the chosen item's Value.</summary>
+    public class RadioGroup : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemRadioGroup();
+        public new RepositoryItemRadioGroup Properties => (RepositoryItemRadioGroup)base.Properties;
+        protected override Control CreateEditor() => new TableLayoutPanel { Margin = Padding.Empty };
+        TableLayoutPanel Table => (TableLayoutPanel)Editor;
+        protected override void EditorChanged() { }
+        int built = -1;
+        int lastIndex = -1;
+
+        protected override void ApplyProperties()
+        {
+            var key = Properties.Items.Count * 1000 + Properties.Columns;
+            if (key != built || Table.Controls.Count != Properties.Items.Count) { built = key; Build(); }
+            ShowValue();
+        }
+
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ApplyProperties(); }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if (Properties.Columns == 0 && Properties.Items.Count > 0) Build(); }
+
+        void Build()
+        {
+            Table.SuspendLayout();
+            Table.Controls.Clear();
+            int n = Properties.Items.Count;
+            int cols = Properties.Columns > 0 ? Properties.Columns : (Width >= Height * 2 ? Math.Max(1, n) : 1);
+            int rows = Math.Max(1, (n + cols - 1) / cols);
+            Table.ColumnStyles.Clear(); Table.RowStyles.Clear();
+            Table.ColumnCount = cols; Table.RowCount = rows;
+            for (int c = 0; c < cols; c++) Table.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100f / cols));
+            for (int r = 0; r < rows; r++) Table.RowStyles.Add(new RowStyle(SizeType.Percent, 100f / rows));
+            for (int i = 0; i < n; i++)
+            {
+                var item = Properties.Items[i];
+                var rb = new RadioButton { Text = item.Description, AutoCheck = false, Enabled = item.Enabled, Tag = i, Dock = DockStyle.Fill, Margin = new Padding(2, 0, 2, 0) };
+                rb.Click += (s, e) => { if (!Properties.ReadOnly) SelectedIndex = (int)((Control)s).Tag; OnClick(e); };
+                Table.Controls.Add(rb, i % cols, i / cols);
+            }
+            Table.ResumeLayout();
+            ShowValue();
+        }
+
+        protected override void ShowValueInEditor(object value)
+        {
+            var sel = SelectedIndex;
+            foreach (RadioButton rb in Table.Controls)
+            {
+                var i = (int)rb.Tag;
+                rb.Checked = i == sel;
+                if (i < Properties.Items.Count) rb.Text = Properties.Items[i].Description;
+            }
+        }
+
+        public int SelectedIndex
+        {
+            get => Properties.Items.GetItemIndexByValue(EditValue);
+            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
+        }
+
+        public event EventHandler SelectedIndexChanged;
+
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            var i = SelectedIndex;
+            if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); Properties.RaiseSelectedIndexChanged(this); }
+        }
+
+        public override string Text { get => SelectedIndex >= 0 ? Properties.Items[SelectedIndex].Description : ""; set { } }
+    }
+
+    /// <summary>A slider: EditValue is its int Value.</summary>
+    public class TrackBarControl : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTrackBar();
+        public new RepositoryItemTrackBar Properties => (RepositoryItemTrackBar)base.Properties;
+        protected override Control CreateEditor()
+        {
+            var t = new TrackBar { AutoSize = false };
+            t.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(t.Value, false); };
+            return t;
+        }
+        TrackBar Bar => (TrackBar)Editor;
+        public TrackBarControl() { base.EditValue = 0; }
+        protected override void EditorChanged() { }
+        protected override void ApplyProperties()
+        {
+            Bar.Minimum = Math.Min(Properties.Minimum, Properties.Maximum);
+            Bar.Maximum = Properties.Maximum;
+            Bar.TickFrequency = Math.Max(1, Properties.TickFrequency);
+            Bar.SmallChange = Properties.SmallChange;
+            Bar.LargeChange = Properties.LargeChange;
+            Bar.TickStyle = Properties.TickStyle;
+            Bar.Orientation = Properties.Orientation;
+            ShowValue();
+        }
+        protected override void ShowValueInEditor(object value) => Bar.Value = Math.Max(Bar.Minimum, Math.Min(Bar.Maximum, Value));
+        public int Value { get { try { return Convert.ToInt32(EditValue); } catch { return 0; } } set => EditValue = value; }
+        public event EventHandler ValueChanged;
+        protected override void OnEditValueChanged() { base.OnEditValueChanged(); ValueChanged?.Invoke(this, EventArgs.Empty); Properties.RaiseValueChanged(this); }
+        public override string Text { get => Value.ToString(); set { } }
+    }
+
+    /// <summary>A progress bar: Position moves between Minimum and Maximum.</summary>
+    public class ProgressBarControl : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemProgressBar();
+        public new RepositoryItemProgressBar Properties => (RepositoryItemProgressBar)base.Properties;
+        protected override Control CreateEditor() => new ProgressBar();
+        ProgressBar Bar => (ProgressBar)Editor;
+        public ProgressBarControl() { base.EditValue = 0; }
+        protected override void EditorChanged() { }
+        protected override void ApplyProperties() { Bar.Minimum = Math.Min(Properties.Minimum, Properties.Maximum); Bar.Maximum = Properties.Maximum; Bar.Step = Properties.Step; ShowValue(); }
+        protected override void ShowValueInEditor(object value) => Bar.Value = Math.Max(Bar.Minimum, Math.Min(Bar.Maximum, Position));
+        public int Position { get { try { return Convert.ToInt32(EditValue); } catch { return 0; } } set => EditValue = Math.Max(Properties.Minimum, Math.Min(Properties.Maximum, value)); }
+        public void Increment(int value) => Position += value;
+        public void PerformStep() => Position += Properties.Step;
+        public event EventHandler PositionChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
+        public override string Text { get => Position.ToString(); set { } }
+    }
+
+    /// <summary>A running (marquee) progress bar, with an optional caption in Text.</summary>
+    public class MarqueeProgressBarControl : BaseEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMarqueeProgressBar();
+        public new RepositoryItemMarqueeProgressBar Properties => (RepositoryItemMarqueeProgressBar)base.Properties;
+        protected override Control CreateEditor() => new ProgressBar { Style = ProgressBarStyle.Marquee, MarqueeAnimationSpeed = 100 };
+        ProgressBar Bar => (ProgressBar)Editor;
+        protected override void EditorChanged() { }
+        protected override void ShowValueInEditor(object value) { }
+        protected override void ApplyProperties()
+        {
+            Bar.Style = Properties.Stopped ? ProgressBarStyle.Continuous : ProgressBarStyle.Marquee;
+            Bar.MarqueeAnimationSpeed = Properties.MarqueeAnimationSpeed;
+        }
+        public override string Text { get => EditValue?.ToString() ?? ""; set => EditValue = value; }
+    }
+
+    /// <summary>Link text shown in a text box; clicking it raises OpenLink and opens the link.</summary>
+    public class HyperLinkEdit : ButtonEdit
+    {
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemHyperLinkEdit();
+        public new RepositoryItemHyperLinkEdit Properties => (RepositoryItemHyperLinkEdit)base.Properties;
+        protected override bool ShowsButtons => false;
+        public event OpenLinkEventHandler OpenLink;
+        public void ShowBrowser()
+        {
+            var e = new OpenLinkEventArgs(EditValue);
+            OpenLink?.Invoke(this, e);
+            Properties.RaiseOpenLink(this, e);
+            if (!e.Handled && e.EditValue != null) try { System.Diagnostics.Process.Start(e.EditValue.ToString()); } catch { }
+        }
+        protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); ShowBrowser(); }
+    }
+
+    /// <summary>A search box: its text filters its Client (a TreeList) as the user types.</summary>
+    public class SearchControl : ButtonEdit
+    {
+        readonly Timer delay = new Timer();
+        protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemSearchControl();
+        public new RepositoryItemSearchControl Properties => (RepositoryItemSearchControl)base.Properties;
+        protected override bool ShowsButtons => false;
+        public SearchControl() { delay.Tick += (s, e) => { delay.Stop(); ApplyFind(); }; }
+        public ISearchControlClient Client { get; set; }
+        protected override void OnEditValueChanged()
+        {
+            base.OnEditValueChanged();
+            if (Properties.FindDelay <= 0) ApplyFind();
+            else { delay.Stop(); delay.Interval = Properties.FindDelay; delay.Start(); }
+        }
+        public void ApplyFind() => Client?.ApplyFindFilter(Text);
+        public void ClearFilter() => EditValue = "";
+    }
+
+    public interface ISearchControlClient
+    {
+        void ApplyFindFilter(string filter);
+    }
+
+    /// <summary>A label that paints its text with Appearance, sizing itself by AutoSizeMode.</summary>
+    public class LabelControl : BaseControl
+    {
+        LabelAutoSizeMode autoSizeMode = LabelAutoSizeMode.Default;
+        public LabelControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; BackColor = Color.Transparent; Appearance.Changed += (s, e) => { Fit(); Invalidate(); }; }
+        public LabelAutoSizeMode AutoSizeMode { get => autoSizeMode; set { autoSizeMode = value; Fit(); } }
+        public bool AllowHtmlString { get; set; }
+        public LineLocation LineLocation { get; set; }
+        public bool LineVisible { get; set; }
+        public LabelLineOrientation LineOrientation { get; set; }
+        public bool ShowLineShadow { get; set; }
+        public LabelImageOptions ImageOptions { get; } = new LabelImageOptions();
+        public ImageAlignToText ImageAlignToText { get; set; }
+        public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
+        public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
+        public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
+        public virtual bool UseMnemonic { get; set; } = true;
+
+        protected string ShownText => AllowHtmlString ? Regex.Replace(Text ?? "", "<[^>]*>", "") : Text ?? "";
+        protected Font ShownFont => Appearance.GetFont(Font);
+
+        void Fit()
+        {
+            if (autoSizeMode == LabelAutoSizeMode.None || Parent == null) return;
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical) | TextFormatFlags.NoPadding;
+            var img = ImageOptions.GetImage();
+            var extra = img != null ? img.Width + 4 : 0;
+            if (autoSizeMode == LabelAutoSizeMode.Vertical)
+            {
+                var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, new Size(Math.Max(1, Width - Padding.Horizontal - extra), int.MaxValue), flags);
+                Height = Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical;
+            }
+            else if (Dock == DockStyle.None || Dock == DockStyle.Left || Dock == DockStyle.Right)
+            {
+                var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
+                Size = new Size(s.Width + Padding.Horizontal + extra, Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
+            }
+        }
+
+        protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Fit(); Invalidate(); }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Fit(); }
+        protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); Fit(); }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if (autoSizeMode == LabelAutoSizeMode.Vertical) Fit(); Invalidate(); }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var r = new Rectangle(Padding.Left, Padding.Top, Width - Padding.Horizontal, Height - Padding.Vertical);
+            if (!Appearance.BackColor.IsEmpty) using (var b = new SolidBrush(Appearance.BackColor)) e.Graphics.FillRectangle(b, ClientRectangle);
+            var img = ImageOptions.GetImage();
+            if (img != null) { e.Graphics.DrawImage(img, r.X, r.Y + (r.Height - img.Height) / 2, img.Width, img.Height); r.X += img.Width + 4; r.Width -= img.Width + 4; }
+            var fore = Enabled ? (Appearance.ForeColor.IsEmpty ? ForeColor : Appearance.ForeColor) : SystemColors.GrayText;
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None);
+            TextRenderer.DrawText(e.Graphics, ShownText, ShownFont, r, fore, flags);
+            if (LineVisible) e.Graphics.DrawLine(SystemPens.ControlDark, 0, Height - 1, Width, Height - 1);
+        }
+    }
+
+    public enum LabelLineOrientation { Default, Horizontal, Vertical }
+
+    public class LabelImageOptions : ImageCollectionImageOptions
+    {
+        public ImageAlignToText Alignment { get; set; }
+    }
+
+    public class HyperlinkClickEventArgs : EventArgs
+    {
+        public string Link { get; set; }
+        public string Text { get; set; }
+        public MouseEventArgs MouseArgs { get; set; }
+    }
+    public delegate void HyperlinkClickEventHandler(object sender, HyperlinkClickEventArgs e);
+
+    /// <summary>A label whose &lt;href=...&gt;text&lt;/href&gt; parts are links; clicking one raises HyperlinkClick.</summary>
+    public class HyperlinkLabelControl : LabelControl
+    {
+        static readonly Regex Href = new Regex("<href\\s*=\\s*\"?([^\">]*)\"?>(.*?)</href>", RegexOptions.IgnoreCase);
+        public HyperlinkLabelControl() { Cursor = Cursors.Hand; AllowHtmlString = true; }
+        public event HyperlinkClickEventHandler HyperlinkClick;
+        public AppearanceObject LinkAppearance { get; } = new AppearanceObject();
+
+        protected override void OnMouseClick(MouseEventArgs e)
+        {
+            base.OnMouseClick(e);
+            var m = Href.Match(Text ?? "");
+            var link = m.Success ? m.Groups[1].Value : Text;
+            var text = m.Success ? m.Groups[2].Value : Text;
+            HyperlinkClick?.Invoke(this, new HyperlinkClickEventArgs { Link = link, Text = text, MouseArgs = e });
+        }
+
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            var text = Regex.Replace(Href.Replace(Text ?? "", "$2"), "<[^>]*>", "");
+            var fore = Enabled ? (LinkAppearance.ForeColor.IsEmpty ? Color.Blue : LinkAppearance.ForeColor) : SystemColors.GrayText;
+            using (var f = new Font(ShownFont, ShownFont.Style | FontStyle.Underline))
+                TextRenderer.DrawText(e.Graphics, text, f, ClientRectangle, fore, Appearance.TextOptions.Flags(false));
+        }
+    }
+
+    public class SimpleButtonImageOptions : ImageCollectionImageOptions
+    {
+        public ImageAlignToText ImageToTextAlignment { get; set; }
+        public int ImageToTextIndent { get; set; }
+        public ImageLocation Location { get; set; }
+        public object ImageList { get => Images; set => Images = value; }
+    }
+
+    /// <summary>A push button; Click, DialogResult and AcceptButton/CancelButton work as on a WinForms button.</summary>
+    public class SimpleButton : BaseControl, IButtonControl
+    {
+        readonly Button button = new Button { Dock = DockStyle.Fill, UseVisualStyleBackColor = true };
+        public SimpleButton()
+        {
+            button.Click += (s, e) => OnClick(e);
+            button.MouseDown += (s, e) => OnMouseDown(e);
+            button.MouseUp += (s, e) => OnMouseUp(e);
+            button.KeyDown += (s, e) => OnKeyDown(e);
+            Controls.Add(button);
+            Appearance.Changed += (s, e) => Appearance.ApplyTo(button);
+        }
+        public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
+        public Image Image { get => ImageOptions.Image; set { ImageOptions.Image = value; ShowImage(); } }
+        public ImageLocation ImageLocation { get => ImageOptions.Location; set => ImageOptions.Location = value; }
+        public object ImageList { get => ImageOptions.Images; set => ImageOptions.Images = value; }
+        public int ImageIndex { get => ImageOptions.ImageIndex; set => ImageOptions.ImageIndex = value; }
+        public DialogResult DialogResult { get; set; }
+        public bool AllowFocus { get => button.TabStop; set => button.TabStop = value; }
+        public BaseButtonPaintStyle PaintStyle { get; set; }
+        public BorderStyles ButtonStyle { get; set; }
+        public bool AutoWidthInLayoutControl { get; set; }
+        public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
+        public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
+
+        public override string Text { get => base.Text; set { base.Text = value; button.Text = value; } }
+        protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = Text; }
+        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); Appearance.ApplyTo(button); }
+        public override void EndInit() => ShowImage();
+
+        void ShowImage()
+        {
+            var img = ImageOptions.GetImage();
+            button.Image = img;
+            if (img == null) return;
+            var loc = ImageOptions.Location;
+            button.ImageAlign = loc == ImageLocation.MiddleCenter ? ContentAlignment.MiddleCenter : loc == ImageLocation.MiddleRight ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
+            button.TextImageRelation = loc == ImageLocation.MiddleCenter && string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay : TextImageRelation.ImageBeforeText;
+        }
+
+        protected override void OnClick(EventArgs e)
+        {
+            if (DialogResult != DialogResult.None && FindForm() is Form f) f.DialogResult = DialogResult;
+            base.OnClick(e);
+        }
+
+        public void NotifyDefault(bool value) => button.NotifyDefault(value);
+        public void PerformClick() { if (CanSelect || Enabled) OnClick(EventArgs.Empty); }
+    }
+
+    public enum BaseButtonPaintStyle { Default, Light }
+
+    public class DropDownButton : SimpleButton
+    {
+        public object DropDownControl { get; set; }
+    }
+
+    /// <summary>A panel with a DevExpress-style border.</summary>
+    public class PanelControl : Panel, ISupportInitialize
+    {
+        BorderStyles borderStyle;
+        public PanelControl() { base.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle; Appearance.Changed += (s, e) => Appearance.ApplyTo(this); }
+        public new BorderStyles BorderStyle
+        {
+            get => borderStyle;
+            set { borderStyle = value; base.BorderStyle = value == BorderStyles.NoBorder ? System.Windows.Forms.BorderStyle.None : value == BorderStyles.Style3D ? System.Windows.Forms.BorderStyle.Fixed3D : System.Windows.Forms.BorderStyle.FixedSingle; }
+        }
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public string ToolTip { get; set; } = "";
+        public bool ShowCaption { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    /// <summary>A panel with a caption bar; children sit below the caption.</summary>
+    public class GroupControl : PanelControl
+    {
+        bool showCaption = true;
+        const int CaptionHeight = 21;
+        public GroupControl() { base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
+        public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
+        public GroupStyle GroupStyle { get; set; }
+        public Locations CaptionLocation { get; set; }
+        public HorzAlignment CaptionImageLocation { get; set; }
+        public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
+        public ImageCollectionImageOptions CaptionImageOptions { get; } = new ImageCollectionImageOptions();
+        public List<object> CustomHeaderButtons { get; } = new List<object>();
+        public override Rectangle DisplayRectangle
+        {
+            get { var r = base.DisplayRectangle; if (showCaption) { r.Y += CaptionHeight; r.Height -= CaptionHeight; } r.Inflate(-1, -1); return r; }
+        }
+        protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Invalidate(); }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var g = e.Graphics;
+            g.DrawRectangle(SystemPens.ControlDark, 0, 0, Width - 1, Height - 1);
+            if (!showCaption) return;
+            var cap = new Rectangle(0, 0, Width, CaptionHeight);
+            using (var b = new SolidBrush(AppearanceCaption.BackColor.IsEmpty ? ControlPaint.Dark(BackColor.A == 0 ? SystemColors.Control : BackColor, 0.05f) : AppearanceCaption.BackColor)) g.FillRectangle(b, cap);
+            g.DrawLine(SystemPens.ControlDark, 0, CaptionHeight - 1, Width, CaptionHeight - 1);
+            var text = cap; text.X += 6; text.Width -= 12;
+            var img = CaptionImageOptions.GetImage();
+            if (img != null) { g.DrawImage(img, text.X, (CaptionHeight - img.Height) / 2, img.Width, img.Height); text.X += img.Width + 4; }
+            TextRenderer.DrawText(g, Text, AppearanceCaption.GetFont(Font), text, AppearanceCaption.ForeColor.IsEmpty ? (Enabled ? ForeColor : SystemColors.GrayText) : AppearanceCaption.ForeColor,
+                TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix | (AppearanceCaption.TextOptions.HAlignment == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left));
+        }
+    }
+
+    public class SeparatorControl : Control
+    {
+        public SeparatorControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; }
+        public Orientation LineOrientation { get; set; }
+        public int LineThickness { get; set; } = 1;
+        public Color LineColor { get; set; }
+        public bool AutoSizeMode { get; set; }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            using (var p = new Pen(LineColor.IsEmpty ? SystemColors.ControlDark : LineColor, LineThickness))
+                if (LineOrientation == Orientation.Vertical) e.Graphics.DrawLine(p, Width / 2, Padding.Top, Width / 2, Height - Padding.Bottom);
+                else e.Graphics.DrawLine(p, Padding.Left, Height / 2, Width - Padding.Right, Height / 2);
+        }
+    }
+
+    public class XtraScrollableControl : ScrollableControl
+    {
+        public XtraScrollableControl() { AutoScroll = true; }
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
+        public bool FireScrollEventOnMouseWheel { get; set; }
+    }
+
+    public enum SplitFixedPanel { None, Panel1, Panel2 }
+    public enum SplitPanelVisibility { Both, Panel1, Panel2 }
+
+    /// <summary>Two panels with a movable splitter; Horizontal puts them side by side.</summary>
+    public class SplitContainerControl : SplitContainer, ISupportInitialize
+    {
+        public bool Horizontal { get => Orientation == Orientation.Vertical; set => Orientation = value ? Orientation.Vertical : Orientation.Horizontal; }
+        public int SplitterPosition { get => SplitterDistance; set { try { SplitterDistance = value; } catch (InvalidOperationException) { } catch (ArgumentException) { } } }
+        public new SplitFixedPanel FixedPanel { get => (SplitFixedPanel)(int)base.FixedPanel; set => base.FixedPanel = (System.Windows.Forms.FixedPanel)(int)value; }
+        public SplitPanelVisibility PanelVisibility
+        {
+            get => Panel1Collapsed ? SplitPanelVisibility.Panel2 : Panel2Collapsed ? SplitPanelVisibility.Panel1 : SplitPanelVisibility.Both;
+            set { Panel1Collapsed = value == SplitPanelVisibility.Panel2; Panel2Collapsed = value == SplitPanelVisibility.Panel1; }
+        }
+        public bool Collapsed { get => Panel1Collapsed; set => Panel1Collapsed = value; }
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public void BeginInit() { }
+        public void EndInit() { }
+    }
+
+    public class FormIconOptions
+    {
+        Icon icon;
+        internal Form Owner;
+        public Icon Icon { get => icon; set { icon = value; if (Owner != null && value != null) Owner.Icon = value; } }
+        public Image Image { get; set; }
+        public Image SvgImage { get; set; }
+        public bool ShowIcon { get; set; } = true;
+    }
+
+    /// <summary>A form with looks settings.</summary>
+    public class XtraForm : Form
+    {
+        public XtraForm() { IconOptions.Owner = this; }
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+        public FormIconOptions IconOptions { get; } = new FormIconOptions();
+        public FormBorderEffect FormBorderEffect { get; set; }
+        public bool AllowFormSkin { get; set; } = true;
+        public DefaultBoolean AllowMdiBar { get; set; }
+        public bool CloseBox { get => ControlBox; set => ControlBox = value; }
+        public bool ShowMdiChildCaptionInParentTitle { get; set; }
+        public string HtmlText { get => Text; set => Text = value; }
+        protected override void OnLoad(EventArgs e) { Appearance.ApplyTo(this); base.OnLoad(e); }
+    }
+
+    public class XtraUserControl : UserControl
+    {
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public AppearanceObject Appearance { get; } = new AppearanceObject();
+    }
+
+    public class XtraMessageBoxArgs
+    {
+        public IWin32Window Owner { get; set; }
+        public string Text { get; set; }
+        public string Caption { get; set; }
+        public DialogResult[] Buttons { get; set; }
+        public Icon Icon { get; set; }
+        public int DefaultButtonIndex { get; set; }
+    }
+
+    /// <summary>A message box; Show returns the button the user pressed.</summary>
+    public static class XtraMessageBox
+    {
+        public static bool AllowCustomLookAndFeel { get; set; }
+        public static DialogResult Show(string text) => MessageBox.Show(text);
+        public static DialogResult Show(string text, string caption) => MessageBox.Show(text, caption);
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons) => MessageBox.Show(text, caption, buttons);
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(text, caption, buttons, icon);
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) => MessageBox.Show(text, caption, buttons, icon, defaultButton);
+        public static DialogResult Show(IWin32Window owner, string text) => MessageBox.Show(owner, text);
+        public static DialogResult Show(IWin32Window owner, string text, string caption) => MessageBox.Show(owner, text, caption);
+        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons) => MessageBox.Show(owner, text, caption, buttons);
+        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(owner, text, caption, buttons, icon);
+        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) => MessageBox.Show(owner, text, caption, buttons, icon, defaultButton);
+        public static DialogResult Show(UserLookAndFeel lookAndFeel, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(text, caption, buttons, icon);
+        public static DialogResult Show(UserLookAndFeel lookAndFeel, IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(owner, text, caption, buttons, icon);
+    }
+}
+
+namespace DevExpress.XtraEditors.Popup
+{
+    public enum ColorDialogType { Simple, Advanced }
+}
+
+namespace DevExpress.XtraEditors.DXErrorProvider
+{
+    public enum ErrorType { None, Default, Information, Warning, Critical, User1 }
+
+    public class DXErrorProvider : System.Windows.Forms.ErrorProvider
+    {
+        public DXErrorProvider() { }
+        public DXErrorProvider(System.ComponentModel.IContainer container) : base(container) { }
+        public void SetError(Control control, string text, ErrorType type) => SetError(control, text);
+    }
+}
+

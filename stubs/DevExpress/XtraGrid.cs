@@ -1,0 +1,153 @@
+// Stands in for DevExpress (XtraGrid): a grid of rows bound to a list, on a WinForms DataGridView, written from the parts' calls.
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.Utils;
+using DevExpress.XtraEditors.Repository;
+using DevExpress.XtraGrid.Columns;
+using DevExpress.XtraGrid.Views.Base;
+using DevExpress.XtraGrid.Views.Grid;
+
+namespace DevExpress.XtraGrid.Columns
+{
+    public class OptionsColumn
+    {
+        public bool AllowEdit { get; set; } = true;
+        public bool AllowMove { get; set; } = true;
+        public bool AllowShowHide { get; set; } = true;
+        public bool AllowSize { get; set; } = true;
+        public DefaultBoolean AllowSort { get; set; }
+        public bool AllowFocus { get; set; } = true;
+        public bool ReadOnly { get; set; }
+    }
+
+    public class OptionsColumnFilter { public bool AllowFilter { get; set; } = true; }
+
+    public class GridColumn : Component
+    {
+        public string Caption { get; set; } = "";
+        public string FieldName { get; set; } = "";
+        public string Name { get; set; } = "";
+        public int Width { get; set; } = 75;
+        public int MinWidth { get; set; } = 20;
+        public int MaxWidth { get; set; }
+        public bool Visible { get; set; }
+        public int VisibleIndex { get; set; } = -1;
+        public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
+        public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
+        public RepositoryItem ColumnEdit { get; set; }
+        public Data.UnboundColumnType UnboundType { get; set; }
+        public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
+        public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
+    }
+
+    public class GridColumnCollection : XtraEditors.Controls.Collection<GridColumn>
+    {
+        public void AddRange(GridColumn[] columns) => base.AddRange(columns);
+        public GridColumn this[string fieldName] => this.FirstOrDefault(c => c.FieldName == fieldName);
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Base
+{
+    public class BaseView : Component, ISupportInitialize
+    {
+        public GridControl GridControl { get; set; }
+        public string Name { get; set; } = "";
+        public void BeginInit() { }
+        public void EndInit() => GridControl?.ShowColumns();
+    }
+
+    public class ColumnView : BaseView
+    {
+        public GridColumnCollection Columns { get; } = new GridColumnCollection();
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Grid
+{
+    public class GridOptionsBehavior { public DefaultBoolean AllowAddRows { get; set; } public DefaultBoolean AllowDeleteRows { get; set; } public bool Editable { get; set; } = true; }
+    public class GridOptionsFind { public bool AllowFindPanel { get; set; } = true; }
+    public class GridOptionsMenu { public bool EnableColumnMenu { get; set; } = true; public bool EnableFooterMenu { get; set; } = true; public bool EnableGroupPanelMenu { get; set; } = true; public DefaultBoolean ShowAddNewSummaryItem { get; set; } public bool ShowAutoFilterRowItem { get; set; } = true; }
+    public class GridOptionsNavigation { public bool AutoFocusNewRow { get; set; } }
+    public class GridOptionsView { public bool ShowGroupPanel { get; set; } = true; public bool ShowIndicator { get; set; } = true; public bool ColumnAutoWidth { get; set; } = true; }
+
+    /// <summary>The rows view of a GridControl: its columns and selection.</summary>
+    public class GridView : ColumnView
+    {
+        public GridOptionsBehavior OptionsBehavior { get; } = new GridOptionsBehavior();
+        public GridOptionsFind OptionsFind { get; } = new GridOptionsFind();
+        public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
+        public GridOptionsNavigation OptionsNavigation { get; } = new GridOptionsNavigation();
+        public GridOptionsView OptionsView { get; } = new GridOptionsView();
+        public int FocusedRowHandle { get => GridControl?.CurrentCell?.RowIndex ?? -1; set { if (GridControl != null && value >= 0 && value < GridControl.Rows.Count) GridControl.CurrentCell = GridControl.Rows[value].Cells.Cast<DataGridViewCell>().FirstOrDefault(c => c.Visible); } }
+        public int RowCount => GridControl?.Rows.Count ?? 0;
+        public object GetRow(int rowHandle) => GridControl != null && rowHandle >= 0 && rowHandle < GridControl.Rows.Count ? GridControl.Rows[rowHandle].DataBoundItem : null;
+        public object GetFocusedRow() => GetRow(FocusedRowHandle);
+        public int[] GetSelectedRows() => GridControl == null ? new int[0] : GridControl.SelectedCells.Cast<DataGridViewCell>().Select(c => c.RowIndex).Concat(GridControl.SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index)).Distinct().OrderBy(i => i).ToArray();
+
+        /// <summary>Removes the selected rows from the bound list.</summary>
+        public void DeleteSelectedRows()
+        {
+            if (GridControl == null) return;
+            var rows = GetSelectedRows().Select(GetRow).Where(r => r != null).ToList();
+            if (GridControl.DataSource is IList list) foreach (var r in rows) list.Remove(r);
+        }
+        public void DeleteRow(int rowHandle) { var r = GetRow(rowHandle); if (r != null && GridControl.DataSource is IList list) list.Remove(r); }
+        public void RefreshData() => GridControl?.Refresh();
+        public void PostEditor() => GridControl?.EndEdit();
+        public void CloseEditor() => GridControl?.EndEdit();
+        public bool UpdateCurrentRow() => GridControl?.EndEdit() ?? false;
+    }
+}
+
+namespace DevExpress.XtraGrid.Views.Grid.ViewInfo { internal static class Placeholder { } }
+namespace DevExpress.XtraGrid.Views.BandedGrid { internal static class Placeholder { } }
+namespace DevExpress.XtraGrid.Views { internal static class Placeholder { } }
+
+namespace DevExpress.XtraGrid
+{
+    public class ViewCollection : XtraEditors.Controls.Collection<BaseView>
+    {
+        public void AddRange(BaseView[] views) => base.AddRange(views);
+    }
+
+    /// <summary>A grid bound to DataSource; its columns come from MainView's columns (FieldName, Caption, Width).</summary>
+    public class GridControl : DataGridView, ISupportInitialize
+    {
+        BaseView mainView;
+        public GridControl()
+        {
+            AutoGenerateColumns = false;
+            AllowUserToAddRows = false;
+            RowHeadersVisible = false;
+            SelectionMode = DataGridViewSelectionMode.FullRowSelect;
+            BackgroundColor = System.Drawing.SystemColors.Window;
+        }
+        public BaseView MainView { get => mainView; set { mainView = value; if (value != null) value.GridControl = this; ShowColumns(); } }
+        public ViewCollection ViewCollection { get; } = new ViewCollection();
+        public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
+        public LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new LookAndFeel.UserLookAndFeel();
+        public object DefaultView => mainView;
+
+        internal void ShowColumns()
+        {
+            if (!(mainView is ColumnView v)) return;
+            Columns.Clear();
+            foreach (var c in v.Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex))
+                Columns.Add(new DataGridViewTextBoxColumn
+                {
+                    DataPropertyName = c.FieldName, HeaderText = c.Caption, Name = c.Name == "" ? c.FieldName : c.Name, Width = Math.Max(c.Width, 2),
+                    ReadOnly = c.OptionsColumn.ReadOnly || !c.OptionsColumn.AllowEdit, MinimumWidth = Math.Max(2, c.MinWidth),
+                    AutoSizeMode = c == v.Columns.Where(x => x.Visible).OrderBy(x => x.VisibleIndex).Last() ? DataGridViewAutoSizeColumnMode.Fill : DataGridViewAutoSizeColumnMode.NotSet,
+                });
+        }
+
+        public void BeginInit() { }
+        public void EndInit() => ShowColumns();
+        public void ForceInitialize() => ShowColumns();
+        public void RefreshDataSource() => Refresh();
+    }
+}

@@ -1,0 +1,102 @@
+// Stands in for DevExpress (XtraTab): tab pages on a WinForms TabControl, written from the parts' calls.
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using DevExpress.LookAndFeel;
+using DevExpress.Utils;
+
+namespace DevExpress.XtraTab
+{
+    public class TabPageChangedEventArgs : EventArgs
+    {
+        public TabPageChangedEventArgs(XtraTabPage prevPage, XtraTabPage page) { PrevPage = prevPage; Page = page; }
+        public XtraTabPage PrevPage { get; }
+        public XtraTabPage Page { get; }
+    }
+    public delegate void TabPageChangedEventHandler(object sender, TabPageChangedEventArgs e);
+
+    public class TabPageChangingEventArgs : TabPageChangedEventArgs
+    {
+        public TabPageChangingEventArgs(XtraTabPage prevPage, XtraTabPage page) : base(prevPage, page) { }
+        public bool Cancel { get; set; }
+    }
+    public delegate void TabPageChangingEventHandler(object sender, TabPageChangingEventArgs e);
+
+    public class PageAppearance
+    {
+        public AppearanceObject Header { get; } = new AppearanceObject();
+        public AppearanceObject HeaderActive { get; } = new AppearanceObject();
+        public AppearanceObject PageClient { get; } = new AppearanceObject();
+    }
+
+    public class XtraTabPage : TabPage
+    {
+        bool pageEnabled = true;
+        public XtraTabPage() { UseVisualStyleBackColor = true; }
+        public bool PageEnabled { get => pageEnabled; set { pageEnabled = value; Enabled = value; } }
+        public bool PageVisible { get; set; } = true;
+        public PageAppearance Appearance { get; } = new PageAppearance();
+        public ImageCollectionImageOptions ImageOptions { get; } = new ImageCollectionImageOptions();
+        public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
+        public DefaultBoolean ShowCloseButton { get; set; }
+        public string Tooltip { get; set; } = "";
+        public new void Show() { if (Parent is TabControl t) t.SelectedTab = this; base.Show(); }
+    }
+
+    /// <summary>Pages with headers (hidden when ShowTabHeader is False); selecting a page raises SelectedPageChanged.</summary>
+    public class XtraTabControl : TabControl, System.ComponentModel.ISupportInitialize
+    {
+        DefaultBoolean showTabHeader = DefaultBoolean.Default;
+        XtraTabPage previous;
+        public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
+        public PageAppearance AppearancePage { get; } = new PageAppearance();
+        public string PaintStyleName { get; set; } = "";
+        public TabHeaderLocation HeaderLocation { get; set; }
+        public TabOrientation HeaderOrientation { get; set; }
+        public TabButtonShowMode ClosePageButtonShowMode { get; set; }
+        public event TabPageChangedEventHandler SelectedPageChanged;
+        public event TabPageChangingEventHandler SelectedPageChanging;
+        public event EventHandler CloseButtonClick;
+
+        public DefaultBoolean ShowTabHeader
+        {
+            get => showTabHeader;
+            set
+            {
+                showTabHeader = value;
+                if (value == DefaultBoolean.False) { Appearance = TabAppearance.FlatButtons; ItemSize = new Size(0, 1); SizeMode = TabSizeMode.Fixed; }
+                else { Appearance = TabAppearance.Normal; SizeMode = TabSizeMode.Normal; ItemSize = new Size(0, 18); }
+            }
+        }
+
+        public XtraTabPage SelectedTabPage { get => SelectedTab as XtraTabPage; set => SelectedTab = value; }
+        public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
+
+        protected override void OnSelecting(TabControlCancelEventArgs e)
+        {
+            base.OnSelecting(e);
+            var page = e.TabPage as XtraTabPage;
+            if (page != null && !page.PageEnabled) { e.Cancel = true; return; }
+            var args = new TabPageChangingEventArgs(previous, page);
+            SelectedPageChanging?.Invoke(this, args);
+            e.Cancel |= args.Cancel;
+        }
+
+        protected override void OnSelectedIndexChanged(EventArgs e)
+        {
+            base.OnSelectedIndexChanged(e);
+            var page = SelectedTab as XtraTabPage;
+            var prev = previous;
+            previous = page;
+            SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, page));
+        }
+
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (previous == null) previous = SelectedTab as XtraTabPage; }
+        public void BeginInit() { }
+        public void EndInit() { previous = SelectedTab as XtraTabPage; }
+    }
+
+    public enum TabHeaderLocation { Top, Bottom, Left, Right }
+    public enum TabOrientation { Default, Horizontal, Vertical }
+    public enum TabButtonShowMode { Default, Never, Always, WhenActiveAndHovered, OnMouseHover, OnlyInHeader }
+}
