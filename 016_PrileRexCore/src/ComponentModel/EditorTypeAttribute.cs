@@ -25,7 +25,40 @@ namespace PrileRex.Core.ComponentModel
         DateTime,
 
         /// <summary>An enum constant representing the version option.</summary>
-        Version
+        Version,
+
+        /// <summary>A name and value pair.</summary>
+        NameValuePair = 6,
+
+        /// <summary>An IPv4 address or network.</summary>
+        IPv4Network = 7,
+
+        /// <summary>A flag value.</summary>
+        Flag = 8,
+
+        /// <summary>A list of values.</summary>
+        List = 9,
+
+        /// <summary>A size in bytes, compared as a whole number.</summary>
+        Size = 10,
+
+        /// <summary>Another name for Decimal (a double).</summary>
+        Double = Decimal,
+
+        /// <summary>Another name for Integer (a long).</summary>
+        Long = Integer,
+
+        /// <summary>Another name for String.</summary>
+        Text = String,
+
+        /// <summary>Another name for DateTime.</summary>
+        System_DateTime = DateTime,
+
+        /// <summary>Another name for Boolean.</summary>
+        System_Boolean = Boolean,
+
+        /// <summary>Another name for List.</summary>
+        Many = List,
     }
 
     /// <summary>
@@ -150,6 +183,8 @@ namespace PrileRex.Core.ComponentModel
             switch (type)
             {
                 case ValueTypes.Integer: return typeof(Int64);
+                // A size (for example a file size in bytes) compares as a whole number.
+                case ValueTypes.Size: return typeof(Int64);
                 case ValueTypes.Decimal: return typeof(Double);
                 case ValueTypes.Boolean: return typeof(Boolean);
                 case ValueTypes.DateTime: return typeof(DateTime);

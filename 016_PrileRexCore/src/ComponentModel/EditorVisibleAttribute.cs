@@ -102,8 +102,9 @@ namespace PrileRex.Core.ComponentModel
         /// </returns>
         public static IEnumerable<TUnknownType> GetVisibleValues<TUnknownType>(this Type type, params Object[] conditions) where TUnknownType : struct
         {
-            // type must be the enum TUnknownType itself, or the array cast throws.
-            return ((TUnknownType[])Enum.GetValues(type)).Where(value => value.IsVisible(conditions));
+            // type must be the enum TUnknownType itself, or the array cast throws. Distinct: a
+            // value with two names (an alias) is listed once.
+            return ((TUnknownType[])Enum.GetValues(type)).Distinct().Where(value => value.IsVisible(conditions));
         }
 
         /// <summary>

@@ -25,6 +25,33 @@ namespace PrileRex.Core.Logging
 
         /// <summary>General information exceptions.</summary>
         Information = 5,
+
+        /// <summary>Debugging detail, below Information.</summary>
+        Debug = 6,
+
+        /// <summary>Verbose detail, below Debug.</summary>
+        Verbose = 7,
+
+        /// <summary>The most detailed level; as a threshold it lets every line through.</summary>
+        Debug3 = 8,
+
+        /// <summary>Another name for FatalError.</summary>
+        Critical = FatalError,
+
+        /// <summary>Another name for Error, used for caught exceptions.</summary>
+        Exception = Error,
+
+        /// <summary>Another name for Warning.</summary>
+        Warn = Warning,
+
+        /// <summary>Another name for Warning.</summary>
+        TSWarn = Warning,
+
+        /// <summary>Another name for Information.</summary>
+        Info = Information,
+
+        /// <summary>Another name for Notification: a line worth seeing whatever the threshold.</summary>
+        Interesting = Notification,
     }
 
     /// <summary>

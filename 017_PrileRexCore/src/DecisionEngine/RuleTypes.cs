@@ -6,6 +6,9 @@ namespace PrileRex.Core.DecisionEngine
     public enum RuleTypes
     {
         User,
-        System
+        System,
+
+        /// <summary>Another name for System: a rule added by the program itself.</summary>
+        Allow = System,
     }
 }

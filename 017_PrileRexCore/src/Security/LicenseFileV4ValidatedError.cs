@@ -43,6 +43,9 @@ namespace PrileRex.Core.Security
         /// <summary>
         /// The license invalid.
         /// </summary>
-        InvalidLicense
+        InvalidLicense,
+
+        /// <summary>The licence is for another product.</summary>
+        InvalidProductType,
     }
 }

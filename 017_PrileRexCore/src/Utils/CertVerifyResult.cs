@@ -58,6 +58,15 @@ namespace PrileRex.Core.Utils
         /// <summary>
         /// The untrusted root
         /// </summary>
-        UntrustedRoot = 0x800B0109
+        UntrustedRoot = 0x800B0109,
+
+        /// <summary>Another name for FileNotSigned.</summary>
+        TRUST_E_NOSIGNATURE = FileNotSigned,
+
+        /// <summary>Another name for SignatureOrFileCorrupt.</summary>
+        TRUST_E_BAD_DIGEST = SignatureOrFileCorrupt,
+
+        /// <summary>Another name for ActionUnknown.</summary>
+        TRUST_E_ACTION_UNKNOWN = ActionUnknown,
     }
 }

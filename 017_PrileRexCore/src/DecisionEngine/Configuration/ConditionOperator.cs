@@ -37,6 +37,18 @@ namespace PrileRex.Core.DecisionEngine.Configuration
 
         [EditorDescription("Regular Expression")]
         [EditorVisible(true, ValueTypes.List, ValueTypes.IPv4Network)]
-        RegExpression
+        RegExpression,
+
+        /// <summary>Another name for Is. It carries the attributes of Is, so that whichever name
+        /// ToString picks, the operator binds to the Is methods and shows as "Is".</summary>
+        [MemberName("Is")]
+        [EditorDescription("Is")]
+        IsEqualTo = Is,
+
+        /// <summary>Another name for Is. It carries the attributes of Is, so that whichever name
+        /// ToString picks, the operator binds to the Is methods and shows as "Is".</summary>
+        [MemberName("Is")]
+        [EditorDescription("Is")]
+        Equal = Is,
     }
 }

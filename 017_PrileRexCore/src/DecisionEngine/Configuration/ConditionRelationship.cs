@@ -6,6 +6,9 @@ namespace PrileRex.Core.DecisionEngine.Configuration
     public enum ConditionRelationship
     {
         And,
-        Or
+        Or,
+
+        /// <summary>Another name for And: every condition must match.</summary>
+        All = And,
     }
 }

@@ -28,6 +28,10 @@ namespace PrileRex.Core.DecisionEngine.Configuration
         /// At most one Rule entry is kept.
         /// </summary>
         [ExtenderTypeConstraint(ExtenderTypeConstraintFlags.Single)]
-        Rule
+        Rule,
+
+        /// <summary>A parent rule, stored as JSON text.</summary>
+        [ExtenderTypeConstraint(ExtenderTypeConstraintFlags.Single)]
+        ParentRuleData
     }
 }
