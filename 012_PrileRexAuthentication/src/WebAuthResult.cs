@@ -5,6 +5,9 @@ namespace PrileRex.Authentication
         None,
         Cancel,
         Close,
-        Navigate
+        Navigate,
+        // The Azure flow's names for Close (code received) and Cancel (no code).
+        Succeeded = Close,
+        Failed = Cancel
     }
 }

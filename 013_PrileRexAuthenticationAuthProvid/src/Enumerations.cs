@@ -32,7 +32,13 @@ namespace PrileRex.Authentication.AuthProviderDetails
             GoogleIdP = 8,
             OneLogin = 9,
             Auth0 = 10,
-            WindowsAccount = 11
+            WindowsAccount = 11,
+            MsOktaMgmt = 12,
+            // Other names the callers use for the same providers.
+            Ping = PingForCustomer,
+            LdapV1 = LDAP,
+            LdapV2 = LDAPv2,
+            AzureAD = Azure
 
         }
 
@@ -42,7 +48,9 @@ namespace PrileRex.Authentication.AuthProviderDetails
             AccessToken = 1,
             RefreshToken = 2,
             ServerAccessToken = 3,
-            OktaServiceAppAccessToken = 4
+            OktaServiceAppAccessToken = 4,
+            IDToken = IdToken,
+            ServiceAppToken = OktaServiceAppAccessToken
         }
 
         public enum AzurePrompt
@@ -50,7 +58,9 @@ namespace PrileRex.Authentication.AuthProviderDetails
             ForceLogin = 0,
             SelectAccount = 1,
             AskConsent = 2,
-            None = 3
+            None = 3,
+            Login = ForceLogin,
+            Consent = AskConsent
         }
 
         public enum OktaPrompt
@@ -58,7 +68,8 @@ namespace PrileRex.Authentication.AuthProviderDetails
             None = 0,
             Login = 1,
             Consent = 2,
-            LoginConsent = 3
+            LoginConsent = 3,
+            Login_Consent = LoginConsent
         }
 
         /// <summary>
@@ -79,7 +90,17 @@ namespace PrileRex.Authentication.AuthProviderDetails
             GroupsRetrievalFailure,
             IdTokenRevokationFailure,
             AccessTokenRevokationFailure,
-            RefreshTokenRevokationFailure
+            RefreshTokenRevokationFailure,
+            TokenUsed,
+            CommunicationError,
+            // Other names the validators use for the same errors.
+            NoErrors = NoError,
+            JsonParse = InvalidClientTokenFormat,
+            TokenParamsErr = InvalidClientTokenFormat,
+            Signature = InvalidSignature,
+            TokenSigErr = InvalidSignature,
+            AccountIsNotValid = InvalidUser,
+            AccountIsNotInGroup = GroupsRetrievalFailure
         }
 
         /// <summary>

@@ -1,5 +1,5 @@
 using System;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 
 namespace PrileRex.Authentication.AuthProviderDetails
 {

@@ -6,7 +6,7 @@ using System.Security.Cryptography;
 using System.Text;
 using System.Text.Json;
 using System.Text.Json.Serialization;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.Common;
 using PrileRex.Authentication.Interfaces;
 using PrileRex.Authentication.Models;
@@ -103,7 +103,7 @@ namespace PrileRex.Authentication.Authenticators
                                 // entries to tokenUri. The response JSON is read into AzAuthInfo
                                 // whatever the HTTP status.
                                 AzAuthInfo authInfo = JsonSerializer.Deserialize<AzAuthInfo>(webRequest.PostAsync(OAuthFlowParameters.First(elm => elm.Key.Equals("tokenUri")).Value[0],
-                                                                                                                         new ByteArrayContent(Encoding.UTF8.GetBytes(AppendUriFragments(OAuthFlowParameters.Where(elm => (elm.Value[1].Equals("common")) || (elm.Value[1].Equals("token")))))))
+                                                                                                                         new StringContent(AppendUriFragments(OAuthFlowParameters.Where(elm => (elm.Value[1].Equals("common")) || (elm.Value[1].Equals("token")))), Encoding.UTF8, "application/x-www-form-urlencoded"))
                                                                                                             .GetAwaiter().GetResult().Content.ReadAsStringAsync().GetAwaiter().GetResult(), _serializerOptions);
 
                                 // Errors from the provider come back in the body, so a non-empty

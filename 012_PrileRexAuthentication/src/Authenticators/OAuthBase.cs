@@ -6,10 +6,11 @@ using System.Net.Http;
 using System.Text.Json;
 using System.Text.Json.Serialization;
 using System.Threading.Tasks;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.Common;
 using PrileRex.Authentication.Interfaces;
 using PrileRex.Authentication.Models;
+using PrileRex.Authentication.AuthProviderDetails.Models.Okta;
 
 namespace PrileRex.Authentication.Authenticators
 {
@@ -51,9 +52,9 @@ namespace PrileRex.Authentication.Authenticators
                 { "grant_type", new string[] {"authorization_code", "token" } }
             };
 
-            // Only Azure without a discovery URL skips discovery. Empty endpoint slots are created
-            // for the subclass to fill.
-            if ((authProvider == AuthProviderType.Azure) && (string.IsNullOrEmpty(discoveryUrl)))
+            // Without a discovery URL (Azure by tenant, Ping by its base URI) discovery is skipped.
+            // Empty endpoint slots are created for the subclass to fill.
+            if (string.IsNullOrEmpty(discoveryUrl))
             {
                 _oauthFlowParameters.Add("authorizationUri", new string[] {"", "" });
                 _oauthFlowParameters.Add("tokenUri", new string[] { "", "" });

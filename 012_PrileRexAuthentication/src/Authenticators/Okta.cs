@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Net.Http;
 using System.Text.Json;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.Interfaces;
 using PrileRex.Authentication.Models;
 using PrileRex.Core.Logging;
@@ -105,7 +105,7 @@ namespace PrileRex.Authentication.Authenticators
                 }
                 catch (Exception e)
                 {
-                    Logger.CLogger.LogException("Failed to authenticate to Okta tenant", e);
+                    Logger.CLogger.LogException("Failed to authenticate to Okta tenant", e, LoggingSeverity.Error);
                     OktaAuthInfo info = new OktaAuthInfo(string.Empty, string.Empty, 0, string.Empty, string.Empty, string.Empty, string.Empty, string.Empty, string.Empty);
                     completion?.Invoke(false, info);
                 }

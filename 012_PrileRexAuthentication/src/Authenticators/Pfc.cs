@@ -6,7 +6,7 @@ using System.Net.Http;
 using System.Security.Cryptography;
 using System.Text;
 using System.Text.Json;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.Interfaces;
 using PrileRex.Authentication.Models;
 using PrileRex.Core.Logging;
@@ -92,7 +92,7 @@ namespace PrileRex.Authentication.Authenticators
                 }
                 catch (Exception e)
                 {
-                    Logger.CLogger.LogException("Failed to authenticate to PingOne Environment", e);
+                    Logger.CLogger.LogException("Failed to authenticate to PingOne Environment", e, LoggingSeverity.Error);
                     PfcAuthInfo info = new PfcAuthInfo(string.Empty, string.Empty, default, 0, string.Empty, string.Empty, string.Empty, string.Empty, string.Empty, 0, string.Empty);
                     completion?.Invoke(false, info);
                     return;

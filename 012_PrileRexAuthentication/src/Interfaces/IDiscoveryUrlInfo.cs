@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Text.Json.Serialization;
-using PrileRex.Authentication.Models;
 
 namespace PrileRex.Authentication.Interfaces
 {

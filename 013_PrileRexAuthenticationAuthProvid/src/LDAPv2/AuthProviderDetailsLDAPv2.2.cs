@@ -7,7 +7,7 @@ namespace PrileRex.Authentication.AuthProviderDetails.LDAPv2
     /// <summary>
     /// Settings for a directory connection that may span several domains.
     /// </summary>
-    public class AuthProviderDetailsLDAPv2
+    public partial class AuthProviderDetailsLDAPv2
     {
         /// <summary>
         /// IP Address or FQDN to pass to LdapConnection

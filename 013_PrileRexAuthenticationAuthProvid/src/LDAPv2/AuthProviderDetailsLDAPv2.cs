@@ -3,10 +3,10 @@ using System.Collections.Generic;
 namespace PrileRex.Authentication.AuthProviderDetails.LDAPv2
 {
     /// <summary>
-    /// Directory settings; unlike the Windows account provider, groups come as one comma-separated
-    /// string here.
+    /// Directory settings: the attribute mapping. The connection and the groups are in
+    /// AuthProviderDetailsLDAPv2.2.cs.
     /// </summary>
-    public class AuthProviderDetailsLDAPv2
+    public partial class AuthProviderDetailsLDAPv2
     {
         /// <summary>
         /// Key value pairs of LDAP attribute names and users parameters names
@@ -14,14 +14,6 @@ namespace PrileRex.Authentication.AuthProviderDetails.LDAPv2
         /// then just copy the same attribute name for both the LDAP attribute's name and the Kiosk CustomValue
         /// </summary>
         public List<AttributeConfiguration_LDAPv2> AttributeConfigurations { get; set; }
-        /// <summary>
-        /// A comma seperated list of groups the user should be part of.
-        /// Use CASE_INSENSITIVE syntax
-        /// Unsupported characters in the list are:
-        ///  1). /
-        /// <returns>Optional</returns>
-        /// </summary>
-        public string GroupAuthorisation { get; set; }
     }
 
 }

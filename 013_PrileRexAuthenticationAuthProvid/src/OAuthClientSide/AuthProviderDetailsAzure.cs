@@ -1,5 +1,5 @@
 using PrileRex.Authentication.AuthProviderDetails.OAuthServerSide.Azure;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.AuthProviderDetails.Interfaces;
 
 namespace PrileRex.Authentication.AuthProviderDetails.OAuthClientSide

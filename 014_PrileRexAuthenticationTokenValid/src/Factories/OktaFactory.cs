@@ -1,4 +1,4 @@
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.AuthProviderDetails.OAuthClientSide;
 using PrileRex.Authentication.TokenValidation.Idps;
 using PrileRex.Authentication.TokenValidation.Interfaces;

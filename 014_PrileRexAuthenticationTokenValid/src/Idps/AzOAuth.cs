@@ -1,6 +1,6 @@
 using System.Net.Http;
 
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.AuthProviderDetails.Interfaces;
 using PrileRex.Authentication.AuthProviderDetails.OAuthClientSide;
 using PrileRex.Authentication.Common;

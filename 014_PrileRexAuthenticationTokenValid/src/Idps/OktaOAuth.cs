@@ -6,7 +6,7 @@ using PrileRex.Core.Logging;
 using System;
 using System.Text;
 using System.Threading.Tasks;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.AuthProviderDetails.Interfaces;
 using PrileRex.Authentication.AuthProviderDetails.Models.Okta;
 using PrileRex.Authentication.AuthProviderDetails.OAuthClientSide;

@@ -1,6 +1,7 @@
 using System.Collections.Generic;
 using System.Text.Json;
 using System.Text.Json.Serialization;
+using PrileRex.Authentication.Interfaces;
 
 namespace PrileRex.Authentication.AuthProviderDetails.Models.Okta
 {
@@ -8,7 +9,7 @@ namespace PrileRex.Authentication.AuthProviderDetails.Models.Okta
     /// OpenID discovery document. The properties are get-only, so deserialisation fills them
     /// through the constructor, whose parameter names match the property names.
     /// </summary>
-    public class OktaDiscoveryUrlInfo
+    public class OktaDiscoveryUrlInfo : IDiscoveryUrlInfo
     {
         public OktaDiscoveryUrlInfo(string issuer,
             string authorizationEndpoint,

@@ -1,4 +1,4 @@
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Authentication.AuthProviderDetails.Interfaces;
 using System;
 
