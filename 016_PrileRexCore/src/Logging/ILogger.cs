@@ -25,6 +25,9 @@ namespace PrileRex.Core.Logging
 
         /// <summary>General information exceptions.</summary>
         Information = 5,
+
+        /// <summary>Debugging detail, below Information.</summary>
+        Debug = 6,
     }
 
     /// <summary>
