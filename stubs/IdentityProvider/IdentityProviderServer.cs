@@ -70,8 +70,9 @@ namespace IdentityProvider
                 Console.WriteLine("Azure discovery: " + server.AzureDiscoveryUrl("{tenant-guid}"));
                 Console.WriteLine("Okta discovery:  " + server.OktaDiscoveryUrl + "  (OktaDomain " + server.OktaDomain + ")");
                 Console.WriteLine("Graph: " + server.BaseUrl + "/graph (set PRILEREX_GRAPH_URL to it). Users: " + string.Join(", ", server.Users.Select(u => u.Login)));
-                Console.WriteLine("Press Enter to stop.");
-                Console.ReadLine();
+                Console.WriteLine("Press Enter to stop (without a console it runs until it is ended).");
+                if (Console.ReadLine() == null)
+                    System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
             }
         }
 

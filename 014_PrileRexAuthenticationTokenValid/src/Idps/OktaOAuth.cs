@@ -262,7 +262,7 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 							sb.AppendLine($"Issuer: {issuer}");
 							sb.AppendLine($"ClientId: {clientId}");
 							Logger.CLogger.Log("OAuth Okta Token Revocation Async: " + sb.ToString(), LoggingSeverity.Error, nameof(RevokeTokenAsync));
-							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, clientId, issuer);
+							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, issuer, clientId);
 						}
 					}
 					catch (Exception e)
@@ -271,7 +271,7 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 						sb.AppendLine($"Message: {e.Message}");
 						sb.AppendLine($"InnerException: {e.InnerException?.ToString()}");
 						Logger.CLogger.Log("OAuth Okta Token Revocation Async: " + sb.ToString(), LoggingSeverity.Error, nameof(RevokeTokenAsync));
-						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, clientId, issuer);
+						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, issuer, clientId);
 					}
 
 					break;
@@ -292,7 +292,7 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 							sb.AppendLine($"Issuer: {issuer}");
 							sb.AppendLine($"ClientId: {clientId}");
 							Logger.CLogger.Log("OAuth Okta Token Revocation Async: " + sb.ToString(), LoggingSeverity.Error, nameof(RevokeTokenAsync));
-							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, clientId, issuer);
+							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, issuer, clientId);
 						}
 					}
 					catch (Exception e)
@@ -301,7 +301,7 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 						sb.AppendLine($"Message: {e.Message}");
 						sb.AppendLine($"InnerException: {e.InnerException?.ToString()}");
 						Logger.CLogger.Log("OAuth Okta Token Revocation Async: " + sb.ToString(), LoggingSeverity.Error, nameof(RevokeTokenAsync));
-						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, clientId, issuer);
+						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, issuer, clientId);
 					}
 
 					break;
@@ -321,7 +321,7 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 							sb.AppendLine($"Issuer: {issuer}");
 							sb.AppendLine($"ClientId: {clientId}");
 							Logger.CLogger.Log("OAuth Okta Token Revocation Async: " + sb.ToString(), LoggingSeverity.Error, nameof(RevokeTokenAsync));
-							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, clientId, issuer);
+							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, issuer, clientId);
 						}
 					}
 					catch (Exception e)
@@ -330,12 +330,12 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 						sb.AppendLine($"Message: {e.Message}");
 						Logger.CLogger.Log("OAuth Okta Token Revocation Async: " + sb.ToString(), LoggingSeverity.Error, nameof(RevokeTokenAsync));
 						sb.AppendLine($"InnerException: {e.InnerException?.ToString()}");
-						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, clientId, issuer);
+						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, issuer, clientId);
 					}
 					break;
 			}
 			
-			return new OktaRevokeTokenResult(true, string.Empty, ValidationErrorType.NoErrors, TokenType.AccessToken, clientId, issuer);
+			return new OktaRevokeTokenResult(true, string.Empty, ValidationErrorType.NoErrors, tokenType, issuer, clientId);
 		}
 		
 		public ITokenValidationResult RevokeTokenSync(string token, HttpClient httpClient, TokenType tokenType)
@@ -386,7 +386,7 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 							sb.AppendLine($"Issuer: {payload.Iss}");
 							sb.AppendLine($"ClientId: {payload.Cid}");
 							Logger.CLogger.Log("OAuth Okta Token Revocation Sync: " + sb.ToString(), LoggingSeverity.Debug, nameof(RevokeTokenSync));
-							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, payload.Cid, payload.Iss);
+							return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, payload.Iss, payload.Cid);
 						}
 					}
 					catch (Exception e)
@@ -395,13 +395,13 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 						sb.AppendLine($"Message: {e.Message}");
 						sb.AppendLine($"InnerException: {e.InnerException?.ToString()}");
 						Logger.CLogger.Log("OAuth Okta Token Revocation Sync: " + sb.ToString(), LoggingSeverity.Debug, nameof(RevokeTokenSync));
-						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, payload.Cid, payload.Iss);
+						return new OktaRevokeTokenResult(false, sb.ToString(), ValidationErrorType.CommunicationError, tokenType, payload.Iss, payload.Cid);
 					}
 
 					break;
 			}
 			
-			return new OktaRevokeTokenResult(true, string.Empty, ValidationErrorType.NoErrors, TokenType.AccessToken, payload.Cid, payload.Iss);
+			return new OktaRevokeTokenResult(true, string.Empty, ValidationErrorType.NoErrors, TokenType.AccessToken, payload.Iss, payload.Cid);
 		}
 	}
 }

@@ -5,6 +5,7 @@ using System.Security.Cryptography;
 using System.Text;
 using IdentityProvider;
 using PrileRex.Authentication.AuthProviderDetails;
+using PrileRex.Authentication.AuthProviderDetails.Models.Okta;
 using PrileRex.Authentication.AuthProviderDetails.OAuthClientSide;
 using PrileRex.Authentication.AuthProviderDetails.OAuthServerSide;
 using PrileRex.Authentication.AuthProviderDetails.OAuthServerSide.Azure;
@@ -100,6 +101,7 @@ namespace ThinKiosk.Tests.Authentication
 
             var revoke = new FactoryProvider(profile).GetFactory().BuildIdP().RevokeTokenAsync(info.AccessToken, _http, TokenType.AccessToken).Result;
             Assert.True(revoke.ValidationResult, revoke.Description);
+            Assert.Equal("0oakiosk", ((OktaRevokeTokenResult)revoke).ClientId);
             Assert.Single(_idp.RevokedTokenIds);
         }
 
