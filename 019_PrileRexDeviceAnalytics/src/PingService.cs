@@ -92,9 +92,9 @@ namespace PrileRex.Device.Analytics
 				try
 				{
 					var localIsp = new PingTarget();
-					// Takes the first public address on the path toward a public resolver as the
-					// local provider's hop.
-					var firsthop = Network.NetUtil.GetFirstPublicIP4("8.8.8.8");
+					// Takes the first public address on the path toward a public resolver (or the
+					// configured RouteTarget) as the local provider's hop.
+					var firsthop = Network.NetUtil.GetFirstPublicIP4(_config.PingService.LocalISP.RouteTarget ?? "8.8.8.8");
 					if (!IPAddress.TryParse(firsthop, out IPAddress _))
 					{
 						_timerStartupDelay.Stop();
@@ -116,6 +116,7 @@ namespace PrileRex.Device.Analytics
 							_timerStartupDelay.Interval += (15000);
 							_timerStartupDelay.Start();
 							_firstHopRetryCount++;
+							return;
 						}
 
 					}

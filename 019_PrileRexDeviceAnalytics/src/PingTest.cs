@@ -39,7 +39,7 @@ namespace PrileRex.Device.Analytics
 				try
 				{
 					// A non-success status counts as a lost packet. An exception ends the test and
-					// leaves AvgResponse and PacketLoss at 0.
+					// counts every packet not yet answered as lost.
 					var reply = ping.Send(this.Host);
 					if (reply.Status == IPStatus.Success)
 					{
@@ -55,7 +55,8 @@ namespace PrileRex.Device.Analytics
 				catch (Exception ex)
 				{
 					DeviceAnalyticsService.Log(LogCat.Ping,ex.Message ?? "", DALogLevel.Critical);
-					return;
+					pLoss = this.PingCount - pSuccess;
+					break;
 				}
 
 				// Waits between pings. If the stop event is signalled, the test ends without
@@ -66,7 +67,8 @@ namespace PrileRex.Device.Analytics
 
 			}
 			// Rounded to whole milliseconds, e.g. replies of 20, 21, 22 and 25 ms average to 22.
-			AvgResponse = Math.Round((double)responseSum / pSuccess);
+			// With no reply at all the average is -1.
+			AvgResponse = pSuccess > 0 ? Math.Round((double)responseSum / pSuccess) : -1;
 			PacketLoss = pLoss;
 		}
 	}

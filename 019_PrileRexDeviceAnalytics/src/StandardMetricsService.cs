@@ -288,7 +288,8 @@ namespace PrileRex.Device.Analytics
             }
 
             var memRow = perfDefs.Find(v => v.PerfCounter.Measurement == "mem_used_percent");
-            if (memRow != null)
+            // Without the total (WMI failed) no percentage can be made.
+            if (memRow != null && this.TotalVisibleMemoryMb > 0)
             {
                 var val = memRow.PerformanceCounter.NextValue();
                 // Available MB is converted to percent used. Example: total 16384 MB and available
@@ -336,7 +337,8 @@ namespace PrileRex.Device.Analytics
 
         /// <summary>
         /// Returns total visible memory, not available memory. WMI reports it in KB, e.g. 16777216
-        /// KB becomes 16384 MB. Returns 0 when the query fails or returns no rows.
+        /// KB becomes 16384 MB. Returns 0 when the query fails or returns no rows, and then no
+        /// memory metric is sent.
         /// </summary>
         private double GetAvailableMemoryMB()
         {
