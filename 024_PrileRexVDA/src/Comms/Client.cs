@@ -21,6 +21,7 @@ namespace PrileRex.VDA.Comms
 
         private NamedPipeServerStream _pipeServer;
         private PipeSecurity _pSec;
+        private PipeTransmissionMode _mode = PipeTransmissionMode.Message;
 
         /// <summary>
         /// One key for the process lifetime, so every reply carries the same wrapped key.
@@ -34,9 +35,15 @@ namespace PrileRex.VDA.Comms
 
         public Client()
         {
-            _pSec = new PipeSecurity();
-            // Only the account running this process is granted access to the pipe.
-            _pSec.AddAccessRule(new PipeAccessRule(WindowsIdentity.GetCurrent().User, PipeAccessRights.FullControl, AccessControlType.Allow));
+            if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+            {
+                _pSec = new PipeSecurity();
+                // Only the account running this process is granted access to the pipe.
+                _pSec.AddAccessRule(new PipeAccessRule(WindowsIdentity.GetCurrent().User, PipeAccessRights.FullControl, AccessControlType.Allow));
+            }
+            else
+                // Mono has neither pipe ACLs nor message mode: a byte pipe, one request per write.
+                _mode = PipeTransmissionMode.Byte;
 
             _aesKey = new AesCryptoServiceProvider();
         }
@@ -46,7 +53,7 @@ namespace PrileRex.VDA.Comms
             // Each call creates a fresh instance; at most ten may exist at once, so an eleventh
             // concurrent connection fails to be created.
             _pipeServer = new NamedPipeServerStream(_pipeName, PipeDirection.InOut, _instanceCount,
-                PipeTransmissionMode.Message, PipeOptions.Asynchronous, 4096, 4096, _pSec);
+                _mode, PipeOptions.Asynchronous, 4096, 4096, _pSec);
 
             _pipeServer.BeginWaitForConnection(WaitForConnectionCallback, _pipeServer);
         }
@@ -96,13 +103,16 @@ namespace PrileRex.VDA.Comms
                         int bytesRead = 0;
                         byte[] buffer = new byte[4096];
 
-                        // A request longer than the 4096-byte buffer can't be read whole: once the
-                        // buffer is full, Read is asked for zero bytes.
+                        // A request longer than the 4096-byte buffer is refused: the connection is
+                        // dropped with no reply.
                         do
                         {
+                            if (bytesRead == buffer.Length)
+                                throw new InvalidOperationException("Request too long");
+
                             bytesRead += pipeServer.Read(buffer, bytesRead, buffer.Length - bytesRead);
 
-                        } while (!pipeServer.IsMessageComplete);
+                        } while (_mode == PipeTransmissionMode.Message ? !pipeServer.IsMessageComplete : bytesRead == buffer.Length);
 
                         // Non-ASCII characters in the request, such as in user names, arrive as
                         // '?'.
@@ -181,7 +191,7 @@ namespace PrileRex.VDA.Comms
                         pipeServer.Close();
                         pipeServer.Dispose();
                     }
-                    catch { }
+                    catch { pipeServer.Dispose(); }
                 }).Start();
             }
         }

@@ -1,0 +1,78 @@
+using System;
+using System.Linq;
+using System.Net.NetworkInformation;
+using System.Net.Sockets;
+using System.Threading;
+using System.Windows.Forms;
+using PrileRex.Core.Products;
+using PrileRex.VDA.Comms;
+using PrileRex.VDA.Common;
+
+namespace PrileRex.VDA
+{
+    /// <summary>
+    /// Starts the pipe server and answers each request with this machine's data until the process ends.
+    /// </summary>
+    internal static class Program
+    {
+        private static void Main()
+        {
+            var client = new Client
+            {
+                GetFixedDataCallback = () => new GetFixedDataResponse
+                {
+                    ProductType = ProductType.ThinKiosk,
+                    Version = typeof(Client).Assembly.GetName().Version,
+                    UIRunning = System.Diagnostics.Process.GetProcessesByName("ThinKiosk").Length > 0
+                },
+                GetDynamicDataCallback = GetDynamicData,
+                GetDeviceInventoryCallback = GetDeviceInventory,
+                ReceiveSessionDataCallback = s => Console.WriteLine($"Session: {s.DomainName}\\{s.UserName}")
+            };
+
+            client.Listen();
+            Console.WriteLine("Listening on ThinKioskVDClient");
+            Thread.Sleep(Timeout.Infinite);
+        }
+
+        private static GetDynamicDataResponse GetDynamicData()
+        {
+            var resp = new GetDynamicDataResponse();
+            try
+            {
+                var power = SystemInformation.PowerStatus;
+                resp.Battery.Available = (power.BatteryChargeStatus & (BatteryChargeStatus.NoSystemBattery | BatteryChargeStatus.Unknown)) == 0;
+                resp.Battery.OnBattery = power.PowerLineStatus == PowerLineStatus.Offline;
+                resp.Battery.Charging = (power.BatteryChargeStatus & BatteryChargeStatus.Charging) != 0;
+                resp.Battery.Percent = (int)(power.BatteryLifePercent * 100);
+                resp.Battery.Remaining = power.BatteryLifeRemaining;
+            }
+            catch (Exception)
+            {
+                // Mono has no power status: the battery stays unavailable.
+            }
+            return resp;
+        }
+
+        private static GetDeviceInventoryResponse GetDeviceInventory()
+        {
+            var nic = NetworkInterface.GetAllNetworkInterfaces().FirstOrDefault(n =>
+                n.OperationalStatus == OperationalStatus.Up && n.NetworkInterfaceType != NetworkInterfaceType.Loopback);
+            var ip = nic?.GetIPProperties().UnicastAddresses.FirstOrDefault(a => a.Address.AddressFamily == AddressFamily.InterNetwork);
+
+            return new GetDeviceInventoryResponse
+            {
+                SystemType = Environment.Is64BitOperatingSystem ? "x64-based PC" : "X86-based PC",
+                ProcessorCount = Environment.ProcessorCount,
+                MACAddress = nic?.GetPhysicalAddress().ToString(),
+                IPAddress = ip?.Address.Address ?? 0,
+                LastBootTime = DateTime.Now.AddMilliseconds(-Environment.TickCount),
+                OperatingSystemName = Environment.OSVersion.VersionString,
+                OperatingSystemVersion = Environment.OSVersion.Version.ToString(),
+                DomainMember = IPGlobalProperties.GetIPGlobalProperties().DomainName.Length > 0,
+                WindowsDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Windows),
+                DotNetVersion = Environment.Version.Major
+            };
+        }
+    }
+}
