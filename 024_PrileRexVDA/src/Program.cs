@@ -4,6 +4,7 @@ using System.Net.NetworkInformation;
 using System.Net.Sockets;
 using System.Threading;
 using System.Windows.Forms;
+using Microsoft.VisualBasic.Devices;
 using PrileRex.Core.Products;
 using PrileRex.VDA.Comms;
 using PrileRex.VDA.Common;
@@ -13,11 +14,18 @@ namespace PrileRex.VDA
     /// <summary>
     /// Starts the pipe server and answers each request with this machine's data until the process ends.
     /// </summary>
-    internal static class Program
+    public static class Program
     {
         private static void Main()
         {
-            var client = new Client
+            CreateClient().Listen();
+            Console.WriteLine("Listening on ThinKioskVDClient");
+            Thread.Sleep(Timeout.Infinite);
+        }
+
+        public static Client CreateClient()
+        {
+            return new Client
             {
                 GetFixedDataCallback = () => new GetFixedDataResponse
                 {
@@ -29,10 +37,6 @@ namespace PrileRex.VDA
                 GetDeviceInventoryCallback = GetDeviceInventory,
                 ReceiveSessionDataCallback = s => Console.WriteLine($"Session: {s.DomainName}\\{s.UserName}")
             };
-
-            client.Listen();
-            Console.WriteLine("Listening on ThinKioskVDClient");
-            Thread.Sleep(Timeout.Infinite);
         }
 
         private static GetDynamicDataResponse GetDynamicData()
@@ -64,6 +68,7 @@ namespace PrileRex.VDA
             {
                 SystemType = Environment.Is64BitOperatingSystem ? "x64-based PC" : "X86-based PC",
                 ProcessorCount = Environment.ProcessorCount,
+                TotalPhysicalMemory = (int)(new ComputerInfo().TotalPhysicalMemory / 1048576),
                 MACAddress = nic?.GetPhysicalAddress().ToString(),
                 IPAddress = ip?.Address.Address ?? 0,
                 LastBootTime = DateTime.Now.AddMilliseconds(-Environment.TickCount),
