@@ -43,6 +43,12 @@ namespace nshared
         [DllImport("tstu", EntryPoint = "CommsDone")]
         public static extern void Done();
 
+        /// <summary>
+        /// Connects to the filter port; clientId receives the id the other calls take.
+        /// </summary>
+        [DllImport("tstu", EntryPoint = "CommsConnect", CharSet = CharSet.Unicode)]
+        public static extern Int32 Connect(ref uint clientId, string portName, uint threads, uint channel);
+
         [DllImport("tstu", EntryPoint = "CommsDisconnect")]
         public static extern void Disconnect(uint clientId);
 

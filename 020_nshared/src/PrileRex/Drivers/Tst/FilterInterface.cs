@@ -10,6 +10,7 @@ using PrileRex.Drivers.Tst.Native;
 using PrileRex.Drivers.Tst.Registry;
 using nshared;
 using Key = PrileRex.Drivers.Tst.Registry.Key;
+using TSTComms = nshared.TSTComms;
 
 namespace PrileRex.Drivers.Tst
 {
