@@ -13,7 +13,7 @@ namespace ThinKiosk.Resources
 
     using PrileRex.Core;
     using PrileRex.Core.Logging;
-    using PrileRex.Core.Logging.Logger;
+    using static PrileRex.Core.Logging.Logger;
     using PrileRex.Core.Products;
 
     public static class ImageResourceHelper

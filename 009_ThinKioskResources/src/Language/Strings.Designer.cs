@@ -81,5 +81,7 @@ namespace ThinKiosk.Resources.Language
         public static string UrlFilteringLoadError => ResourceManager.GetString("UrlFilteringLoadError", Culture);
         public static string VMwareViewExeError => ResourceManager.GetString("VMwareViewExeError", Culture);
         public static string url_blocked_template => ResourceManager.GetString("url_blocked_template", Culture);
+        public static string UnlockErrTitle => ResourceManager.GetString("UnlockErrTitle", Culture);
+        public static string UnlockErrExt => ResourceManager.GetString("UnlockErrExt", Culture);
     }
 }
