@@ -12,7 +12,7 @@ Imports ThinKiosk.Configuration.Profile
 ''' connection to the machine service (whose requests reach ClientPipeServerCallback), the splash
 ''' screen and the main window; then the power action the window closed with.
 ''' </summary>
-Public Module ThinKioskStartup
+Friend Module ThinKioskStartup
 
     Public _frmWindow As frmWindow
     ''' <summary>Set by the main window once it has loaded; later instances are ignored until then.</summary>

@@ -83,7 +83,7 @@ Friend Class frmDebug
     ''' <summary>
     ''' Write failures are shown in a message box instead of escaping the dialog.
     ''' </summary>
-    Private Sub sfd_FileOk(sender As Object, e As ComponentModel.CancelEventArgs) Handles sfd.FileOk
+    Private Sub sfd_FileOk(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles sfd.FileOk
 
         Try
             Dim logLines As New List(Of String)

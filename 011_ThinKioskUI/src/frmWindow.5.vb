@@ -21,13 +21,6 @@ Imports TileHorizontalAlignment = DevExpress.XtraEditors.TileHorizontalAlignment
 Partial Friend Class frmWindow
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    ''' <summary>
-    ''' These are Windows virtual-key codes for the volume keys. They are registered with no
-    ''' modifier when the volume hotkey is enabled.
-    ''' </summary>
-    Private Const VK_VOLUME_DOWN As Integer = &HAE
-    Private Const VK_VOLUME_UP As Integer = &HAF
-    Private Const VK_VOLUME_MUTE As Integer = &HAD
 
     ''' <summary>
     ''' Cleared by the first Shown of this form.

@@ -272,7 +272,7 @@ Rechecklist:
                                                          ' non-main entries of the pre-launch list.
                                                          If PreLaunchList.Where(Function(t) Not t.isMain AndAlso t.handle = w).FirstOrDefault Is Nothing Then
 
-                                                             Dim lval As LaunchWindowData = w.GetWindowClassName
+                                                             Dim lval As LaunchWindowData = w.GetLaunchWindowData
                                                              If lval IsNot Nothing Then
                                                                  Writelog("AppDetection - New Child Window - " & lval.ClassName, 5)
                                                                  If LaunchDetection.DetectionObjects.WindowLaunchDetected(lval) Then

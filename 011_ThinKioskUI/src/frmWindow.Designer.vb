@@ -1505,7 +1505,7 @@ Partial Class frmWindow
     Private WithEvents tgRemoteApps As DevExpress.XtraEditors.TileGroup
     Private WithEvents tgApps As DevExpress.XtraEditors.TileGroup
     Private WithEvents tgWebsite As DevExpress.XtraEditors.TileGroup
-    Private WithEvents icIcons As Utils.ImageCollection
+    Private WithEvents icIcons As DevExpress.Utils.ImageCollection
     Private WithEvents BarDockControl3 As XtraBars.BarDockControl
     Private WithEvents BarManagerReceiverToolbar As XtraBars.BarManager
     Private WithEvents BarTSConnector As XtraBars.Bar
@@ -1522,7 +1522,7 @@ Partial Class frmWindow
     Private WithEvents RepositoryItemTrackBar3 As RepositoryItemTrackBar
     Private WithEvents bbiSubscribe As BarButtonItem
     Private WithEvents bbiUnsubscribe As BarButtonItem
-    Private WithEvents icTiles As Utils.ImageCollection
+    Private WithEvents icTiles As DevExpress.Utils.ImageCollection
     Private WithEvents skinsRibbonPageGroup As RibbonPageGroup
     Private WithEvents TileItem4 As TileItem
     Friend WithEvents tmrTicker As Timer
