@@ -1,6 +1,6 @@
 using System;
 using System.Diagnostics;
-using PrileRex.Core.Logging.Logger;
+using static PrileRex.Core.Logging.Logger;
 using PrileRex.Core.Utils;
 
 namespace ThinKiosk.Connector

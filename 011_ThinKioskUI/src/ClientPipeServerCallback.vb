@@ -1,5 +1,5 @@
 Imports Newtonsoft.Json
-Imports ThinKiosk.Shared
+Imports [Shared]
 
 Public Module ClientPipeServerCallback
 

@@ -187,7 +187,7 @@ Module Misc
     ''' <summary>
     ''' Centrally logs data.
     ''' </summary>
-    Public Sub Writelog(message As String, severity As Integer)
+    Public Sub Writelog(message As String, Optional severity As Integer = 1)
 
         Dim sFunction As String = String.Empty
 

@@ -30,16 +30,16 @@ Friend Class frmScreenShot
     End Sub
 
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles pbScreenShot.Click
-        If pbScreenShot.BackgroundImageLayout = Windows.Forms.ImageLayout.Zoom Then
+        If pbScreenShot.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Zoom Then
             pbScreenShot.Dock = DockStyle.None
             ' Dock must be None first, or Fill would override this Size. Sizing the box to the
             ' image shows it at 1:1 and lets the scroll container scroll. BackgroundImage must be
             ' set before the first click.
             pbScreenShot.Size = pbScreenShot.BackgroundImage.Size
-            pbScreenShot.BackgroundImageLayout = Windows.Forms.ImageLayout.None
+            pbScreenShot.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Else
             pbScreenShot.Dock = DockStyle.Fill
-            pbScreenShot.BackgroundImageLayout = Windows.Forms.ImageLayout.Zoom
+            pbScreenShot.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Zoom
         End If
     End Sub
     Private Sub sbSend_Click(sender As Object, e As EventArgs) Handles sbSend.Click

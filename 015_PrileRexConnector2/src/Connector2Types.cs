@@ -1,0 +1,80 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+
+namespace PrileRex.Connector2
+{
+    public enum ResourceType { Application, Desktop, Disk, Content }
+
+    public enum ResourceIconType { Application, Desktop }
+
+    public enum PowerControlStates { Unknown, On, Off, Failed }
+
+    public enum LaunchResult { Success, Retry, Failed }
+
+    public enum ResourceRebootResult { Success, Failed, NotSupported }
+
+    /// <summary>One icon of a resource, as the broker sends it.</summary>
+    public class ResourceIcon
+    {
+        public ResourceIcon(ResourceIconType type, byte[] imageData, int width, int height)
+        {
+            Type = type;
+            ImageData = imageData;
+            Width = width;
+            Height = height;
+        }
+
+        public ResourceIconType Type { get; }
+        public byte[] ImageData { get; }
+        public int Width { get; }
+        public int Height { get; }
+    }
+
+    public class ResourceIconCollection : List<ResourceIcon>
+    {
+        /// <summary>The icon whose width is nearest to size (the larger one on a tie); null when there is none.</summary>
+        public ResourceIcon FindBestIconMatch(int size) =>
+            this.OrderBy(i => Math.Abs(i.Width - size)).ThenByDescending(i => i.Width).FirstOrDefault();
+    }
+
+    /// <summary>An application, desktop or other item that a broker offers the signed-in user.</summary>
+    public interface IResource
+    {
+        IConnector Connector { get; }
+        string ResourceId { get; }
+        string Name { get; }
+        ResourceType ResourceType { get; }
+        ResourceIconCollection Icons { get; }
+        bool PowerOffAvailable { get; }
+        PowerControlStates PowerControlStates { get; }
+
+        /// <summary>Starts the resource; returns "OK" or the broker's error text.</summary>
+        string Launch();
+
+        /// <summary>Powers the resource off; returns "OK" or the broker's error text.</summary>
+        string PowerOff();
+    }
+
+    /// <summary>What a broker returns to start a resource: a connection file for one of the clients.</summary>
+    public class LaunchData
+    {
+        public IConnector Connector { get; set; }
+        public LaunchResult Result { get; set; }
+        public string ResultReason { get; set; }
+        public int RetryWaitHint { get; set; }
+        public string IcaData { get; set; }
+        public List<string> RDPData { get; set; } = new List<string>();
+        public string HorizonData { get; set; }
+    }
+
+    /// <summary>What a broker asks of its host during sign-in.</summary>
+    public class CallbackData
+    {
+        public CallbackRequestType RequestType { get; set; }
+        public CallbackDataLoginTypes LoginTypes { get; set; }
+        public object LoginRequest { get; set; }
+        public object LoginResponse { get; set; }
+        public object RDmiPublisher { get; set; }
+    }
+}
