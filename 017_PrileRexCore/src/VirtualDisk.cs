@@ -19,7 +19,7 @@ using System.Reflection;
 namespace PrileRex.Core
 {
 
-    public static class VirtualDisk
+    public static partial class VirtualDisk
     {
 
         #region Public Methods

@@ -247,6 +247,30 @@ namespace PrileRex.Core.Logging
             InternalLog(message + ": " + Ex.ToString(), severity, category, callerMemberName);
         }
 
+        // LoggingSeverity has second names for some values (Info, Warn, Critical...), and
+        // Enum.ToString may pick either name of a value; a line always shows the first-declared one.
+        private static readonly Dictionary<LoggingSeverity, string> SeverityNames = BuildSeverityNames();
+
+        private static Dictionary<LoggingSeverity, string> BuildSeverityNames()
+        {
+            var names = new Dictionary<LoggingSeverity, string>();
+            foreach (FieldInfo field in typeof(LoggingSeverity).GetFields(BindingFlags.Public | BindingFlags.Static))
+            {
+                var value = (LoggingSeverity)field.GetValue(null);
+                if (!names.ContainsKey(value))
+                {
+                    names.Add(value, field.Name);
+                }
+            }
+
+            return names;
+        }
+
+        private static string SeverityName(LoggingSeverity severity)
+        {
+            return SeverityNames.TryGetValue(severity, out string name) ? name : severity.ToString();
+        }
+
         private void InternalLog(string message, LoggingSeverity severity, LoggingCategory category, string callerMemberName)
         {
             // A null or blank category always counts as enabled, so lines without a category are
@@ -330,7 +354,7 @@ namespace PrileRex.Core.Logging
                             sPid,
                             sThreadId,
                             _productName,
-                            severity.ToString().PadRight(15),
+                            SeverityName(severity).PadRight(15),
                             category.PadRight(15),
                             sMethod.PadRight(23),
                             message

@@ -82,12 +82,15 @@ namespace PrileRex.Core.Products
         SRW = SecureRemoteWorker,
 
         /// <summary>Another name for ThinKiosk.</summary>
+        [PrileRex.Core.ComponentModel.EditorDescription("ThinKiosk")]
         Kiosk = ThinKiosk,
 
         /// <summary>No product: another name for Invalid.</summary>
+        [PrileRex.Core.ComponentModel.EditorDescription("Invalid")]
         None = Invalid,
 
         /// <summary>Unknown product: another name for Invalid.</summary>
+        [PrileRex.Core.ComponentModel.EditorDescription("Invalid")]
         Unknown = Invalid,
     }
 
