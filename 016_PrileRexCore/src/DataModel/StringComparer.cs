@@ -102,10 +102,9 @@ namespace PrileRex.Core.DataModel
                             simple_boolean_indicatior[i] = index >= 0;
                             if (index >= 0)
                             {
-                                // Moves to where the match starts, not where it ends, so the next
-                                // piece may overlap this one. For "a*bc*c", "abc" therefore
-                                // matches.
-                                SeekPosition = index;
+                                // The next piece is searched after the end of this match, so
+                                // pieces never overlap: "abc" does not match "a*bc*c".
+                                SeekPosition = index + simple_filters[i].Length;
                             }
                         }
                         else 
@@ -116,9 +115,10 @@ namespace PrileRex.Core.DataModel
                     }
                     if (!string.IsNullOrWhiteSpace(simple_filters[MaxPosition]))
                     {
-                        // The last piece is not trimmed and is not checked for overlap with
-                        // earlier pieces.
-                        simple_boolean_indicatior[MaxPosition] = text.EndsWith(simple_filters[MaxPosition], comparison);
+                        // The last piece is not trimmed. It must end the text and start at or
+                        // after the end of the pieces before it, so "ab" does not match "ab*b".
+                        simple_boolean_indicatior[MaxPosition] = text.Length - simple_filters[MaxPosition].Length >= SeekPosition &&
+                            text.EndsWith(simple_filters[MaxPosition], comparison);
                     }
                     else
                     {

@@ -69,7 +69,9 @@ namespace PrileRex.Core.DecisionEngine
                 {
                     Type valueType = TypeExtender.ToType(ValueTypes.Double);
                     comparitorInfo = operatorType.GetMethod(operatorName, new Type[] { valueType, valueType });
-                    if (comparitorInfo != null)
+                    // Only when there is no double overload is the long one tried, so fractions
+                    // (e.g. of a decimal property) are kept wherever the operator allows.
+                    if (comparitorInfo == null)
                     {
                         valueType = TypeExtender.ToType(ValueTypes.Long);
                         comparitorInfo = operatorType.GetMethod(operatorName, new Type[] { valueType, valueType });

@@ -138,16 +138,43 @@ namespace PrileRex.Core.Internal
 
         #region kernel32: threads, WOW64, handles, volumes, devices
 
-        [DllImport("kernel32.dll")]
-        public static extern uint GetCurrentThreadId();
+        /// <summary>Whether this is Windows, where kernel32 and user32 exist.</summary>
+        public static bool IsWindows => System.Environment.OSVersion.Platform == PlatformID.Win32NT;
 
-        [DllImport("kernel32.dll", SetLastError = true)]
-        [return: MarshalAs(UnmanagedType.Bool)]
-        public static extern bool Wow64DisableWow64FsRedirection(ref IntPtr ptr);
+        [DllImport("kernel32.dll", EntryPoint = "GetCurrentThreadId")]
+        private static extern uint NativeGetCurrentThreadId();
 
-        [DllImport("kernel32.dll", SetLastError = true)]
+        /// <summary>
+        /// The Windows id of the calling thread. Another system has no Windows thread id (and no
+        /// thread message queue to post to); there the managed thread id identifies the thread.
+        /// </summary>
+        public static uint GetCurrentThreadId()
+        {
+            return IsWindows ? NativeGetCurrentThreadId() : (uint)System.Threading.Thread.CurrentThread.ManagedThreadId;
+        }
+
+        [DllImport("kernel32.dll", EntryPoint = "Wow64DisableWow64FsRedirection", SetLastError = true)]
         [return: MarshalAs(UnmanagedType.Bool)]
-        public static extern bool Wow64RevertWow64FsRedirection(IntPtr ptr);
+        private static extern bool NativeWow64DisableWow64FsRedirection(ref IntPtr ptr);
+
+        [DllImport("kernel32.dll", EntryPoint = "Wow64RevertWow64FsRedirection", SetLastError = true)]
+        [return: MarshalAs(UnmanagedType.Bool)]
+        private static extern bool NativeWow64RevertWow64FsRedirection(IntPtr ptr);
+
+        /// <summary>
+        /// Turns WOW64 file-system redirection off for the calling thread. Only Windows has WOW64:
+        /// elsewhere there is no redirection to turn off, and the answer is false (nothing done).
+        /// </summary>
+        public static bool Wow64DisableWow64FsRedirection(ref IntPtr ptr)
+        {
+            return IsWindows && NativeWow64DisableWow64FsRedirection(ref ptr);
+        }
+
+        /// <summary>Restores WOW64 file-system redirection; false where there is no WOW64.</summary>
+        public static bool Wow64RevertWow64FsRedirection(IntPtr ptr)
+        {
+            return IsWindows && NativeWow64RevertWow64FsRedirection(ptr);
+        }
 
         public static readonly IntPtr INVALID_HANDLE_VALUE = new IntPtr(-1);
 

@@ -189,6 +189,11 @@ namespace PrileRex.Core.Utils
 
                     if (verifyCertificate)
                     {
+                        // Not signed until a check says otherwise: a check that fails part way
+                        // (no catalog context, a hash call failing, or the signature functions
+                        // missing altogether) must not leave the Success default behind.
+                        SignedResult = CertVerifyResult.FileNotSigned;
+
                         if (useLegacyCertCheck)
                         {
                             LegacyVerifyCertificate();
