@@ -16,6 +16,7 @@ namespace DevExpress.Utils
     public enum FormatType { None, Numeric, DateTime, Custom }
     public enum GroupStyle { Default, Standard, Light, Title, Card }
     public enum Locations { Default, Left, Top, Right, Bottom }
+    public enum ToolTipAnchor { Default, Object, Cursor }
     public enum ToolTipIconType { None, Application, Asterisk, Error, Exclamation, Hand, Information, Question, Warning, WindLogo }
 
     public class TextOptions
@@ -32,6 +33,7 @@ namespace DevExpress.Utils
             f |= HAlignment == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : HAlignment == HorzAlignment.Far ? TextFormatFlags.Right : TextFormatFlags.Left;
             f |= VAlignment == VertAlignment.Top ? TextFormatFlags.Top : VAlignment == VertAlignment.Bottom ? TextFormatFlags.Bottom : TextFormatFlags.VerticalCenter;
             if (WordWrap == WordWrap.Wrap || (multiLine && WordWrap == WordWrap.Default)) f |= TextFormatFlags.WordBreak;
+            else f |= TextFormatFlags.SingleLine;
             if (Trimming == Trimming.EllipsisCharacter || Trimming == Trimming.EllipsisWord) f |= TextFormatFlags.EndEllipsis;
             return f;
         }
@@ -124,7 +126,10 @@ namespace DevExpress.Utils
         public Appearance.AppearanceObjectHolder Appearance { get; } = new Appearance.AppearanceObjectHolder();
     }
 
-    public class ToolTipTitleItem : ToolTipItem { }
+    public class ToolTipTitleItem : ToolTipItem
+    {
+        public ImageCollectionImageOptions ImageOptions { get; } = new ImageCollectionImageOptions();
+    }
     public class ToolTipSeparatorItem : ToolTipItem { }
 
     public class SuperToolTip
@@ -290,6 +295,7 @@ namespace DevExpress.LookAndFeel
         public LookAndFeelStyle Style { get; set; } = LookAndFeelStyle.Skin;
         public bool UseDefaultLookAndFeel { get; set; } = true;
         public bool UseWindowsXPTheme { get; set; }
+        public UserLookAndFeel ActiveLookAndFeel => UseDefaultLookAndFeel && this != Default ? Default : this;
         public string ActiveSkinName => UseDefaultLookAndFeel && this != Default ? Default.ActiveSkinName : SkinName;
         public void SetSkinStyle(string skinName) { Style = LookAndFeelStyle.Skin; UseDefaultLookAndFeel = false; SkinName = skinName; }
         public void SetFlatStyle() => Style = LookAndFeelStyle.Flat;

@@ -285,9 +285,16 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
 {
     public enum ItemImageLocation { Default, Left, Top, Right, Bottom }
 
+    public class GalleryAppearances
+    {
+        public StateAppearances ItemCaptionAppearance { get; } = new StateAppearances();
+        public StateAppearances ItemDescriptionAppearance { get; } = new StateAppearances();
+        public StateAppearances ItemImageAppearance { get; } = new StateAppearances();
+    }
+
     public class GalleryControlGallery
     {
-        public StateAppearances Appearance { get; } = new StateAppearances();
+        public GalleryAppearances Appearance { get; } = new GalleryAppearances();
         public int RowCount { get; set; }
         public int ColumnCount { get; set; }
         public Size ImageSize { get; set; }

@@ -41,6 +41,13 @@ namespace DevExpress.XtraBars
 
     public class BarItemAppearance : StateAppearances { }
 
+    public class BarAndDockingAppearance
+    {
+        public AppearanceObject MenuBar { get; } = new AppearanceObject();
+        public AppearanceObject MenuCaption { get; } = new AppearanceObject();
+        public AppearanceObject HeaderItemAppearance { get; } = new AppearanceObject();
+    }
+
     public class BarItemImageOptions : ImageCollectionImageOptions
     {
         Image largeImage;
@@ -145,7 +152,7 @@ namespace DevExpress.XtraBars
             t.Enabled = Enabled;
             var img = large ? BigImage(m) ?? SmallImage(m) : SmallImage(m);
             t.Image = img;
-            var style = link.UserPaintStyle ?? PaintStyle;
+            var style = link.userStyle ?? PaintStyle;
             t.DisplayStyle = img == null || inMenu ? ToolStripItemDisplayStyle.ImageAndText
                 : style == BarItemPaintStyle.Caption ? ToolStripItemDisplayStyle.Text
                 : style == BarItemPaintStyle.CaptionGlyph || large || link.Caption != "" && (RibbonStyle & Ribbon.RibbonItemStyles.SmallWithText) != 0 ? ToolStripItemDisplayStyle.ImageAndText
@@ -287,6 +294,7 @@ namespace DevExpress.XtraBars
         public int EditWidth { get; set; } = 100;
         public int EditHeight { get; set; }
         public bool CanOpenEdit { get; set; } = true;
+        public HorzAlignment CaptionAlignment { get; set; }
         public event EventHandler EditValueChanged;
         public event EventHandler ShownEditor;
         public object EditValue
@@ -359,14 +367,15 @@ namespace DevExpress.XtraBars
         internal BarItemLinkCollection OwnerCollection;
         bool visible = true, beginGroup;
         string caption;
-        internal BarItemPaintStyle? UserPaintStyle;
+        internal BarItemPaintStyle? userStyle;
 
         public BarItemLink(BarItem item, BarItemLinkCollection owner) { Item = item; OwnerCollection = owner; }
         public BarItem Item { get; }
         public bool BeginGroup { get => beginGroup; set { beginGroup = value; OwnerCollection?.Changed(); } }
         public bool Visible { get => visible; set { visible = value; Update(); } }
         public string Caption { get => caption ?? Item.Caption; set { caption = value; Update(); } }
-        public BarItemPaintStyle PaintStyle { get => UserPaintStyle ?? Item.PaintStyle; set { UserPaintStyle = value; Update(); } }
+        public BarItemPaintStyle PaintStyle { get => userStyle ?? Item.PaintStyle; set { userStyle = value; Update(); } }
+        public BarItemPaintStyle UserPaintStyle { get => PaintStyle; set => PaintStyle = value; }
         public BarItemLinkAlignment Alignment => Item.Alignment;
         public object Data { get; set; }
         public BarManager Manager => OwnerCollection?.Manager ?? Item.Manager;
@@ -656,6 +665,10 @@ namespace DevExpress.XtraBars
         public LinksInfo LinksPersistInfo => new LinksInfo(ItemLinks);
         public MenuDrawMode MenuDrawMode { get; set; }
         public string Name { get; set; } = "";
+        public object Tag { get; set; }
+        public bool ShowNavigationHeader { get; set; }
+        public bool AllowRibbonQATMenu { get; set; } = true;
+        public BarAndDockingAppearance MenuAppearance { get; } = new BarAndDockingAppearance();
         public bool Visible => strip.Visible;
         public event CancelEventHandler BeforePopup;
         public event EventHandler Popup;

@@ -10,6 +10,7 @@ using DevExpress.LookAndFeel;
 using DevExpress.Utils;
 using DevExpress.XtraEditors.Controls;
 using DevExpress.XtraEditors.Mask;
+using ImageLocation = DevExpress.XtraEditors.ImageLocation;
 
 namespace DevExpress.XtraEditors.Controls
 {
@@ -19,7 +20,6 @@ namespace DevExpress.XtraEditors.Controls
     public enum CheckStyles { Standard, Radio, UserDefined }
     public enum CheckBoxStyle { Default, CheckBox, Radio, SvgCheckBox1, SvgToggle1, SvgStar1, SvgHeart1, SvgFlag1, SvgLock1, SvgThumb1, Custom }
     public enum PaintStyles { Default, Light }
-    public enum ImageLocation { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight }
     public enum GlyphAlignment { Default, Near, Center, Far }
 
     public class EditorButton
@@ -182,6 +182,21 @@ namespace DevExpress.XtraEditors.Mask
     }
 }
 
+namespace DevExpress.XtraEditors.Mask
+{
+    /// <summary>Mask settings by name ("MaskManagerType", "mask"), kept in the editor's Mask.</summary>
+    public class MaskSettings
+    {
+        readonly MaskProperties mask;
+        internal MaskSettings(MaskProperties mask) { this.mask = mask; }
+        public void Set(string name, object value)
+        {
+            if (name == "MaskManagerType") mask.MaskType = value as Type == typeof(Data.Mask.NumericMaskManager) ? MaskType.Numeric : mask.MaskType;
+            else if (name == "mask") mask.EditMask = value?.ToString() ?? "";
+        }
+    }
+}
+
 namespace DevExpress.XtraEditors.Repository
 {
     public class RepositoryItem : Component, ISupportInitialize
@@ -204,6 +219,9 @@ namespace DevExpress.XtraEditors.Repository
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
         public string NullText { get; set; } = "";
+        public bool UseReadOnlyAppearance { get; set; } = true;
+        public string AccessibleName { get; set; }
+        public string AccessibleDescription { get; set; }
         public event EventHandler EditValueChanged;
         public event ChangingEventHandler EditValueChanging;
         public event EventHandler Click;
@@ -229,10 +247,12 @@ namespace DevExpress.XtraEditors.Repository
         public int MaxLength { get => maxLength; set { maxLength = value; Changed(); } }
         public CharacterCasing CharacterCasing { get => casing; set { casing = value; Changed(); } }
         public MaskProperties Mask { get; } = new MaskProperties();
+        public MaskSettings MaskSettings => new MaskSettings(Mask);
+        public bool BeepOnError { get => Mask.BeepOnError; set => Mask.BeepOnError = value; }
         public string NullValuePrompt { get; set; } = "";
         public bool NullValuePromptShowForEmptyValue { get; set; }
         public bool ShowNullValuePromptWhenFocused { get; set; }
-        public bool AllowNullInput { get; set; }
+        public DefaultBoolean AllowNullInput { get; set; }
         public bool ValidateOnEnterKey { get; set; }
         public bool HideSelection { get; set; } = true;
         public HorzAlignment ContextImageAlignment { get; set; }
@@ -289,6 +309,7 @@ namespace DevExpress.XtraEditors.Repository
         public bool CycleOnDblClick { get; set; } = true;
         public bool AutoComplete { get; set; } = true;
         public bool ImmediatePopup { get; set; }
+        public bool AllowDropDownWhenReadOnly { get; set; }
         public bool UseCtrlScroll { get; set; }
         public bool HighlightedItemStyle { get; set; }
         public event EventHandler SelectedIndexChanged;
@@ -353,6 +374,7 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowMoreColorsButton { get; set; } = true;
         public bool ShowWebSafeColors { get; set; }
         public bool ShowAutomaticButton { get; set; }
+        public string AutomaticColorButtonCaption { get; set; } = "Automatic";
         public override BaseEdit CreateEditor() => new ColorPickEdit();
     }
 
@@ -433,6 +455,7 @@ namespace DevExpress.XtraEditors.Repository
         public TickStyle TickStyle { get; set; } = TickStyle.BottomRight;
         public Orientation Orientation { get; set; }
         public bool ShowValueToolTip { get; set; }
+        public AppearanceObject LabelAppearance { get; } = new AppearanceObject();
         public bool ShowLabels { get; set; }
         public bool HighlightSelectedRange { get; set; }
         public event EventHandler ValueChanged;
@@ -459,6 +482,9 @@ namespace DevExpress.XtraEditors.Repository
         public int Minimum { get => min; set { min = value; Changed(); } }
         public int Maximum { get => max; set { max = value; Changed(); } }
         public int Step { get => step; set { step = value; Changed(); } }
+        public bool FlowAnimationEnabled { get; set; }
+        public int FlowAnimationDuration { get; set; }
+        public int FlowAnimationDelay { get; set; }
         public override BaseEdit CreateEditor() => new ProgressBarControl();
     }
 
@@ -478,6 +504,7 @@ namespace DevExpress.XtraEditors.Repository
         public bool SingleClick { get; set; }
         public Color LinkColor { get; set; } = Color.Blue;
         public bool Browser { get; set; }
+        public KeyShortcut StartKey { get; set; }
         public event OpenLinkEventHandler OpenLink;
         internal void RaiseOpenLink(object s, OpenLinkEventArgs e) => OpenLink?.Invoke(s, e);
         public override BaseEdit CreateEditor() => new HyperLinkEdit();
@@ -490,6 +517,7 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowSearchButton { get; set; } = true;
         public bool ShowMRUButton { get; set; }
         public bool ShowDefaultButtonsMode { get; set; }
+        public ISearchControlClient Client { get => (OwnerEdit as SearchControl)?.Client; set { if (OwnerEdit is SearchControl s) s.Client = value; } }
         public override BaseEdit CreateEditor() => new SearchControl();
     }
 

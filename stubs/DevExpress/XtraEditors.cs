@@ -18,6 +18,7 @@ namespace DevExpress.XtraEditors
     public enum LineLocation { Default, Top, Bottom, Left, Right, Center }
     public enum FormBorderEffect { Default, None, Shadow, Glow }
     public enum ShowTabs { All, RGBModel, HSBModel, ColorWheelMode }
+    public enum ImageLocation { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight }
 
     /// <summary>Base of the editors and styled controls: a WinForms control with a tooltip and looks.</summary>
     public class BaseControl : Control, ISupportInitialize
@@ -29,6 +30,7 @@ namespace DevExpress.XtraEditors
         public SuperToolTip SuperTip { get => superTip; set { superTip = value; ApplyToolTip(); } }
         public string ToolTipTitle { get; set; } = "";
         public ToolTipIconType ToolTipIconType { get; set; }
+        public ToolTipAnchor ToolTipAnchor { get; set; }
         public DefaultBoolean AllowHtmlTextInToolTip { get; set; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public virtual AppearanceObject Appearance { get; } = new AppearanceObject();
@@ -218,7 +220,13 @@ namespace DevExpress.XtraEditors
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemMemoEdit();
         public new RepositoryItemMemoEdit Properties => (RepositoryItemMemoEdit)base.Properties;
-        protected override Control CreateEditor() => new TextBox { Multiline = true, ScrollBars = ScrollBars.Vertical, AcceptsReturn = true, WordWrap = true };
+        protected override Control CreateEditor()
+        {
+            var t = new TextBox { Multiline = true, AutoSize = false, ScrollBars = ScrollBars.Vertical, AcceptsReturn = true, WordWrap = true };
+            // Mono shrinks a new text box to one line when its handle is made: lay it out again afterwards
+            t.HandleCreated += (s, e) => { if (IsHandleCreated) BeginInvoke(new Action(() => { t.Bounds = DisplayRectangle; })); };
+            return t;
+        }
         public override string EditorTypeName => "MemoEdit";
 
         protected override void ApplyProperties()
@@ -541,12 +549,10 @@ namespace DevExpress.XtraEditors
     {
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemColorEdit();
         public new RepositoryItemColorEdit Properties => (RepositoryItemColorEdit)base.Properties;
-        protected override Control CreateEditor()
-        {
-            var b = new Button { FlatStyle = FlatStyle.Flat, TextAlign = ContentAlignment.MiddleLeft };
-            b.Click += (s, e) => PickColor();
-            return b;
-        }
+        protected override bool ShowsButtons => true;
+        protected override void OnButtonClick(EditorButton button) => PickColor();
+        protected override void ApplyProperties() { base.ApplyProperties(); if (Box != null) { Box.ReadOnly = true; Box.Cursor = Cursors.Hand; } }
+        protected override void OnClick(EventArgs e) { base.OnClick(e); PickColor(); }
         public ColorEdit() { base.EditValue = Color.Empty; ShowValue(); }
         protected override void EditorChanged() { }
 
@@ -563,7 +569,7 @@ namespace DevExpress.XtraEditors
         {
             if (Editor == null) return;
             var c = Color;
-            Editor.BackColor = c.IsEmpty || c.A == 0 ? SystemColors.Window : c;
+            if (Box != null) Box.BackColor = c.IsEmpty || c.A == 0 ? SystemColors.Window : c;
             Editor.ForeColor = c.GetBrightness() < 0.5 && c.A > 0 ? Color.White : Color.Black;
             Editor.Text = c.IsEmpty ? "" : c.IsNamedColor ? c.Name : $"{c.R}, {c.G}, {c.B}";
         }
@@ -602,12 +608,10 @@ namespace DevExpress.XtraEditors
         ToolStripDropDown popup;
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemCheckedComboBoxEdit();
         public new RepositoryItemCheckedComboBoxEdit Properties => (RepositoryItemCheckedComboBoxEdit)base.Properties;
-        protected override Control CreateEditor()
-        {
-            var b = new Button { FlatStyle = FlatStyle.System, TextAlign = ContentAlignment.MiddleLeft };
-            b.Click += (s, e) => ShowPopup();
-            return b;
-        }
+        protected override bool ShowsButtons => true;
+        protected override void OnButtonClick(EditorButton button) => ShowPopup();
+        protected override void ApplyProperties() { base.ApplyProperties(); if (Box != null) Box.ReadOnly = true; }
+        protected override void OnClick(EventArgs e) { base.OnClick(e); if (!IsPopupOpen) ShowPopup(); }
         protected override void EditorChanged() { }
         string Separator => Properties.SeparatorChar + " ";
 
@@ -642,7 +646,7 @@ namespace DevExpress.XtraEditors
 
         protected override void ShowValueInEditor(object value)
         {
-            if (Editor != null) Editor.Text = string.Join(Separator, Properties.Items.Where(i => i.CheckState == CheckState.Checked).Select(i => i.ToString()));
+            if (Box != null) Box.Text = string.Join(Separator, Properties.Items.Where(i => i.CheckState == CheckState.Checked).Select(i => i.ToString()));
         }
 
         public override object EditValue
@@ -936,6 +940,7 @@ namespace DevExpress.XtraEditors
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
         public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
         public virtual bool UseMnemonic { get; set; } = true;
+        public bool AutoEllipsis { get; set; }
 
         protected string ShownText => AllowHtmlString ? Regex.Replace(Text ?? "", "<[^>]*>", "") : Text ?? "";
         protected Font ShownFont => Appearance.GetFont(Font);
@@ -1046,9 +1051,11 @@ namespace DevExpress.XtraEditors
         public int ImageIndex { get => ImageOptions.ImageIndex; set => ImageOptions.ImageIndex = value; }
         public DialogResult DialogResult { get; set; }
         public bool AllowFocus { get => button.TabStop; set => button.TabStop = value; }
-        public BaseButtonPaintStyle PaintStyle { get; set; }
+        public PaintStyles PaintStyle { get; set; }
+        public DefaultBoolean ShowFocusRectangle { get; set; }
         public BorderStyles ButtonStyle { get; set; }
         public bool AutoWidthInLayoutControl { get; set; }
+        public DefaultBoolean AllowHtmlDraw { get; set; }
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
         public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
@@ -1079,8 +1086,6 @@ namespace DevExpress.XtraEditors
         public void PerformClick() { if (CanSelect || Enabled) OnClick(EventArgs.Empty); }
     }
 
-    public enum BaseButtonPaintStyle { Default, Light }
-
     public class DropDownButton : SimpleButton
     {
         public object DropDownControl { get; set; }
@@ -1100,6 +1105,7 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public string ToolTip { get; set; } = "";
         public bool ShowCaption { get; set; }
+        public bool AlwaysScrollActiveControlIntoView { get; set; } = true;
         public void BeginInit() { }
         public void EndInit() { }
     }
@@ -1110,6 +1116,7 @@ namespace DevExpress.XtraEditors
         bool showCaption = true;
         const int CaptionHeight = 21;
         public GroupControl() { base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
+        public DefaultBoolean AllowTouchScroll { get; set; }
         public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
         public GroupStyle GroupStyle { get; set; }
         public Locations CaptionLocation { get; set; }

@@ -1,5 +1,7 @@
 // Stands in for DevExpress (XtraTab): tab pages on a WinForms TabControl, written from the parts' calls.
 using System;
+using System.Collections.Generic;
+using System.Linq;
 using System.Drawing;
 using System.Windows.Forms;
 using DevExpress.LookAndFeel;
@@ -69,6 +71,7 @@ namespace DevExpress.XtraTab
             }
         }
 
+        public new XtraTabPageCollection TabPages => new XtraTabPageCollection(base.TabPages);
         public XtraTabPage SelectedTabPage { get => SelectedTab as XtraTabPage; set => SelectedTab = value; }
         public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
 
@@ -94,6 +97,26 @@ namespace DevExpress.XtraTab
         protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (previous == null) previous = SelectedTab as XtraTabPage; }
         public void BeginInit() { }
         public void EndInit() { previous = SelectedTab as XtraTabPage; }
+    }
+
+    /// <summary>The pages of an XtraTabControl, typed.</summary>
+    public class XtraTabPageCollection : IEnumerable<XtraTabPage>
+    {
+        readonly TabControl.TabPageCollection pages;
+        internal XtraTabPageCollection(TabControl.TabPageCollection pages) { this.pages = pages; }
+        public int Count => pages.Count;
+        public XtraTabPage this[int index] => (XtraTabPage)pages[index];
+        public void Add(XtraTabPage page) => pages.Add(page);
+        public XtraTabPage Add(string text) { var p = new XtraTabPage { Text = text }; pages.Add(p); return p; }
+        public void AddRange(XtraTabPage[] pagesToAdd) => pages.AddRange(pagesToAdd);
+        public void Insert(int index, XtraTabPage page) => pages.Insert(index, page);
+        public void Remove(XtraTabPage page) => pages.Remove(page);
+        public void RemoveAt(int index) => pages.RemoveAt(index);
+        public void Clear() => pages.Clear();
+        public bool Contains(XtraTabPage page) => pages.Contains(page);
+        public int IndexOf(XtraTabPage page) => pages.IndexOf(page);
+        public IEnumerator<XtraTabPage> GetEnumerator() => pages.OfType<XtraTabPage>().GetEnumerator();
+        System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
     public enum TabHeaderLocation { Top, Bottom, Left, Right }

@@ -29,6 +29,8 @@ namespace DevExpress.XtraTreeList.Columns
         public DefaultBoolean AllowFilter { get; set; }
     }
 
+    public class OptionsColumnFilter { public bool AllowFilter { get; set; } = true; public bool AllowAutoFilter { get; set; } = true; }
+
     public class TreeListColumn : Component
     {
         internal TreeList Owner;
@@ -40,6 +42,8 @@ namespace DevExpress.XtraTreeList.Columns
         public string Name { get; set; } = "";
         public int Width { get => width; set { width = value; Owner?.ViewChanged(); } }
         public int MinWidth { get; set; } = 20;
+        public int MaxWidth { get; set; }
+        public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public bool Visible { get => visible; set { visible = value; Owner?.ViewChanged(); } }
         public int VisibleIndex { get => visible ? vi : -1; set { vi = value; visible = value >= 0; Owner?.ViewChanged(); } }
         int vi = -1;
@@ -258,7 +262,7 @@ namespace DevExpress.XtraTreeList
         bool checkBoxes;
         internal TreeList Owner;
         public bool AutoWidth { get; set; } = true;
-        public bool ColumnHeaderAutoHeight { get; set; }
+        public DefaultBoolean ColumnHeaderAutoHeight { get; set; }
         public bool ShowAutoFilterRow { get; set; }
         public bool ShowFocusedFrame { get; set; } = true;
         public bool ShowTreeLines { get; set; } = true;
@@ -278,7 +282,7 @@ namespace DevExpress.XtraTreeList
         public bool MultiSelect { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
         public bool EnableAppearanceFocusedRow { get; set; } = true;
-        public bool EnableAppearanceHotTrackedRow { get; set; }
+        public DefaultBoolean EnableAppearanceHotTrackedRow { get; set; }
         public bool UseIndicatorForSelection { get; set; }
         public bool SelectNodesOnRightClick { get; set; }
         public bool KeepSelectedOnClick { get; set; } = true;
@@ -306,7 +310,7 @@ namespace DevExpress.XtraTreeList
         public DropNodesMode DropNodesMode { get; set; }
         public bool AcceptOuterNodes { get; set; }
         public bool CanCloneNodesOnDrop { get; set; }
-        public DefaultBoolean ExpandNodeOnDrag { get; set; }
+        public bool ExpandNodeOnDrag { get; set; } = true;
     }
 
     public class TreeListOptionsFilter
@@ -314,7 +318,7 @@ namespace DevExpress.XtraTreeList
         public bool AllowFilterEditor { get; set; } = true;
         public bool AllowMRUFilterList { get; set; } = true;
         public bool AllowColumnMRUFilterList { get; set; } = true;
-        public bool AllowAutoFilterConditionChange { get; set; }
+        public DefaultBoolean AllowAutoFilterConditionChange { get; set; }
         public bool ShowAllValuesInFilterPopup { get; set; }
         public FilterMode FilterMode { get; set; }
     }
@@ -415,7 +419,8 @@ namespace DevExpress.XtraTreeList
 
     public class BeforeDragNodeEventArgs : NodeEventArgs
     {
-        public BeforeDragNodeEventArgs(TreeListNode node) : base(node) { }
+        public BeforeDragNodeEventArgs(TreeListNode node) : base(node) { Nodes = new List<TreeListNode> { node }; }
+        public List<TreeListNode> Nodes { get; }
         public bool CanDrag { get; set; } = true;
     }
     public delegate void BeforeDragNodeEventHandler(object sender, BeforeDragNodeEventArgs e);
@@ -611,6 +616,7 @@ namespace DevExpress.XtraTreeList
         public void BeginInit() => update++;
         public void EndInit() => EndUpdate();
         public void BestFitColumns() { }
+        public void BestFitColumns(bool applyAutoWidth) { }
         public void RefreshDataSource() => StructureChanged();
         public void ForceInitialize() => StructureChanged();
         public void PostEditor() { }
