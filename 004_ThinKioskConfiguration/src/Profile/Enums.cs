@@ -70,7 +70,8 @@ namespace ThinKiosk.Configuration.Profile
         WVDV2 = WindowsVirtualDesktop2, AVD = WindowsVirtualDesktop2, ConnectorWvd2 = WindowsVirtualDesktop2, ClientV2 = WindowsVirtualDesktop2
     }
 
-    public enum HorizonUSBOptions { NotSet, Enabled }
+    // Radio group values: 0 enabled, 1 disabled, 2 left to the user.
+    public enum HorizonUSBOptions { Enabled, Disabled, NotSet }
 
     public enum LocalApplicationType
     {

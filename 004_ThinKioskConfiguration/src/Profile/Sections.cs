@@ -248,8 +248,8 @@ namespace ThinKiosk.Configuration.Profile
         public bool LetHorizonHandleAuth { get; set; }
         public bool DisableHorizonShadeMenuBar { get; set; }
         public bool AlwaysOnTop { get; set; }
-        public HorizonUSBOptions USBStartOptions { get; set; }
-        public HorizonUSBOptions USBInsertOptions { get; set; }
+        public HorizonUSBOptions USBStartOptions { get; set; } = HorizonUSBOptions.NotSet;
+        public HorizonUSBOptions USBInsertOptions { get; set; } = HorizonUSBOptions.NotSet;
         public bool LaunchAppDetection { get; set; }
     }
 
