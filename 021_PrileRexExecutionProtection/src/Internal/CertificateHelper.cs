@@ -12,9 +12,9 @@ namespace PrileRex.ExecutionProtection.Internal
     /// </summary>
     public static bool IsCertificatePresent(CertVerifyResult result)
     {
-      if (result == CertVerifyResult.TRUST_E_BAD_DIGEST ||
-        result == CertVerifyResult.TRUST_E_ACTION_UNKNOWN ||
-        result == CertVerifyResult.TRUST_E_NOSIGNATURE)
+      if (result == CertVerifyResult.SignatureOrFileCorrupt ||
+        result == CertVerifyResult.ActionUnknown ||
+        result == CertVerifyResult.FileNotSigned)
         // file does not have a certificate
         return false;
 
@@ -29,7 +29,7 @@ namespace PrileRex.ExecutionProtection.Internal
     /// </summary>
     public static bool IsWindowsOSBinary(FileDetails file)
     {
-      String systemRoot = PathExtender.FormatPath(Environment.GetFolderPath(Environment.SpecialFolder.Windows));
+      String systemRoot = PathExtender.FormatPath(System.Environment.GetFolderPath(System.Environment.SpecialFolder.Windows));
       String tempFolder = PathExtender.FormatPath(System.IO.Path.Combine(systemRoot, "temp"));
       return file.FileName.StartsWith(systemRoot, StringComparison.CurrentCultureIgnoreCase) && 
         !file.FileName.StartsWith(tempFolder, StringComparison.CurrentCultureIgnoreCase) && 

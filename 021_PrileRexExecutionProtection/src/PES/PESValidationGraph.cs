@@ -23,7 +23,7 @@ namespace PrileRex.ExecutionProtection.PES
     private PESValidationGraph(Configuration.PES configuration) : base(configuration, new ApplicationLog("PES"))
     {
       // Allow is the action used when no rule decides the result.
-      this.DefaultAction = PESRuleAction.Allow;
+      this.DefaultAction = PESRuleAction.None;
     }
 
     public static PESValidationGraph FromProfile(Configuration.PES profile)
@@ -102,7 +102,7 @@ namespace PrileRex.ExecutionProtection.PES
         this.ApplicationLog.Write("Errors were generated whlie validating PES graph", error, "Validate");
       }
 
-      return PESRuleAction.Allow;
+      return PESRuleAction.None;
     }
 
     /// <summary>
@@ -111,7 +111,7 @@ namespace PrileRex.ExecutionProtection.PES
     /// </summary>
     protected override PESRuleAction CompileResults(List<PESRuleAction> results, RuleTypes resultsType, PESRuleAction defaultAction)
     {
-      PESRuleAction combinedValue = PESRuleAction.Allow;
+      PESRuleAction combinedValue = PESRuleAction.None;
 
       // take the union of all values
       results.ForEach((value) =>

@@ -34,12 +34,12 @@ namespace PrileRex.ExecutionProtection.SEP
         /// Internal constructor
         /// </summary>
         /// <param name="configuration"></param>
-        private SEPValidationGraph(SEP configuration, SEPGraphType graphType) :
+        private SEPValidationGraph(Configuration.SEP configuration, SEPGraphType graphType) :
             base(configuration, SEPGlobals.Log)
         {
             // Default action always allows so that the SEP never results in erroneous blocks if there are partial successes
             // but errors took place
-            DefaultAction = SEPRuleAction.Allow;
+            DefaultAction = SEPRuleAction.Ignore;
 
             // Make sure we have a profile configured
             if (configuration != null)
@@ -73,11 +73,14 @@ namespace PrileRex.ExecutionProtection.SEP
                     IsLogout = IsLogout
                 };
 
-                AddRule(RuleTypes.Allow, new Rule<SEPConditionType, SEPRuleAction>()
+                // An unsigned entry assembly has no thumbprint, and an empty one would match every unsigned service.
+                string thumbprint = CertificateHelper.GetPrileRexThumbprint();
+                if (thumbprint.Length > 0)
+                AddRule(RuleTypes.System, new Rule<SEPConditionType, SEPRuleAction>()
                 {
                     Enabled = true,
                     Name = "Verified Prilerex Services (Auto Added)",
-                    Action = SEPRuleAction.Allow,
+                    Action = SEPRuleAction.Ignore,
 
                     Conditions =
                     {
@@ -87,9 +90,9 @@ namespace PrileRex.ExecutionProtection.SEP
                             // product never stops its own services.
                             Enabled = true,
                             Relationship = ConditionRelationship.And,
-                            Type = SEPConditionType.CertificateThumbprint,
-                            Operator = ConditionOperator.IsEqualTo,
-                            Data = CertificateHelper.GetPrileRexThumbprint()
+                            Type = SEPConditionType.DigitalCertificateThumbprint,
+                            Operator = ConditionOperator.Is,
+                            Data = thumbprint
                         }
                     },
                     CustomData = JsonConvert.SerializeObject(customData)
@@ -120,18 +123,26 @@ namespace PrileRex.ExecutionProtection.SEP
         /// <summary>
         /// If rule evaluation throws, the service is force-stopped rather than allowed.
         /// </summary>
-        public override SEPRuleAction ExceptionAction => SEPRuleAction.ForceStopService;
+        public override SEPRuleAction ExceptionAction => SEPRuleAction.ForceStop;
 
         #endregion
         #region Methods
 
+        /// <summary>
+        /// True when a loaded condition reads the signature (thumbprint, issuer, trust, Microsoft or OS binary),
+        /// so the data sources must verify certificates.
+        /// </summary>
+        private bool IsUsingThumbprint()
+        {
+            return ActiveConditions.Exists(type => type.ToString().StartsWith("DigitalCertificate") || type == SEPConditionType.MicrosoftSigned || type == SEPConditionType.WindowsOSBinary);
+        }
 
         /// <summary>
         /// Run validation on a given service
         /// </summary>
         /// <param name="profile"></param>
         /// <returns></returns>
-        public static SEPValidationGraph FromProfile(SEP profile, SEPGraphType graphType)
+        public static SEPValidationGraph FromProfile(Configuration.SEP profile, SEPGraphType graphType)
         {
             // If the profile is enabled then configure it otherwise return an disabled graph
             if (profile.Enabled)
@@ -201,7 +212,7 @@ namespace PrileRex.ExecutionProtection.SEP
             }
 
             // Always allow
-            return SEPRuleAction.Allow;
+            return SEPRuleAction.Ignore;
         }
 
         /// <summary>
@@ -242,8 +253,8 @@ namespace PrileRex.ExecutionProtection.SEP
         /// <summary>
         /// When several rules match, one action is chosen by priority: force restart, restart,
         /// force stop, stop, start, and then notify only. The with-notify form wins within each
-        /// level. For example, StopService combined with NotifyUserOnProcessStop gives
-        /// StopServiceWithNotify.
+        /// level. For example, Stop combined with NotifyStop gives
+        /// StopNotify.
         /// </summary>
         protected override SEPRuleAction CompileResults(List<SEPRuleAction> results, RuleTypes resultsType, SEPRuleAction defaultAction)
         {
@@ -261,76 +272,76 @@ namespace PrileRex.ExecutionProtection.SEP
 
             results.ForEach((result) =>
             {
-                hasRestart |= ((result == SEPRuleAction.RestartService) || (result == SEPRuleAction.RestartServiceWithNotify));
-                hasForceRestart |= ((result == SEPRuleAction.ForceRestartService) || (result == SEPRuleAction.ForceRestartServiceWithNotify));
-                // NotifyUser counts as a restart notification, so NotifyUser together with
-                // RestartService gives RestartServiceWithNotify.
-                hasNotfyRestart |= ((result == SEPRuleAction.NotifyUser) || (result == SEPRuleAction.RestartServiceWithNotify) || (result == SEPRuleAction.ForceRestartServiceWithNotify));
+                hasRestart |= ((result == SEPRuleAction.Restart) || (result == SEPRuleAction.RestartNotify));
+                hasForceRestart |= ((result == SEPRuleAction.ForceRestart) || (result == SEPRuleAction.ForceRestartNotify));
+                // NotifyRestart counts as a restart notification, so NotifyRestart together with
+                // Restart gives RestartNotify.
+                hasNotfyRestart |= ((result == SEPRuleAction.NotifyRestart) || (result == SEPRuleAction.RestartNotify) || (result == SEPRuleAction.ForceRestartNotify));
 
-                hasStop |= ((result == SEPRuleAction.StopService) || (result == SEPRuleAction.StopServiceWithNotify));
-                hasForceStop |= ((result == SEPRuleAction.ForceStopService) || (result == SEPRuleAction.ForceStopServiceWithNotify));
-                hasNotfyStop |= ((result == SEPRuleAction.NotifyUserOnProcessStop) || (result == SEPRuleAction.StopServiceWithNotify) || (result == SEPRuleAction.ForceStopServiceWithNotify));
+                hasStop |= ((result == SEPRuleAction.Stop) || (result == SEPRuleAction.StopNotify));
+                hasForceStop |= ((result == SEPRuleAction.ForceStop) || (result == SEPRuleAction.ForceStopNotify));
+                hasNotfyStop |= ((result == SEPRuleAction.NotifyStop) || (result == SEPRuleAction.StopNotify) || (result == SEPRuleAction.ForceStopNotify));
 
-                hasStart |= ((result == SEPRuleAction.StartService) || (result == SEPRuleAction.StartServiceWithNotify));
-                hasNotfyStart |= ((result == SEPRuleAction.NotifyUserOnProcessStart) || (result == SEPRuleAction.StartServiceWithNotify));
+                hasStart |= ((result == SEPRuleAction.Start) || (result == SEPRuleAction.StartNotify));
+                hasNotfyStart |= ((result == SEPRuleAction.NotifyStart) || (result == SEPRuleAction.StartNotify));
             });
 
             // If force restart and notify is specified - return it
             if (hasForceRestart && hasNotfyRestart)
-                return SEPRuleAction.ForceRestartServiceWithNotify;
+                return SEPRuleAction.ForceRestartNotify;
 
             // If force restart is specified - return it
             if (hasForceRestart)
-                return SEPRuleAction.ForceRestartService;
+                return SEPRuleAction.ForceRestart;
 
             // If restart and notify is specified - return it
             if (hasRestart && hasNotfyRestart)
-                return SEPRuleAction.RestartServiceWithNotify;
+                return SEPRuleAction.RestartNotify;
 
             // If restart is specified - return it
             if (hasRestart)
-                return SEPRuleAction.RestartService;
+                return SEPRuleAction.Restart;
 
             // If force stop and notify is specified - return it
             if (hasForceStop && hasNotfyStop)
-                return SEPRuleAction.ForceStopServiceWithNotify;
+                return SEPRuleAction.ForceStopNotify;
 
             // If force stop is specified - return it
             if (hasForceStop)
-                return SEPRuleAction.ForceStopService;
+                return SEPRuleAction.ForceStop;
 
             // If stop and notify is specified - return it
             if (hasStop && hasNotfyStop)
-                return SEPRuleAction.StopServiceWithNotify;
+                return SEPRuleAction.StopNotify;
 
             // If stop is specified - return it
             if (hasStop)
-                return SEPRuleAction.StopService;
+                return SEPRuleAction.Stop;
 
             // If start and notify is specified - return it
             if (hasStart && hasNotfyStart)
-                return SEPRuleAction.StartServiceWithNotify;
+                return SEPRuleAction.StartNotify;
 
             // If start is specified - return it
             if (hasStart)
-                return SEPRuleAction.StartService;
+                return SEPRuleAction.Start;
 
             // If notify (service) is specified - return it
             if (hasNotfyRestart)
-                return SEPRuleAction.NotifyUser;
+                return SEPRuleAction.NotifyRestart;
 
             // If notify (process) is specified - return it
             if (hasNotfyStop)
-                return SEPRuleAction.NotifyUserOnProcessStop;
+                return SEPRuleAction.NotifyStop;
 
             // If notify (process) is specified - return it
             if (hasNotfyStart)
-                return SEPRuleAction.NotifyUserOnProcessStart;
+                return SEPRuleAction.NotifyStart;
 
             #endregion
 
             // return default action
-            return SEPRuleAction.Allow;
+            return SEPRuleAction.Ignore;
         }
 
         #endregion

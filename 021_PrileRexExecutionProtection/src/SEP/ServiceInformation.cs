@@ -1,4 +1,3 @@
-using PrileRex.ExecutionProtection.Shared.Interfaces.Classes;
 using PrileRex.Core.ExtensionMethods;
 using System;
 using static PrileRex.ExecutionProtection.Internal.ServicesManager;

@@ -121,22 +121,22 @@ namespace PrileRex.ExecutionProtection.SEP
         private static void ProcessResultAction(ServiceValidationResult result, ActionProcessingContext context)
         {
             // Allow results do nothing here but still count toward progress.
-            if (result.Action != SEPRuleAction.Allow)
+            if (result.Action != SEPRuleAction.Ignore)
             {
                 // helper variables
                 bool alreadyStopped = ((result.State == ServiceControllerStatus.Stopped) || (result.State == ServiceControllerStatus.StopPending));
                 bool alreadyStarted = ((result.State == ServiceControllerStatus.Running) || (result.State == ServiceControllerStatus.StartPending));
-                bool allowStop = ((result.Action == SEPRuleAction.ForceRestartService) || (result.Action == SEPRuleAction.ForceStopService) || (result.Action == SEPRuleAction.ForceRestartServiceWithNotify) || (result.Action == SEPRuleAction.ForceStopServiceWithNotify));
+                bool allowStop = ((result.Action == SEPRuleAction.ForceRestart) || (result.Action == SEPRuleAction.ForceStop) || (result.Action == SEPRuleAction.ForceRestartNotify) || (result.Action == SEPRuleAction.ForceStopNotify));
                 // Despite its name, allowRestart means "a stop is requested". That covers every
                 // stop, force and restart action, so the force actions also try a normal stop
                 // first.
-                bool allowRestart = ((allowStop) || (result.Action == SEPRuleAction.StopService) || (result.Action == SEPRuleAction.StopServiceWithNotify) || (result.Action == SEPRuleAction.RestartService) || (result.Action == SEPRuleAction.RestartServiceWithNotify));
-                bool allowStart = ((result.Action == SEPRuleAction.RestartService) || (result.Action == SEPRuleAction.RestartServiceWithNotify) || (result.Action == SEPRuleAction.ForceRestartService) || (result.Action == SEPRuleAction.ForceRestartServiceWithNotify) || (result.Action == SEPRuleAction.StartService) || (result.Action == SEPRuleAction.StartServiceWithNotify));
+                bool allowRestart = ((allowStop) || (result.Action == SEPRuleAction.Stop) || (result.Action == SEPRuleAction.StopNotify) || (result.Action == SEPRuleAction.Restart) || (result.Action == SEPRuleAction.RestartNotify));
+                bool allowStart = ((result.Action == SEPRuleAction.Restart) || (result.Action == SEPRuleAction.RestartNotify) || (result.Action == SEPRuleAction.ForceRestart) || (result.Action == SEPRuleAction.ForceRestartNotify) || (result.Action == SEPRuleAction.Start) || (result.Action == SEPRuleAction.StartNotify));
                 // Notify-only actions never touch the service; they only add a notification.
-                bool doNotify = ((result.Action == SEPRuleAction.NotifyUser) || (result.Action == SEPRuleAction.NotifyUserOnProcessStart) || (result.Action == SEPRuleAction.NotifyUserOnProcessStop));
-                bool doNotifyStop = ((result.Action == SEPRuleAction.NotifyUserOnProcessStop) || (result.Action == SEPRuleAction.StopServiceWithNotify) || (result.Action == SEPRuleAction.ForceStopServiceWithNotify));
-                bool doNotifyStart = ((result.Action == SEPRuleAction.NotifyUserOnProcessStart) || (result.Action == SEPRuleAction.StartServiceWithNotify));
-                bool doNotifyRestart = ((result.Action == SEPRuleAction.NotifyUser) || (result.Action == SEPRuleAction.RestartServiceWithNotify) || (result.Action == SEPRuleAction.ForceRestartServiceWithNotify));
+                bool doNotify = ((result.Action == SEPRuleAction.NotifyRestart) || (result.Action == SEPRuleAction.NotifyStart) || (result.Action == SEPRuleAction.NotifyStop));
+                bool doNotifyStop = ((result.Action == SEPRuleAction.NotifyStop) || (result.Action == SEPRuleAction.StopNotify) || (result.Action == SEPRuleAction.ForceStopNotify));
+                bool doNotifyStart = ((result.Action == SEPRuleAction.NotifyStart) || (result.Action == SEPRuleAction.StartNotify));
+                bool doNotifyRestart = ((result.Action == SEPRuleAction.NotifyRestart) || (result.Action == SEPRuleAction.RestartNotify) || (result.Action == SEPRuleAction.ForceRestartNotify));
 
                 // processing flags
                 bool doNotification = (doNotifyStop || doNotifyStart || doNotifyRestart);

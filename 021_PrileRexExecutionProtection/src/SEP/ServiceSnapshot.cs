@@ -152,7 +152,7 @@ namespace PrileRex.ExecutionProtection.SEP
       if (this.servicesDictionary.Count > 0)
       {
         // The delegate may run on pool threads; actions, itemIndex and lastPercent are shared by
-        // every invocation.
+        // every invocation, so additions to actions take its lock.
         ThreadPoolInvoker.Invoke(this.servicesDictionary, (item) =>
         {
           // inform
@@ -168,6 +168,7 @@ namespace PrileRex.ExecutionProtection.SEP
           // the result.
           if (action != default(SEPRuleAction))
           {
+            lock (actions)
             actions.Add(new ServiceValidationResult()
             {
               IsShared = item.Value.IsShared,
@@ -230,11 +231,13 @@ namespace PrileRex.ExecutionProtection.SEP
             // is item different ?
             if (first.servicesDictionary[item.Key].Compare(item.Value) == false)
             {
+              lock (dictionary)
               dictionary.Add(item.Key, item.Value);
             }
           }
           else
           {
+            lock (dictionary)
             dictionary.Add(item.Key, item.Value);
           }
 

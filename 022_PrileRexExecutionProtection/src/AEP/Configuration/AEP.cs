@@ -3,7 +3,7 @@ using PrileRex.Core.DecisionEngine.Configuration;
 
 namespace PrileRex.ExecutionProtection.AEP.Configuration
 {
-  public sealed class AEP : Configuration<AEPConditionType, AEPRuleAction>
+  public sealed class AEP : Core.DecisionEngine.Configuration.Configuration<AEPConditionType, AEPRuleAction>
   {
     /// <summary>
     /// Extra switch on top of the base configuration, kept apart from the rule list.

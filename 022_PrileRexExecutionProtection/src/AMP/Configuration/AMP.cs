@@ -3,7 +3,7 @@ using PrileRex.Core.DecisionEngine.Configuration;
 
 namespace PrileRex.ExecutionProtection.AMP.Configuration
 {
-  public sealed class AMP : Configuration<AMPConditionType, AMPRuleAction>
+  public sealed class AMP : Core.DecisionEngine.Configuration.Configuration<AMPConditionType, AMPRuleAction>
   {
     /// <summary>
     /// Extra switch on top of the base configuration, tied by name to a block result.

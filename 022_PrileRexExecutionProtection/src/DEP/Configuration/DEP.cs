@@ -8,7 +8,7 @@ namespace PrileRex.ExecutionProtection.DEP.Configuration
   /// Reuses the AMP condition types rather than a set of its own, so changing AMPConditionType also
   /// changes what DEP rules can match on.
   /// </summary>
-  public sealed class DEP : Configuration<AMPConditionType, DEPRuleAction>
+  public sealed class DEP : Core.DecisionEngine.Configuration.Configuration<AMPConditionType, DEPRuleAction>
   {
   }
 }

@@ -8,7 +8,7 @@ namespace PrileRex.ExecutionProtection.PES.Configuration
   /// Adds nothing to the base configuration; all behaviour comes from PES condition types and PES
   /// rule actions.
   /// </summary>
-  public sealed class PES : Configuration<PESConditionType, PESRuleAction>
+  public sealed class PES : Core.DecisionEngine.Configuration.Configuration<PESConditionType, PESRuleAction>
   {
   }
 }

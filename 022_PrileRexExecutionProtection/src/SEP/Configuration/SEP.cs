@@ -8,7 +8,7 @@ namespace PrileRex.ExecutionProtection.SEP.Configuration
   /// Configuration for service rules, pairing SEP condition types with SEP rule actions; the
   /// properties below describe the message shown to the end user.
   /// </summary>
-  public sealed class SEP : Configuration<SEPConditionType, SEPRuleAction>
+  public sealed class SEP : Core.DecisionEngine.Configuration.Configuration<SEPConditionType, SEPRuleAction>
   {
     // end-user message
     public bool DisplayMessage { get; set; }
