@@ -59,18 +59,10 @@ namespace ThinKiosk.Tests.Authentication
         public const string TenantId = "3f2c5a4e-8c1d-4b7e-9a61-2d5f0c9e7b10";
         public const string ClientId = "6b1e9d2a-4c3f-4e8b-b7a0-91d2e5f6c4a3";
 
-        public static UserAuthProvider Azure(IdentityProviderServer idp) => new UserAuthProvider
-        {
-            Type = AuthProviderType.Azure,
-            Details = new AuthProviderDetails
-            {
-                Azure = new AuthProviderDetailsAzure
-                {
-                    DiscoveryUrl = idp.AzureDiscoveryUrl(TenantId), TenantId = TenantId, ClientId = ClientId, RedirectUri = "http://localhost/signin",
-                    Scopes = new List<string> { "openid", "api://kiosk/access" }, Audience = "api://kiosk", IsMfa = true, HoursValidity = 8, IsServerValidationEnabled = false
-                }
-            }
-        };
+        /// <summary>The provider profile as the secure desktop reads it (Newtonsoft, as ProfileHelper.LoadProvider does).</summary>
+        public static UserAuthProvider Azure(IdentityProviderServer idp) => Newtonsoft.Json.JsonConvert.DeserializeObject<UserAuthProvider>(
+            "{'Type':3,'Details':{'Azure':{'DiscoveryUrl':'" + idp.AzureDiscoveryUrl(TenantId) + "','TenantId':'" + TenantId + "','ClientId':'" + ClientId + "'," +
+            "'RedirectUri':'http://localhost/signin','Scopes':['openid','api://kiosk/access'],'Audience':'api://kiosk','IsMfa':true,'HoursValidity':8,'IsServerValidationEnabled':false}}}");
 
         public static UserAuthProvider Okta(IdentityProviderServer idp) => new UserAuthProvider
         {

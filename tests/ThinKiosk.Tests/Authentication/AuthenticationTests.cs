@@ -55,6 +55,9 @@ namespace ThinKiosk.Tests.Authentication
             profile.Details.Azure.Audience = "api://kiosk";
             profile.Details.Azure.HoursValidity = 0;
             Assert.Contains("expired", idp.ValidateTokenClient(token, _http).Description);
+
+            profile.Details.Azure.Audience = null;
+            Assert.Throws<NotSupportedException>(() => idp.ValidateTokenClient(token, _http));
         }
 
         [Fact]
