@@ -24,6 +24,7 @@ namespace ThinKiosk.Tests.Authentication
         private Action<WebAuthCallbackArgs> _callback;
         private string[] _valueNames;
         public string StartUrl;
+        public string ForgedState;
 
         public IAuthUIProcess BeginAuth(string url, string title, Action<WebAuthCallbackArgs> callback, params string[] valueNames)
         {
@@ -43,7 +44,7 @@ namespace ThinKiosk.Tests.Authentication
                     var html = http.GetStringAsync(_url).Result;
                     var action = WebUtility.HtmlDecode(Regex.Match(html, "action=\"([^\"]*)\"").Groups[1].Value);
                     var fields = Regex.Matches(html, "name=\"([^\"]*)\" value=\"([^\"]*)\"").Cast<Match>()
-                                      .Select(m => m.Groups[1].Value + "=" + Uri.EscapeDataString(WebUtility.HtmlDecode(m.Groups[2].Value)));
+                                      .Select(m => m.Groups[1].Value + "=" + Uri.EscapeDataString(m.Groups[1].Value == "state" && ForgedState != null ? ForgedState : WebUtility.HtmlDecode(m.Groups[2].Value)));
                     args = new WebAuthCallbackArgs(action, fields);
                 }
             }

@@ -41,6 +41,14 @@ namespace ThinKiosk.Tests.Authentication
         }
 
         [Fact]
+        public void AzureSignInRefusesForeignState()
+        {
+            var (ok, info) = Auth.SignIn(Auth.Azure(_idp), new TestBrowser { ForgedState = "forged" });
+            Assert.False(ok);
+            Assert.Equal("Inconsistent State parameter", info.Error);
+        }
+
+        [Fact]
         public void AzureValidationRefusesOtherKeyWrongAudienceAndExpiredToken()
         {
             var profile = Auth.Azure(_idp);
