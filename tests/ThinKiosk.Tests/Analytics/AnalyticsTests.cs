@@ -19,7 +19,12 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Analytics
 {
-    /// <summary>Each test has its own local store (LocalApplicationData points at a new folder).</summary>
+    /// <summary>
+    /// Each test has its own local store (LocalApplicationData points at a new folder); they run
+    /// apart from other tests, as they set the process's environment and console.
+    /// </summary>
+    [CollectionDefinition("Analytics", DisableParallelization = true)]
+    [Collection("Analytics")]
     public class AnalyticsTests : IDisposable
     {
         private readonly string _dir = Path.Combine(Path.GetTempPath(), "da-tests-" + Guid.NewGuid().ToString("N"));
