@@ -4,7 +4,6 @@ set -euo pipefail
 cd "$(dirname "$0")"
 name="${1:?usage: ./start.sh NAME [args]}"; shift
 case "$name" in
-  ThinKiosk) exe="out/ThinKioskUI.exe" ;;
   DeviceAnalytics) exe="out/PrileRex.Device.Analytics.exe" ;;
   VDAClient) exe="out/PrileRex.VDA.exe" ;;
   *) exe="out/$name.exe" ;;
