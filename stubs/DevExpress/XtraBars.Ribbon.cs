@@ -203,8 +203,10 @@ namespace DevExpress.XtraBars.Ribbon
     }
 
     /// <summary>A status bar of item links at the bottom of a ribbon form.</summary>
-    public class RibbonStatusBar : Control
+    public class RibbonStatusBar : Control, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() => Rebuild();
         readonly ToolStrip strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Fill, RenderMode = ToolStripRenderMode.System };
         RibbonControl ribbon;
         public RibbonStatusBar()

@@ -666,7 +666,7 @@ namespace DevExpress.XtraBars
         public MenuDrawMode MenuDrawMode { get; set; }
         public string Name { get; set; } = "";
         public object Tag { get; set; }
-        public bool ShowNavigationHeader { get; set; }
+        public DefaultBoolean ShowNavigationHeader { get; set; }
         public bool AllowRibbonQATMenu { get; set; } = true;
         public BarAndDockingAppearance MenuAppearance { get; } = new BarAndDockingAppearance();
         public bool Visible => strip.Visible;

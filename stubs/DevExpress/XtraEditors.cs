@@ -1116,7 +1116,7 @@ namespace DevExpress.XtraEditors
         bool showCaption = true;
         const int CaptionHeight = 21;
         public GroupControl() { base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
-        public DefaultBoolean AllowTouchScroll { get; set; }
+        public bool AllowTouchScroll { get; set; }
         public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
         public GroupStyle GroupStyle { get; set; }
         public Locations CaptionLocation { get; set; }
@@ -1146,8 +1146,10 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    public class SeparatorControl : Control
+    public class SeparatorControl : Control, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public SeparatorControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; }
         public Orientation LineOrientation { get; set; }
         public int LineThickness { get; set; } = 1;
@@ -1161,8 +1163,10 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    public class XtraScrollableControl : ScrollableControl
+    public class XtraScrollableControl : ScrollableControl, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public XtraScrollableControl() { AutoScroll = true; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
