@@ -196,7 +196,7 @@ namespace DevExpress.XtraBars.Ribbon
             FitHeight();
         }
 
-        void FitHeight() => Height = (headers.Visible ? headers.PreferredSize.Height : 0) + (body.Visible ? Math.Max(body.PreferredSize.Height, 40) : 0);
+        void FitHeight() => Height = (showHeaders != ShowPageHeadersMode.Hide ? headers.PreferredSize.Height : 0) + (!minimized ? Math.Max(body.PreferredSize.Height, 40) : 0);
 
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); if (Parent is RibbonForm f) f.SetRibbon(this); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Rebuild(); }
@@ -234,6 +234,7 @@ namespace DevExpress.XtraBars.Ribbon
         public RibbonControl Ribbon { get => ribbon; set { ribbon = value; if (value != null && value.Parent != this) Controls.Add(value); } }
         public RibbonStatusBar StatusBar { get; set; }
         public bool AllowDisplayRibbon { get; set; } = true;
+        public DefaultBoolean AllowFormGlass { get; set; }
         public bool RibbonVisibility { get; set; } = true;
         internal void SetRibbon(RibbonControl r) => ribbon = r;
     }
@@ -301,7 +302,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         public int ColumnCount { get; set; }
         public Size ImageSize { get; set; }
         public Locations ItemImageLocation { get; set; }
-        public Size FixedHoverImageSize { get; set; }
+        public bool FixedHoverImageSize { get; set; }
         public bool AllowHoverImages { get; set; }
         public bool ShowItemText { get; set; }
     }

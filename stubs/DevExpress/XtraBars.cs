@@ -380,14 +380,14 @@ namespace DevExpress.XtraBars
         public object Data { get; set; }
         public BarManager Manager => OwnerCollection?.Manager ?? Item.Manager;
         internal bool OwnerIsRibbon => OwnerCollection?.Owner is Ribbon.RibbonPageGroup || OwnerCollection?.Owner is Ribbon.RibbonStatusBar;
-        public Rectangle Bounds { get { var v = views.FirstOrDefault(x => x.Owner != null && x.Visible); return v?.Bounds ?? Rectangle.Empty; } }
+        public Rectangle Bounds { get { var v = views.FirstOrDefault(x => x.Owner != null && x.Available); return v?.Bounds ?? Rectangle.Empty; } }
 
         /// <summary>Where the link is on the screen (its first shown view).</summary>
         public Rectangle ScreenBounds
         {
             get
             {
-                var v = views.FirstOrDefault(x => x.Owner != null && x.Owner.IsHandleCreated && x.Visible) ?? views.FirstOrDefault(x => x.Owner != null);
+                var v = views.FirstOrDefault(x => x.Owner != null && x.Owner.IsHandleCreated && x.Available) ?? views.FirstOrDefault(x => x.Owner != null);
                 if (v == null) return Rectangle.Empty;
                 var p = v.Owner.PointToScreen(v.Bounds.Location);
                 return new Rectangle(p, v.Bounds.Size);

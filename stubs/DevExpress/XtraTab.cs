@@ -52,6 +52,7 @@ namespace DevExpress.XtraTab
         XtraTabPage previous;
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public PageAppearance AppearancePage { get; } = new PageAppearance();
+        public new AppearanceObject Appearance { get; } = new AppearanceObject();
         public string PaintStyleName { get; set; } = "";
         public TabHeaderLocation HeaderLocation { get; set; }
         public TabOrientation HeaderOrientation { get; set; }
@@ -66,8 +67,8 @@ namespace DevExpress.XtraTab
             set
             {
                 showTabHeader = value;
-                if (value == DefaultBoolean.False) { Appearance = TabAppearance.FlatButtons; ItemSize = new Size(0, 1); SizeMode = TabSizeMode.Fixed; }
-                else { Appearance = TabAppearance.Normal; SizeMode = TabSizeMode.Normal; ItemSize = new Size(0, 18); }
+                if (value == DefaultBoolean.False) { base.Appearance = TabAppearance.FlatButtons; ItemSize = new Size(0, 1); SizeMode = TabSizeMode.Fixed; }
+                else { base.Appearance = TabAppearance.Normal; SizeMode = TabSizeMode.Normal; ItemSize = new Size(0, 18); }
             }
         }
 
