@@ -24,6 +24,7 @@ namespace ThinKiosk.Tests.Authentication
         private Action<WebAuthCallbackArgs> _callback;
         private string[] _valueNames;
         public string StartUrl;
+        public string ForgedState;
 
         public IAuthUIProcess BeginAuth(string url, string title, Action<WebAuthCallbackArgs> callback, params string[] valueNames)
         {
@@ -43,7 +44,7 @@ namespace ThinKiosk.Tests.Authentication
                     var html = http.GetStringAsync(_url).Result;
                     var action = WebUtility.HtmlDecode(Regex.Match(html, "action=\"([^\"]*)\"").Groups[1].Value);
                     var fields = Regex.Matches(html, "name=\"([^\"]*)\" value=\"([^\"]*)\"").Cast<Match>()
-                                      .Select(m => m.Groups[1].Value + "=" + Uri.EscapeDataString(WebUtility.HtmlDecode(m.Groups[2].Value)));
+                                      .Select(m => m.Groups[1].Value + "=" + Uri.EscapeDataString(m.Groups[1].Value == "state" && ForgedState != null ? ForgedState : WebUtility.HtmlDecode(m.Groups[2].Value)));
                     args = new WebAuthCallbackArgs(action, fields);
                 }
             }
@@ -59,18 +60,10 @@ namespace ThinKiosk.Tests.Authentication
         public const string TenantId = "3f2c5a4e-8c1d-4b7e-9a61-2d5f0c9e7b10";
         public const string ClientId = "6b1e9d2a-4c3f-4e8b-b7a0-91d2e5f6c4a3";
 
-        public static UserAuthProvider Azure(IdentityProviderServer idp) => new UserAuthProvider
-        {
-            Type = AuthProviderType.Azure,
-            Details = new AuthProviderDetails
-            {
-                Azure = new AuthProviderDetailsAzure
-                {
-                    DiscoveryUrl = idp.AzureDiscoveryUrl(TenantId), TenantId = TenantId, ClientId = ClientId, RedirectUri = "http://localhost/signin",
-                    Scopes = new List<string> { "openid", "api://kiosk/access" }, Audience = "api://kiosk", IsMfa = true, HoursValidity = 8, IsServerValidationEnabled = false
-                }
-            }
-        };
+        /// <summary>The provider profile as the secure desktop reads it (Newtonsoft, as ProfileHelper.LoadProvider does).</summary>
+        public static UserAuthProvider Azure(IdentityProviderServer idp) => Newtonsoft.Json.JsonConvert.DeserializeObject<UserAuthProvider>(
+            "{'Type':3,'Details':{'Azure':{'DiscoveryUrl':'" + idp.AzureDiscoveryUrl(TenantId) + "','TenantId':'" + TenantId + "','ClientId':'" + ClientId + "'," +
+            "'RedirectUri':'http://localhost/signin','Scopes':['openid','api://kiosk/access'],'Audience':'api://kiosk','IsMfa':true,'HoursValidity':8,'IsServerValidationEnabled':false}}}");
 
         public static UserAuthProvider Okta(IdentityProviderServer idp) => new UserAuthProvider
         {

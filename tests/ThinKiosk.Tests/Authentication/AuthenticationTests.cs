@@ -41,6 +41,14 @@ namespace ThinKiosk.Tests.Authentication
         }
 
         [Fact]
+        public void AzureSignInRefusesForeignState()
+        {
+            var (ok, info) = Auth.SignIn(Auth.Azure(_idp), new TestBrowser { ForgedState = "forged" });
+            Assert.False(ok);
+            Assert.Equal("Inconsistent State parameter", info.Error);
+        }
+
+        [Fact]
         public void AzureValidationRefusesOtherKeyWrongAudienceAndExpiredToken()
         {
             var profile = Auth.Azure(_idp);
@@ -55,6 +63,9 @@ namespace ThinKiosk.Tests.Authentication
             profile.Details.Azure.Audience = "api://kiosk";
             profile.Details.Azure.HoursValidity = 0;
             Assert.Contains("expired", idp.ValidateTokenClient(token, _http).Description);
+
+            profile.Details.Azure.Audience = null;
+            Assert.Throws<NotSupportedException>(() => idp.ValidateTokenClient(token, _http));
         }
 
         [Fact]
