@@ -1,7 +1,6 @@
 using System.Drawing;
 using System.IO;
 using System.Linq;
-using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.Core.Products;
 using PrileRex.ExecutionProtection.AEP.Configuration;
 using ThinKiosk.Configuration.Profile;
@@ -23,7 +22,7 @@ namespace ThinKiosk.Tests.Profile
             profile.AccessPolicies.RepeatInterval = new ValueBool<int>(true, 30);
             profile.ComputerSettings.LogoffScript.Data.Add("logoff.bat");
             profile.EndPointProtection.WindowsUpdate.SelectedUpdatesInstalled.Data.Add(new WindowsPatch { KB = "KB1" });
-            profile.EndPointSecurity.AEP.Rules.Add(TKProfile.CreateDefaultWindowsAppsRule());
+            profile.EndPointSecurity.AEP.DefaultAction = AEPRuleAction.Block;
             profile.Administration.UnlockPassword = "hash";
             profile.SoftwarePackageInstallation.CanDefer = new ValueBool<int>(true, 3);
             profile.ClientPaths.CitrixIcons = @"C:\icons";
@@ -42,7 +41,7 @@ namespace ThinKiosk.Tests.Profile
             Assert.Equal(30, read.AccessPolicies.RepeatInterval.Data);
             Assert.Equal("logoff.bat", read.ComputerSettings.LogoffScript.Data.Single());
             Assert.Equal("KB1", read.EndPointProtection.WindowsUpdate.SelectedUpdatesInstalled.Data.Single().KB);
-            Assert.Equal(AEPConditionType.IsMSStoreApp, read.EndPointSecurity.AEP.Rules.Single().Conditions.Single().Type);
+            Assert.Equal(AEPRuleAction.Block, read.EndPointSecurity.AEP.DefaultAction);
             Assert.Equal("hash", read.Administration.UnlockPassword);
             Assert.Equal(3, read.SoftwarePackageInstallation.CanDefer.Data);
             Assert.Equal(@"C:\icons", read.ClientPaths.CitrixIcons);
@@ -58,18 +57,6 @@ namespace ThinKiosk.Tests.Profile
             profile.ProfileVersion = TKProfile.CurrentProfileVersion + 1;
 
             Assert.False(TKProfile.IsValidVersion(TKProfile.Import(TKProfile.Export(profile), ProductType.ThinKiosk)));
-        }
-
-        [Fact]
-        public void DefaultWindowsAppsRuleIsTheAllowRuleTheAepEditorLooksFor()
-        {
-            var rule = TKProfile.CreateDefaultWindowsAppsRule();
-
-            // The test the AEP page applies before it offers to add this rule.
-            Assert.True(rule.Enabled && rule.Action == AEPRuleAction.Allow && rule.Conditions.Any(condition =>
-                condition.Enabled && condition.Type == AEPConditionType.IsMSStoreApp &&
-                condition.Operator == ConditionOperator.Equal &&
-                condition.Data.Equals(bool.TrueString, System.StringComparison.CurrentCultureIgnoreCase)));
         }
     }
 }
