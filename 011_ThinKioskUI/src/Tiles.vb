@@ -16,7 +16,7 @@ Module Tiles
         t.Appearance.Normal.Options.UseTextOptions = True
         t.TextAlignment = TileItemContentAlignment.TopCenter
         t.Appearance.Normal.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        t.Appearance.Normal.ForeColor = TKProfile.Applications.TileTextColour
+        t.Appearance.Normal.ForeColor = Globals.TKProfile.Applications.TileTextColour
         Return t
     End Function
 
@@ -27,9 +27,9 @@ Module Tiles
     ''' </summary>
     Sub resizetilegroups(ByRef frmwindow As frmWindow)
         Dim showquickfind As Boolean = False
-        If Not TKProfile Is Nothing Then
-            frmwindow.tilecApps.AppearanceGroupText.ForeColor = TKProfile.Applications.TileTextColour
-            showquickfind = TKProfile.Applications.ShowQuickFind
+        If Not Globals.TKProfile Is Nothing Then
+            frmwindow.tilecApps.AppearanceGroupText.ForeColor = Globals.TKProfile.Applications.TileTextColour
+            showquickfind = Globals.TKProfile.Applications.ShowQuickFind
         End If
         'Total width of the visible tiles across the page
         Dim tilewidth, leftpadding, totalwidth As Integer
@@ -318,7 +318,7 @@ Module Tiles
             Else
                 appicon = My.Resources.Chromium_Material_Icon
             End If
-        ElseIf TKProfile.SecureBrowser.DefaultBrowserEngine = BrowserEngineTypes.Chromium Then
+        ElseIf Globals.TKProfile.SecureBrowser.DefaultBrowserEngine = BrowserEngineTypes.Chromium Then
             appicon = My.Resources.Chromium_Material_Icon
         Else
             appicon = My.Resources.Internet_Explorer
@@ -367,7 +367,7 @@ Module Tiles
                 currentappcount += 1
                 ' When apps and websites are merged, site tiles go in the applications group
                 ' instead of the website group.
-                If TKProfile.Applications.MergeAppsAndWebsites Then
+                If Globals.TKProfile.Applications.MergeAppsAndWebsites Then
                     frmwindow.tgApps.Items.Add(ti)
                 Else
                     frmwindow.tgWebsite.Items.Add(ti)

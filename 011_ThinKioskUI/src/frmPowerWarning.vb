@@ -6,7 +6,7 @@ Friend Class frmPowerWarning
     Private countdown As Integer = 0
 
 
-    Protected Overrides Function ProcessCmdKey(ByRef msg As Windows.Forms.Message, keyData As Keys) As Boolean
+    Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, keyData As Keys) As Boolean
 
 
         If keyData = Keys.Escape Then

@@ -24,7 +24,7 @@ Partial Friend Class frmWindow
         SyncLock _UseSecondaryBrokers
             _UseSecondaryBrokers.Clear()
         End SyncLock
-        For Each c As ThinKiosk.Configuration.Profile.Connector In TKProfile.Applications.VDIConnectors.Connectors
+        For Each c As ThinKiosk.Configuration.Profile.Connector In Globals.TKProfile.Applications.VDIConnectors.Connectors
             If c.Enabled = True And c.SecondaryEnabled Then
                 For Each bc As String In c.Beacons
                     Try
@@ -75,7 +75,7 @@ Partial Friend Class frmWindow
     Public Sub BrowserCallReceived(url As String)
         WriteLog("Browser call received: " & url, 5)
         If Globals.IsEnterpriseLicensed = True Then
-            If TKProfile.SecureBrowser.HandleBrowserCalls = True Then
+            If Globals.TKProfile.SecureBrowser.HandleBrowserCalls = True Then
                 Dim browserfound As Boolean = False
                 If webBrowserControl.IsDisposed = False Then
                     If tcMain.SelectedTabPage Is tpBrowser Then
@@ -176,7 +176,7 @@ Partial Friend Class frmWindow
             Exit Sub
         End If
 
-        If TKProfile.Applications.DontHideThinKioskWithResource = False Then
+        If Globals.TKProfile.Applications.DontHideThinKioskWithResource = False Then
             ' An admin-unlocked kiosk stays on screen, so a session launch does not hide the admin
             ' tools.
             If rpAdmin.Visible = False Then
@@ -189,8 +189,8 @@ Partial Friend Class frmWindow
             End If
         End If
 
-        If TKProfile.Applications.LoginOptions.LogoffOnSessionLaunch = True Or
-            TKProfile.SecureBrowser.LogoffVDIResourcesAfterSessionLaunch = True Then
+        If Globals.TKProfile.Applications.LoginOptions.LogoffOnSessionLaunch = True Or
+            Globals.TKProfile.SecureBrowser.LogoffVDIResourcesAfterSessionLaunch = True Then
             ' If the timer is already running, a logoff is already pending, so it is not
             ' restarted.
             If tmrLogoff.Enabled = False Then
@@ -209,7 +209,7 @@ Partial Friend Class frmWindow
 
         scrubconnectionfiles()
 
-        If TKProfile.Applications.DontHideThinKioskWithResource = False Then
+        If Globals.TKProfile.Applications.DontHideThinKioskWithResource = False Then
             WriteLog("All desktops have ended, showing ThinKiosk.", 5)
             If Me.Visible = False Then
                 Me.Visible = True
@@ -226,11 +226,11 @@ Partial Friend Class frmWindow
         ' page is hidden.
         If rpAdmin.Visible = False Then
             If processEvent = True Then
-                If TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Enabled = True Then
+                If Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Enabled = True Then
                     Try
-                        If TKProfile.Applications.WorkspaceControl.EndOfSessionEndProcesses.Enabled = True And
-                           TKProfile.Applications.WorkspaceControl.EndOfSessionEndProcesses.Data.Count > 0 Then
-                            For Each processname As String In TKProfile.Applications.WorkspaceControl.EndOfSessionEndProcesses.Data
+                        If Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionEndProcesses.Enabled = True And
+                           Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionEndProcesses.Data.Count > 0 Then
+                            For Each processname As String In Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionEndProcesses.Data
                                 WriteLog($"Killing all instances of {processname}", 5)
                                 ' GetProcessesByName expects the name without its extension, so
                                 ' "app.exe" becomes "app".
@@ -251,7 +251,7 @@ Partial Friend Class frmWindow
                     Catch ex As Exception
                     End Try
 
-                    Select Case TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Data
+                    Select Case Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Data
                         Case PowerAction.LogOff, PowerAction.Restart, PowerAction.Shutdown
                             ' These fields and AllowedToClose are set before Close so they are
                             ' already in place while the form closes.
@@ -272,11 +272,11 @@ Partial Friend Class frmWindow
     End Sub
 
     Public Sub HandleResize()
-        DoResize(TKProfile.Appearance.ShowMaximised)
+        DoResize(Globals.TKProfile.Appearance.ShowMaximised)
     End Sub
 
     Public Sub DoResize(showMaximised As Boolean)
-        If TKProfile.Appearance.NoWindowResizing = True Then
+        If Globals.TKProfile.Appearance.NoWindowResizing = True Then
             FormCanReSize = False
         Else
             FormCanReSize = True
@@ -292,15 +292,15 @@ Partial Friend Class frmWindow
         Else
             ' Out-of-range settings fall back to 85%. A maximised form always uses 100% and a
             ' fixed border.
-            If TKProfile.Appearance.WindowPercent < 0 Or TKProfile.Appearance.WindowPercent > 100 Then
+            If Globals.TKProfile.Appearance.WindowPercent < 0 Or Globals.TKProfile.Appearance.WindowPercent > 100 Then
                 windowpercentage = 85
             Else
-                windowpercentage = TKProfile.Appearance.WindowPercent
+                windowpercentage = Globals.TKProfile.Appearance.WindowPercent
             End If
 
             FormIsMaximised = False
             moveable = True
-            If TKProfile.Appearance.NoWindowResizing = True Then
+            If Globals.TKProfile.Appearance.NoWindowResizing = True Then
                 border = FormBorderStyle.Fixed3D
             Else
                 border = FormBorderStyle.Sizable
@@ -352,7 +352,7 @@ Partial Friend Class frmWindow
     Public Function GetTheme() As (result As Boolean, theme As String, loadbonusskins As Boolean)
         Dim reply As (result As Boolean, theme As String, loadbonusskins As Boolean)
         If Globals.IsEnterpriseLicensed = True Then
-            Select Case TKProfile.Appearance.Theme
+            Select Case Globals.TKProfile.Appearance.Theme
                 Case Theme.Light
                     reply = (True, "DevExpress Style", False)
                 Case Theme.Dark
@@ -395,7 +395,7 @@ Partial Friend Class frmWindow
             If Globals.IsEnterpriseLicensed = False Then
                 WriteLog("Reverted theme to grey, no license", 3)
             Else
-                WriteLog("An unknown / incorrect theme was requested: " & TKProfile.Appearance.Theme.ToString, 4)
+                WriteLog("An unknown / incorrect theme was requested: " & Globals.TKProfile.Appearance.Theme.ToString, 4)
                 WriteLog("Defaulting to grey theme", 1)
             End If
             ApplySkin("DevExpress Style")

@@ -130,12 +130,12 @@ Partial Friend Class frmWindow
 					' Passing the file straight to mstsc requires a username, a password and a
 					' domain line, and DontScrubCredentials must be set. Otherwise the user is
 					' prompted.
-					If userinfile And passwordinfile And domaininfile And TKProfile.Applications.LoginOptions.DontScrubCredentials Then
+					If userinfile And passwordinfile And domaininfile And Globals.TKProfile.Applications.LoginOptions.DontScrubCredentials Then
 						'we can pass through
 						Writelog("Found full user set of credentials in rdp file.", 5)
 						Try
 							'############### stop the ssl cert dialog from launching if specified in config
-							If Not TKProfile.Applications.VDIConnectors.DontDisableRDSCertPrompt Then
+							If Not Globals.TKProfile.Applications.VDIConnectors.DontDisableRDSCertPrompt Then
 								Try
 									For Each i As String In app.ConnectionFile
 										If i.ToLowerInvariant.StartsWith("full address:s") Then
@@ -208,7 +208,7 @@ Partial Friend Class frmWindow
 
 					' Horizon authenticates by itself if the file asks for the current user or
 					' the profile lets Horizon handle authentication.
-					If horizonpassthroughfaoundi Or TKProfile.Applications.VDIConnectors.LetHorizonHandleAuth Then
+					If horizonpassthroughfaoundi Or Globals.TKProfile.Applications.VDIConnectors.LetHorizonHandleAuth Then
 						'we can pass through
 						If Not My.Computer.FileSystem.DirectoryExists(ConnectionFileLocation) Then
 							My.Computer.FileSystem.CreateDirectory(ConnectionFileLocation)
@@ -370,7 +370,7 @@ Partial Friend Class frmWindow
 
 		' The connector logon is offered only when the profile asks for it and the user is not
 		' already logged on.
-		If TKProfile.Applications.LoginOptions.ShowOnAppsTabSwitch AndAlso Not _connectorLoggedOn Then
+		If Globals.TKProfile.Applications.LoginOptions.ShowOnAppsTabSwitch AndAlso Not _connectorLoggedOn Then
 			ConnectorShowLogon()
 		End If
 	End Sub
@@ -389,7 +389,7 @@ Partial Friend Class frmWindow
 		Else
 			' The built-in display dialog needs both the profile option and an enterprise
 			' licence. Otherwise the control panel applet opens.
-			If TKProfile.Appearance.RibbonStatusBar.UseThinKioskDisplaySettings And IsEnterpriseLicensed Then
+			If Globals.TKProfile.Appearance.RibbonStatusBar.UseThinKioskDisplaySettings And IsEnterpriseLicensed Then
 				Dim xx As New Display.ChangeDisplaySettings()
 				xx.ShowDialog()
 				Return

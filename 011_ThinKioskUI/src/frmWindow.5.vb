@@ -36,7 +36,7 @@ Partial Friend Class frmWindow
 
         If hasshown Then
 
-            If IsEnterpriseLicensed And TKProfile.EndPointSecurity.WiFiAdapter.DisplayMessage And TKProfile.EndPointSecurity.WiFiAdapter.ContinueChecks Then
+            If IsEnterpriseLicensed And Globals.TKProfile.EndPointSecurity.WiFiAdapter.DisplayMessage And Globals.TKProfile.EndPointSecurity.WiFiAdapter.ContinueChecks Then
                 If ThinKiosk.Networking.WiFi.Utils.IsWiFiAdapterEnabled Then
 
                     Dim isConnected As Boolean = ThinKiosk.Networking.WiFi.Utils.IsWiFiAdapterConnected
@@ -44,7 +44,7 @@ Partial Friend Class frmWindow
                     ' The warning is skipped only when IgnoreNotConnected is set and the adapter
                     ' is not connected. For example, IgnoreNotConnected=True with the adapter
                     ' disconnected gives no warning. Any other combination warns.
-                    If Not (TKProfile.EndPointSecurity.WiFiAdapter.IgnoreNotConnected And Not isConnected) Then
+                    If Not (Globals.TKProfile.EndPointSecurity.WiFiAdapter.IgnoreNotConnected And Not isConnected) Then
 
                         ProcessComms.ServiceComms.ClientSend2(New IPCData With {.Command = IPCCommand.ExecuteProfileChange, .i1 = ProfileChangeAction.ShowTaskbutton, .b1 = True}, 0)
 
@@ -55,7 +55,7 @@ Partial Friend Class frmWindow
                         If Not _wifiAdapterDialogActive Then
                             _wifiAdapterDialogActive = True
 
-                            Dim message As String = ConvertUserMessage(TKProfile.EndPointSecurity.WiFiAdapter.Message.Default, Nothing, Nothing)
+                            Dim message As String = ConvertUserMessage(Globals.TKProfile.EndPointSecurity.WiFiAdapter.Message.Default, Nothing, Nothing)
 
                             Dim Dialog = New frmWarningMessage(TKProfile.EndPointSecurity.WiFiAdapter.Message.Default.Title, message, True, 5, True, False, Point.Empty, Nothing, Nothing)
 
@@ -73,7 +73,7 @@ Partial Friend Class frmWindow
                             ' dismissed. Otherwise it is modeless and owned by this form, and
                             ' ticks carry on. Either way, the FormClosed handler above clears the
                             ' flag and does the close.
-                            If TKProfile.EndPointSecurity.WiFiAdapter.MessageAction = ContinueAction.CloseTK Then
+                            If Globals.TKProfile.EndPointSecurity.WiFiAdapter.MessageAction = ContinueAction.CloseTK Then
                                 Dialog.ShowDialog()
                             Else
                                 Dialog.Show(Me)
@@ -83,7 +83,7 @@ Partial Friend Class frmWindow
                 End If
             End If
 
-            If IsEnterprisePlusLicensed And TKProfile.EndPointProtection.SecurityCentre.Enabled And TKProfile.EndPointProtection.SecurityCentre.ContinueChecks Then
+            If IsEnterprisePlusLicensed And Globals.TKProfile.EndPointProtection.SecurityCentre.Enabled And Globals.TKProfile.EndPointProtection.SecurityCentre.ContinueChecks Then
                 ' A check needs a pending notification, no open security dialog and a hidden admin
                 ' page. Clearing the flag first means one notification gives at most one check.
                 If _
@@ -95,7 +95,7 @@ Partial Friend Class frmWindow
                     ' An empty product list means nothing to report, so no dialog opens and the
                     ' close action never runs.
                     If products.Count > 0 Then
-                        Dim message As String = ConvertUserMessage(TKProfile.EndPointProtection.SecurityCentre.Message.Default, "%PRODUCTS%", products)
+                        Dim message As String = ConvertUserMessage(Globals.TKProfile.EndPointProtection.SecurityCentre.Message.Default, "%PRODUCTS%", products)
                         ' The flag is set before ShowDialog because ticks keep firing during its
                         ' modal loop. Those ticks must not start another check.
                         _securityCentreDialogActive = True
@@ -105,7 +105,7 @@ Partial Friend Class frmWindow
                         dialog.ShowDialog()
                         _securityCentreDialogActive = False
 
-                        If TKProfile.EndPointProtection.SecurityCentre.MessageAction = ContinueAction.CloseTK Then
+                        If Globals.TKProfile.EndPointProtection.SecurityCentre.MessageAction = ContinueAction.CloseTK Then
                             DesktopHandler.CloseDesktops(True)
                             AllowedToClose = True
                             Me.Close()
@@ -140,11 +140,11 @@ Partial Friend Class frmWindow
 
             DesktopHandler.ProcessDesktops()
 
-            If TKProfile.Appearance.RibbonStatusBar.Clock <> Clock.No Then
+            If Globals.TKProfile.Appearance.RibbonStatusBar.Clock <> Clock.No Then
                 updateclock()
             End If
 
-            If Not TKProfile.Appearance.RibbonStatusBar.HideBattery Then
+            If Not Globals.TKProfile.Appearance.RibbonStatusBar.HideBattery Then
                 BatteryStatus()
             End If
 
@@ -256,7 +256,7 @@ Partial Friend Class frmWindow
 
         ' are warnings disabled, if so go to yes
         Dim _result As DialogResult = DialogResult.Yes
-        If Not TKProfile.ComputerSettings.PowerOptions.SurpressWarnings Then
+        If Not Globals.TKProfile.ComputerSettings.PowerOptions.SurpressWarnings Then
             'if not disabled, ask for confirmation.
             _result = XtraMessageBox.Show(dialogmsg, productname, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
         End If
@@ -300,10 +300,10 @@ Partial Friend Class frmWindow
             Try
                 FormIsClosing = True
 
-                If IsEnterpriseLicensed And TKProfile.ComputerSettings.LogoffScript.Enabled Then
+                If IsEnterpriseLicensed And Globals.TKProfile.ComputerSettings.LogoffScript.Enabled Then
                     Misc.Writelog("Executing Logoff Script...", 9)
 
-                    Script.ExecuteScript(TKProfile.ComputerSettings.LogoffScript)
+                    Script.ExecuteScript(Globals.TKProfile.ComputerSettings.LogoffScript)
                 End If
 
                 ThinKiosk.Display.WatermarkManager.HideWatermarks()
@@ -350,11 +350,11 @@ Partial Friend Class frmWindow
                 ' non-empty. Otherwise no startup logon comes from the profile.
                 If Not LoginOnStartup Then
 
-                    If TKProfile.Applications.LoginOptions.AutoConnectorLogin.Enabled Then
+                    If Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Enabled Then
                         'check if all 3 fields are not empty
-                        If Not String.IsNullOrEmpty(TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Username) And Not String.IsNullOrEmpty(TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Password) And Not String.IsNullOrEmpty(TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Domain) Then
+                        If Not String.IsNullOrEmpty(Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Username) And Not String.IsNullOrEmpty(Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Password) And Not String.IsNullOrEmpty(Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Domain) Then
                             ' fill logon object
-                            StartupLoginObject = New LogonAPIObject(TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Username, TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Password, TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Domain)
+                            StartupLoginObject = New LogonAPIObject(Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Username, Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Password, Globals.TKProfile.Applications.LoginOptions.AutoConnectorLogin.Data.Domain)
                             LoginOnStartup = True
                         End If
                     End If
@@ -367,7 +367,7 @@ Partial Friend Class frmWindow
                     LoginOnStartup = False
                     ' setup event fire
                     Eventy.RaiseLogonApiCall(StartupLoginObject)
-                ElseIf tcMain.SelectedTabPage Is tpApps AndAlso Not TKProfile.Applications.LoginOptions.DontAutoLoginAtStartup Then
+                ElseIf tcMain.SelectedTabPage Is tpApps AndAlso Not Globals.TKProfile.Applications.LoginOptions.DontAutoLoginAtStartup Then
                     Misc.Writelog("starting receiver logon process", 5)
 
                     ConnectorShowLogon()
@@ -413,9 +413,9 @@ Partial Friend Class frmWindow
         Misc.Writelog("Explorer launched from admin menu or autolaunched after unlock.....", 5)
 
         'close tk and apps list
-        If TKProfile.ThinKiosk.ShowTaskbar Then
+        If Globals.TKProfile.ThinKiosk.ShowTaskbar Then
             Misc.Writelog("Disabling Windows 10 UWP Applications...", 9)
-            TKTaskbar.Close(TKProfile.ComputerSettings.SessionSettings.EnableUWPSupport)
+            TKTaskbar.Close(Globals.TKProfile.ComputerSettings.SessionSettings.EnableUWPSupport)
         End If
 
         ProcessComms.ServiceComms.ClientSend2(New IPCData With {.Command = IPCCommand.TASK_EXPLORER}, 0)
@@ -586,29 +586,29 @@ Partial Friend Class frmWindow
     ''' use modifier value 3; the volume keys use no modifier.
     ''' </summary>
     Private Sub reghotkey()
-        If Not TKProfile.Administration.DisableUnlockHotkey Then
+        If Not Globals.TKProfile.Administration.DisableUnlockHotkey Then
             ' Asc("U") is 85, which is the Windows virtual-key code for U. Letter keys use their
             ' uppercase ASCII codes.
             Hotkey.RegisterHotKey(Me.Handle, 1, 3, Asc("U".ToUpperInvariant))
         End If
 
-        If TKProfile.ComputerSettings.SessionSettings.EnableVolumeHotKey Then
+        If Globals.TKProfile.ComputerSettings.SessionSettings.EnableVolumeHotKey Then
             Hotkey.RegisterHotKey(Me.Handle, 2, 0, VK_VOLUME_DOWN)
             Hotkey.RegisterHotKey(Me.Handle, 3, 0, VK_VOLUME_UP)
             Hotkey.RegisterHotKey(Me.Handle, 4, 0, VK_VOLUME_MUTE)
         End If
 
-        If TKProfile.ThinKiosk.EnablePulldownMenu.Enabled Then
+        If Globals.TKProfile.ThinKiosk.EnablePulldownMenu.Enabled Then
             ' An empty string is skipped because Asc throws on empty input.
-            If TKProfile.ThinKiosk.EnablePulldownMenu.Data.Length > 0 Then
+            If Globals.TKProfile.ThinKiosk.EnablePulldownMenu.Data.Length > 0 Then
                 Dim pulldownKey As Integer
 
                 ' "{DARROW}" maps to the down-arrow key. Otherwise Asc takes the first character
                 ' in upper case, so "m" gives 77.
-                If TKProfile.ThinKiosk.EnablePulldownMenu.Data = "{DARROW}" Then
+                If Globals.TKProfile.ThinKiosk.EnablePulldownMenu.Data = "{DARROW}" Then
                     pulldownKey = Keys.Down
                 Else
-                    pulldownKey = Asc(TKProfile.ThinKiosk.EnablePulldownMenu.Data.ToUpperInvariant)
+                    pulldownKey = Asc(Globals.TKProfile.ThinKiosk.EnablePulldownMenu.Data.ToUpperInvariant)
                 End If
 
                 Hotkey.RegisterHotKey(Me.Handle, 5, 3, pulldownKey)

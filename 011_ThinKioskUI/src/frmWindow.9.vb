@@ -149,7 +149,7 @@ Partial Friend Class frmWindow
                 ti.Name = r.Name
                 ti.Elements.Add(te)
                 ti.Tag = r
-                If TKProfile.Applications.DisplayConnectorNameOnResource Then
+                If Globals.TKProfile.Applications.DisplayConnectorNameOnResource Then
                     ti.Text = r.Connector.ConnectorName
                 End If
                 ti.ItemSize = TileItemSize.Medium
@@ -161,7 +161,7 @@ Partial Friend Class frmWindow
 
                 ' horstartup is True only for applications, and only when
                 ' MergeRemoteAppAndDesktopIcons is off; desktops always pass False.
-                If r.ResourceType = ResourceType.Application And (Not TKProfile.Applications.MergeRemoteAppAndDesktopIcons) Then
+                If r.ResourceType = ResourceType.Application And (Not Globals.TKProfile.Applications.MergeRemoteAppAndDesktopIcons) Then
                     horstartup = True
                 End If
 
@@ -183,7 +183,7 @@ Partial Friend Class frmWindow
                                          Threading.Thread.Sleep(1000)
                                          ' With detection off or no pre-launch list, the task
                                          ' only waits one second and completes.
-                                         If TKProfile.Applications.VDIConnectors.LaunchAppDetection AndAlso PreLaunchList IsNot Nothing Then
+                                         If Globals.TKProfile.Applications.VDIConnectors.LaunchAppDetection AndAlso PreLaunchList IsNot Nothing Then
                                              Dim i As Integer = 20
 
 
@@ -321,7 +321,7 @@ Rechecklist:
     ''' the ribbon and logoff timer to the logged-on state.
     ''' </summary>
     Private Sub ConnectorSetLoggedOn()
-        If TKProfile.Applications.VDIConnectors.EnableRDGatewaySSO Then
+        If Globals.TKProfile.Applications.VDIConnectors.EnableRDGatewaySSO Then
             WindowsCredential.ClearWindowsCredentials()
         End If
 
@@ -349,7 +349,7 @@ Rechecklist:
                 .s1 = BSISFUsername.Caption
             }
             ProcessComms.ServiceComms.ClientSend2(data, 0)
-            If TKProfile.Applications.LoginOptions.SetMgmtDeviceNameOnConnectorLogon.Enabled Then
+            If Globals.TKProfile.Applications.LoginOptions.SetMgmtDeviceNameOnConnectorLogon.Enabled Then
                 Dim connuser As String
                 Dim conndomain As String
                 If _connectorCredentials Is Nothing Then
@@ -364,7 +364,7 @@ Rechecklist:
                     .Command = [Shared].Comms.IPCCommand.SetCustomVariableByConnectorLogon,
                     .s1 = connuser,
                     .s2 = conndomain,
-                    .b1 = TKProfile.Applications.LoginOptions.SetMgmtDeviceNameOnConnectorLogon.Data
+                    .b1 = Globals.TKProfile.Applications.LoginOptions.SetMgmtDeviceNameOnConnectorLogon.Data
                 }
                 ProcessComms.ServiceComms.ClientSend2(d1, 0)
             End If
@@ -379,20 +379,20 @@ Rechecklist:
 
         ' Unsubscribe is only made visible here, never hidden, and only when an enabled
         ' Horizon connector exists.
-        If TKProfile.Applications.VDIConnectors.Connectors.Find(Function(c) c.Enabled AndAlso c.Type = ConnectorType.Horizon) IsNot Nothing Then
+        If Globals.TKProfile.Applications.VDIConnectors.Connectors.Find(Function(c) c.Enabled AndAlso c.Type = ConnectorType.Horizon) IsNot Nothing Then
             bbiUnsubscribe.Visibility = BarItemVisibility.Always
         End If
 
-        If TKProfile.Applications.LoginOptions.LogoffInterval.Enabled Then
+        If Globals.TKProfile.Applications.LoginOptions.LogoffInterval.Enabled Then
             ' Values of 0 or 1 leave the timer as it was. Otherwise Data is in seconds, so 300
             ' gives an interval of 300000 ms.
-            If TKProfile.Applications.LoginOptions.LogoffInterval.Data > 1 Then
+            If Globals.TKProfile.Applications.LoginOptions.LogoffInterval.Data > 1 Then
                 ' Stopping first makes each logon restart the countdown from the full
                 ' interval.
                 If tmrConnectorLogoff.Enabled Then
                     tmrConnectorLogoff.Stop()
                 End If
-                tmrConnectorLogoff.Interval = TKProfile.Applications.LoginOptions.LogoffInterval.Data * 1000
+                tmrConnectorLogoff.Interval = Globals.TKProfile.Applications.LoginOptions.LogoffInterval.Data * 1000
                 tmrConnectorLogoff.Start()
             End If
         End If
@@ -430,7 +430,7 @@ Rechecklist:
                                          End Function, Me, 0)
         If dr = DialogResult.Abort Then
 
-            If Not TKProfile.Applications.VDIConnectors.DontShowRestartErrors Then
+            If Not Globals.TKProfile.Applications.VDIConnectors.DontShowRestartErrors Then
                 XtraMessageBox.Show(Language.Strings.PowerOffResourceError & " " & poweroff, Language.Strings.PowerOffResourceErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         ElseIf dr = DialogResult.OK Then
@@ -450,9 +450,9 @@ Rechecklist:
         Dim retrydelay As Integer
         Dim skipfirst As Boolean
         Try
-            If TKProfile.Applications.WorkspaceControl.RetryOnLaunchFailure.Enabled Then
-                retries = TKProfile.Applications.WorkspaceControl.RetryOnLaunchFailure.Data.X
-                retrydelay = TKProfile.Applications.WorkspaceControl.RetryOnLaunchFailure.Data.Y
+            If Globals.TKProfile.Applications.WorkspaceControl.RetryOnLaunchFailure.Enabled Then
+                retries = Globals.TKProfile.Applications.WorkspaceControl.RetryOnLaunchFailure.Data.X
+                retrydelay = Globals.TKProfile.Applications.WorkspaceControl.RetryOnLaunchFailure.Data.Y
                 skipfirst = False
                 ' Retry enabled with a count of 0 sets skipfirst, which bypasses the screen
                 ' lock test on the first pass. Whether the checked path runs at all then
@@ -632,7 +632,7 @@ Rechecklist:
                     ' skipped, but key passthrough is still set.
                     If appname.Length > 0 Then
 
-                        If sfforcecb = 1 Or TKProfile.Applications.VDIConnectors.EnableCitrixDesktopViewer Then
+                        If sfforcecb = 1 Or Globals.TKProfile.Applications.VDIConnectors.EnableCitrixDesktopViewer Then
                             'Add logging to capture (not) addition of ConnectionBar=1
                             Writelog("Setting connectionbar to 1", 5)
                             Misc.WriteICAFileSetting(tf, appname, "ConnectionBar", 1)
@@ -643,7 +643,7 @@ Rechecklist:
                             Misc.WriteICAFileSetting(tf, appname, "ConnectionBar", 0)
 
                         End If
-                        If TKProfile.Applications.VDIConnectors.CitrixDesktopViewerFullScreenStartup Then
+                        If Globals.TKProfile.Applications.VDIConnectors.CitrixDesktopViewerFullScreenStartup Then
                             Misc.WriteICAFileSetting(tf, appname, "DesktopViewer-ForceFullScreenStartup", "On")
                         End If
 
@@ -682,18 +682,18 @@ Rechecklist:
 
             ' NotSet adds no flag. Otherwise the Boolean formats as True or False, e.g.
             ' "-connectUSBOnStartup True".
-            If TKProfile.Applications.VDIConnectors.USBStartOptions <> HorizonUSBOptions.NotSet Then
-                Dim b As Boolean = (TKProfile.Applications.VDIConnectors.USBStartOptions = HorizonUSBOptions.Enabled)
+            If Globals.TKProfile.Applications.VDIConnectors.USBStartOptions <> HorizonUSBOptions.NotSet Then
+                Dim b As Boolean = (Globals.TKProfile.Applications.VDIConnectors.USBStartOptions = HorizonUSBOptions.Enabled)
                 ld.HorizonData.Add(String.Format("-connectUSBOnStartup {0}", b))
             End If
-            If TKProfile.Applications.VDIConnectors.USBInsertOptions <> HorizonUSBOptions.NotSet Then
-                Dim bi As Boolean = (TKProfile.Applications.VDIConnectors.USBInsertOptions = HorizonUSBOptions.Enabled)
+            If Globals.TKProfile.Applications.VDIConnectors.USBInsertOptions <> HorizonUSBOptions.NotSet Then
+                Dim bi As Boolean = (Globals.TKProfile.Applications.VDIConnectors.USBInsertOptions = HorizonUSBOptions.Enabled)
                 ld.HorizonData.Add(String.Format("-connectUSBOnInsert {0}", bi))
             End If
 
         Else
             If TypeOf (Resource.Connector) Is RDSConnector Or TypeOf (Resource.Connector) Is RDmiConnector Then
-                If TKProfile.Applications.VDIConnectors.DisableRDPConnectionBar Then
+                If Globals.TKProfile.Applications.VDIConnectors.DisableRDPConnectionBar Then
                     Writelog("disabling the RDP connection bar", 5)
                     ' RDP file setting in name:type:value form. Nothing is added when the
                     ' option is off.

@@ -1412,12 +1412,12 @@ Partial Class frmWindow
 
     End Sub
 
-    Private WithEvents ribbonControl As DevExpress.XtraBars.Ribbon.RibbonControl
+    Friend WithEvents ribbonControl As DevExpress.XtraBars.Ribbon.RibbonControl
     Friend WithEvents BackstageViewControl1 As DevExpress.XtraBars.Ribbon.BackstageViewControl
     Friend WithEvents BackstageViewClientControl1 As DevExpress.XtraBars.Ribbon.BackstageViewClientControl
     Friend WithEvents BackstageViewTabItem1 As DevExpress.XtraBars.Ribbon.BackstageViewTabItem
-    Private WithEvents ribbonImageCollection As DevExpress.Utils.ImageCollection
-    Private WithEvents rgbiSkins As DevExpress.XtraBars.RibbonGalleryBarItem
+    Friend WithEvents ribbonImageCollection As DevExpress.Utils.ImageCollection
+    Friend WithEvents rgbiSkins As DevExpress.XtraBars.RibbonGalleryBarItem
     Friend WithEvents bbiKeyboard As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents bbiMouse As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents bbiDisplay As DevExpress.XtraBars.BarButtonItem
@@ -1483,52 +1483,52 @@ Partial Class frmWindow
     Friend WithEvents beiAudioDevice As DevExpress.XtraBars.BarEditItem
     Friend WithEvents repoComboAudioDevice As RepositoryItemComboBox
     Friend WithEvents RibbonMiniToolbar1 As RibbonMiniToolbar
-    Private WithEvents homeRibbonPage As XtraBars.Ribbon.RibbonPage
-    Private WithEvents rpgTabs As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rpgFavourites As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rpgaccessibility As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents frpgPreferences As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rpgVolume As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rpgPower As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rpgAdvanced As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rpAdmin As XtraBars.Ribbon.RibbonPage
-    Private WithEvents RibbonPageGroup1 As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents RibbonPageGroup2 As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents RibbonPageGroup3 As XtraBars.Ribbon.RibbonPageGroup
-    Private WithEvents rsb As XtraBars.Ribbon.RibbonStatusBar
-    Private WithEvents tcMain As XtraTab.XtraTabControl
-    Private WithEvents tpBrowser As XtraTab.XtraTabPage
-    Private WithEvents tpApps As XtraTab.XtraTabPage
-    Private WithEvents quickFindControl As Common.QuickFind.QuickFindControl
-    Private WithEvents tilecApps As DevExpress.XtraEditors.TileControl
-    Private WithEvents tgResources As DevExpress.XtraEditors.TileGroup
-    Private WithEvents tgRemoteApps As DevExpress.XtraEditors.TileGroup
-    Private WithEvents tgApps As DevExpress.XtraEditors.TileGroup
-    Private WithEvents tgWebsite As DevExpress.XtraEditors.TileGroup
-    Private WithEvents icIcons As DevExpress.Utils.ImageCollection
-    Private WithEvents BarDockControl3 As XtraBars.BarDockControl
-    Private WithEvents BarManagerReceiverToolbar As XtraBars.BarManager
-    Private WithEvents BarTSConnector As XtraBars.Bar
-    Private WithEvents BSISFUsername As XtraBars.BarStaticItem
-    Private WithEvents bbiReceiverLogin As XtraBars.BarButtonItem
-    Private WithEvents bbiReceiverRefresh As XtraBars.BarButtonItem
-    Private WithEvents bbiChgPwd As XtraBars.BarButtonItem
+    Friend WithEvents homeRibbonPage As XtraBars.Ribbon.RibbonPage
+    Friend WithEvents rpgTabs As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rpgFavourites As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rpgaccessibility As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents frpgPreferences As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rpgVolume As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rpgPower As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rpgAdvanced As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rpAdmin As XtraBars.Ribbon.RibbonPage
+    Friend WithEvents RibbonPageGroup1 As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents RibbonPageGroup2 As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents RibbonPageGroup3 As XtraBars.Ribbon.RibbonPageGroup
+    Friend WithEvents rsb As XtraBars.Ribbon.RibbonStatusBar
+    Friend WithEvents tcMain As XtraTab.XtraTabControl
+    Friend WithEvents tpBrowser As XtraTab.XtraTabPage
+    Friend WithEvents tpApps As XtraTab.XtraTabPage
+    Friend WithEvents quickFindControl As Common.QuickFind.QuickFindControl
+    Friend WithEvents tilecApps As DevExpress.XtraEditors.TileControl
+    Friend WithEvents tgResources As DevExpress.XtraEditors.TileGroup
+    Friend WithEvents tgRemoteApps As DevExpress.XtraEditors.TileGroup
+    Friend WithEvents tgApps As DevExpress.XtraEditors.TileGroup
+    Friend WithEvents tgWebsite As DevExpress.XtraEditors.TileGroup
+    Friend WithEvents icIcons As DevExpress.Utils.ImageCollection
+    Friend WithEvents BarDockControl3 As XtraBars.BarDockControl
+    Friend WithEvents BarManagerReceiverToolbar As XtraBars.BarManager
+    Friend WithEvents BarTSConnector As XtraBars.Bar
+    Friend WithEvents BSISFUsername As XtraBars.BarStaticItem
+    Friend WithEvents bbiReceiverLogin As XtraBars.BarButtonItem
+    Friend WithEvents bbiReceiverRefresh As XtraBars.BarButtonItem
+    Friend WithEvents bbiChgPwd As XtraBars.BarButtonItem
     Friend WithEvents bbireceiverlogoff As BarButtonItem
-    Private WithEvents BarDockControl1 As XtraBars.BarDockControl
-    Private WithEvents BarDockControl2 As XtraBars.BarDockControl
-    Private WithEvents BarDockControl4 As XtraBars.BarDockControl
+    Friend WithEvents BarDockControl1 As XtraBars.BarDockControl
+    Friend WithEvents BarDockControl2 As XtraBars.BarDockControl
+    Friend WithEvents BarDockControl4 As XtraBars.BarDockControl
     Friend WithEvents bbireceiverLogon As BarButtonItem
-    Private WithEvents RepositoryItemMarqueeProgressBar3 As RepositoryItemMarqueeProgressBar
-    Private WithEvents RepositoryItemTrackBar3 As RepositoryItemTrackBar
-    Private WithEvents bbiSubscribe As BarButtonItem
-    Private WithEvents bbiUnsubscribe As BarButtonItem
-    Private WithEvents icTiles As DevExpress.Utils.ImageCollection
-    Private WithEvents skinsRibbonPageGroup As RibbonPageGroup
-    Private WithEvents TileItem4 As TileItem
+    Friend WithEvents RepositoryItemMarqueeProgressBar3 As RepositoryItemMarqueeProgressBar
+    Friend WithEvents RepositoryItemTrackBar3 As RepositoryItemTrackBar
+    Friend WithEvents bbiSubscribe As BarButtonItem
+    Friend WithEvents bbiUnsubscribe As BarButtonItem
+    Friend WithEvents icTiles As DevExpress.Utils.ImageCollection
+    Friend WithEvents skinsRibbonPageGroup As RibbonPageGroup
+    Friend WithEvents TileItem4 As TileItem
     Friend WithEvents tmrTicker As Timer
     Friend WithEvents DefaultLookAndFeel1 As DevExpress.LookAndFeel.DefaultLookAndFeel
     Friend WithEvents tmrWifi As Timer
-    Private WithEvents bwpipecomms As System.ComponentModel.BackgroundWorker
+    Friend WithEvents bwpipecomms As System.ComponentModel.BackgroundWorker
     Friend WithEvents sfdLogs As SaveFileDialog
     Friend WithEvents tmrConnectorLogoff As Timer
     Friend WithEvents tmrSendToBack As Timer

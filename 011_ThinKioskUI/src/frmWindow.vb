@@ -34,7 +34,7 @@ Partial Friend Class frmWindow
     ''' These two are Private, unlike the other controls, so other types in the assembly cannot
     ''' reach them through the form.
     ''' </summary>
-    Private WithEvents webBrowserControl As Web.Controls.WebLayout
+    Friend WithEvents webBrowserControl As Web.Controls.WebLayout
 
     Private _frmSplashScreen As frmSplashScreen
     Private _UseSecondaryBrokers As List(Of ThinKiosk.Configuration.Profile.Connector)
