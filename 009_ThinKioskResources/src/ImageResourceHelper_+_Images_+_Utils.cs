@@ -65,8 +65,8 @@ namespace ThinKiosk.Resources
                 catch (Exception ex)
                 {
                     // On any blending error the unfaded wallpaper is used instead.
-                    CLogger.Log("Error creating custom alpha wallpaper - using profile wallpaper", methodName : nameof(GetWallPaperForProfileWithAlpha));
-                    CLogger.LogException(exception: ex, methodName: nameof(GetWallPaperForProfileWithAlpha));
+                    CLogger.Log("Error creating custom alpha wallpaper - using profile wallpaper", nameof(GetWallPaperForProfileWithAlpha));
+                    CLogger.LogException(ex, LoggingSeverity.Error, nameof(GetWallPaperForProfileWithAlpha));
                 }
             }
 
@@ -138,8 +138,8 @@ namespace ThinKiosk.Resources
                         }
                         catch (Exception ex)
                         {
-                            CLogger.Log("Error loading custom wallpaper - reverting to product default", methodName: nameof(GetWallPaperForProfile));
-                            CLogger.LogException(exception: ex, methodName: nameof(GetWallPaperForProfile));
+                            CLogger.Log("Error loading custom wallpaper - reverting to product default", nameof(GetWallPaperForProfile));
+                            CLogger.LogException(ex, LoggingSeverity.Error, nameof(GetWallPaperForProfile));
                         }
 
                         // This is reached for a blank path, a missing file or a load error.
@@ -152,8 +152,8 @@ namespace ThinKiosk.Resources
             }
             catch (Exception ex)
             {
-                CLogger.Log(logText: "Error getting wallpaper for profile - reverting to default", methodName: nameof(GetWallPaperForProfile));
-                CLogger.LogException(exception: ex, methodName: nameof(GetWallPaperForProfile));
+                CLogger.Log("Error getting wallpaper for profile - reverting to default", nameof(GetWallPaperForProfile));
+                CLogger.LogException(ex, LoggingSeverity.Error, nameof(GetWallPaperForProfile));
             }
 
             // Any other failure, such as a null profile, falls back to the grey tile whatever the
