@@ -211,11 +211,11 @@ namespace ThinKiosk.Configuration
             else
                 kioskOptions = AddPage(new ThinKioskPage());
 
-            AddPage(new ProfileTabContainer(new Appearance(), new RibbonBar(ProductType), new KioskBar(), new Display(ProductType)), kioskOptions);
+            AddPage(new ProfileTabContainer(new ProfileTabs.Appearance(), new RibbonBar(ProductType), new KioskBar(), new Display(ProductType)), kioskOptions);
             AddPage(new ProfileTabContainer(new Applications(ProductType), new VDIConnectors(ProductType), new ConnectorLogin(), new LoginOptions(ProductType), new WorkspaceControl(ProductType), new LDAPIntegration(), new LocalApplications(ProductType)), kioskOptions);
             AddPage(new ProfileTabContainer(new SecureBrowser(ProductType), new WebSites(ProductType), new UrlFiltering(ProductType)), kioskOptions);
 
-            var accessPolicies = new ProfileTabContainer(new AccessPolicies(ProductType));
+            var accessPolicies = new ProfileTabContainer(new ProfileTabs.AccessPolicies(ProductType));
             accessPolicies.AddPage(new APNetwork());
             accessPolicies.AddPage(new APWindowsUpdate());
             AddPage(accessPolicies);

@@ -102,15 +102,8 @@ namespace ThinKiosk.Configuration
                     case SimpleButton simpleButton:
                         TransformDevXControl(simpleButton, product, multiPass);
                         break;
-                    case LabelControl labelControl:
-                        TransformDevXControl(labelControl, product, multiPass);
-                        break;
-                    // TextEdit is matched before MemoEdit, so a MemoEdit that derives from
-                    // TextEdit never reaches its own case. Both cases call the same helper, so the
-                    // result is the same either way.
-                    case TextEdit textEdit:
-                        TransformDevXControl(textEdit, product, multiPass);
-                        break;
+                    // The derived editors come before their bases (MemoEdit and ColorPickEdit derive
+                    // from TextEdit, HyperlinkLabelControl from LabelControl), so each reaches its own case.
                     case MemoEdit memoEdit:
                         TransformDevXControl(memoEdit, product, multiPass);
                         break;
@@ -123,6 +116,12 @@ namespace ThinKiosk.Configuration
                         {
                             colorPickEdit.ToolTip = Macros.Transform(colorPickEdit.ToolTip, product, multiPass);
                         }
+                        break;
+                    case LabelControl labelControl:
+                        TransformDevXControl(labelControl, product, multiPass);
+                        break;
+                    case TextEdit textEdit:
+                        TransformDevXControl(textEdit, product, multiPass);
                         break;
                     // Plain WinForms controls and any DevExpress control not listed above get only
                     // their Text transformed and never their tooltip.

@@ -309,7 +309,7 @@ namespace DevExpress.XtraEditors.Repository
         public bool CycleOnDblClick { get; set; } = true;
         public bool AutoComplete { get; set; } = true;
         public bool ImmediatePopup { get; set; }
-        public bool AllowDropDownWhenReadOnly { get; set; }
+        public DefaultBoolean AllowDropDownWhenReadOnly { get; set; }
         public bool UseCtrlScroll { get; set; }
         public bool HighlightedItemStyle { get; set; }
         public event EventHandler SelectedIndexChanged;

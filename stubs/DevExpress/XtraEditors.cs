@@ -1116,7 +1116,7 @@ namespace DevExpress.XtraEditors
         bool showCaption = true;
         const int CaptionHeight = 21;
         public GroupControl() { base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
-        public DefaultBoolean AllowTouchScroll { get; set; }
+        public bool AllowTouchScroll { get; set; }
         public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
         public GroupStyle GroupStyle { get; set; }
         public Locations CaptionLocation { get; set; }

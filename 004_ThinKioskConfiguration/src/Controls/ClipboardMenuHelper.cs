@@ -134,6 +134,12 @@ namespace ThinKiosk.Configuration.Controls
             }
         }
 
+        public static string FindNextName(string name, ListView.ListViewItemCollection items,
+            Func<int, string> nameQuery, Func<ListViewItem, string, bool> comparitor) => FindNextName<ListViewItem>(name, items, nameQuery, comparitor);
+
+        public static string FindNextName(string name, DevExpress.XtraTreeList.Nodes.TreeListNodes items,
+            Func<int, string> nameQuery, Func<DevExpress.XtraTreeList.Nodes.TreeListNode, string, bool> comparitor) => FindNextName<DevExpress.XtraTreeList.Nodes.TreeListNode>(name, items, nameQuery, comparitor);
+
         /// <summary>
         /// Returns name if no item of TUnknownItemType matches it. Otherwise returns name +
         /// nameQuery(p) for the first unused p from 1. With "Item" and "Item 1" taken and p =&gt; "

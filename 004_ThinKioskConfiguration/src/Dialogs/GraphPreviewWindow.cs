@@ -29,6 +29,7 @@ using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.Core.Management;
 using PrileRex.Core.Windows;
 using PrileRex.Core.Windows.Data;
+using PrileRex.Core.Products;
 
 namespace ThinKiosk.Configuration.Dialogs
 {

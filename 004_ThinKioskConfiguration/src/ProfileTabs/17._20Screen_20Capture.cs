@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using DevExpress.XtraEditors;
 using ThinKiosk.Configuration.Profile;
 using System.Net.Mail;
+using PrileRex.Core.Products;
 
 
 namespace ThinKiosk.Configuration.ProfileTabs

@@ -158,8 +158,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
             return new Controls.ProfileValidationAction[] {
                 new Controls.ProfileValidationAction
                 {
-                    Group = Controls.ValidationActionGroup.AEPDefaultRule,
-                    Type = Controls.ValidationActionType.Required,
+                    Group = Configuration.Controls.ValidationActionGroup.AEPDefaultRule,
+                    Type = Configuration.Controls.ValidationActionType.Required,
                     Text = "Add a rule to allow verified Windows applications",
                     Validator = (profile) =>
                     {
@@ -184,8 +184,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
                 },
                 new Controls.ProfileValidationAction
                 {
-                    Group = Controls.ValidationActionGroup.AEPDefaultRule,
-                    Type = Controls.ValidationActionType.Required,
+                    Group = Configuration.Controls.ValidationActionGroup.AEPDefaultRule,
+                    Type = Configuration.Controls.ValidationActionType.Required,
                     Text = "Disable block executable by default setting",
                     Validator = (profile) =>
                     {
@@ -208,8 +208,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
                 },
                 new Controls.ProfileValidationAction
                 {
-                    Group = Controls.ValidationActionGroup.AEPDefaultRule,
-                    Type = Controls.ValidationActionType.Required,
+                    Group = Configuration.Controls.ValidationActionGroup.AEPDefaultRule,
+                    Type = Configuration.Controls.ValidationActionType.Required,
                     Text = "Disable application execution prevention",
                     Validator = (profile) =>
                     {
@@ -230,8 +230,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
                 },
                 new Controls.ProfileValidationAction
                 {
-                    Group = Controls.ValidationActionGroup.AEPNoRules,
-                    Type = Controls.ValidationActionType.Optional,
+                    Group = Configuration.Controls.ValidationActionGroup.AEPNoRules,
+                    Type = Configuration.Controls.ValidationActionType.Optional,
                     Text = "Disable application execution prevention",
                     Validator = (profile) =>
                     {

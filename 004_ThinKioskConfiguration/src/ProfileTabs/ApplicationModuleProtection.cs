@@ -9,7 +9,7 @@ using ThinKiosk.Configuration.Profile;
 
 namespace ThinKiosk.Configuration.ProfileTabs
 {
-	class ApplicationModuleProtection : ExecutionPreventionCommon<AMPConditionType, AMPRuleAction>
+	partial class ApplicationModuleProtection : ExecutionPreventionCommon<AMPConditionType, AMPRuleAction>
 	{
 		public ApplicationModuleProtection(PrileRex.Core.Products.ProductType product)
 			: base(product)

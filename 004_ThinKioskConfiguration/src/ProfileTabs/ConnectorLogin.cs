@@ -1,5 +1,6 @@
 using PrileRex.Core;
 using System;
+using System.Drawing;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;

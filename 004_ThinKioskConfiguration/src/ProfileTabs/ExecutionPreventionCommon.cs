@@ -13,6 +13,7 @@ using ThinKiosk.Configuration.Dialogs;
 using ThinKiosk.Configuration.Profile;
 using PrileRex.Core;
 using PrileRex.Core.ComponentModel;
+using PrileRex.Core.Products;
 
 namespace ThinKiosk.Configuration.ProfileTabs
 {
@@ -154,12 +155,12 @@ namespace ThinKiosk.Configuration.ProfileTabs
             }
         }
 
-        public override IEnumerable<(Type Type, string Title)> GetExportableItemTypes()
+        public override IEnumerable<(Type, string)> GetExportableItemTypes()
         {
             return new[] { (typeof(PrileRex.Core.DecisionEngine.Configuration.Rule<TConditionType, TActionType>), Category + " Rules") }; 
         }
 
-        public override IEnumerable<(object Object, string Text)> GetExportableItems(Type type)
+        public override IEnumerable<(object, string)> GetExportableItems(Type type)
         {
             if (type == typeof(PrileRex.Core.DecisionEngine.Configuration.Rule<TConditionType, TActionType>))
                 return tlRules.Nodes.Select((item) => ((object)item[0], ((PrileRex.Core.DecisionEngine.Configuration.Rule<TConditionType, TActionType>)item[0]).Name));

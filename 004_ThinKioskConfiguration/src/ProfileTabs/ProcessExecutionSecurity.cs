@@ -160,8 +160,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
 			// Offered when PES is enabled, not passive and has no rules. The action turns PES off
 			// in the profile and in this tab.
 			return new[] { new ThinKiosk.Configuration.Controls.ProfileValidationAction {
-                Group = Controls.ValidationActionGroup.PESNoRules,
-                Type = Controls.ValidationActionType.Optional,
+                Group = Configuration.Controls.ValidationActionGroup.PESNoRules,
+                Type = Configuration.Controls.ValidationActionType.Optional,
                 Text = "Disable process execution security",
                 Validator = (profile) =>
                         {

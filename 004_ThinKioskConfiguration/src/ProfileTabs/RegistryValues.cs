@@ -78,12 +78,12 @@ namespace ThinKiosk.Configuration.ProfileTabs
             }
         }
 
-        public override IEnumerable<(Type type, string category)> GetExportableItemTypes()
+        public override IEnumerable<(Type, string)> GetExportableItemTypes()
         {
             yield return (typeof(RegistryValue), Category ?? "");
         }
 
-        public override IEnumerable<(object item, string text)> GetExportableItems(Type type)
+        public override IEnumerable<(object, string)> GetExportableItems(Type type)
         {
             if (type == typeof(RegistryValue))
             {

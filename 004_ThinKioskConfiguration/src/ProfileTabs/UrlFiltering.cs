@@ -126,7 +126,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
             }
         }
 
-        public override IEnumerable<(Type Type, string Description)> GetExportableItemTypes()
+        public override IEnumerable<(Type, string)> GetExportableItemTypes()
         {
             return new[]
             {
@@ -134,7 +134,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
             };
         }
 
-        public override IEnumerable<(object Item, string Text)> GetExportableItems(Type type)
+        public override IEnumerable<(object, string)> GetExportableItems(Type type)
         {
             if (type == typeof(UrlFilterRule))
                 return tlRules.Nodes.Select(item => (item[0], ((UrlFilterRule)item[0]).Name));

@@ -149,14 +149,14 @@ namespace ThinKiosk.Configuration.ProfileTabs
             tkProfile.Applications.VDIConnectors.USBInsertOptions = (HorizonUSBOptions)rgUSBonInsert.EditValue;
         }
 
-        public override IEnumerable<(Type type, string label)> GetExportableItemTypes()
+        public override IEnumerable<(Type, string)> GetExportableItemTypes()
         {
             // Category is set in the designer; the fallback keeps the label non-null if it is ever
             // cleared.
             return new[] { (typeof(Connector), Category ?? "") };
         }
 
-        public override IEnumerable<(object item, string display)> GetExportableItems(Type type)
+        public override IEnumerable<(object, string)> GetExportableItems(Type type)
         {
             if (type == typeof(Connector))
             {

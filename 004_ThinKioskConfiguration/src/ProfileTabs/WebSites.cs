@@ -92,12 +92,12 @@ namespace ThinKiosk.Configuration.ProfileTabs
             }
         }
 
-        public override IEnumerable<(Type type, string friendlyName)> GetExportableItemTypes()
+        public override IEnumerable<(Type, string)> GetExportableItemTypes()
         {
             return new[] { (typeof(SecureBrowserSite), "Secure Browser Web Sites") };
         }
 
-        public override IEnumerable<(object data, string text)> GetExportableItems(Type type)
+        public override IEnumerable<(object, string)> GetExportableItems(Type type)
         {
             // Types other than SecureBrowserSite yield no items.
             if (type == typeof(SecureBrowserSite))

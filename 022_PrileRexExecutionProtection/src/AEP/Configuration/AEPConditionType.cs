@@ -108,6 +108,20 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     /// for the same reason.
     /// </summary>
     [EditorDescription("File Hash (sha256)")]
-    FileHashSha256
+    FileHashSha256,
+
+    // Used by the profile editor's offline rules (certificate browse) and the default Windows-apps rule.
+    [EditorDescription("Certificate Name"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    CertificateName,
+
+    [EditorDescription("Certificate Public Key Hash"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    CertificatePublicKeyHash,
+
+    [EditorDescription("Certificate Thumbprint (File)"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    CertificateThumbprint,
+
+    [EditorDescription("Is Microsoft Store App")]
+    [EditorType(ValueTypes.System_Boolean)]
+    IsMSStoreApp
   }
 }

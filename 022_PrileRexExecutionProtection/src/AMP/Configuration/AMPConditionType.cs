@@ -77,6 +77,16 @@ namespace PrileRex.ExecutionProtection.AMP.Configuration
     /// Last member, so its value is the count of earlier members.
     /// </summary>
     [EditorDescription("File Hash (sha256)")]
-    FileHashSha256
+    FileHashSha256,
+
+    // Used by the profile editor's module protection page, which offers no file browse for them.
+    [EditorDescription("Process (All Modules)"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    ProcessAllModules,
+
+    [EditorDescription("Required Modules"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    RequiredModules,
+
+    [EditorDescription("Managed Assembly Certificate"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    ManagedAssebmlyCertificate
   }
 }

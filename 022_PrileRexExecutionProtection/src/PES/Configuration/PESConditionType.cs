@@ -92,6 +92,16 @@ namespace PrileRex.ExecutionProtection.PES.Configuration
     /// Keep new members after this one so existing numbers stay stable.
     /// </summary>
     [EditorDescription("File Hash (sha256)")]
-    FileHashSha256
+    FileHashSha256,
+
+    // Certificate of a file named in the rule, used by the profile editor's certificate browse.
+    [EditorDescription("File Certificate Issued To")]
+    DigitalCertificateFileIssuedTo,
+
+    [EditorDescription("File Certificate Signed By")]
+    DigitalCertificateFileSignedBy,
+
+    [EditorDescription("File Certificate Thumbprint"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    DigitalCertificateFileThumbprint
   }
 }

@@ -90,6 +90,26 @@ namespace PrileRex.ExecutionProtection.SEP.Configuration
     MicrosoftSigned,
 
     [EditorDescription("File Hash (sha256)")]
-    FileHashSha256
+    FileHashSha256,
+
+    // Used by the profile editor's service rules; the WMI and Task Manager ones have no browse.
+    [EditorDescription("Process Name"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    ProcessName,
+
+    [EditorDescription("Task Manager")]
+    [EditorType(ValueTypes.System_Boolean)]
+    TaskManager,
+
+    [EditorDescription("WMI BIOS")]
+    WMIBios,
+
+    [EditorDescription("WMI MAC Address"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    WMIMACAddress,
+
+    [EditorDescription("WMI Processor")]
+    WMIProcessor,
+
+    [EditorDescription("WMI System")]
+    WMISystem
   }
 }

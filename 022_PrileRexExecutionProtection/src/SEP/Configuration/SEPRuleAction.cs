@@ -51,6 +51,22 @@ namespace PrileRex.ExecutionProtection.SEP.Configuration
     RestartNotify = 0xD,
 
     [EditorDescription("Restart (Force) / Notfy")]
-    ForceRestartNotify = 0xE
+    ForceRestartNotify = 0xE,
+
+    // Message actions: the profile editor asks for their message text (SEP user message).
+    [EditorDescription("Prevent Control Panel Access / Message")]
+    PreventControlPanelAccessMessage = 0xF,
+
+    [EditorDescription("Prevent Program / CMD Access / Message")]
+    PreventProgramCMDAccessMessage = 0x10,
+
+    [EditorDescription("Close Control Panel / Message")]
+    CloseControlPanelMessage = 0x11,
+
+    [EditorDescription("Close Program / CMD / Message")]
+    CloseProgramCMDMessage = 0x12,
+
+    [EditorDescription("Revert Service State / Message")]
+    RevertServiceStateMessage = 0x13
   }
 }
