@@ -7,8 +7,8 @@ namespace ThinKiosk.Configuration
     /// </summary>
     public static class StringExtensions
     {
-        public static string ExpandMacros(this string text) => Macros.ExpandMacros(text);
+        public static string ExpandMacros(this string text) => PrileRex.Core.Products.Macros.ExpandMacros(text);
 
-        public static string ExpandMacros(this string text, ProductType product) => Macros.ExpandMacros(text, product);
+        public static string ExpandMacros(this string text, ProductType product) => PrileRex.Core.Products.Macros.ExpandMacros(text, product);
     }
 }

@@ -29,7 +29,6 @@ using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.Core.Management;
 using PrileRex.Core.Windows;
 using PrileRex.Core.Windows.Data;
-using PrileRex.Core.Products;
 
 namespace ThinKiosk.Configuration.Dialogs
 {

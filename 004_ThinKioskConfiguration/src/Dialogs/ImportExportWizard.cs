@@ -15,7 +15,6 @@ using DevExpress.XtraTreeList.Nodes.Operations;
 using Newtonsoft.Json;
 using ThinKiosk.Configuration.Controls;
 using ThinKiosk.Configuration.Profile;
-using PrileRex.Core.Products;
 
 namespace ThinKiosk.Configuration.Dialogs
 {

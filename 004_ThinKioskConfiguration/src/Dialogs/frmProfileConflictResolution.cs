@@ -14,7 +14,6 @@ namespace ThinKiosk.Configuration.Dialogs {
     using ThinKiosk.Configuration.Properties;
     using PrileRex.Core.ComponentModel;
     using PrileRex.Management.Common;
-    using PrileRex.Core.Products;
 
     internal partial class frmProfileConflictResolution : XtraForm {
 

@@ -6,7 +6,6 @@ using System.Windows.Forms;
 using DevExpress.XtraEditors;
 using ThinKiosk.Configuration.Profile;
 using System.Net.Mail;
-using PrileRex.Core.Products;
 
 
 namespace ThinKiosk.Configuration.ProfileTabs

@@ -13,7 +13,6 @@ using ThinKiosk.Configuration.Dialogs;
 using ThinKiosk.Configuration.Profile;
 using PrileRex.Core;
 using PrileRex.Core.ComponentModel;
-using PrileRex.Core.Products;
 
 namespace ThinKiosk.Configuration.ProfileTabs
 {
