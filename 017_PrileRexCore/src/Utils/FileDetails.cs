@@ -203,7 +203,8 @@ namespace PrileRex.Core.Utils
                             if (osDetection == null)
                             {
                                 osDetection = new OSDetection();
-                                isWin7OrBefore = osDetection.OSMajorVersion < 6 || (osDetection.OSMajorVersion == 6 && osDetection.OSMinorVersion < 2);
+                                // 0.0 means not Windows: no Windows 7 API there, so the current path runs.
+                                isWin7OrBefore = (osDetection.OSMajorVersion > 0 && osDetection.OSMajorVersion < 6) || (osDetection.OSMajorVersion == 6 && osDetection.OSMinorVersion < 2);
                             }
 
                             if (isWin7OrBefore)

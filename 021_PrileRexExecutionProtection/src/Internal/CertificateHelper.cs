@@ -40,9 +40,15 @@ namespace PrileRex.ExecutionProtection.Internal
     {
       // File system redirection is turned off while the entry assembly is read, and is restored on
       // dispose.
+      // A host that is not a managed program (a test runner, a native loader) has no entry
+      // assembly, so nothing is signed as ours.
+      Assembly entryAssembly = Assembly.GetEntryAssembly();
+      if (entryAssembly == null)
+        return String.Empty;
+
       using (FileSystemRedirection.Disable())
       {
-        FileDetails details = new FileDetails(Assembly.GetEntryAssembly().Location, true, false, true);
+        FileDetails details = new FileDetails(entryAssembly.Location, true, false, true);
         // A thumbprint is returned only for a successful verification with at least one
         // certificate; otherwise the result is an empty string.
         if (details.Exists && details.SignedResult == CertVerifyResult.Success && details.Certificates.Count > 0)

@@ -11,6 +11,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.ExecutionProtection
 {
+    [Collection("ExecutionProtection")]
     public class ServiceSweepTests
     {
         // a snapshot as CreateSnapshot builds it from the SCM (which this host lacks)

@@ -12,6 +12,8 @@ using Xunit;
 
 namespace ThinKiosk.Tests.ExecutionProtection
 {
+    // one collection: graphs of one source type share a static accessor cache that is not built for parallel loads
+    [Collection("ExecutionProtection")]
     public class ValidationGraphTests
     {
         internal const string ServiceName = "EpTestSvc";
