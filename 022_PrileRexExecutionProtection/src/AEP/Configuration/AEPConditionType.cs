@@ -108,6 +108,10 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     /// for the same reason.
     /// </summary>
     [EditorDescription("File Hash (sha256)")]
-    FileHashSha256
+    FileHashSha256,
+
+    [EditorDescription("Microsoft Store App")]
+    [EditorType(ValueTypes.System_Boolean)]
+    IsMSStoreApp
   }
 }
