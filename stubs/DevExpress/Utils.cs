@@ -234,9 +234,13 @@ namespace DevExpress.Utils
 
     public class ImageCollectionImageOptions
     {
-        public Image Image { get; set; }
-        public object Images { get; set; }
-        public int ImageIndex { get; set; } = -1;
+        Image image;
+        object images;
+        int imageIndex = -1;
+        internal Action Changed;
+        public Image Image { get => image; set { image = value; Changed?.Invoke(); } }
+        public object Images { get => images; set { images = value; Changed?.Invoke(); } }
+        public int ImageIndex { get => imageIndex; set { imageIndex = value; Changed?.Invoke(); } }
         public Image SvgImage { get; set; }
         public Size SvgImageSize { get; set; }
         internal Image GetImage() => Image ?? (ImageIndex >= 0 && Images != null ? ImageCollection.GetImageListImage(Images, ImageIndex) : null);

@@ -53,8 +53,6 @@ namespace DevExpress.XtraBars
         Image largeImage;
         int largeImageIndex = -1;
         internal BarItem Owner;
-        public new Image Image { get => base.Image; set { base.Image = value; Owner?.Refresh(); } }
-        public new int ImageIndex { get => base.ImageIndex; set { base.ImageIndex = value; Owner?.Refresh(); } }
         public Image LargeImage { get => largeImage; set { largeImage = value; Owner?.Refresh(); } }
         public int LargeImageIndex { get => largeImageIndex; set { largeImageIndex = value; Owner?.Refresh(); } }
         public bool AllowGlyphSkinning { get; set; }
@@ -69,7 +67,7 @@ namespace DevExpress.XtraBars
         internal readonly List<BarItemLink> links = new List<BarItemLink>();
         BarManager manager;
 
-        public BarItem() { ImageOptions.Owner = this; }
+        public BarItem() { ImageOptions.Owner = this; ImageOptions.Changed = Refresh; }
         public string Caption { get => caption; set { caption = value ?? ""; Refresh(); } }
         public string Name { get; set; } = "";
         public int Id { get; set; } = -1;

@@ -339,7 +339,7 @@ namespace DevExpress.XtraEditors
         protected override Control CreateEditor()
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
-            c.SelectedIndexChanged += (s, e) => { if (!Syncing && c.SelectedIndex >= 0) SetEditValue(Properties.Items[c.SelectedIndex], false); };
+            c.SelectedIndexChanged += (s, e) => { if (Syncing || c.SelectedIndex < 0) return; if (Properties.ReadOnly) ShowValue(); else SetEditValue(Properties.Items[c.SelectedIndex], false); };
             c.DropDown += (s, e) => ShowPopup();
             c.DropDownClosed += (s, e) => ClosePopup();
             return c;
@@ -926,7 +926,7 @@ namespace DevExpress.XtraEditors
     public class LabelControl : BaseControl
     {
         LabelAutoSizeMode autoSizeMode = LabelAutoSizeMode.Default;
-        public LabelControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; BackColor = Color.Transparent; Appearance.Changed += (s, e) => { Fit(); Invalidate(); }; }
+        public LabelControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; BackColor = Color.Transparent; Appearance.Changed += (s, e) => { Fit(); Invalidate(); }; ImageOptions.Changed = () => { Fit(); Invalidate(); }; }
         public LabelAutoSizeMode AutoSizeMode { get => autoSizeMode; set { autoSizeMode = value; Fit(); } }
         public bool AllowHtmlString { get; set; }
         public LineLocation LineLocation { get; set; }
@@ -1043,9 +1043,10 @@ namespace DevExpress.XtraEditors
             button.KeyDown += (s, e) => OnKeyDown(e);
             Controls.Add(button);
             Appearance.Changed += (s, e) => Appearance.ApplyTo(button);
+            ImageOptions.Changed = ShowImage;
         }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
-        public Image Image { get => ImageOptions.Image; set { ImageOptions.Image = value; ShowImage(); } }
+        public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
         public ImageLocation ImageLocation { get => ImageOptions.Location; set => ImageOptions.Location = value; }
         public object ImageList { get => ImageOptions.Images; set => ImageOptions.Images = value; }
         public int ImageIndex { get => ImageOptions.ImageIndex; set => ImageOptions.ImageIndex = value; }
@@ -1115,7 +1116,7 @@ namespace DevExpress.XtraEditors
     {
         bool showCaption = true;
         const int CaptionHeight = 21;
-        public GroupControl() { base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
+        public GroupControl() { CaptionImageOptions.Changed = Invalidate; base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
         public bool AllowTouchScroll { get; set; }
         public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
         public GroupStyle GroupStyle { get; set; }

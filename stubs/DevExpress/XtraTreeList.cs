@@ -564,9 +564,17 @@ namespace DevExpress.XtraTreeList
         {
             if (node?.owner == null) return;
             var gone = new[] { node }.Concat(Walk(node.Nodes)).ToList();
+            TreeListNode next = null;
+            if (gone.Contains(focused))
+            {
+                // the focus moves to the next shown node, or else the one before
+                var order = AllNodes().Where(n => n.Visible).ToList();
+                int i = order.IndexOf(node);
+                next = order.Skip(i + 1).FirstOrDefault(n => !gone.Contains(n)) ?? order.Take(Math.Max(0, i)).LastOrDefault();
+            }
             node.owner.RemoveNode(node);
             foreach (var n in gone) Selection.Drop(n);
-            if (gone.Contains(focused)) SetFocused(null);
+            if (gone.Contains(focused)) SetFocused(next);
             StructureChanged();
         }
 
@@ -775,6 +783,7 @@ namespace DevExpress.XtraTreeList
         {
             if (update > 0) return;
             ApplyFilter();
+            if (focused == null && Nodes.Count > 0) SetFocused(Nodes.FirstOrDefault(n => n.Visible && filterVisible.Contains(n)));
             showing = true;
             try
             {
