@@ -959,7 +959,7 @@ namespace DevExpress.XtraEditors
             else if (Dock == DockStyle.None || Dock == DockStyle.Left || Dock == DockStyle.Right)
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
-                Size = new Size(s.Width + Padding.Horizontal + extra, Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
+                Size = new Size(s.Width + Padding.Horizontal + extra + 3, Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
             }
         }
 

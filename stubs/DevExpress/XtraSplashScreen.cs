@@ -78,7 +78,7 @@ namespace DevExpress.XtraSplashScreen
             form = null;
             if (Default == this) Default = null;
             if (f == null || f.IsDisposed) return;
-            if (f.InvokeRequired) f.Invoke(new Action(f.Close)); else f.Close();
+            if (f.InvokeRequired) f.BeginInvoke(new Action(f.Close)); else f.Close();
             parent?.Activate();
         }
 
@@ -93,7 +93,7 @@ namespace DevExpress.XtraSplashScreen
                 else if (f is XtraWaitForm.WaitForm w) w.ProcessCommand(cmd, arg);
                 f.Refresh();
             };
-            if (f.InvokeRequired) f.Invoke(run); else { run(); Application.DoEvents(); }
+            if (f.InvokeRequired) f.BeginInvoke(run); else { run(); Application.DoEvents(); }
         }
 
         public void SetWaitFormCaption(string caption) { if (form is XtraWaitForm.WaitForm w) w.SetCaption(caption); }

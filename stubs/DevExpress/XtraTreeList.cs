@@ -825,7 +825,7 @@ namespace DevExpress.XtraTreeList
             foreach (var n in all)
             {
                 bool visible = findFilterText == "" || ShownColumns.DefaultIfEmpty(null).Any(c => (c == null ? n.GetDisplayText(0) : n.GetDisplayText(c)).IndexOf(findFilterText, StringComparison.OrdinalIgnoreCase) >= 0);
-                if (findFilterText != "" || CustomRowFilter != null)
+                if (findFilterText != "")
                 {
                     var e = new CustomRowFilterEventArgs(n, visible);
                     CustomRowFilter?.Invoke(this, e);
