@@ -9,7 +9,7 @@ namespace PrileRex.Core.Utils
     /// 6.2 on Windows 8.1 and later for a program without a compatibility manifest. Where that
     /// key is absent (not Windows), the version is 0.0 and no Windows check passes.
     /// </summary>
-    public class OSDetection
+    public partial class OSDetection
     {
         private const string CurrentVersionKey = @"SOFTWARE\Microsoft\Windows NT\CurrentVersion";
         private const string TerminalServerKey = @"SYSTEM\CurrentControlSet\Control\Terminal Server";
