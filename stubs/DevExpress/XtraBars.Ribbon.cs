@@ -196,15 +196,17 @@ namespace DevExpress.XtraBars.Ribbon
             FitHeight();
         }
 
-        void FitHeight() => Height = (headers.Visible ? headers.PreferredSize.Height : 0) + (body.Visible ? Math.Max(body.PreferredSize.Height, 40) : 0);
+        void FitHeight() => Height = (showHeaders != ShowPageHeadersMode.Hide ? headers.PreferredSize.Height : 0) + (!minimized ? Math.Max(body.PreferredSize.Height, 40) : 0);
 
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); if (Parent is RibbonForm f) f.SetRibbon(this); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Rebuild(); }
     }
 
     /// <summary>A status bar of item links at the bottom of a ribbon form.</summary>
-    public class RibbonStatusBar : Control
+    public class RibbonStatusBar : Control, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() => Rebuild();
         readonly ToolStrip strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Fill, RenderMode = ToolStripRenderMode.System };
         RibbonControl ribbon;
         public RibbonStatusBar()
@@ -232,6 +234,7 @@ namespace DevExpress.XtraBars.Ribbon
         public RibbonControl Ribbon { get => ribbon; set { ribbon = value; if (value != null && value.Parent != this) Controls.Add(value); } }
         public RibbonStatusBar StatusBar { get; set; }
         public bool AllowDisplayRibbon { get; set; } = true;
+        public DefaultBoolean AllowFormGlass { get; set; }
         public bool RibbonVisibility { get; set; } = true;
         internal void SetRibbon(RibbonControl r) => ribbon = r;
     }
@@ -299,7 +302,7 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         public int ColumnCount { get; set; }
         public Size ImageSize { get; set; }
         public Locations ItemImageLocation { get; set; }
-        public Size FixedHoverImageSize { get; set; }
+        public bool FixedHoverImageSize { get; set; }
         public bool AllowHoverImages { get; set; }
         public bool ShowItemText { get; set; }
     }
