@@ -10,13 +10,13 @@ namespace ThinKiosk.Tests.CoreUI
 {
     public class LicensingTests
     {
-        /// <summary>Closes each message box the dialogs open (counting them) and runs step on the licence dialog.</summary>
+        /// <summary>Closes each message box this thread opens (counting them) and runs step on the licence dialog.</summary>
         private static Timer CloseMessageBoxes(Action<LicensingForm> step, Func<int> boxClosed)
         {
             var timer = new Timer { Interval = 100 };
             timer.Tick += (s, e) =>
             {
-                var forms = Application.OpenForms.Cast<Form>().ToList();
+                var forms = Application.OpenForms.Cast<Form>().Where(f => !f.InvokeRequired).ToList();
                 var box = forms.FirstOrDefault(f => !(f is LicensingForm));
                 if (box != null) { boxClosed(); box.Close(); return; }
                 var dialog = forms.OfType<LicensingForm>().FirstOrDefault();
