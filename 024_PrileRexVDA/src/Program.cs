@@ -1,11 +1,14 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Net.NetworkInformation;
 using System.Net.Sockets;
 using System.Threading;
 using System.Windows.Forms;
 using Microsoft.VisualBasic.Devices;
+using Newtonsoft.Json;
 using PrileRex.Core.Products;
+using PrileRex.Management.Interface;
 using PrileRex.VDA.Comms;
 using PrileRex.VDA.Common;
 
@@ -27,16 +30,32 @@ namespace PrileRex.VDA
         {
             return new Client
             {
-                GetFixedDataCallback = () => new GetFixedDataResponse
-                {
-                    ProductType = ProductType.ThinKiosk,
-                    Version = typeof(Client).Assembly.GetName().Version,
-                    UIRunning = System.Diagnostics.Process.GetProcessesByName("ThinKiosk").Length > 0
-                },
+                GetFixedDataCallback = GetFixedData,
                 GetDynamicDataCallback = GetDynamicData,
                 GetDeviceInventoryCallback = GetDeviceInventory,
                 ReceiveSessionDataCallback = s => Console.WriteLine($"Session: {s.DomainName}\\{s.UserName}")
             };
+        }
+
+        private static GetFixedDataResponse GetFixedData()
+        {
+            var resp = new GetFixedDataResponse
+            {
+                ProductType = ProductType.ThinKiosk,
+                Version = typeof(Client).Assembly.GetName().Version,
+                UIRunning = System.Diagnostics.Process.GetProcessesByName("ThinKiosk").Length > 0
+            };
+
+            // The active profile is the device profile file the kiosk shell loads (Globals.LocalProfileFilename).
+            var fileName = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LocalProfile.json");
+            if (File.Exists(fileName))
+            {
+                var profile = JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(fileName));
+                resp.ProfileName = profile.ProfileName;
+                resp.ProfileGuid = profile.ProfileId;
+                resp.ProfileRevision = profile.ProfileRevision;
+            }
+            return resp;
         }
 
         private static GetDynamicDataResponse GetDynamicData()

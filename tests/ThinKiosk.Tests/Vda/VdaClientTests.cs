@@ -6,6 +6,7 @@ using System.Text;
 using Newtonsoft.Json;
 using PrileRex.Core.Products;
 using PrileRex.Core.Security;
+using PrileRex.Management.Interface;
 using PrileRex.VDA.Comms;
 using PrileRex.VDA.Common;
 using Xunit;
@@ -50,14 +51,22 @@ namespace ThinKiosk.Tests.Vda
             JsonConvert.DeserializeObject<Response>(Send(JsonConvert.SerializeObject(new Request { Type = type, Key = key })));
 
         [Fact]
-        public void FixedDataIsEncryptedUnderTheKeySentByTheRequester()
+        public void FixedDataIsEncryptedUnderTheKeySentByTheRequesterAndNamesTheActiveProfile()
         {
-            var response = Ask(RequestType.GetFixedData, VdaServer.PublicKey);
+            var file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LocalProfile.json");
+            var profile = new DeviceProfile { ProfileId = Guid.NewGuid(), ProfileName = "Ward 3", ProfileRevision = 4 };
+            File.WriteAllText(file, JsonConvert.SerializeObject(profile));
+            try
+            {
+                var response = Ask(RequestType.GetFixedData, VdaServer.PublicKey);
 
-            Assert.Equal(ResponseStatus.Success, response.Status);
-            var data = VdaServer.Decrypt<GetFixedDataResponse>(response);
-            Assert.Equal(ProductType.ThinKiosk, data.ProductType);
-            Assert.Equal(typeof(Client).Assembly.GetName().Version, data.Version);
+                Assert.Equal(ResponseStatus.Success, response.Status);
+                var data = VdaServer.Decrypt<GetFixedDataResponse>(response);
+                Assert.Equal(ProductType.ThinKiosk, data.ProductType);
+                Assert.Equal(typeof(Client).Assembly.GetName().Version, data.Version);
+                Assert.Equal((profile.ProfileName, profile.ProfileId, 4), (data.ProfileName, data.ProfileGuid, data.ProfileRevision));
+            }
+            finally { File.Delete(file); }
         }
 
         [Fact]
