@@ -9,7 +9,7 @@ namespace PrileRex.Drivers.Tst.Registry
     /// Value types as the driver gets them: the Windows registry types, and Block for a value that
     /// is hidden from the listed processes.
     /// </summary>
-    public enum ValueType : uint
+    public enum ValueKind : uint
     {
         Block = 0,
         RegSZ = 1,
@@ -23,7 +23,7 @@ namespace PrileRex.Drivers.Tst.Registry
     public class Value
     {
         public string Name;
-        public ValueType Type;
+        public ValueKind Type;
         /// <summary>The data laid out as the registry holds it (UTF-16 strings with terminators, little-endian numbers).</summary>
         public byte[] Data;
         /// <summary>The processes the value applies to; empty for all.</summary>
@@ -46,28 +46,28 @@ namespace PrileRex.Drivers.Tst.Registry
         }
 
         public bool AddValueBlock(string valueName, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.Block, new byte[0], processes, false, overwrite);
+            Add(valueName, ValueKind.Block, new byte[0], processes, false, overwrite);
 
         public bool AddRegSZ(string valueName, string valueData, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.RegSZ, Text(valueData), processes, false, overwrite);
+            Add(valueName, ValueKind.RegSZ, Text(valueData), processes, false, overwrite);
 
         public bool AddRegExpandSZ(string valueName, string valueData, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.RegExpandSZ, Text(valueData), processes, false, overwrite);
+            Add(valueName, ValueKind.RegExpandSZ, Text(valueData), processes, false, overwrite);
 
         public bool AddRegExpandSZ(string valueName, string valueData, bool protectedProcessesOnly, bool overwrite) =>
-            Add(valueName, ValueType.RegExpandSZ, Text(valueData), null, protectedProcessesOnly, overwrite);
+            Add(valueName, ValueKind.RegExpandSZ, Text(valueData), null, protectedProcessesOnly, overwrite);
 
         public bool AddRegMultiSZ(string valueName, string[] valueData, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.RegMultiSZ, Text(string.Concat(valueData.Select(s => s + "\0"))), processes, false, overwrite);
+            Add(valueName, ValueKind.RegMultiSZ, Text(string.Concat(valueData.Select(s => s + "\0"))), processes, false, overwrite);
 
         public bool AddRegDWORD(string valueName, uint valueData, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.RegDWORD, BitConverter.GetBytes(valueData), processes, false, overwrite);
+            Add(valueName, ValueKind.RegDWORD, BitConverter.GetBytes(valueData), processes, false, overwrite);
 
         public bool AddRegBinary(string valueName, byte[] valueData, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.RegBinary, valueData ?? new byte[0], processes, false, overwrite);
+            Add(valueName, ValueKind.RegBinary, valueData ?? new byte[0], processes, false, overwrite);
 
         public bool AddRegQWORD(string valueName, ulong valueData, string[] processes, bool overwrite) =>
-            Add(valueName, ValueType.RegQWORD, BitConverter.GetBytes(valueData), processes, false, overwrite);
+            Add(valueName, ValueKind.RegQWORD, BitConverter.GetBytes(valueData), processes, false, overwrite);
 
         public void RemoveValue(string valueName)
         {
@@ -85,7 +85,7 @@ namespace PrileRex.Drivers.Tst.Registry
         /// A value of the same name (ignoring case) is replaced when overwrite is set, otherwise kept
         /// and false returned.
         /// </summary>
-        private bool Add(string name, ValueType type, byte[] data, string[] processes, bool protectedOnly, bool overwrite)
+        private bool Add(string name, ValueKind type, byte[] data, string[] processes, bool protectedOnly, bool overwrite)
         {
             if (Values.Exists(v => string.Equals(v.Name, name, StringComparison.OrdinalIgnoreCase)))
             {

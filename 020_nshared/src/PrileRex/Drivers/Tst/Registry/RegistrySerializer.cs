@@ -51,7 +51,7 @@ namespace PrileRex.Drivers.Tst.Registry
                 var v = new Value();
                 BasicTypesSerializer.Read(buffer, size, ref offset, out v.Name);
                 BasicTypesSerializer.Read(buffer, size, ref offset, out uint type);
-                v.Type = (ValueType)type;
+                v.Type = (ValueKind)type;
                 BasicTypesSerializer.Read(buffer, size, ref offset, out v.ProtectedProcessesOnly);
                 CollectionsSerializer.Read(buffer, size, ref offset, out v.Processes);
                 CollectionsSerializer.Read(buffer, size, ref offset, out v.Data);
