@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Security.Cryptography;
+using PrileRex.Core.ExtensionMethods;
 using PrileRex.Core.Logging;
 
 namespace PrileRex.Authentication.TokenValidation.Crypto
