@@ -120,7 +120,7 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     [EditorDescription("Certificate Thumbprint (File)"), StringComparer(StringComparison.OrdinalIgnoreCase)]
     CertificateThumbprint,
 
-    [EditorDescription("Is Microsoft Store App")]
+    [EditorDescription("Microsoft Store App")]
     [EditorType(ValueTypes.System_Boolean)]
     IsMSStoreApp
   }
