@@ -477,11 +477,16 @@ namespace DevExpress.XtraBars
         internal void Fill(ToolStripItemCollection into, bool inMenu = true, bool large = false)
         {
             foreach (ToolStripItem old in into.Cast<ToolStripItem>().ToList()) { into.Remove(old); old.Dispose(); }
+            var right = new List<ToolStripItem>();
             foreach (var l in list)
             {
-                if (l.BeginGroup && into.Count > 0) into.Add(new ToolStripSeparator());
-                into.Add(l.MakeView(inMenu, large));
+                var v = l.MakeView(inMenu, large);
+                var group = l.BeginGroup && (into.Count > 0 || right.Count > 0) ? new ToolStripSeparator { Alignment = v.Alignment } : null;
+                // a tool strip stacks right-aligned items from the right edge: keep them in link order by adding them last, reversed
+                if (v.Alignment == ToolStripItemAlignment.Right) { right.Insert(0, v); if (group != null) right.Insert(1, group); }
+                else { if (group != null) into.Add(group); into.Add(v); }
             }
+            foreach (var v in right) into.Add(v);
         }
     }
 
