@@ -348,8 +348,6 @@ namespace DevExpress.XtraEditors
         public override string EditorTypeName => "ComboBoxEdit";
         int lastIndex = -1;
 
-        public ComboBoxEdit() { Properties.Items.CollectionChanged += (s, e) => FillItems(); }
-
         void FillItems()
         {
             if (Combo == null) return;
@@ -370,8 +368,7 @@ namespace DevExpress.XtraEditors
             if (Combo == null) return;
             Combo.DropDownStyle = Properties.TextEditStyle == TextEditStyles.Standard && !Properties.ReadOnly ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
             Combo.MaxDropDownItems = Math.Max(1, Properties.DropDownRows);
-            if (Combo.Items.Count != Properties.Items.Count) FillItems();
-            else ShowValue();
+            FillItems();
         }
 
         protected override void ShowValueInEditor(object value)
