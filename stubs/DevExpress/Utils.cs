@@ -86,7 +86,7 @@ namespace DevExpress.Utils
         /// <summary>Applies the colours and font that are set to a plain WinForms control.</summary>
         internal void ApplyTo(Control c)
         {
-            if (!backColor.IsEmpty && !(backColor == Color.Transparent && !(c is Label || c is ContainerControl || c is Panel))) c.BackColor = backColor;
+            if (!backColor.IsEmpty) try { c.BackColor = backColor; } catch (ArgumentException) { } // a control without transparency keeps its colour
             if (!foreColor.IsEmpty) c.ForeColor = foreColor;
             if (font != null || FontSizeDelta != 0 || FontStyleDelta != FontStyle.Regular) c.Font = GetFont(c.Font);
         }
