@@ -82,6 +82,8 @@ namespace DevExpress.XtraEditors
             editor.MouseUp += (s, e) => OnMouseUp(e);
             editor.MouseEnter += (s, e) => OnMouseEnter(e);
             editor.MouseLeave += (s, e) => OnMouseLeave(e);
+            editor.GotFocus += (s, e) => InnerGotFocus(e);
+            editor.LostFocus += (s, e) => InnerLostFocus(e);
             Controls.Add(editor);
             ApplyToolTip();
             ApplyAppearance();
@@ -154,7 +156,12 @@ namespace DevExpress.XtraEditors
         public void SendKey(KeyEventArgs e) { }
         public override bool Focused => ContainsFocus;
 
-        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); if (Editor != null && Editor.CanFocus) Editor.Focus(); }
+        // Focus lives in the inner editor: its GotFocus/LostFocus are this editor's.
+        protected override void OnGotFocus(EventArgs e) { if (Editor != null && Editor.CanFocus) Editor.Focus(); else base.OnGotFocus(e); }
+        protected override void OnLostFocus(EventArgs e) { if (Editor == null || !Editor.CanFocus) base.OnLostFocus(e); }
+        public new bool Focus() => Editor != null && Editor.CanFocus ? Editor.Focus() : base.Focus();
+        void InnerGotFocus(EventArgs e) => base.OnGotFocus(e);
+        void InnerLostFocus(EventArgs e) => base.OnLostFocus(e);
 
         /// <summary>Called when a setting of Properties changes.</summary>
         internal void PropertiesChanged() { ApplyProperties(); ApplyAppearance(); }
