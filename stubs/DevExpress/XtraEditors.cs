@@ -1045,8 +1045,12 @@ namespace DevExpress.XtraEditors
             button.MouseDown += (s, e) => OnMouseDown(e);
             button.MouseUp += (s, e) => OnMouseUp(e);
             button.KeyDown += (s, e) => OnKeyDown(e);
+            button.MouseEnter += (s, e) => OnMouseEnter(e);
+            button.MouseLeave += (s, e) => OnMouseLeave(e);
+            button.MouseHover += (s, e) => OnMouseHover(e);
+            button.MouseMove += (s, e) => OnMouseMove(e);
             Controls.Add(button);
-            Appearance.Changed += (s, e) => Appearance.ApplyTo(button);
+            Appearance.Changed += (s, e) => ApplyLooks();
             ImageOptions.Changed = ShowImage;
         }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
@@ -1068,7 +1072,15 @@ namespace DevExpress.XtraEditors
         public override string Text { get => base.Text; set { base.Text = value; button.Text = value; } }
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = Text; }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); Appearance.ApplyTo(button); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
+
+        void ApplyLooks()
+        {
+            Appearance.ApplyTo(button);
+            var h = Appearance.TextOptions.HAlignment;
+            button.TextAlign = h == HorzAlignment.Near ? ContentAlignment.MiddleLeft : h == HorzAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter;
+            button.AutoEllipsis = Appearance.TextOptions.Trimming == Trimming.EllipsisCharacter || Appearance.TextOptions.Trimming == Trimming.EllipsisWord;
+        }
         public override void EndInit() => ShowImage();
 
         void ShowImage()
@@ -1077,8 +1089,13 @@ namespace DevExpress.XtraEditors
             button.Image = img;
             if (img == null) return;
             var loc = ImageOptions.Location;
+            var toText = ImageOptions.ImageToTextAlignment;
             button.ImageAlign = loc == ImageLocation.MiddleCenter ? ContentAlignment.MiddleCenter : loc == ImageLocation.MiddleRight ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
-            button.TextImageRelation = loc == ImageLocation.MiddleCenter && string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay : TextImageRelation.ImageBeforeText;
+            button.TextImageRelation = string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay
+                : toText == ImageAlignToText.RightCenter || toText == ImageAlignToText.RightTop || toText == ImageAlignToText.RightBottom ? TextImageRelation.TextBeforeImage
+                : toText == ImageAlignToText.TopCenter || toText == ImageAlignToText.TopLeft || toText == ImageAlignToText.TopRight ? TextImageRelation.ImageAboveText
+                : toText == ImageAlignToText.BottomCenter || toText == ImageAlignToText.BottomLeft || toText == ImageAlignToText.BottomRight ? TextImageRelation.TextAboveImage
+                : TextImageRelation.ImageBeforeText;
         }
 
         protected override void OnClick(EventArgs e)
