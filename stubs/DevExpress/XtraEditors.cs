@@ -82,6 +82,8 @@ namespace DevExpress.XtraEditors
             editor.MouseUp += (s, e) => OnMouseUp(e);
             editor.MouseEnter += (s, e) => OnMouseEnter(e);
             editor.MouseLeave += (s, e) => OnMouseLeave(e);
+            editor.GotFocus += (s, e) => InnerGotFocus(e);
+            editor.LostFocus += (s, e) => InnerLostFocus(e);
             Controls.Add(editor);
             ApplyToolTip();
             ApplyAppearance();
@@ -154,7 +156,12 @@ namespace DevExpress.XtraEditors
         public void SendKey(KeyEventArgs e) { }
         public override bool Focused => ContainsFocus;
 
-        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); if (Editor != null && Editor.CanFocus) Editor.Focus(); }
+        // Focus lives in the inner editor: its GotFocus/LostFocus are this editor's.
+        protected override void OnGotFocus(EventArgs e) { if (Editor != null && Editor.CanFocus) Editor.Focus(); else base.OnGotFocus(e); }
+        protected override void OnLostFocus(EventArgs e) { if (Editor == null || !Editor.CanFocus) base.OnLostFocus(e); }
+        public new bool Focus() => Editor != null && Editor.CanFocus ? Editor.Focus() : base.Focus();
+        void InnerGotFocus(EventArgs e) => base.OnGotFocus(e);
+        void InnerLostFocus(EventArgs e) => base.OnLostFocus(e);
 
         /// <summary>Called when a setting of Properties changes.</summary>
         internal void PropertiesChanged() { ApplyProperties(); ApplyAppearance(); }
@@ -348,8 +355,6 @@ namespace DevExpress.XtraEditors
         public override string EditorTypeName => "ComboBoxEdit";
         int lastIndex = -1;
 
-        public ComboBoxEdit() { Properties.Items.CollectionChanged += (s, e) => FillItems(); }
-
         void FillItems()
         {
             if (Combo == null) return;
@@ -370,8 +375,7 @@ namespace DevExpress.XtraEditors
             if (Combo == null) return;
             Combo.DropDownStyle = Properties.TextEditStyle == TextEditStyles.Standard && !Properties.ReadOnly ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
             Combo.MaxDropDownItems = Math.Max(1, Properties.DropDownRows);
-            if (Combo.Items.Count != Properties.Items.Count) FillItems();
-            else ShowValue();
+            FillItems();
         }
 
         protected override void ShowValueInEditor(object value)
@@ -1041,8 +1045,12 @@ namespace DevExpress.XtraEditors
             button.MouseDown += (s, e) => OnMouseDown(e);
             button.MouseUp += (s, e) => OnMouseUp(e);
             button.KeyDown += (s, e) => OnKeyDown(e);
+            button.MouseEnter += (s, e) => OnMouseEnter(e);
+            button.MouseLeave += (s, e) => OnMouseLeave(e);
+            button.MouseHover += (s, e) => OnMouseHover(e);
+            button.MouseMove += (s, e) => OnMouseMove(e);
             Controls.Add(button);
-            Appearance.Changed += (s, e) => Appearance.ApplyTo(button);
+            Appearance.Changed += (s, e) => ApplyLooks();
             ImageOptions.Changed = ShowImage;
         }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
@@ -1064,7 +1072,15 @@ namespace DevExpress.XtraEditors
         public override string Text { get => base.Text; set { base.Text = value; button.Text = value; } }
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = Text; }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); Appearance.ApplyTo(button); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
+
+        void ApplyLooks()
+        {
+            Appearance.ApplyTo(button);
+            var h = Appearance.TextOptions.HAlignment;
+            button.TextAlign = h == HorzAlignment.Near ? ContentAlignment.MiddleLeft : h == HorzAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter;
+            button.AutoEllipsis = Appearance.TextOptions.Trimming == Trimming.EllipsisCharacter || Appearance.TextOptions.Trimming == Trimming.EllipsisWord;
+        }
         public override void EndInit() => ShowImage();
 
         void ShowImage()
@@ -1073,8 +1089,13 @@ namespace DevExpress.XtraEditors
             button.Image = img;
             if (img == null) return;
             var loc = ImageOptions.Location;
+            var toText = ImageOptions.ImageToTextAlignment;
             button.ImageAlign = loc == ImageLocation.MiddleCenter ? ContentAlignment.MiddleCenter : loc == ImageLocation.MiddleRight ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
-            button.TextImageRelation = loc == ImageLocation.MiddleCenter && string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay : TextImageRelation.ImageBeforeText;
+            button.TextImageRelation = string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay
+                : toText == ImageAlignToText.RightCenter || toText == ImageAlignToText.RightTop || toText == ImageAlignToText.RightBottom ? TextImageRelation.TextBeforeImage
+                : toText == ImageAlignToText.TopCenter || toText == ImageAlignToText.TopLeft || toText == ImageAlignToText.TopRight ? TextImageRelation.ImageAboveText
+                : toText == ImageAlignToText.BottomCenter || toText == ImageAlignToText.BottomLeft || toText == ImageAlignToText.BottomRight ? TextImageRelation.TextAboveImage
+                : TextImageRelation.ImageBeforeText;
         }
 
         protected override void OnClick(EventArgs e)
