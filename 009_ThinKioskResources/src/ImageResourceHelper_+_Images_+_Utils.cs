@@ -8,6 +8,7 @@ namespace ThinKiosk.Resources
 
     using ThinKiosk.Configuration;
     using ThinKiosk.Configuration.Profile;
+    using Macros = ThinKiosk.Configuration.Macros;
 
     using DevExpress.XtraEditors;
 

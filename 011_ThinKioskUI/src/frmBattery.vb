@@ -25,7 +25,7 @@ Friend Class frmBattery
         End If
         lblextended.Text = Resources.Language.Strings.BatteryExtnd
         ' Runs after the texts are set so their macros get expanded.
-        ExpandMacros(Me)
+        Me.ExpandMacros()
     End Sub
 
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click

@@ -31,7 +31,7 @@ Friend Class frmMOTD
     ''' Setting DialogResult closes a modal dialog and returns OK to the caller.
     ''' </summary>
     Private Sub btnAccept_Click(sender As Object, e As EventArgs) Handles btnAccept.Click
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
     End Sub
 

@@ -27,7 +27,7 @@ Partial Class frmPopUp
         ' frmPopUp
         ' 
         resources.ApplyResources(Me, "$this")
-        AutoScaleMode = Windows.Forms.AutoScaleMode.Font
+        AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Name = "frmPopUp"
         TopMost = True
         ResumeLayout(False)
