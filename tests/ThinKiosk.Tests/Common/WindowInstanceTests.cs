@@ -1,0 +1,29 @@
+using System.Threading;
+using System.Windows.Forms;
+using ThinKiosk.Common.UI;
+using Xunit;
+
+namespace ThinKiosk.Tests.Common
+{
+    // J003.3: the form is created on its own thread with its own message loop, and exists when the
+    // constructor returns.
+    public class WindowInstanceTests
+    {
+        public class Probe : Form
+        {
+            public Probe(string title) { Text = title; }
+        }
+
+        [Fact]
+        public void FormRunsOnItsOwnThread()
+        {
+            using (var instance = new WindowInstance<Probe>("probe"))
+            {
+                var form = instance.Window;
+                Assert.Equal("probe", form.Text);
+                int thread = (int)form.Invoke(new System.Func<int>(() => Thread.CurrentThread.ManagedThreadId));
+                Assert.NotEqual(Thread.CurrentThread.ManagedThreadId, thread);
+            }
+        }
+    }
+}
