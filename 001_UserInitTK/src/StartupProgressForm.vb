@@ -150,7 +150,7 @@ Public Class StartupProgressForm
 
             createlistofexclusions()
 
-            Vars.username = System.Security.Principal.WindowsIdentity.GetCurrent().Name.Split("\"c)(1)
+            Vars.username = System.Security.Principal.WindowsIdentity.GetCurrent().Name.Split("\"c).Last()
 
             ActiveSetup.writedebug("defined Username as: " & Vars.username)
 
