@@ -140,7 +140,8 @@ namespace DevExpress.XtraBars.Ribbon
         public bool AllowCustomization { get; set; }
         public bool AutoSizeItems { get; set; }
         public RibbonQuickAccessToolbarLocation ToolbarLocation { get; set; }
-        public RibbonStatusBar StatusBar { get; set; }
+        RibbonStatusBar statusBar;
+        public RibbonStatusBar StatusBar { get => statusBar; set { statusBar = value; if (value != null && value.Ribbon != this) value.Ribbon = this; } }
         public Control ApplicationButtonDropDownControl { get; set; }
         public string ApplicationButtonText { get; set; } = "";
         public LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new LookAndFeel.UserLookAndFeel();
@@ -217,7 +218,7 @@ namespace DevExpress.XtraBars.Ribbon
             ItemLinks.CollectionChanged += (s, e) => Rebuild();
             Controls.Add(strip);
         }
-        public RibbonControl Ribbon { get => ribbon; set { ribbon = value; if (value != null) value.StatusBar = this; Rebuild(); } }
+        public RibbonControl Ribbon { get => ribbon; set { if (ribbon == value) return; ribbon = value; if (value != null) value.StatusBar = this; Rebuild(); } }
         public BarItemLinkCollection ItemLinks { get; }
         public bool ShowSizeGrip { get; set; } = true;
         internal void Rebuild()
