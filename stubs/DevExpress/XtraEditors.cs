@@ -174,6 +174,17 @@ namespace DevExpress.XtraEditors
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ApplyProperties(); ApplyAppearance(); }
         public override void EndInit() { ApplyProperties(); ApplyAppearance(); }
+
+        // A text box does not take its parent's colour: a colour set on the editor (a highlight) is passed on.
+        bool backColorSet;
+        public override Color BackColor { get => base.BackColor; set { backColorSet = !value.IsEmpty && value != Color.Transparent; base.BackColor = value; } }
+        protected override void OnBackColorChanged(EventArgs e)
+        {
+            base.OnBackColorChanged(e);
+            if (!(Editor is TextBoxBase) || this is ColorEdit) return;
+            if (backColorSet) Editor.BackColor = BackColor;
+            else { Editor.ResetBackColor(); ApplyAppearance(); }
+        }
     }
 
     public delegate void ConvertEditValueEventHandler(object sender, ConvertEditValueEventArgs e);
