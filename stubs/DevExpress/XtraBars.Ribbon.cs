@@ -154,7 +154,7 @@ namespace DevExpress.XtraBars.Ribbon
 
         public RibbonPage SelectedPage
         {
-            get => selected ?? Pages.FirstOrDefault(p => p.Visible);
+            get => selected != null && selected.Visible && Pages.Contains(selected) ? selected : Pages.FirstOrDefault(p => p.Visible);
             set { if (selected == value) return; selected = value; Rebuild(); SelectedPageChanged?.Invoke(this, EventArgs.Empty); }
         }
 
@@ -178,7 +178,7 @@ namespace DevExpress.XtraBars.Ribbon
             }
             var right = new List<ToolStripItem>();
             foreach (var l in PageHeaderItemLinks) { var v = l.MakeView(false, false); v.Alignment = ToolStripItemAlignment.Right; headers.Items.Add(v); }
-            headers.Visible = showHeaders != ShowPageHeadersMode.Hide;
+            headers.Visible = HeadersShown;
 
             foreach (ToolStripItem i in body.Items.Cast<ToolStripItem>().ToList()) { body.Items.Remove(i); i.Dispose(); }
             if (page != null)
@@ -197,7 +197,8 @@ namespace DevExpress.XtraBars.Ribbon
             FitHeight();
         }
 
-        void FitHeight() => Height = (showHeaders != ShowPageHeadersMode.Hide ? headers.PreferredSize.Height : 0) + (!minimized ? Math.Max(body.PreferredSize.Height, 40) : 0);
+        bool HeadersShown => showHeaders != ShowPageHeadersMode.Hide && (showHeaders != ShowPageHeadersMode.ShowOnMultiplePages || Pages.Count(p => p.Visible) > 1);
+        void FitHeight() => Height = (HeadersShown ? headers.PreferredSize.Height : 0) + (!minimized ? Math.Max(body.PreferredSize.Height, 40) : 0);
 
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); if (Parent is RibbonForm f) f.SetRibbon(this); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Rebuild(); }
