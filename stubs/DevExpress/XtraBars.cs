@@ -53,8 +53,6 @@ namespace DevExpress.XtraBars
         Image largeImage;
         int largeImageIndex = -1;
         internal BarItem Owner;
-        public new Image Image { get => base.Image; set { base.Image = value; Owner?.Refresh(); } }
-        public new int ImageIndex { get => base.ImageIndex; set { base.ImageIndex = value; Owner?.Refresh(); } }
         public Image LargeImage { get => largeImage; set { largeImage = value; Owner?.Refresh(); } }
         public int LargeImageIndex { get => largeImageIndex; set { largeImageIndex = value; Owner?.Refresh(); } }
         public bool AllowGlyphSkinning { get; set; }
@@ -69,7 +67,7 @@ namespace DevExpress.XtraBars
         internal readonly List<BarItemLink> links = new List<BarItemLink>();
         BarManager manager;
 
-        public BarItem() { ImageOptions.Owner = this; }
+        public BarItem() { ImageOptions.Owner = this; ImageOptions.Changed = Refresh; }
         public string Caption { get => caption; set { caption = value ?? ""; Refresh(); } }
         public string Name { get; set; } = "";
         public int Id { get; set; } = -1;
@@ -380,14 +378,14 @@ namespace DevExpress.XtraBars
         public object Data { get; set; }
         public BarManager Manager => OwnerCollection?.Manager ?? Item.Manager;
         internal bool OwnerIsRibbon => OwnerCollection?.Owner is Ribbon.RibbonPageGroup || OwnerCollection?.Owner is Ribbon.RibbonStatusBar;
-        public Rectangle Bounds { get { var v = views.FirstOrDefault(x => x.Owner != null && x.Visible); return v?.Bounds ?? Rectangle.Empty; } }
+        public Rectangle Bounds { get { var v = views.FirstOrDefault(x => x.Owner != null && x.Available); return v?.Bounds ?? Rectangle.Empty; } }
 
         /// <summary>Where the link is on the screen (its first shown view).</summary>
         public Rectangle ScreenBounds
         {
             get
             {
-                var v = views.FirstOrDefault(x => x.Owner != null && x.Owner.IsHandleCreated && x.Visible) ?? views.FirstOrDefault(x => x.Owner != null);
+                var v = views.FirstOrDefault(x => x.Owner != null && x.Owner.IsHandleCreated && x.Available) ?? views.FirstOrDefault(x => x.Owner != null);
                 if (v == null) return Rectangle.Empty;
                 var p = v.Owner.PointToScreen(v.Bounds.Location);
                 return new Rectangle(p, v.Bounds.Size);
@@ -666,7 +664,7 @@ namespace DevExpress.XtraBars
         public MenuDrawMode MenuDrawMode { get; set; }
         public string Name { get; set; } = "";
         public object Tag { get; set; }
-        public bool ShowNavigationHeader { get; set; }
+        public DefaultBoolean ShowNavigationHeader { get; set; }
         public bool AllowRibbonQATMenu { get; set; } = true;
         public BarAndDockingAppearance MenuAppearance { get; } = new BarAndDockingAppearance();
         public bool Visible => strip.Visible;

@@ -110,7 +110,7 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     [EditorDescription("File Hash (sha256)")]
     FileHashSha256,
 
-    // Used by the profile editor's offline rules (certificate browse) and the default Windows-apps rule.
+    // Used by the profile editor's offline rules (certificate browse).
     [EditorDescription("Certificate Name"), StringComparer(StringComparison.OrdinalIgnoreCase)]
     CertificateName,
 
@@ -120,7 +120,7 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     [EditorDescription("Certificate Thumbprint (File)"), StringComparer(StringComparison.OrdinalIgnoreCase)]
     CertificateThumbprint,
 
-    [EditorDescription("Is Microsoft Store App")]
+    [EditorDescription("Microsoft Store App")]
     [EditorType(ValueTypes.System_Boolean)]
     IsMSStoreApp
   }
