@@ -8,7 +8,7 @@ using DevExpress.XtraEditors;
 using DevExpress.XtraWaitForm;
 using PrileRex.Core.Products;
 using System.Drawing;
-using ThinKiosk.Networking.WiFi.Utils;
+using static ThinKiosk.Networking.WiFi.Utils;
 using ThinKiosk.WiFi;
 
 namespace ThinKiosk.Init.UI.Dialogs
