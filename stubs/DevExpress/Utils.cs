@@ -86,7 +86,7 @@ namespace DevExpress.Utils
         /// <summary>Applies the colours and font that are set to a plain WinForms control.</summary>
         internal void ApplyTo(Control c)
         {
-            if (!backColor.IsEmpty && !(backColor == Color.Transparent && !(c is Label || c is ContainerControl || c is Panel))) c.BackColor = backColor;
+            if (!backColor.IsEmpty) try { c.BackColor = backColor; } catch (ArgumentException) { } // a control without transparency keeps its colour
             if (!foreColor.IsEmpty) c.ForeColor = foreColor;
             if (font != null || FontSizeDelta != 0 || FontStyleDelta != FontStyle.Regular) c.Font = GetFont(c.Font);
         }
@@ -234,9 +234,13 @@ namespace DevExpress.Utils
 
     public class ImageCollectionImageOptions
     {
-        public Image Image { get; set; }
-        public object Images { get; set; }
-        public int ImageIndex { get; set; } = -1;
+        Image image;
+        object images;
+        int imageIndex = -1;
+        internal Action Changed;
+        public Image Image { get => image; set { image = value; Changed?.Invoke(); } }
+        public object Images { get => images; set { images = value; Changed?.Invoke(); } }
+        public int ImageIndex { get => imageIndex; set { imageIndex = value; Changed?.Invoke(); } }
         public Image SvgImage { get; set; }
         public Size SvgImageSize { get; set; }
         internal Image GetImage() => Image ?? (ImageIndex >= 0 && Images != null ? ImageCollection.GetImageListImage(Images, ImageIndex) : null);

@@ -53,8 +53,6 @@ namespace DevExpress.XtraBars
         Image largeImage;
         int largeImageIndex = -1;
         internal BarItem Owner;
-        public new Image Image { get => base.Image; set { base.Image = value; Owner?.Refresh(); } }
-        public new int ImageIndex { get => base.ImageIndex; set { base.ImageIndex = value; Owner?.Refresh(); } }
         public Image LargeImage { get => largeImage; set { largeImage = value; Owner?.Refresh(); } }
         public int LargeImageIndex { get => largeImageIndex; set { largeImageIndex = value; Owner?.Refresh(); } }
         public bool AllowGlyphSkinning { get; set; }
@@ -69,7 +67,7 @@ namespace DevExpress.XtraBars
         internal readonly List<BarItemLink> links = new List<BarItemLink>();
         BarManager manager;
 
-        public BarItem() { ImageOptions.Owner = this; }
+        public BarItem() { ImageOptions.Owner = this; ImageOptions.Changed = Refresh; }
         public string Caption { get => caption; set { caption = value ?? ""; Refresh(); } }
         public string Name { get; set; } = "";
         public int Id { get; set; } = -1;
@@ -479,11 +477,16 @@ namespace DevExpress.XtraBars
         internal void Fill(ToolStripItemCollection into, bool inMenu = true, bool large = false)
         {
             foreach (ToolStripItem old in into.Cast<ToolStripItem>().ToList()) { into.Remove(old); old.Dispose(); }
+            var right = new List<ToolStripItem>();
             foreach (var l in list)
             {
-                if (l.BeginGroup && into.Count > 0) into.Add(new ToolStripSeparator());
-                into.Add(l.MakeView(inMenu, large));
+                var v = l.MakeView(inMenu, large);
+                var group = l.BeginGroup && (into.Count > 0 || right.Count > 0) ? new ToolStripSeparator { Alignment = v.Alignment } : null;
+                // a tool strip stacks right-aligned items from the right edge: keep them in link order by adding them last, reversed
+                if (v.Alignment == ToolStripItemAlignment.Right) { right.Insert(0, v); if (group != null) right.Insert(1, group); }
+                else { if (group != null) into.Add(group); into.Add(v); }
             }
+            foreach (var v in right) into.Add(v);
         }
     }
 

@@ -82,6 +82,8 @@ namespace DevExpress.XtraEditors
             editor.MouseUp += (s, e) => OnMouseUp(e);
             editor.MouseEnter += (s, e) => OnMouseEnter(e);
             editor.MouseLeave += (s, e) => OnMouseLeave(e);
+            editor.GotFocus += (s, e) => InnerGotFocus(e);
+            editor.LostFocus += (s, e) => InnerLostFocus(e);
             Controls.Add(editor);
             ApplyToolTip();
             ApplyAppearance();
@@ -154,7 +156,12 @@ namespace DevExpress.XtraEditors
         public void SendKey(KeyEventArgs e) { }
         public override bool Focused => ContainsFocus;
 
-        protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); if (Editor != null && Editor.CanFocus) Editor.Focus(); }
+        // Focus lives in the inner editor: its GotFocus/LostFocus are this editor's.
+        protected override void OnGotFocus(EventArgs e) { if (Editor != null && Editor.CanFocus) Editor.Focus(); else base.OnGotFocus(e); }
+        protected override void OnLostFocus(EventArgs e) { if (Editor == null || !Editor.CanFocus) base.OnLostFocus(e); }
+        public new bool Focus() => Editor != null && Editor.CanFocus ? Editor.Focus() : base.Focus();
+        void InnerGotFocus(EventArgs e) => base.OnGotFocus(e);
+        void InnerLostFocus(EventArgs e) => base.OnLostFocus(e);
 
         /// <summary>Called when a setting of Properties changes.</summary>
         internal void PropertiesChanged() { ApplyProperties(); ApplyAppearance(); }
@@ -167,6 +174,17 @@ namespace DevExpress.XtraEditors
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ApplyProperties(); ApplyAppearance(); }
         public override void EndInit() { ApplyProperties(); ApplyAppearance(); }
+
+        // A text box does not take its parent's colour: a colour set on the editor (a highlight) is passed on.
+        bool backColorSet;
+        public override Color BackColor { get => base.BackColor; set { backColorSet = !value.IsEmpty && value != Color.Transparent; base.BackColor = value; } }
+        protected override void OnBackColorChanged(EventArgs e)
+        {
+            base.OnBackColorChanged(e);
+            if (!(Editor is TextBoxBase) || this is ColorEdit) return;
+            if (backColorSet) Editor.BackColor = BackColor;
+            else { Editor.ResetBackColor(); ApplyAppearance(); }
+        }
     }
 
     public delegate void ConvertEditValueEventHandler(object sender, ConvertEditValueEventArgs e);
@@ -339,7 +357,7 @@ namespace DevExpress.XtraEditors
         protected override Control CreateEditor()
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
-            c.SelectedIndexChanged += (s, e) => { if (!Syncing && c.SelectedIndex >= 0) SetEditValue(Properties.Items[c.SelectedIndex], false); };
+            c.SelectedIndexChanged += (s, e) => { if (Syncing || c.SelectedIndex < 0) return; if (Properties.ReadOnly) ShowValue(); else SetEditValue(Properties.Items[c.SelectedIndex], false); };
             c.DropDown += (s, e) => ShowPopup();
             c.DropDownClosed += (s, e) => ClosePopup();
             return c;
@@ -347,8 +365,6 @@ namespace DevExpress.XtraEditors
         ComboBox Combo => Editor as ComboBox;
         public override string EditorTypeName => "ComboBoxEdit";
         int lastIndex = -1;
-
-        public ComboBoxEdit() { Properties.Items.CollectionChanged += (s, e) => FillItems(); }
 
         void FillItems()
         {
@@ -370,8 +386,7 @@ namespace DevExpress.XtraEditors
             if (Combo == null) return;
             Combo.DropDownStyle = Properties.TextEditStyle == TextEditStyles.Standard && !Properties.ReadOnly ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
             Combo.MaxDropDownItems = Math.Max(1, Properties.DropDownRows);
-            if (Combo.Items.Count != Properties.Items.Count) FillItems();
-            else ShowValue();
+            FillItems();
         }
 
         protected override void ShowValueInEditor(object value)
@@ -926,7 +941,7 @@ namespace DevExpress.XtraEditors
     public class LabelControl : BaseControl
     {
         LabelAutoSizeMode autoSizeMode = LabelAutoSizeMode.Default;
-        public LabelControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; BackColor = Color.Transparent; Appearance.Changed += (s, e) => { Fit(); Invalidate(); }; }
+        public LabelControl() { SetStyle(ControlStyles.Selectable, false); TabStop = false; BackColor = Color.Transparent; Appearance.Changed += (s, e) => { Fit(); Invalidate(); }; ImageOptions.Changed = () => { Fit(); Invalidate(); }; }
         public LabelAutoSizeMode AutoSizeMode { get => autoSizeMode; set { autoSizeMode = value; Fit(); } }
         public bool AllowHtmlString { get; set; }
         public LineLocation LineLocation { get; set; }
@@ -959,7 +974,7 @@ namespace DevExpress.XtraEditors
             else if (Dock == DockStyle.None || Dock == DockStyle.Left || Dock == DockStyle.Right)
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
-                Size = new Size(s.Width + Padding.Horizontal + extra, Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
+                Size = new Size(s.Width + Padding.Horizontal + extra + 3, Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
             }
         }
 
@@ -1041,11 +1056,16 @@ namespace DevExpress.XtraEditors
             button.MouseDown += (s, e) => OnMouseDown(e);
             button.MouseUp += (s, e) => OnMouseUp(e);
             button.KeyDown += (s, e) => OnKeyDown(e);
+            button.MouseEnter += (s, e) => OnMouseEnter(e);
+            button.MouseLeave += (s, e) => OnMouseLeave(e);
+            button.MouseHover += (s, e) => OnMouseHover(e);
+            button.MouseMove += (s, e) => OnMouseMove(e);
             Controls.Add(button);
-            Appearance.Changed += (s, e) => Appearance.ApplyTo(button);
+            Appearance.Changed += (s, e) => ApplyLooks();
+            ImageOptions.Changed = ShowImage;
         }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
-        public Image Image { get => ImageOptions.Image; set { ImageOptions.Image = value; ShowImage(); } }
+        public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
         public ImageLocation ImageLocation { get => ImageOptions.Location; set => ImageOptions.Location = value; }
         public object ImageList { get => ImageOptions.Images; set => ImageOptions.Images = value; }
         public int ImageIndex { get => ImageOptions.ImageIndex; set => ImageOptions.ImageIndex = value; }
@@ -1063,7 +1083,15 @@ namespace DevExpress.XtraEditors
         public override string Text { get => base.Text; set { base.Text = value; button.Text = value; } }
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = Text; }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); Appearance.ApplyTo(button); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
+
+        void ApplyLooks()
+        {
+            Appearance.ApplyTo(button);
+            var h = Appearance.TextOptions.HAlignment;
+            button.TextAlign = h == HorzAlignment.Near ? ContentAlignment.MiddleLeft : h == HorzAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter;
+            button.AutoEllipsis = Appearance.TextOptions.Trimming == Trimming.EllipsisCharacter || Appearance.TextOptions.Trimming == Trimming.EllipsisWord;
+        }
         public override void EndInit() => ShowImage();
 
         void ShowImage()
@@ -1072,8 +1100,13 @@ namespace DevExpress.XtraEditors
             button.Image = img;
             if (img == null) return;
             var loc = ImageOptions.Location;
+            var toText = ImageOptions.ImageToTextAlignment;
             button.ImageAlign = loc == ImageLocation.MiddleCenter ? ContentAlignment.MiddleCenter : loc == ImageLocation.MiddleRight ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
-            button.TextImageRelation = loc == ImageLocation.MiddleCenter && string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay : TextImageRelation.ImageBeforeText;
+            button.TextImageRelation = string.IsNullOrEmpty(Text) ? TextImageRelation.Overlay
+                : toText == ImageAlignToText.RightCenter || toText == ImageAlignToText.RightTop || toText == ImageAlignToText.RightBottom ? TextImageRelation.TextBeforeImage
+                : toText == ImageAlignToText.TopCenter || toText == ImageAlignToText.TopLeft || toText == ImageAlignToText.TopRight ? TextImageRelation.ImageAboveText
+                : toText == ImageAlignToText.BottomCenter || toText == ImageAlignToText.BottomLeft || toText == ImageAlignToText.BottomRight ? TextImageRelation.TextAboveImage
+                : TextImageRelation.ImageBeforeText;
         }
 
         protected override void OnClick(EventArgs e)
@@ -1115,7 +1148,7 @@ namespace DevExpress.XtraEditors
     {
         bool showCaption = true;
         const int CaptionHeight = 21;
-        public GroupControl() { base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
+        public GroupControl() { CaptionImageOptions.Changed = Invalidate; base.BorderStyle = BorderStyles.NoBorder; SetStyle(ControlStyles.ResizeRedraw | ControlStyles.OptimizedDoubleBuffer, true); }
         public bool AllowTouchScroll { get; set; }
         public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
         public GroupStyle GroupStyle { get; set; }
