@@ -41,7 +41,7 @@ Public Module ActiveSetup
             End If
 
             For Each akey As String In machinekeys.GetSubKeyNames()
-                If exclusionlist.Exists(Function(x) String.Equals(x.Trim(), akey, StringComparison.OrdinalIgnoreCase)) Then
+                If exclusionlist.Exists(Function(x) String.Equals(x, akey, StringComparison.OrdinalIgnoreCase)) Then
                     writedebug("excluded: " & akey)
                     Continue For
                 End If
