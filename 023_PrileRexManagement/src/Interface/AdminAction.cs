@@ -1,6 +1,10 @@
 namespace PrileRex.Management.Interface
 {
-    /// <summary>An action the management server asks of a device (travels as IPCData.i1 with PipeRaiseAdminAction / ADMINACTION).</summary>
+    /// <summary>
+    /// An administrative action that the management side asks of a device (sent as IPCData.i1).
+    /// The Init process names them in capitals, its dialogs and the shell in Pascal case; both
+    /// spellings are the same values.
+    /// </summary>
     public enum AdminAction
     {
         LOGOFF,
@@ -12,12 +16,12 @@ namespace PrileRex.Management.Interface
         GPUPDATE,
         REMOTECONTROL,
         Lockdown,
-        Logoff,
-        Restart,
-        Shutdown,
-        VNC,
         LockScreen,
         UnlockScreen,
+        Logoff = LOGOFF,
+        Restart = RESTART,
+        Shutdown = SHUTDOWN,
+        VNC = REMOTECONTROL
     }
 
     /// <summary>The answer to a sign-in that the device relayed to the management server (its text travels in IPCData.s1).</summary>
