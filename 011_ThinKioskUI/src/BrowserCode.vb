@@ -1,5 +1,5 @@
-Imports ThinKiosk.Shared.Comms
-Imports PrileRex.Shared.ProcessComms
+Imports [Shared].Comms
+Imports ThinKiosk.UI.ProcessComms
 Imports ThinKiosk.Configuration.Profile
 Imports DevExpress.XtraEditors
 

@@ -67,7 +67,7 @@ Module Misc
         Return satians(satians.Length - 1)
     End Function
 
-    Public Sub RaiseMsgBox(title As String, message As String, severity As Integer)
+    Public Sub RaiseMsgBox(title As String, message As String, Optional severity As Integer = 1)
         Dim iconsel As MessageBoxIcon = Nothing
 
         ' Any other severity leaves the icon at 0, which is MessageBoxIcon.None.

@@ -50,11 +50,11 @@ Friend Module ThinKioskStartup
         End If
 
         Dim license As New LicenseHandler(ProductType.ThinKiosk, Nothing)
-        license.ValidateLicense(licenseString)
+        license.ValidateLicense(If(licenseString, ""))
         Globals.IsEnterpriseLicensed = license.IsEnterpriseLicensed
         Globals.IsEnterprisePlusLicensed = license.IsEnterprisePlusLicensed
         Globals.IsEnterpriseLicenseExpired = license.IsEnterpriseLicenseExpired
-        Licensing.ThinKioskLicense = license.License
+        If license.License IsNot Nothing AndAlso license.License.IsValidLicense Then Licensing.ThinKioskLicense.License = license.License
     End Sub
 
     ''' <summary>Connects to the machine service; its requests are answered by DoPipeServerCallback2.</summary>

@@ -149,7 +149,7 @@ Partial Friend Class frmWindow
     Private Const WM_NCLBUTTONDBLCLK As Integer = &HA3
     Protected Overrides Sub WndProc(ByRef m As Message)
         ' The hotkey is handled here and then still passed to the base handler below.
-        If m.Msg = WM_HOTKEY Then
+        If m.Msg = Hotkey.WM_HOTKEY Then
             handleHotKeyEvent(m.WParam)
         End If
 

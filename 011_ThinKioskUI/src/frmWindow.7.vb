@@ -348,7 +348,7 @@ Partial Friend Class frmWindow
             End If
 
         Catch ex As Exception
-            Logger.CLogger.LogException("Failed to retieve patchData from machine service", ex, , "GetPatchingData")
+            Logger.CLogger.LogException("Failed to retieve patchData from machine service", ex, LoggingSeverity.Error, "GetPatchingData")
         End Try
         Return Nothing
 

@@ -132,10 +132,10 @@ Partial Class frmWindow
 
                     If logonObject IsNot Nothing Then
                         _connectorCredentials = New Variables.LogonAPIObject(logonObject.username, logonObject.password, logonObject.domain)
-                        Dim ipcAuth As New [Shared].Comms.Datagram.IPCData With {.Command = [Shared].Comms.IPCCommand.DisplayNotifAlert, .i1 = 10, .s1 = logonObject.username, .s2 = logonObject.domain}
+                        Dim ipcAuth As New IPCData With {.Command = [Shared].Comms.IPCCommand.DisplayNotifAlert, .i1 = 10, .s1 = logonObject.username, .s2 = logonObject.domain}
                         ProcessComms.ServiceComms.ClientSend2(ipcAuth, 0)
                     Else
-                        Dim ipcAuth As New [Shared].Comms.Datagram.IPCData With {.Command = [Shared].Comms.IPCCommand.DisplayNotifAlert, .i1 = 10, .s1 = Environ("Username"), .s2 = Environ("UserDomain")}
+                        Dim ipcAuth As New IPCData With {.Command = [Shared].Comms.IPCCommand.DisplayNotifAlert, .i1 = 10, .s1 = Environ("Username"), .s2 = Environ("UserDomain")}
                         ProcessComms.ServiceComms.ClientSend2(ipcAuth, 0)
                     End If
 
@@ -488,7 +488,7 @@ Partial Class frmWindow
                 Else
                     uexc = pexc
                 End If
-                Dim ipcErr = New [Shared].Comms.Datagram.IPCData With {.Command = [Shared].Comms.IPCCommand.DisplayNotifAlert,
+                Dim ipcErr = New IPCData With {.Command = [Shared].Comms.IPCCommand.DisplayNotifAlert,
                                                                          .i1 = 13,
                                                                          .s1 = "Connector",
                                                                          .s2 = uexc}

@@ -1,5 +1,5 @@
 Imports DevExpress.XtraEditors
-Imports ThinKiosk.ProcessComms
+Imports ThinKiosk.UI.ProcessComms
 
 Friend Class frmWindowsUpdate
     Inherits XtraForm

@@ -8,5 +8,10 @@ namespace ThinKiosk.Common.QuickFind
         Button,
         Minimal,
         Expanded,
+
+        // The names the kiosk shell uses: collapsed or hidden to the search button, or opened as the search box.
+        Collapsed = Button,
+        Hidden = Button,
+        QuickFind = Minimal,
     }
 }
