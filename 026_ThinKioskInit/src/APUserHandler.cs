@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using ThinKiosk.Common;
 using ThinKiosk.Configuration;
 using ThinKiosk.Configuration.AccessPolicies;
+using Profile = ThinKiosk.Configuration.Profile;
 using PrileRex.Core.Logging;
 
 namespace ThinKiosk.Init
