@@ -110,6 +110,16 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     [EditorDescription("File Hash (sha256)")]
     FileHashSha256,
 
+    // Used by the profile editor's offline rules (certificate browse) and the default Windows-apps rule.
+    [EditorDescription("Certificate Name"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    CertificateName,
+
+    [EditorDescription("Certificate Public Key Hash"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    CertificatePublicKeyHash,
+
+    [EditorDescription("Certificate Thumbprint (File)"), StringComparer(StringComparison.OrdinalIgnoreCase)]
+    CertificateThumbprint,
+
     [EditorDescription("Microsoft Store App")]
     [EditorType(ValueTypes.System_Boolean)]
     IsMSStoreApp
