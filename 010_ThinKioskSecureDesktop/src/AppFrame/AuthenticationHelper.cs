@@ -4,7 +4,7 @@ using System.Net.Http;
 using Newtonsoft.Json;
 
 using ThinKiosk.SecureDesktop.Internal;
-using PrileRex.Authentication.AuthProviderDetails.Enumerations;
+using static PrileRex.Authentication.AuthProviderDetails.Enumerations;
 using PrileRex.Management.Interface;
 
 using Shared.Comms;

@@ -1,0 +1,9 @@
+namespace ThinKiosk.SecureDesktop.Forms;
+
+/// <summary>What a desktop window asks of the program.</summary>
+internal enum WindowCommand
+{
+    Authenticate,
+    PowerAction,
+    Close
+}
