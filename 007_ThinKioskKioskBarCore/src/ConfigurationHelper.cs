@@ -5,6 +5,7 @@ using System.Drawing;
 using System.Linq;
 using ThinKiosk.Configuration;
 using PrileRex.Core.Products;
+using Macros = PrileRex.Core.Products.Macros;
 using ThinKiosk.KioskBar.Core.Controls;
 using Shared.Comms;
 using Newtonsoft.Json;

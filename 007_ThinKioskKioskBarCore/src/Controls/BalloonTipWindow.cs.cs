@@ -11,6 +11,8 @@ using DevExpress.Utils;
 
 namespace ThinKiosk.KioskBar.Core.Controls
 {
+    using Resources = ThinKiosk.KioskBar.Core.Properties.Resources;
+
     /// <summary>
     /// Always-on-top borderless popup for a single tray balloon tip. It signals the tip once when
     /// shown and at most once when closed.

@@ -8,6 +8,8 @@ using ThinKiosk.KioskBar.Core.Properties;
 
 namespace ThinKiosk.KioskBar.Core.Internal
 {
+    using Resources = ThinKiosk.KioskBar.Core.Properties.Resources;
+
     internal static class WindowHelper
     {
         #region Public properties

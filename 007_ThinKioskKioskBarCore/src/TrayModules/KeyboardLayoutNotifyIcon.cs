@@ -5,9 +5,12 @@ using System.Windows.Forms;
 using ThinKiosk.KioskBar.Core.Controls;
 using ThinKiosk.KioskBar.Core.Internal;
 using ThinKiosk.KioskBar.Core.Properties;
+using ThinKiosk.KioskBar.Core.AppFrame;
 
 namespace ThinKiosk.KioskBar.Core.TrayModules
 {
+    using Resources = ThinKiosk.KioskBar.Core.Properties.Resources;
+
     /// <summary>
     /// Tray icon, created at most once, for switching keyboard layout; it appears only when the
     /// setting is on and more than one layout exists.
