@@ -9,8 +9,7 @@ using ThinKiosk.KioskBar.Core.Controls;
 namespace ThinKiosk.KioskBar.Core.AppFrame
 {
     /// <summary>
-    /// The bar on one display: the task buttons across its bottom edge and the clock at the right,
-    /// which opens the calendar unless it is blocked.
+    /// The bar on one display: the task buttons across its bottom edge and the clock at the right.
     /// </summary>
     internal sealed class KioskBarWindow : XtraForm
     {
@@ -29,13 +28,6 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
             Bounds = new Rectangle(display.Bounds.X, display.Bounds.Bottom - BarHeight, display.Bounds.Width, BarHeight);
             clock.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center;
             clock.Visible = ConfigurationHelper.TimeFormat != ClockTimeFormat.None || ConfigurationHelper.DateFormat != ClockDateFormat.None;
-            clock.Click += (s, e) =>
-            {
-                if (!ConfigurationHelper.BlockCalendar)
-                {
-                    CalendarWindow.ShowWindow(this, AnchorStyles.Bottom | AnchorStyles.Right);
-                }
-            };
             Controls.Add(taskButtons);
             Controls.Add(clock);
             clockTimer.Tick += (s, e) => UpdateClock();
