@@ -136,14 +136,29 @@ namespace DevExpress.XtraGrid
         {
             if (!(mainView is ColumnView v)) return;
             Columns.Clear();
+            var itemType = DataSource?.GetType().GetInterfaces().FirstOrDefault(i => i.IsGenericType && i.GetGenericTypeDefinition() == typeof(System.Collections.Generic.IList<>))?.GetGenericArguments()[0];
             foreach (var c in v.Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex))
-                Columns.Add(new DataGridViewTextBoxColumn
-                {
-                    DataPropertyName = c.FieldName, HeaderText = c.Caption, Name = c.Name == "" ? c.FieldName : c.Name, Width = Math.Max(c.Width, 2),
-                    ReadOnly = c.OptionsColumn.ReadOnly || !c.OptionsColumn.AllowEdit, MinimumWidth = Math.Max(2, c.MinWidth),
-                    AutoSizeMode = c == v.Columns.Where(x => x.Visible).OrderBy(x => x.VisibleIndex).Last() ? DataGridViewAutoSizeColumnMode.Fill : DataGridViewAutoSizeColumnMode.NotSet,
-                });
+            {
+                // a yes/no value is shown as a check box
+                var type = itemType?.GetProperty(c.FieldName)?.PropertyType;
+                DataGridViewColumn col = c.ColumnEdit is RepositoryItemCheckEdit || type == typeof(bool) ? new DataGridViewCheckBoxColumn() : (DataGridViewColumn)new DataGridViewTextBoxColumn();
+                Columns.Add(col);
+                SetUp(col, c, v);
+            }
         }
+
+        static void SetUp(DataGridViewColumn col, GridColumn c, ColumnView v)
+        {
+            col.DataPropertyName = c.FieldName;
+            col.HeaderText = c.Caption;
+            col.Name = c.Name == "" ? c.FieldName : c.Name;
+            col.Width = Math.Max(c.Width, 2);
+            col.ReadOnly = c.OptionsColumn.ReadOnly || !c.OptionsColumn.AllowEdit;
+            col.MinimumWidth = Math.Max(2, c.MinWidth);
+            if (c == v.Columns.Where(x => x.Visible).OrderBy(x => x.VisibleIndex).Last()) col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+        }
+
+        protected override void OnDataSourceChanged(EventArgs e) { base.OnDataSourceChanged(e); ShowColumns(); }
 
         public void BeginInit() { }
         public void EndInit() => ShowColumns();
