@@ -25,7 +25,6 @@ namespace DevExpress.Utils
         public VertAlignment VAlignment { get; set; }
         public WordWrap WordWrap { get; set; }
         public Trimming Trimming { get; set; }
-        public HKeyPrefix HotkeyPrefix { get; set; }
 
         internal TextFormatFlags Flags(bool multiLine)
         {
@@ -97,7 +96,6 @@ namespace DevExpress.Utils
     public class StateAppearances
     {
         public AppearanceObject Normal { get; } = new AppearanceObject();
-        public AppearanceObject Hovered { get; } = new AppearanceObject();
         public AppearanceObject Pressed { get; } = new AppearanceObject();
         public AppearanceObject Disabled { get; } = new AppearanceObject();
         public AppearanceObject Selected { get; } = new AppearanceObject();
@@ -242,7 +240,6 @@ namespace DevExpress.Utils
         public object Images { get => images; set { images = value; Changed?.Invoke(); } }
         public int ImageIndex { get => imageIndex; set { imageIndex = value; Changed?.Invoke(); } }
         public Image SvgImage { get; set; }
-        public Size SvgImageSize { get; set; }
         internal Image GetImage() => Image ?? (ImageIndex >= 0 && Images != null ? ImageCollection.GetImageListImage(Images, ImageIndex) : null);
     }
 
@@ -282,7 +279,6 @@ namespace DevExpress.Data.Mask
 {
     public class NumericMaskManager
     {
-        public static string GetNumericFormat(string mask) => mask;
     }
 }
 
@@ -293,16 +289,14 @@ namespace DevExpress.LookAndFeel
     public class UserLookAndFeel
     {
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
-        public event EventHandler StyleChanged;
         string skinName = "DevExpress Style";
-        public string SkinName { get => skinName; set { skinName = value; StyleChanged?.Invoke(this, EventArgs.Empty); } }
+        public string SkinName { get => skinName; set => skinName = value; }
         public LookAndFeelStyle Style { get; set; } = LookAndFeelStyle.Skin;
         public bool UseDefaultLookAndFeel { get; set; } = true;
         public bool UseWindowsXPTheme { get; set; }
         public UserLookAndFeel ActiveLookAndFeel => UseDefaultLookAndFeel && this != Default ? Default : this;
         public string ActiveSkinName => UseDefaultLookAndFeel && this != Default ? Default.ActiveSkinName : SkinName;
         public void SetSkinStyle(string skinName) { Style = LookAndFeelStyle.Skin; UseDefaultLookAndFeel = false; SkinName = skinName; }
-        public void SetFlatStyle() => Style = LookAndFeelStyle.Flat;
         public void Assign(UserLookAndFeel other)
         {
             Style = other.Style; UseDefaultLookAndFeel = other.UseDefaultLookAndFeel; UseWindowsXPTheme = other.UseWindowsXPTheme; SkinName = other.SkinName;
@@ -336,7 +330,6 @@ namespace DevExpress.Skins
     {
         public static bool FormSkinsEnabled { get; private set; }
         public static void EnableFormSkins() => FormSkinsEnabled = true;
-        public static void EnableMdiFormSkins() { }
     }
 
     /// <summary>A skin: a named set of colours.</summary>
@@ -356,7 +349,6 @@ namespace DevExpress.Skins
             ["DisabledText"] = SystemColors.GrayText, ["Info"] = SystemColors.Info, ["InfoText"] = SystemColors.InfoText,
         };
         public Color this[string name] { get => colors.TryGetValue(name, out var c) ? c : Color.Empty; set => colors[name] = value; }
-        public Color GetColor(string name) => this[name];
     }
 
     public static class CommonSkins

@@ -31,11 +31,9 @@ namespace DevExpress.XtraBars.Ribbon
         public bool Visible { get => visible; set { visible = value; Ribbon?.Rebuild(); } }
         public object Tag { get; set; }
         public bool AllowTextClipping { get; set; } = true;
-        public bool ShowCaptionButton { get; set; } = true;
         public DefaultBoolean CaptionButtonVisible { get; set; }
         public RibbonPageGroupState State { get; set; }
         public ImageCollectionImageOptions ImageOptions { get; } = new ImageCollectionImageOptions();
-        public event EventHandler CaptionButtonClick;
     }
 
     public class RibbonPageGroupCollection : XtraEditors.Controls.Collection<RibbonPageGroup>
@@ -43,7 +41,6 @@ namespace DevExpress.XtraBars.Ribbon
         internal RibbonPage Owner;
         protected override void InsertItem(int index, RibbonPageGroup item) { item.Page = Owner; base.InsertItem(index, item); }
         public void AddRange(RibbonPageGroup[] groups) => base.AddRange(groups);
-        public RibbonPageGroup GetGroupByName(string name) => this.FirstOrDefault(g => g.Name == name);
     }
 
     public class RibbonPage : Component
@@ -128,29 +125,21 @@ namespace DevExpress.XtraBars.Ribbon
         public DefaultBoolean ShowDisplayOptionsMenuButton { get; set; }
         public DefaultBoolean ShowExpandCollapseButton { get; set; }
         public DefaultBoolean ShowPageHeadersInFormCaption { get; set; }
-        public DefaultBoolean ShowSearchItem { get; set; }
         public ShowPageHeadersMode ShowPageHeadersMode { get => showHeaders; set { showHeaders = value; Rebuild(); } }
         ShowPageHeadersMode showHeaders;
         public bool ShowToolbarCustomizeItem { get; set; } = true;
-        public bool ShowItemCaptionsInPageHeader { get; set; }
-        public bool ShowCategoryInCaption { get; set; } = true;
-        public bool AllowMinimizeRibbon { get; set; } = true;
-        public bool AllowKeyTips { get; set; } = true;
         public bool AllowRibbonQATMenu { get; set; } = true;
         public bool AllowCustomization { get; set; }
-        public bool AutoSizeItems { get; set; }
         public RibbonQuickAccessToolbarLocation ToolbarLocation { get; set; }
         RibbonStatusBar statusBar;
         public RibbonStatusBar StatusBar { get => statusBar; set { statusBar = value; if (value != null && value.Ribbon != this) value.Ribbon = this; } }
         public Control ApplicationButtonDropDownControl { get; set; }
-        public string ApplicationButtonText { get; set; } = "";
         public LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new LookAndFeel.UserLookAndFeel();
         public event ItemClickEventHandler ItemClick;
         public event EventHandler SelectedPageChanged;
-        public event EventHandler MinimizedChanged;
         internal void RaiseItemClick(ItemClickEventArgs e) => ItemClick?.Invoke(this, e);
 
-        public bool Minimized { get => minimized; set { minimized = value; body.Visible = !value; FitHeight(); MinimizedChanged?.Invoke(this, EventArgs.Empty); } }
+        public bool Minimized { get => minimized; set { minimized = value; body.Visible = !value; FitHeight(); } }
 
         public RibbonPage SelectedPage
         {
@@ -160,8 +149,6 @@ namespace DevExpress.XtraBars.Ribbon
 
         public void BeginInit() => init++;
         public void EndInit() { if (--init <= 0) { init = 0; Rebuild(); } }
-        public void ForceInitialize() => Rebuild();
-        public List<RibbonPage> TotalPageCategory => Pages.ToList();
 
         /// <summary>Shows the page headers and the selected page's groups.</summary>
         internal void Rebuild()
@@ -235,9 +222,7 @@ namespace DevExpress.XtraBars.Ribbon
         RibbonControl ribbon;
         public RibbonControl Ribbon { get => ribbon; set { ribbon = value; if (value != null && value.Parent != this) Controls.Add(value); } }
         public RibbonStatusBar StatusBar { get; set; }
-        public bool AllowDisplayRibbon { get; set; } = true;
         public DefaultBoolean AllowFormGlass { get; set; }
-        public bool RibbonVisibility { get; set; } = true;
         internal void SetRibbon(RibbonControl r) => ribbon = r;
     }
 
@@ -265,7 +250,6 @@ namespace DevExpress.XtraBars.Ribbon
 
     public class BackstageViewButtonItem : BackstageViewItemBase
     {
-        public event EventHandler ItemClick;
     }
 
     public class BackstageViewClientControl : Panel { }
@@ -278,7 +262,6 @@ namespace DevExpress.XtraBars.Ribbon
         public RibbonControl Ribbon { get; set; }
         public Control OwnerControl { get; set; }
         public BackstageViewTabItem SelectedTab { get; set; }
-        public int SelectedTabIndex { get; set; }
         public RibbonControlStyle Style { get; set; }
         public bool VisibleInDesignTime { get; set; }
         public void BeginInit() { }
@@ -293,8 +276,6 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
     public class GalleryAppearances
     {
         public StateAppearances ItemCaptionAppearance { get; } = new StateAppearances();
-        public StateAppearances ItemDescriptionAppearance { get; } = new StateAppearances();
-        public StateAppearances ItemImageAppearance { get; } = new StateAppearances();
     }
 
     public class GalleryControlGallery
@@ -306,6 +287,5 @@ namespace DevExpress.XtraBars.Ribbon.Gallery
         public Locations ItemImageLocation { get; set; }
         public bool FixedHoverImageSize { get; set; }
         public bool AllowHoverImages { get; set; }
-        public bool ShowItemText { get; set; }
     }
 }

@@ -44,8 +44,6 @@ namespace DevExpress.XtraBars
     public class BarAndDockingAppearance
     {
         public AppearanceObject MenuBar { get; } = new AppearanceObject();
-        public AppearanceObject MenuCaption { get; } = new AppearanceObject();
-        public AppearanceObject HeaderItemAppearance { get; } = new AppearanceObject();
     }
 
     public class BarItemImageOptions : ImageCollectionImageOptions
@@ -55,7 +53,6 @@ namespace DevExpress.XtraBars
         internal BarItem Owner;
         public Image LargeImage { get => largeImage; set { largeImage = value; Owner?.Refresh(); } }
         public int LargeImageIndex { get => largeImageIndex; set { largeImageIndex = value; Owner?.Refresh(); } }
-        public bool AllowGlyphSkinning { get; set; }
     }
 
     /// <summary>A command shown by its links in bars, menus and ribbon groups; a click raises ItemClick.</summary>
@@ -82,7 +79,6 @@ namespace DevExpress.XtraBars
         public BarItemPaintStyle PaintStyle { get; set; }
         public BarItemImageOptions ImageOptions { get; } = new BarItemImageOptions();
         public Image Glyph { get => ImageOptions.Image; set => ImageOptions.Image = value; }
-        public Image LargeGlyph { get => ImageOptions.LargeImage; set => ImageOptions.LargeImage = value; }
         public int ImageIndex { get => ImageOptions.ImageIndex; set => ImageOptions.ImageIndex = value; }
         public int LargeImageIndex { get => ImageOptions.LargeImageIndex; set => ImageOptions.LargeImageIndex = value; }
         public BarItemAppearance ItemAppearance { get; } = new BarItemAppearance();
@@ -94,13 +90,9 @@ namespace DevExpress.XtraBars
         public BorderStyles Border { get; set; }
         public bool AllowHtmlText { get; set; }
         public int Width { get; set; }
-        public bool CloseSubMenuOnClick { get; set; } = true;
-        public BarShortcut ItemShortcut { get; set; }
         public BarManager Manager { get => manager; set { manager = value; if (value != null && !value.Items.Contains(this)) value.Items.Add(this); } }
         public BarItemLinkCollection Links => new BarItemLinkCollection(null, links);
         public event ItemClickEventHandler ItemClick;
-        public event ItemClickEventHandler ItemPress;
-        public event ItemClickEventHandler ItemDoubleClick;
 
         /// <summary>Clicks the item: ItemClick here, then on its manager (or ribbon).</summary>
         public void PerformClick() => PerformClick(links.FirstOrDefault());
@@ -108,7 +100,6 @@ namespace DevExpress.XtraBars
         {
             if (!enabled) return;
             var e = new ItemClickEventArgs(this, link);
-            ItemPress?.Invoke(this, e);
             ItemClick?.Invoke(this, e);
             (manager ?? link?.Manager)?.RaiseItemClick(e);
         }
@@ -119,7 +110,6 @@ namespace DevExpress.XtraBars
 
         /// <summary>Brings every shown link up to date with the item.</summary>
         public void Refresh() { foreach (var l in links.ToList()) l.Update(); }
-        public virtual void ResetImageOptions() { }
 
         internal Image SmallImage(BarManager m)
         {
@@ -177,13 +167,11 @@ namespace DevExpress.XtraBars
         public BarButtonItem(BarManager manager, string caption) { Caption = caption; Manager = manager; }
         public BarButtonItem(BarManager manager, string caption, int imageIndex) : this(manager, caption) { ImageIndex = imageIndex; }
         public BarButtonStyle ButtonStyle { get; set; }
-        public bool Down { get => down; set { down = value; Refresh(); DownChanged?.Invoke(this, new ItemClickEventArgs(this, null)); } }
+        public bool Down { get => down; set { down = value; Refresh(); } }
         public int GroupIndex { get; set; }
         public bool AllowAllUp { get; set; }
         public bool ActAsDropDown { get; set; }
         public PopupMenu DropDownControl { get; set; }
-        public bool DropDownEnabled { get; set; } = true;
-        public event ItemClickEventHandler DownChanged;
         internal override BarItemLink CreateLink(BarItemLinkCollection owner) => new BarButtonItemLink(this, owner);
 
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
@@ -241,7 +229,6 @@ namespace DevExpress.XtraBars
     {
         public StringAlignment TextAlignment { get; set; }
         public bool AutoSize { get; set; } = true;
-        public bool ShowImageInToolbar { get; set; } = true;
         internal override BarItemLink CreateLink(BarItemLinkCollection owner) => new BarStaticItemLink(this, owner);
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
@@ -267,7 +254,6 @@ namespace DevExpress.XtraBars
         internal override BarItemLink CreateLink(BarItemLinkCollection owner) => new BarSubItemLink(this, owner);
         public BarItemLink AddItem(BarItem item) => ItemLinks.Add(item);
         public void AddItems(BarItem[] items) { foreach (var i in items) ItemLinks.Add(i); }
-        public void ClearLinks() => ItemLinks.Clear();
         public List<BarItemLink> GetVisibleLinks() => ItemLinks.Where(l => l.Visible && l.Item.Visibility != BarItemVisibility.Never).ToList();
         internal override void PerformClick(BarItemLink link) => base.PerformClick(link);
 
@@ -291,10 +277,8 @@ namespace DevExpress.XtraBars
         public RepositoryItem Edit { get; set; }
         public int EditWidth { get; set; } = 100;
         public int EditHeight { get; set; }
-        public bool CanOpenEdit { get; set; } = true;
         public HorzAlignment CaptionAlignment { get; set; }
         public event EventHandler EditValueChanged;
-        public event EventHandler ShownEditor;
         public object EditValue
         {
             get => editValue;
@@ -428,12 +412,10 @@ namespace DevExpress.XtraBars
     {
         public BarEditItemLink(BarItem item, BarItemLinkCollection owner) : base(item, owner) { }
         public BaseEdit ActiveEditor => views.OfType<ToolStripControlHost>().Select(h => h.Control).OfType<BaseEdit>().FirstOrDefault();
-        public void ShowEditor() => ActiveEditor?.Focus();
     }
     public class BarSubItemLink : BarItemLink
     {
         public BarSubItemLink(BarItem item, BarItemLinkCollection owner) : base(item, owner) { }
-        public void OpenMenu() => views.OfType<ToolStripDropDownItem>().FirstOrDefault()?.ShowDropDown();
     }
 
     /// <summary>The links of a bar, menu, sub-item or ribbon group.</summary>
@@ -530,12 +512,8 @@ namespace DevExpress.XtraBars
         public bool DisableCustomization { get; set; }
         public bool DrawDragBorder { get; set; } = true;
         public bool UseWholeRow { get; set; }
-        public bool MultiLine { get; set; }
-        public bool AllowCollapse { get; set; }
         public bool DrawBorder { get; set; } = true;
         public BarAutoPopupMode AutoPopupMode { get; set; }
-        public bool AllowDelete { get; set; }
-        public bool RotateWhenVertical { get; set; } = true;
         public bool Hidden { get; set; }
     }
 
@@ -554,7 +532,6 @@ namespace DevExpress.XtraBars
         public int DockRow { get; set; }
         public BarDockStyle DockStyle { get; set; } = BarDockStyle.Top;
         public BarCanDockStyle CanDockStyle { get; set; } = BarCanDockStyle.All;
-        public Point FloatLocation { get; set; }
         public bool Visible { get => visible; set { visible = value; if (Strip != null) Strip.Visible = value; } }
         public BarOptions OptionsBar { get; } = new BarOptions();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
@@ -564,7 +541,6 @@ namespace DevExpress.XtraBars
         internal void RaiseLinkAdded(BarItemLink l) => LinkAdded?.Invoke(this, new LinkEventArgs(l));
         public BarItemLink AddItem(BarItem item) => ItemLinks.Add(item);
         public void AddItems(BarItem[] items) { foreach (var i in items) ItemLinks.Add(i); }
-        public void ClearLinks() => ItemLinks.Clear();
         public Rectangle Bounds => Strip?.Bounds ?? Rectangle.Empty;
     }
 
@@ -582,7 +558,6 @@ namespace DevExpress.XtraBars
         protected override void InsertItem(int index, BarItem item) { base.InsertItem(index, item); item.SetManagerQuiet(Owner); }
         public void AddRange(BarItem[] items) => base.AddRange(items);
         public BarItem this[string name] => this.FirstOrDefault(i => i.Name == name);
-        public BarItem FindById(int id) => this.FirstOrDefault(i => i.Id == id);
     }
 
     /// <summary>The place at a form's edge where bars dock.</summary>
@@ -613,7 +588,6 @@ namespace DevExpress.XtraBars
         public object Images { get; set; }
         public object LargeImages { get; set; }
         public int MaxItemId { get; set; }
-        public Bar MainMenu { get; set; }
         public Bar StatusBar { get; set; }
         public bool AllowCustomization { get; set; } = true;
         public bool AllowQuickCustomization { get; set; } = true;
@@ -623,17 +597,14 @@ namespace DevExpress.XtraBars
         public bool CloseButtonAffectAllTabs { get; set; } = true;
         public bool UseAltKeyForMenu { get; set; } = true;
         public bool UseF10KeyForMenu { get; set; } = true;
-        public bool ShowScreenTipsInToolbars { get; set; } = true;
         public LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new LookAndFeel.UserLookAndFeel();
         public event ItemClickEventHandler ItemClick;
-        public event ItemClickEventHandler ItemPress;
-        internal virtual void RaiseItemClick(ItemClickEventArgs e) { ItemPress?.Invoke(this, e); ItemClick?.Invoke(this, e); }
+        internal virtual void RaiseItemClick(ItemClickEventArgs e) => ItemClick?.Invoke(this, e);
 
         public void BeginInit() => init++;
         public void EndInit() { if (--init <= 0) { init = 0; BuildBars(); } }
         public void BeginUpdate() => init++;
         public void EndUpdate() => EndInit();
-        public void ForceInitialize() => BuildBars();
 
         internal void BuildBars() { if (init == 0) foreach (var b in Bars) BuildBar(b); }
 
@@ -678,7 +649,6 @@ namespace DevExpress.XtraBars
         public event EventHandler CloseUp;
         public BarItemLink AddItem(BarItem item) => ItemLinks.Add(item);
         public void AddItems(BarItem[] items) { foreach (var i in items) ItemLinks.Add(i); }
-        public void ClearLinks() => ItemLinks.Clear();
         internal void Fill(ToolStripItemCollection into) => ItemLinks.Fill(into);
 
         public void ShowPopup(Point screenPoint)

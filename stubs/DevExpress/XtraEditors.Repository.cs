@@ -214,11 +214,9 @@ namespace DevExpress.XtraEditors.Repository
         public BorderStyles BorderStyle { get; set; }
         public string Name { get; set; }
         public object Tag { get; set; }
-        public bool AllowFocused { get; set; } = true;
         public DefaultBoolean AllowHtmlDraw { get; set; }
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
-        public string NullText { get; set; } = "";
         public bool UseReadOnlyAppearance { get; set; } = true;
         public string AccessibleName { get; set; }
         public string AccessibleDescription { get; set; }
@@ -251,11 +249,9 @@ namespace DevExpress.XtraEditors.Repository
         public bool BeepOnError { get => Mask.BeepOnError; set => Mask.BeepOnError = value; }
         public string NullValuePrompt { get; set; } = "";
         public bool NullValuePromptShowForEmptyValue { get; set; }
-        public bool ShowNullValuePromptWhenFocused { get; set; }
         public DefaultBoolean AllowNullInput { get; set; }
         public bool ValidateOnEnterKey { get; set; }
         public bool HideSelection { get; set; } = true;
-        public HorzAlignment ContextImageAlignment { get; set; }
         public override BaseEdit CreateEditor() => new TextEdit();
     }
 
@@ -267,7 +263,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool WordWrap { get => wordWrap; set { wordWrap = value; Changed(); } }
         public bool AcceptsReturn { get; set; } = true;
         public bool AcceptsTab { get; set; }
-        public int LinesCount { get; set; }
         public override BaseEdit CreateEditor() => new MemoEdit();
     }
 
@@ -276,21 +271,14 @@ namespace DevExpress.XtraEditors.Repository
         TextEditStyles textEditStyle;
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
         public TextEditStyles TextEditStyle { get => textEditStyle; set { textEditStyle = value; Changed(); } }
-        public BorderStyles ButtonsStyle { get; set; }
         public event ButtonPressedEventHandler ButtonClick;
-        public event ButtonPressedEventHandler ButtonPressed;
-        internal void RaiseButtonClick(object sender, ButtonPressedEventArgs e) { ButtonPressed?.Invoke(sender, e); ButtonClick?.Invoke(sender, e); }
+        internal void RaiseButtonClick(object sender, ButtonPressedEventArgs e) => ButtonClick?.Invoke(sender, e);
         public override BaseEdit CreateEditor() => new ButtonEdit();
     }
 
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
         public bool ShowDropDown { get; set; } = true;
-        public bool PopupSizeable { get; set; }
-        public Size PopupFormMinSize { get; set; }
-        public Size PopupFormSize { get; set; }
-        public ShowDropDown ShowPopupShadow { get; set; }
-        public bool CloseOnOuterMouseClick { get; set; } = true;
         public event EventHandler Popup;
         public event EventHandler QueryPopUp;
         public event EventHandler CloseUp;
@@ -306,12 +294,8 @@ namespace DevExpress.XtraEditors.Repository
         public ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
         public int DropDownRows { get; set; } = 7;
         public bool Sorted { get; set; }
-        public bool CycleOnDblClick { get; set; } = true;
         public bool AutoComplete { get; set; } = true;
-        public bool ImmediatePopup { get; set; }
         public DefaultBoolean AllowDropDownWhenReadOnly { get; set; }
-        public bool UseCtrlScroll { get; set; }
-        public bool HighlightedItemStyle { get; set; }
         public event EventHandler SelectedIndexChanged;
         public event EventHandler SelectedValueChanged;
         internal void RaiseSelectedIndexChanged(object s) { SelectedIndexChanged?.Invoke(s, EventArgs.Empty); SelectedValueChanged?.Invoke(s, EventArgs.Empty); }
@@ -326,23 +310,16 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemTimeEdit CalendarTimeProperties { get; } = new RepositoryItemTimeEdit();
         public DateTime MinValue { get; set; } = DateTime.MinValue;
         public DateTime MaxValue { get; set; } = DateTime.MinValue;
-        public DefaultBoolean VistaDisplayMode { get; set; }
-        public bool VistaEditTime { get; set; }
-        public DefaultBoolean ShowClear { get; set; }
-        public DefaultBoolean ShowToday { get; set; }
-        public DefaultBoolean CalendarTimeEditing { get; set; }
         public override BaseEdit CreateEditor() => new DateEdit();
     }
 
     public class RepositoryItemBaseSpinEdit : RepositoryItemButtonEdit
     {
-        public bool AllowNullInputSpin { get; set; }
     }
 
     public class RepositoryItemTimeEdit : RepositoryItemBaseSpinEdit
     {
         public RepositoryItemTimeEdit() { Mask.MaskType = MaskType.DateTime; Mask.EditMask = "T"; }
-        public bool TimeEditStyle { get; set; }
         public override BaseEdit CreateEditor() => new TimeEdit();
     }
 
@@ -362,7 +339,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool StoreColorAsInteger { get; set; }
         public bool ShowSystemColors { get; set; } = true;
         public bool ShowWebColors { get; set; } = true;
-        public bool ShowCustomColors { get; set; } = true;
         public Color AutomaticColor { get; set; } = Color.Black;
         public override BaseEdit CreateEditor() => new ColorEdit();
     }
@@ -371,8 +347,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public Popup.ColorDialogType ColorDialogType { get; set; }
         public ColorDialogOptions ColorDialogOptions { get; } = new ColorDialogOptions();
-        public bool ShowMoreColorsButton { get; set; } = true;
-        public bool ShowWebSafeColors { get; set; }
         public bool ShowAutomaticButton { get; set; }
         public string AutomaticColorButtonCaption { get; set; } = "Automatic";
         public override BaseEdit CreateEditor() => new ColorPickEdit();
@@ -391,14 +365,8 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemCheckedComboBoxEdit() { Items.CollectionChanged += (s, e) => Changed(); }
         public CheckedListBoxItemCollection Items { get; } = new CheckedListBoxItemCollection();
         public char SeparatorChar { get; set; } = ',';
-        public bool SelectAllItemVisible { get; set; } = true;
-        public string SelectAllItemCaption { get; set; } = "(Select All)";
         public object DataSource { get; set; }
-        public string DisplayMember { get; set; } = "";
-        public string ValueMember { get; set; } = "";
         public bool ShowButtons { get; set; } = true;
-        public bool PopupFormShowSizeGrip { get; set; }
-        public DefaultBoolean AllowMultiSelect { get; set; }
         public event ItemCheckEventHandler ItemCheck;
         internal void RaiseItemCheck(object s, ItemCheckEventArgs e) => ItemCheck?.Invoke(s, e);
         public override BaseEdit CreateEditor() => new CheckedComboBoxEdit();
@@ -415,12 +383,9 @@ namespace DevExpress.XtraEditors.Repository
         public bool AutoWidth { get; set; }
         public bool AllowGrayed { get; set; }
         public HorzAlignment GlyphAlignment { get; set; }
-        public HorzAlignment GlyphVAlignment { get; set; }
         public object ValueChecked { get; set; } = true;
         public object ValueUnchecked { get; set; } = false;
         public object ValueGrayed { get; set; }
-        public StyleIndeterminate NullStyle { get; set; }
-        public int FullFocusRect { get; set; }
         public event EventHandler CheckedChanged;
         internal void RaiseCheckedChanged(object s) => CheckedChanged?.Invoke(s, EventArgs.Empty);
         public override BaseEdit CreateEditor() => new CheckEdit();
@@ -434,8 +399,6 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemRadioGroup() { Items.CollectionChanged += (s, e) => Changed(); }
         public RadioGroupItemCollection Items { get; } = new RadioGroupItemCollection();
         public int Columns { get => columns; set { columns = value; Changed(); } }
-        public bool EnableFocusRect { get; set; }
-        public RadioGroupItemsLayout ItemsLayout { get; set; }
         public HorzAlignment GlyphAlignment { get; set; }
         public event EventHandler SelectedIndexChanged;
         internal void RaiseSelectedIndexChanged(object s) => SelectedIndexChanged?.Invoke(s, EventArgs.Empty);
@@ -454,10 +417,7 @@ namespace DevExpress.XtraEditors.Repository
         public int LargeChange { get => large; set { large = value; Changed(); } }
         public TickStyle TickStyle { get; set; } = TickStyle.BottomRight;
         public Orientation Orientation { get; set; }
-        public bool ShowValueToolTip { get; set; }
         public AppearanceObject LabelAppearance { get; } = new AppearanceObject();
-        public bool ShowLabels { get; set; }
-        public bool HighlightSelectedRange { get; set; }
         public event EventHandler ValueChanged;
         internal void RaiseValueChanged(object s) => ValueChanged?.Invoke(s, EventArgs.Empty);
         public override BaseEdit CreateEditor() => new TrackBarControl();
@@ -465,10 +425,6 @@ namespace DevExpress.XtraEditors.Repository
 
     public class RepositoryItemBaseProgressBar : RepositoryItem
     {
-        public bool ShowTitle { get; set; }
-        public bool PercentView { get; set; } = true;
-        public Color StartColor { get; set; }
-        public Color EndColor { get; set; }
         public ProgressViewStyle ProgressViewStyle { get; set; }
         public ProgressKind ProgressKind { get; set; }
     }
@@ -494,7 +450,6 @@ namespace DevExpress.XtraEditors.Repository
         bool stopped;
         public int MarqueeAnimationSpeed { get => speed; set { speed = value; Changed(); } }
         public bool Stopped { get => stopped; set { stopped = value; Changed(); } }
-        public int MarqueeWidth { get; set; }
         public override BaseEdit CreateEditor() => new MarqueeProgressBarControl();
     }
 
@@ -502,7 +457,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public string Caption { get; set; } = "";
         public bool SingleClick { get; set; }
-        public Color LinkColor { get; set; } = Color.Blue;
         public bool Browser { get; set; }
         public KeyShortcut StartKey { get; set; }
         public event OpenLinkEventHandler OpenLink;
@@ -514,9 +468,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public int FindDelay { get; set; } = 1000;
         public bool ShowClearButton { get; set; } = true;
-        public bool ShowSearchButton { get; set; } = true;
-        public bool ShowMRUButton { get; set; }
-        public bool ShowDefaultButtonsMode { get; set; }
         public ISearchControlClient Client { get => (OwnerEdit as SearchControl)?.Client; set { if (OwnerEdit is SearchControl s) s.Client = value; } }
         public override BaseEdit CreateEditor() => new SearchControl();
     }

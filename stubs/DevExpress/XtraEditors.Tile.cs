@@ -78,7 +78,6 @@ namespace DevExpress.XtraEditors
         public TileControl Control => Group?.Control;
         public event TileItemClickEventHandler ItemClick;
         public event TileItemClickEventHandler RightItemClick;
-        public event TileItemClickEventHandler ItemDoubleClick;
 
         public void PerformItemClick()
         {
@@ -95,7 +94,6 @@ namespace DevExpress.XtraEditors
             Control?.RaiseRightItemClick(e);
         }
 
-        internal void PerformDoubleClick() => ItemDoubleClick?.Invoke(this, new TileItemEventArgs(this));
         internal void Changed() => Control?.ItemChanged(this);
     }
 
@@ -162,7 +160,6 @@ namespace DevExpress.XtraEditors
         public TileGroupCollection Groups { get; } = new TileGroupCollection();
         public TileItemAppearances AppearanceItem { get; } = new TileItemAppearances();
         public AppearanceObject AppearanceGroupText { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceText { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public int ItemSize { get; set; } = 120;
         public Padding ItemPadding { get; set; } = new Padding(8);
@@ -171,22 +168,15 @@ namespace DevExpress.XtraEditors
         public int RowCount { get; set; } = 3;
         public int MaxId { get; set; }
         public bool ShowGroupText { get; set; }
-        public bool ShowText { get; set; }
         public bool AllowDrag { get; set; }
         public bool AllowDragTilesBetweenGroups { get; set; }
-        public bool AllowItemHover { get; set; }
-        public bool AllowSelectedItem { get; set; }
-        public TileItemCheckMode ItemCheckMode { get; set; }
         public TileControlScrollMode ScrollMode { get; set; }
-        public TileHorizontalAlignment HorizontalContentAlignment { get; set; }
         public VertAlignment VerticalContentAlignment { get; set; }
-        public TileItemContentAlignment ItemContentAnimation { get; set; }
         public object Images { get; set; }
         public int Position { get => -AutoScrollPosition.X; set => AutoScrollPosition = new Point(value, -AutoScrollPosition.Y); }
 
         public event TileItemClickEventHandler ItemClick;
         public event TileItemClickEventHandler RightItemClick;
-        public event EventHandler SelectedItemChanged;
 
         public TileItem SelectedItem
         {
@@ -196,7 +186,6 @@ namespace DevExpress.XtraEditors
                 selected = value;
                 foreach (var b in buttons.Values) b.Invalidate();
                 if (value != null && buttons.TryGetValue(value, out var btn)) { ScrollControlIntoView(btn); btn.Focus(); }
-                SelectedItemChanged?.Invoke(this, EventArgs.Empty);
             }
         }
 
@@ -295,7 +284,6 @@ namespace DevExpress.XtraEditors
                 if (e.Button == MouseButtons.Right) item.PerformRightItemClick();
                 else if (e.Button == MouseButtons.Left) item.PerformItemClick();
             }
-            protected override void OnDoubleClick(EventArgs e) { base.OnDoubleClick(e); item.PerformDoubleClick(); }
             protected override void OnKeyDown(KeyEventArgs e) { base.OnKeyDown(e); if (e.KeyCode == Keys.Enter || e.KeyCode == Keys.Space) item.PerformItemClick(); }
             protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Invalidate(); }
             protected override void OnLostFocus(EventArgs e) { base.OnLostFocus(e); Invalidate(); }

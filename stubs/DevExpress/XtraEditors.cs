@@ -147,13 +147,8 @@ namespace DevExpress.XtraEditors
         }
 
         public override string Text { get => FormatValue(editValue); set => EditValue = value; }
-        public virtual bool IsModified { get; set; }
         public bool ReadOnly { get => properties.ReadOnly; set => properties.ReadOnly = value; }
-        public bool InplaceType => false;
         public virtual void Reset() => EditValue = null;
-        public bool DoValidate() => Validate();
-        public new bool Validate() { var c = new CancelEventArgs(); OnValidating(c); if (!c.Cancel) OnValidated(EventArgs.Empty); return !c.Cancel; }
-        public void SendKey(KeyEventArgs e) { }
         public override bool Focused => ContainsFocus;
 
         // Focus lives in the inner editor: its GotFocus/LostFocus are this editor's.
@@ -217,21 +212,16 @@ namespace DevExpress.XtraEditors
             base.EditorChanged();
         }
 
-        protected override void OnEnter(EventArgs e) { base.OnEnter(e); }
         protected override void OnLeave(EventArgs e) { base.OnLeave(e); if (Properties.DisplayFormat.FormatString != "") ShowValue(); }
 
         public int SelectionStart { get => Box?.SelectionStart ?? 0; set { if (Box != null) Box.SelectionStart = value; } }
         public int SelectionLength { get => Box?.SelectionLength ?? 0; set { if (Box != null) Box.SelectionLength = value; } }
-        public string SelectedText { get => Box?.SelectedText ?? ""; set { if (Box != null) Box.SelectedText = value; } }
         public void SelectAll() => Box?.SelectAll();
         public void Select(int start, int length) => Box?.Select(start, length);
-        public void DeselectAll() => Box?.DeselectAll();
         public void Copy() => Box?.Copy();
         public void Paste() => Box?.Paste();
         public void Cut() => Box?.Cut();
         public void Undo() => Box?.Undo();
-        public void ScrollToCaret() => Box?.ScrollToCaret();
-        public int TextLength => Text.Length;
     }
 
     public class MemoEdit : TextEdit
@@ -316,12 +306,10 @@ namespace DevExpress.XtraEditors
         }
 
         public event ButtonPressedEventHandler ButtonClick;
-        public event ButtonPressedEventHandler ButtonPressed;
 
         public void PerformClick(EditorButton button)
         {
             var e = new ButtonPressedEventArgs(button);
-            ButtonPressed?.Invoke(this, e);
             ButtonClick?.Invoke(this, e);
             Properties.RaiseButtonClick(this, e);
             OnButtonClick(button);
@@ -342,7 +330,6 @@ namespace DevExpress.XtraEditors
         public bool IsPopupOpen { get; protected set; }
         public virtual void ShowPopup() { IsPopupOpen = true; Properties.RaisePopup(this); }
         public virtual void ClosePopup() { IsPopupOpen = false; Properties.RaiseCloseUp(this); }
-        public void CancelPopup() => ClosePopup();
         public event EventHandler Popup { add => Properties.Popup += value; remove => Properties.Popup -= value; }
         public event EventHandler QueryPopUp { add => Properties.QueryPopUp += value; remove => Properties.QueryPopUp -= value; }
         public event EventHandler Closed { add => Properties.CloseUp += value; remove => Properties.CloseUp -= value; }
@@ -475,7 +462,6 @@ namespace DevExpress.XtraEditors
         public DateTime DateTime { get => EditValue is DateTime d ? d : DateTime.MinValue; set => EditValue = value; }
         public DateTime? DateTimeOffset => EditValue as DateTime?;
         public override string Text { get => EditValue is DateTime d ? d.ToString(Picker.CustomFormat.Trim() == "" ? "d" : Picker.CustomFormat) : ""; set => EditValue = value; }
-        public event EventHandler DateTimeChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
     }
 
     /// <summary>A time picker: EditValue is a DateTime whose time is edited.</summary>
@@ -607,7 +593,6 @@ namespace DevExpress.XtraEditors
         }
 
         public Color Color { get => base.EditValue is Color c ? c : Color.Empty; set => EditValue = value; }
-        public event EventHandler ColorChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
         public override string Text { get => Editor?.Text ?? ""; set => EditValue = value; }
     }
 
@@ -680,7 +665,6 @@ namespace DevExpress.XtraEditors
 
         public void SetEditValue(object value) => EditValue = value;
         public void CheckAll() { foreach (var i in Properties.Items) i.CheckState = CheckState.Checked; RefreshEditValue(); }
-        public void SetItemChecked(int index, bool value) { Properties.Items[index].CheckState = value ? CheckState.Checked : CheckState.Unchecked; RefreshEditValue(); }
         public override string Text { get => EditValue?.ToString() ?? ""; set => EditValue = value; }
     }
 
@@ -874,8 +858,6 @@ namespace DevExpress.XtraEditors
         protected override void ShowValueInEditor(object value) => Bar.Value = Math.Max(Bar.Minimum, Math.Min(Bar.Maximum, Position));
         public int Position { get { try { return Convert.ToInt32(EditValue); } catch { return 0; } } set => EditValue = Math.Max(Properties.Minimum, Math.Min(Properties.Maximum, value)); }
         public void Increment(int value) => Position += value;
-        public void PerformStep() => Position += Properties.Step;
-        public event EventHandler PositionChanged { add => EditValueChanged += value; remove => EditValueChanged -= value; }
         public override string Text { get => Position.ToString(); set { } }
     }
 
@@ -929,7 +911,6 @@ namespace DevExpress.XtraEditors
             else { delay.Stop(); delay.Interval = Properties.FindDelay; delay.Start(); }
         }
         public void ApplyFind() => Client?.ApplyFindFilter(Text);
-        public void ClearFilter() => EditValue = "";
     }
 
     public interface ISearchControlClient
@@ -947,7 +928,6 @@ namespace DevExpress.XtraEditors
         public LineLocation LineLocation { get; set; }
         public bool LineVisible { get; set; }
         public LabelLineOrientation LineOrientation { get; set; }
-        public bool ShowLineShadow { get; set; }
         public LabelImageOptions ImageOptions { get; } = new LabelImageOptions();
         public ImageAlignToText ImageAlignToText { get; set; }
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
@@ -1074,7 +1054,6 @@ namespace DevExpress.XtraEditors
         public PaintStyles PaintStyle { get; set; }
         public DefaultBoolean ShowFocusRectangle { get; set; }
         public BorderStyles ButtonStyle { get; set; }
-        public bool AutoWidthInLayoutControl { get; set; }
         public DefaultBoolean AllowHtmlDraw { get; set; }
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
         public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
@@ -1152,11 +1131,8 @@ namespace DevExpress.XtraEditors
         public bool AllowTouchScroll { get; set; }
         public new bool ShowCaption { get => showCaption; set { showCaption = value; PerformLayout(); Invalidate(); } }
         public GroupStyle GroupStyle { get; set; }
-        public Locations CaptionLocation { get; set; }
-        public HorzAlignment CaptionImageLocation { get; set; }
         public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
         public ImageCollectionImageOptions CaptionImageOptions { get; } = new ImageCollectionImageOptions();
-        public List<object> CustomHeaderButtons { get; } = new List<object>();
         public override Rectangle DisplayRectangle
         {
             get { var r = base.DisplayRectangle; if (showCaption) { r.Y += CaptionHeight; r.Height -= CaptionHeight; } r.Inflate(-1, -1); return r; }
@@ -1208,24 +1184,16 @@ namespace DevExpress.XtraEditors
     }
 
     public enum SplitFixedPanel { None, Panel1, Panel2 }
-    public enum SplitPanelVisibility { Both, Panel1, Panel2 }
 
     /// <summary>Two panels with a movable splitter; Horizontal puts them side by side.</summary>
-    public class SplitContainerControl : SplitContainer, ISupportInitialize
+    public class SplitContainerControl : SplitContainer
     {
         public bool Horizontal { get => Orientation == Orientation.Vertical; set => Orientation = value ? Orientation.Vertical : Orientation.Horizontal; }
         public int SplitterPosition { get => SplitterDistance; set { try { SplitterDistance = value; } catch (InvalidOperationException) { } catch (ArgumentException) { } } }
         public new SplitFixedPanel FixedPanel { get => (SplitFixedPanel)(int)base.FixedPanel; set => base.FixedPanel = (System.Windows.Forms.FixedPanel)(int)value; }
-        public SplitPanelVisibility PanelVisibility
-        {
-            get => Panel1Collapsed ? SplitPanelVisibility.Panel2 : Panel2Collapsed ? SplitPanelVisibility.Panel1 : SplitPanelVisibility.Both;
-            set { Panel1Collapsed = value == SplitPanelVisibility.Panel2; Panel2Collapsed = value == SplitPanelVisibility.Panel1; }
-        }
         public bool Collapsed { get => Panel1Collapsed; set => Panel1Collapsed = value; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
-        public void BeginInit() { }
-        public void EndInit() { }
     }
 
     public class FormIconOptions
@@ -1246,11 +1214,7 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public FormIconOptions IconOptions { get; } = new FormIconOptions();
         public FormBorderEffect FormBorderEffect { get; set; }
-        public bool AllowFormSkin { get; set; } = true;
-        public DefaultBoolean AllowMdiBar { get; set; }
         public bool CloseBox { get => ControlBox; set => ControlBox = value; }
-        public bool ShowMdiChildCaptionInParentTitle { get; set; }
-        public string HtmlText { get => Text; set => Text = value; }
         protected override void OnLoad(EventArgs e) { Appearance.ApplyTo(this); base.OnLoad(e); }
     }
 
@@ -1267,13 +1231,11 @@ namespace DevExpress.XtraEditors
         public string Caption { get; set; }
         public DialogResult[] Buttons { get; set; }
         public Icon Icon { get; set; }
-        public int DefaultButtonIndex { get; set; }
     }
 
     /// <summary>A message box; Show returns the button the user pressed.</summary>
     public static class XtraMessageBox
     {
-        public static bool AllowCustomLookAndFeel { get; set; }
         public static DialogResult Show(string text) => MessageBox.Show(text);
         public static DialogResult Show(string text, string caption) => MessageBox.Show(text, caption);
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons) => MessageBox.Show(text, caption, buttons);

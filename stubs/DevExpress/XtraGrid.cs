@@ -72,7 +72,7 @@ namespace DevExpress.XtraGrid.Views.Grid
     public class GridOptionsFind { public bool AllowFindPanel { get; set; } = true; }
     public class GridOptionsMenu { public bool EnableColumnMenu { get; set; } = true; public bool EnableFooterMenu { get; set; } = true; public bool EnableGroupPanelMenu { get; set; } = true; public DefaultBoolean ShowAddNewSummaryItem { get; set; } public bool ShowAutoFilterRowItem { get; set; } = true; }
     public class GridOptionsNavigation { public bool AutoFocusNewRow { get; set; } }
-    public class GridOptionsView { public bool ShowGroupPanel { get; set; } = true; public bool ShowIndicator { get; set; } = true; public bool ColumnAutoWidth { get; set; } = true; }
+    public class GridOptionsView { public bool ShowGroupPanel { get; set; } = true; public bool ShowIndicator { get; set; } = true; }
 
     /// <summary>The rows view of a GridControl: its columns and selection.</summary>
     public class GridView : ColumnView
@@ -82,10 +82,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         public GridOptionsMenu OptionsMenu { get; } = new GridOptionsMenu();
         public GridOptionsNavigation OptionsNavigation { get; } = new GridOptionsNavigation();
         public GridOptionsView OptionsView { get; } = new GridOptionsView();
-        public int FocusedRowHandle { get => GridControl?.CurrentCell?.RowIndex ?? -1; set { if (GridControl != null && value >= 0 && value < GridControl.Rows.Count) GridControl.CurrentCell = GridControl.Rows[value].Cells.Cast<DataGridViewCell>().FirstOrDefault(c => c.Visible); } }
         public int RowCount => GridControl?.Rows.Count ?? 0;
         public object GetRow(int rowHandle) => GridControl != null && rowHandle >= 0 && rowHandle < GridControl.Rows.Count ? GridControl.Rows[rowHandle].DataBoundItem : null;
-        public object GetFocusedRow() => GetRow(FocusedRowHandle);
         public int[] GetSelectedRows() => GridControl == null ? new int[0] : GridControl.SelectedCells.Cast<DataGridViewCell>().Select(c => c.RowIndex).Concat(GridControl.SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index)).Distinct().OrderBy(i => i).ToArray();
 
         /// <summary>Removes the selected rows from the bound list.</summary>
@@ -95,11 +93,6 @@ namespace DevExpress.XtraGrid.Views.Grid
             var rows = GetSelectedRows().Select(GetRow).Where(r => r != null).ToList();
             if (GridControl.DataSource is IList list) foreach (var r in rows) list.Remove(r);
         }
-        public void DeleteRow(int rowHandle) { var r = GetRow(rowHandle); if (r != null && GridControl.DataSource is IList list) list.Remove(r); }
-        public void RefreshData() => GridControl?.Refresh();
-        public void PostEditor() => GridControl?.EndEdit();
-        public void CloseEditor() => GridControl?.EndEdit();
-        public bool UpdateCurrentRow() => GridControl?.EndEdit() ?? false;
     }
 }
 
@@ -130,7 +123,6 @@ namespace DevExpress.XtraGrid
         public ViewCollection ViewCollection { get; } = new ViewCollection();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new LookAndFeel.UserLookAndFeel();
-        public object DefaultView => mainView;
 
         internal void ShowColumns()
         {
@@ -162,7 +154,5 @@ namespace DevExpress.XtraGrid
 
         public void BeginInit() { }
         public void EndInit() => ShowColumns();
-        public void ForceInitialize() => ShowColumns();
-        public void RefreshDataSource() => Refresh();
     }
 }

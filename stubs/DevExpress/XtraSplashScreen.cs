@@ -15,7 +15,6 @@ namespace DevExpress.XtraSplashScreen
     {
         public SplashScreen() { FormBorderStyle = FormBorderStyle.None; StartPosition = FormStartPosition.CenterScreen; ShowInTaskbar = false; }
         public virtual void ProcessCommand(Enum cmd, object arg) { }
-        public bool ShowMode { get; set; }
     }
 
     /// <summary>Shows one splash (or wait) form at a time on the calling UI thread and passes commands to it.</summary>
@@ -29,10 +28,8 @@ namespace DevExpress.XtraSplashScreen
         public SplashScreenManager(Form parentForm, Type splashFormType, bool useFadeIn, bool useFadeOut, bool allowGlowEffect) : this(parentForm, splashFormType, useFadeIn, useFadeOut) { }
 
         public static SplashScreenManager Default { get; private set; }
-        public Type ActiveSplashFormType => form?.GetType();
         public bool IsSplashFormVisible => form != null && !form.IsDisposed && form.Visible;
         public Point SplashFormLocation { get => form?.Location ?? Point.Empty; set { if (form != null) form.Location = value; } }
-        public Size SplashFormSize => form?.Size ?? Size.Empty;
         public SplashFormStartPosition SplashFormStartPosition { get; set; }
         public Form ParentForm => parent;
 
@@ -58,7 +55,6 @@ namespace DevExpress.XtraSplashScreen
         }
         public static void CloseForm(bool throwExceptionIfAlreadyClosed, int closingDelay, Form parentForm) => CloseForm(throwExceptionIfAlreadyClosed);
         public static void CloseDefaultSplashScreen() => CloseForm(false);
-        public static void CloseDefaultWaitForm() => CloseForm(false);
 
         public void ShowWaitForm()
         {
@@ -96,8 +92,6 @@ namespace DevExpress.XtraSplashScreen
             if (f.InvokeRequired) f.BeginInvoke(run); else { run(); Application.DoEvents(); }
         }
 
-        public void SetWaitFormCaption(string caption) { if (form is XtraWaitForm.WaitForm w) w.SetCaption(caption); }
-        public void SetWaitFormDescription(string description) { if (form is XtraWaitForm.WaitForm w) w.SetDescription(description); }
         public void Dispose() => CloseWaitForm();
     }
 }
@@ -127,7 +121,6 @@ namespace DevExpress.XtraWaitForm
         public int AnimationToTextDistance { get; set; }
         public int BarAnimationElementThickness { get; set; }
         public int ImageHorzOffset { get; set; }
-        public int AnimationSpeed { get; set; }
         public bool AutoHeight { get; set; }
         public WaitAnimationType WaitAnimationType { get; set; }
         public HorzAlignment ContentAlignment { get; set; }

@@ -17,17 +17,10 @@ namespace DevExpress.XtraTab
     }
     public delegate void TabPageChangedEventHandler(object sender, TabPageChangedEventArgs e);
 
-    public class TabPageChangingEventArgs : TabPageChangedEventArgs
-    {
-        public TabPageChangingEventArgs(XtraTabPage prevPage, XtraTabPage page) : base(prevPage, page) { }
-        public bool Cancel { get; set; }
-    }
-    public delegate void TabPageChangingEventHandler(object sender, TabPageChangingEventArgs e);
 
     public class PageAppearance
     {
         public AppearanceObject Header { get; } = new AppearanceObject();
-        public AppearanceObject HeaderActive { get; } = new AppearanceObject();
         public AppearanceObject PageClient { get; } = new AppearanceObject();
     }
 
@@ -36,11 +29,9 @@ namespace DevExpress.XtraTab
         bool pageEnabled = true;
         public XtraTabPage() { UseVisualStyleBackColor = true; }
         public bool PageEnabled { get => pageEnabled; set { pageEnabled = value; Enabled = value; } }
-        public bool PageVisible { get; set; } = true;
         public PageAppearance Appearance { get; } = new PageAppearance();
         public ImageCollectionImageOptions ImageOptions { get; } = new ImageCollectionImageOptions();
         public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
-        public DefaultBoolean ShowCloseButton { get; set; }
         public string Tooltip { get; set; } = "";
         public new void Show() { if (Parent is TabControl t) t.SelectedTab = this; base.Show(); }
     }
@@ -54,12 +45,7 @@ namespace DevExpress.XtraTab
         public PageAppearance AppearancePage { get; } = new PageAppearance();
         public new AppearanceObject Appearance { get; } = new AppearanceObject();
         public string PaintStyleName { get; set; } = "";
-        public TabHeaderLocation HeaderLocation { get; set; }
-        public TabOrientation HeaderOrientation { get; set; }
-        public TabButtonShowMode ClosePageButtonShowMode { get; set; }
         public event TabPageChangedEventHandler SelectedPageChanged;
-        public event TabPageChangingEventHandler SelectedPageChanging;
-        public event EventHandler CloseButtonClick;
 
         public DefaultBoolean ShowTabHeader
         {
@@ -74,16 +60,12 @@ namespace DevExpress.XtraTab
 
         public new XtraTabPageCollection TabPages => new XtraTabPageCollection(base.TabPages);
         public XtraTabPage SelectedTabPage { get => SelectedTab as XtraTabPage; set => SelectedTab = value; }
-        public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
 
         protected override void OnSelecting(TabControlCancelEventArgs e)
         {
             base.OnSelecting(e);
             var page = e.TabPage as XtraTabPage;
             if (page != null && !page.PageEnabled) { e.Cancel = true; return; }
-            var args = new TabPageChangingEventArgs(previous, page);
-            SelectedPageChanging?.Invoke(this, args);
-            e.Cancel |= args.Cancel;
         }
 
         protected override void OnSelectedIndexChanged(EventArgs e)

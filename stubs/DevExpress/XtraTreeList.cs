@@ -52,7 +52,6 @@ namespace DevExpress.XtraTreeList.Columns
         public RepositoryItem ColumnEdit { get; set; }
         public Data.UnboundColumnType UnboundType { get; set; }
         public SortOrder SortOrder { get; set; }
-        public int SortIndex { get; set; } = -1;
         public FormatInfo Format { get; } = new FormatInfo();
         public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
         public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
@@ -68,8 +67,6 @@ namespace DevExpress.XtraTreeList.Columns
         protected override void InsertItem(int index, TreeListColumn item) { item.Owner = Owner; base.InsertItem(index, item); }
         public void AddRange(TreeListColumn[] columns) => base.AddRange(columns);
         public TreeListColumn Add() { var c = new TreeListColumn(); Add(c); return c; }
-        public TreeListColumn AddField(string fieldName) { var c = new TreeListColumn { FieldName = fieldName, Caption = fieldName, Name = fieldName }; Add(c); return c; }
-        public TreeListColumn AddVisible(string fieldName) { var c = AddField(fieldName); c.Visible = true; c.VisibleIndex = Count - 1; return c; }
         public TreeListColumn ColumnByFieldName(string fieldName) => this.FirstOrDefault(c => c.FieldName == fieldName);
         public TreeListColumn ColumnByName(string name) => this.FirstOrDefault(c => c.Name == name);
         public TreeListColumn this[string fieldName] => ColumnByFieldName(fieldName) ?? ColumnByName(fieldName);
@@ -87,7 +84,7 @@ namespace DevExpress.XtraTreeList.Nodes
         readonly Dictionary<int, object> values = new Dictionary<int, object>();
         bool expanded, visible = true;
         CheckState checkState;
-        int imageIndex = -1, selectImageIndex = -1, stateImageIndex = -1;
+        int imageIndex = -1, selectImageIndex = -1;
 
         public TreeListNode(int id, TreeListNodes owner)
         {
@@ -103,16 +100,12 @@ namespace DevExpress.XtraTreeList.Nodes
         public TreeList TreeList => treeList;
         public TreeListNode ParentNode => owner?.ParentNode;
         public int Level => ParentNode == null ? 0 : ParentNode.Level + 1;
-        public bool HasChildren => Nodes.Count > 0;
         public bool HasAsParent(TreeListNode node) { for (var p = ParentNode; p != null; p = p.ParentNode) if (p == node) return true; return false; }
         public object Tag { get; set; }
         public object Data { get; set; }
         public int ImageIndex { get => imageIndex; set { imageIndex = value; Redraw(); } }
         public int SelectImageIndex { get => selectImageIndex; set { selectImageIndex = value; Redraw(); } }
-        public int StateImageIndex { get => stateImageIndex; set { stateImageIndex = value; Redraw(); } }
         public int Index => owner?.IndexOf(this) ?? -1;
-        public TreeListNode PrevNode => Index > 0 ? owner[Index - 1] : null;
-        public TreeListNode NextNode => owner != null && Index + 1 < owner.Count ? owner[Index + 1] : null;
         public TreeListNode FirstNode => Nodes.FirstNode;
         public TreeListNode LastNode => Nodes.LastNode;
 
@@ -167,7 +160,6 @@ namespace DevExpress.XtraTreeList.Nodes
             if (i < 0) return;
             values[i] = value;
             Redraw();
-            treeList?.RaiseCellValueChanged(this, i);
         }
 
         internal void SetValues(object data)
@@ -185,10 +177,8 @@ namespace DevExpress.XtraTreeList.Nodes
         }
 
         public void ExpandAll() { Expanded = true; foreach (var n in Nodes) n.ExpandAll(); }
-        public void CollapseAll() { foreach (var n in Nodes) n.CollapseAll(); Expanded = false; }
         public void Remove() => owner?.Remove(this);
         public void CheckAll() { Checked = true; foreach (var n in Nodes) n.CheckAll(); }
-        public void UncheckAll() { Checked = false; foreach (var n in Nodes) n.UncheckAll(); }
         public override string ToString() => GetDisplayText(0);
     }
 
@@ -263,30 +253,20 @@ namespace DevExpress.XtraTreeList
         internal TreeList Owner;
         public bool AutoWidth { get; set; } = true;
         public DefaultBoolean ColumnHeaderAutoHeight { get; set; }
-        public bool ShowAutoFilterRow { get; set; }
-        public bool ShowFocusedFrame { get; set; } = true;
-        public bool ShowTreeLines { get; set; } = true;
         public DefaultNodeCheckBoxStyle CheckBoxStyle { get; set; }
         public NodeCheckBoxStyle RootCheckBoxStyle { get; set; }
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public ShowFilterPanelMode ShowFilterPanelMode { get; set; }
-        public bool EnableAppearanceEvenRow { get; set; }
-        public bool EnableAppearanceOddRow { get; set; }
-        public bool ShowSummaryFooter { get; set; }
-        public bool ShowFirstLines { get; set; }
-        public bool AnimationType { get; set; }
     }
 
     public class TreeListOptionsSelection
     {
         public bool MultiSelect { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
-        public bool EnableAppearanceFocusedRow { get; set; } = true;
         public DefaultBoolean EnableAppearanceHotTrackedRow { get; set; }
         public bool UseIndicatorForSelection { get; set; }
         public bool SelectNodesOnRightClick { get; set; }
         public bool KeepSelectedOnClick { get; set; } = true;
-        public bool InvertSelection { get; set; }
     }
 
     public class TreeListOptionsBehavior
@@ -295,11 +275,7 @@ namespace DevExpress.XtraTreeList
         public bool AllowRecursiveNodeChecking { get; set; }
         public bool AllowExpandOnDblClick { get; set; } = true;
         public bool PopulateServiceColumns { get; set; }
-        public bool AllowIndeterminateCheckState { get; set; }
         public bool ReadOnly { get; set; }
-        public bool ImmediateEditor { get; set; } = true;
-        public bool EnableFiltering { get; set; }
-        public bool AutoPopulateColumns { get; set; } = true;
         public bool KeepSelectedOnClick { get; set; } = true;
         public DragNodesMode DragNodesMode { get; set; }
     }
@@ -308,8 +284,6 @@ namespace DevExpress.XtraTreeList
     {
         public DragNodesMode DragNodesMode { get; set; }
         public DropNodesMode DropNodesMode { get; set; }
-        public bool AcceptOuterNodes { get; set; }
-        public bool CanCloneNodesOnDrop { get; set; }
         public bool ExpandNodeOnDrag { get; set; } = true;
     }
 
@@ -319,7 +293,6 @@ namespace DevExpress.XtraTreeList
         public bool AllowMRUFilterList { get; set; } = true;
         public bool AllowColumnMRUFilterList { get; set; } = true;
         public DefaultBoolean AllowAutoFilterConditionChange { get; set; }
-        public bool ShowAllValuesInFilterPopup { get; set; }
         public FilterMode FilterMode { get; set; }
     }
 
@@ -330,7 +303,6 @@ namespace DevExpress.XtraTreeList
         public bool AllowQuickHideColumns { get; set; } = true;
         public bool AllowFilter { get; set; } = true;
         public bool AllowColumnMoving { get; set; } = true;
-        public bool AllowColumnResizing { get; set; } = true;
         public bool AllowBandMoving { get; set; } = true;
         public bool AllowSort { get; set; } = true;
     }
@@ -340,24 +312,16 @@ namespace DevExpress.XtraTreeList
         public bool EnableColumnMenu { get; set; } = true;
         public bool EnableFooterMenu { get; set; } = true;
         public bool ShowAutoFilterRowItem { get; set; } = true;
-        public bool EnableNodeMenu { get; set; } = true;
     }
 
     public class TreeListOptionsLayout { public bool AddNewColumns { get; set; } }
     public class TreeListOptionsClipboard { public DefaultBoolean AllowCopy { get; set; } }
-    public class TreeListOptionsFind { public bool AlwaysVisible { get; set; } public bool AllowFindPanel { get; set; } = true; }
+    public class TreeListOptionsFind { public bool AllowFindPanel { get; set; } = true; }
 
     public class TreeListAppearanceCollection
     {
         public AppearanceObject Row { get; } = new AppearanceObject();
-        public AppearanceObject FocusedRow { get; } = new AppearanceObject();
-        public AppearanceObject FocusedCell { get; } = new AppearanceObject();
-        public AppearanceObject SelectedRow { get; } = new AppearanceObject();
-        public AppearanceObject HideSelectionRow { get; } = new AppearanceObject();
-        public AppearanceObject HeaderPanel { get; } = new AppearanceObject();
         public AppearanceObject Empty { get; } = new AppearanceObject();
-        public AppearanceObject EvenRow { get; } = new AppearanceObject();
-        public AppearanceObject OddRow { get; } = new AppearanceObject();
     }
 
     public class TreeListHitInfo
@@ -367,7 +331,6 @@ namespace DevExpress.XtraTreeList
         public HitInfoType HitInfoType { get; internal set; } = HitInfoType.None;
         public Point MousePoint { get; internal set; }
         public bool InRow => Node != null;
-        public bool InRowCell => Node != null && Column != null;
     }
 
     public class NodeEventArgs : EventArgs
@@ -376,15 +339,6 @@ namespace DevExpress.XtraTreeList
         public TreeListNode Node { get; }
     }
     public delegate void NodeEventHandler(object sender, NodeEventArgs e);
-
-    public class CheckNodeEventArgs : NodeEventArgs
-    {
-        public CheckNodeEventArgs(TreeListNode node, CheckState prev, CheckState state) : base(node) { PrevState = prev; State = state; }
-        public CheckState PrevState { get; }
-        public CheckState State { get; set; }
-        public bool CanCheck { get; set; } = true;
-    }
-    public delegate void CheckNodeEventHandler(object sender, CheckNodeEventArgs e);
 
     public class BeforeCollapseEventArgs : NodeEventArgs
     {
@@ -434,14 +388,6 @@ namespace DevExpress.XtraTreeList
         public bool Cancel { get; set; }
     }
     public delegate void BeforeDropNodeEventHandler(object sender, BeforeDropNodeEventArgs e);
-
-    public class CellValueChangedEventArgs : NodeEventArgs
-    {
-        public CellValueChangedEventArgs(TreeListNode node, TreeListColumn column, object value) : base(node) { Column = column; Value = value; }
-        public TreeListColumn Column { get; }
-        public object Value { get; }
-    }
-    public delegate void CellValueChangedEventHandler(object sender, CellValueChangedEventArgs e);
 
     /// <summary>Selected nodes (one unless OptionsSelection.MultiSelect).</summary>
     public class TreeListMultiSelection : IEnumerable<TreeListNode>
@@ -507,30 +453,18 @@ namespace DevExpress.XtraTreeList
         public Rectangle CustomizationFormBounds { get; set; }
         public TreeListViewStyle ViewStyle { get; set; }
         public object ColumnsImageList { get; set; }
-        public string KeyFieldName { get; set; } = "";
-        public string ParentFieldName { get; set; } = "";
-        public int TreeLevelWidth { get; set; } = 18;
-        public int RowHeight { get; set; } = -1;
-        public BorderStyle BorderStyleDx { get; set; }
 
-        object selectImageList, stateImageList;
+        object selectImageList;
         public object SelectImageList { get => selectImageList; set { selectImageList = value; ImageList = value as ImageList ?? (value as ImageCollection)?.ToImageList(); } }
-        public object StateImageList { get => stateImageList; set { stateImageList = value; } }
 
         public event FocusedNodeChangedEventHandler FocusedNodeChanged;
         public event EventHandler SelectionChanged;
         public event NodeEventHandler AfterCheckNode;
-        public event CheckNodeEventHandler BeforeCheckNode;
-        public event BeforeCollapseEventHandler BeforeCollapse;
-        public event NodeEventHandler AfterCollapse;
-        public event NodeEventHandler AfterExpand;
+        public new event BeforeCollapseEventHandler BeforeCollapse;
         public event CustomRowFilterEventHandler CustomRowFilter;
         public event RowClickEventHandler RowClick;
         public event BeforeDragNodeEventHandler BeforeDragNode;
         public event BeforeDropNodeEventHandler BeforeDropNode;
-        public event NodeEventHandler AfterDropNode;
-        public event CellValueChangedEventHandler CellValueChanged;
-        public event NodeEventHandler NodeChanged;
 
         // ---- nodes ----
 
@@ -548,8 +482,6 @@ namespace DevExpress.XtraTreeList
         public TreeListNode AppendNode(object nodeData, int parentNodeId, object tag) => AppendNode(nodeData, parentNodeId < 0 ? null : FindNodeByID(parentNodeId), tag);
 
         public TreeListNode FindNodeByID(int id) => AllNodes().FirstOrDefault(n => n.Id == id);
-        public TreeListNode FindNodeByFieldValue(string fieldName, object value) => AllNodes().FirstOrDefault(n => Equals(n.GetValue(fieldName), value));
-        public TreeListNode FindNode(Predicate<TreeListNode> match) => AllNodes().FirstOrDefault(n => match(n));
 
         internal IEnumerable<TreeListNode> AllNodes() => Walk(Nodes);
         static IEnumerable<TreeListNode> Walk(TreeListNodes nodes)
@@ -557,7 +489,6 @@ namespace DevExpress.XtraTreeList
             foreach (var n in nodes) { yield return n; foreach (var c in Walk(n.Nodes)) yield return c; }
         }
 
-        public List<TreeListNode> GetNodeList() => AllNodes().ToList();
         public List<TreeListNode> GetAllCheckedNodes() => AllNodes().Where(n => n.Checked).ToList();
 
         public void DeleteNode(TreeListNode node)
@@ -604,13 +535,9 @@ namespace DevExpress.XtraTreeList
             node.CheckState = state;
             if (recursive) foreach (var c in Walk(node.Nodes)) c.CheckState = state;
         }
-        public CheckState GetNodeCheckState(TreeListNode node) => node.CheckState;
         public void CheckAll() { foreach (var n in AllNodes()) n.Checked = true; }
-        public void UncheckAll() { foreach (var n in AllNodes()) n.Checked = false; }
 
-        public void ExpandAll() { foreach (var n in AllNodes()) n.Expanded = true; if (update == 0) base.ExpandAll(); }
-        public new void CollapseAll() { foreach (var n in AllNodes()) n.Expanded = false; if (update == 0) base.CollapseAll(); }
-        public void ExpandToLevel(int level) { foreach (var n in AllNodes()) n.Expanded = n.Level < level; }
+        public new void ExpandAll() { foreach (var n in AllNodes()) n.Expanded = true; if (update == 0) base.ExpandAll(); }
         public void MakeNodeVisible(TreeListNode node)
         {
             for (var p = node?.ParentNode; p != null; p = p.ParentNode) p.Expanded = true;
@@ -625,15 +552,6 @@ namespace DevExpress.XtraTreeList
         public void EndInit() => EndUpdate();
         public void BestFitColumns() { }
         public void BestFitColumns(bool applyAutoWidth) { }
-        public void RefreshDataSource() => StructureChanged();
-        public void ForceInitialize() => StructureChanged();
-        public void PostEditor() { }
-        public void CloseEditor() { }
-        public void ShowEditor() { }
-        public void HideEditor() { }
-        public void NodesIterator(Nodes.Operations.TreeListOperation op) { foreach (var n in AllNodes()) op.Execute(n); }
-        public int VisibleNodesCount => AllNodes().Count(n => n.Visible);
-        public TreeListColumn FocusedColumn { get; set; }
 
         // ---- focus and selection ----
 
@@ -652,12 +570,8 @@ namespace DevExpress.XtraTreeList
         }
 
         public void SelectNode(TreeListNode node) { Selection.Add(node); if (!OptionsSelection.MultiSelect) FocusedNode = node; }
-        public void UnselectNode(TreeListNode node) => Selection.Remove(node);
-        public void SelectNodes(TreeListNode start, TreeListNode end) { var all = AllNodes().ToList(); int a = all.IndexOf(start), b = all.IndexOf(end); for (int i = Math.Min(a, b); i <= Math.Max(a, b) && i >= 0; i++) Selection.Add(all[i]); }
         public void SelectAll() { foreach (var n in AllNodes()) Selection.Add(n); }
         public void ClearSelection() => Selection.Clear();
-        public void ClearFocusedColumn() => FocusedColumn = null;
-        public void MoveFirst() => FocusedNode = Nodes.FirstNode;
         public void MoveNext() { var all = AllNodes().Where(n => n.Visible).ToList(); var i = all.IndexOf(focused); if (i + 1 < all.Count) FocusedNode = all[i + 1]; }
 
         internal void SelectionChangedInternal() { Invalidate(); SelectionChanged?.Invoke(this, EventArgs.Empty); }
@@ -677,15 +591,6 @@ namespace DevExpress.XtraTreeList
         }
 
         // ---- checks ----
-
-        protected override void OnBeforeCheck(TreeViewCancelEventArgs e)
-        {
-            base.OnBeforeCheck(e);
-            if (showing || !(e.Node.Tag is TreeListNode n)) return;
-            var args = new CheckNodeEventArgs(n, n.CheckState, n.CheckState == CheckState.Checked ? CheckState.Unchecked : CheckState.Checked);
-            BeforeCheckNode?.Invoke(this, args);
-            e.Cancel = !args.CanCheck;
-        }
 
         protected override void OnAfterCheck(TreeViewEventArgs e)
         {
@@ -722,22 +627,16 @@ namespace DevExpress.XtraTreeList
         protected override void OnAfterCollapse(TreeViewEventArgs e)
         {
             base.OnAfterCollapse(e);
-            if (e.Node.Tag is TreeListNode n && !showing) { n.Expanded = false; AfterCollapse?.Invoke(this, new NodeEventArgs(n)); }
+            if (e.Node.Tag is TreeListNode n && !showing) n.Expanded = false;
         }
 
         protected override void OnAfterExpand(TreeViewEventArgs e)
         {
             base.OnAfterExpand(e);
-            if (e.Node.Tag is TreeListNode n && !showing) { n.Expanded = true; AfterExpand?.Invoke(this, new NodeEventArgs(n)); }
+            if (e.Node.Tag is TreeListNode n && !showing) n.Expanded = true;
         }
 
         // ---- values ----
-
-        internal void RaiseCellValueChanged(TreeListNode n, int column)
-        {
-            if (column < Columns.Count) CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(n, Columns[column], n.GetValue(column)));
-            NodeChanged?.Invoke(this, new NodeEventArgs(n));
-        }
 
         IEnumerable<TreeListColumn> ShownColumns => Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex);
 
@@ -862,7 +761,6 @@ namespace DevExpress.XtraTreeList
             return hit;
         }
 
-        public TreeListNode GetNodeAt(int x, int y) => GetNodeAt(new Point(x, y))?.Tag as TreeListNode;
 
         protected override void OnMouseDown(MouseEventArgs e)
         {
@@ -898,7 +796,6 @@ namespace DevExpress.XtraTreeList
             BeforeDropNode?.Invoke(this, args);
             if (args.Cancel) return;
             MoveNode(n, dest);
-            AfterDropNode?.Invoke(this, new NodeEventArgs(n));
         }
     }
 }
