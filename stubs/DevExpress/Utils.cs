@@ -38,7 +38,6 @@ namespace DevExpress.Utils
         }
     }
 
-    public enum HKeyPrefix { Default, None, Show, Hide }
 
     public class AppearanceOptions
     {
@@ -91,7 +90,6 @@ namespace DevExpress.Utils
         }
     }
 
-    public class AppearanceDefault : AppearanceObject { }
 
     public class StateAppearances
     {
@@ -128,7 +126,6 @@ namespace DevExpress.Utils
     {
         public ImageCollectionImageOptions ImageOptions { get; } = new ImageCollectionImageOptions();
     }
-    public class ToolTipSeparatorItem : ToolTipItem { }
 
     public class SuperToolTip
     {
@@ -255,15 +252,7 @@ namespace DevExpress.Utils.Appearance
     public class AppearanceObjectHolder : AppearanceObject { }
 }
 
-namespace DevExpress.Utils.Menu
-{
-    public class DXMenuItem
-    {
-        public string Caption { get; set; }
-        public event EventHandler Click;
-        public void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
-    }
-}
+namespace DevExpress.Utils.Menu { internal static class Placeholder { } }
 
 namespace DevExpress.Utils.Extensions { internal static class Placeholder { } }
 namespace DevExpress.Utils.MVVM.Services { internal static class Placeholder { } }

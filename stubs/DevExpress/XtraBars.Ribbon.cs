@@ -248,10 +248,6 @@ namespace DevExpress.XtraBars.Ribbon
         public bool Selected { get; set; }
     }
 
-    public class BackstageViewButtonItem : BackstageViewItemBase
-    {
-    }
-
     public class BackstageViewClientControl : Panel { }
 
     /// <summary>The application menu page of a ribbon: tab items with their content.</summary>

@@ -22,7 +22,6 @@ namespace DevExpress.XtraBars
     public enum BarButtonStyle { Default, Check, DropDown, CheckDropDown }
     public enum BarAutoPopupMode { Default, All, OnlyMenu, None }
     public enum MenuDrawMode { Default, SmallImagesText, LargeImagesText, LargeImagesTextDescription }
-    public enum BarMenuMerge { Add, MergeItems, Remove, Replace }
 
     public class ItemClickEventArgs : EventArgs
     {
@@ -202,7 +201,6 @@ namespace DevExpress.XtraBars
         }
     }
 
-    public class BarLargeButtonItem : BarButtonItem { }
 
     public class BarCheckItem : BarItem
     {
@@ -211,7 +209,6 @@ namespace DevExpress.XtraBars
         public BarCheckItem(BarManager manager, bool isChecked) { Manager = manager; this.isChecked = isChecked; }
         public bool Checked { get => isChecked; set { if (isChecked == value) return; isChecked = value; Refresh(); CheckedChanged?.Invoke(this, new ItemClickEventArgs(this, null)); } }
         public int GroupIndex { get; set; }
-        public BarCheckStyles CheckStyle { get; set; }
         public event ItemClickEventHandler CheckedChanged;
         internal override BarItemLink CreateLink(BarItemLinkCollection owner) => new BarCheckItemLink(this, owner);
         internal override void PerformClick(BarItemLink link) { if (Enabled) Checked = !Checked; base.PerformClick(link); }
@@ -223,7 +220,6 @@ namespace DevExpress.XtraBars
         }
     }
 
-    public enum BarCheckStyles { Standard, Radio }
 
     public class BarStaticItem : BarItem
     {
@@ -238,7 +234,6 @@ namespace DevExpress.XtraBars
         }
     }
 
-    public class BarHeaderItem : BarStaticItem { }
 
     /// <summary>An item with a sub-menu of its ItemLinks.</summary>
     public class BarSubItem : BarItem
@@ -335,7 +330,6 @@ namespace DevExpress.XtraBars
         }
     }
 
-    public class BarListItem : BarSubItem { }
 
     public class RibbonGalleryBarItem : BarItem
     {

@@ -302,7 +302,6 @@ namespace DevExpress.XtraEditors.Repository
         public override BaseEdit CreateEditor() => new ComboBoxEdit();
     }
 
-    public class RepositoryItemImageComboBox : RepositoryItemComboBox { }
 
     public class RepositoryItemDateEdit : RepositoryItemPopupBase
     {
@@ -391,7 +390,6 @@ namespace DevExpress.XtraEditors.Repository
         public override BaseEdit CreateEditor() => new CheckEdit();
     }
 
-    public enum StyleIndeterminate { Unchecked, Grayed, Inactive }
 
     public class RepositoryItemRadioGroup : RepositoryItem
     {
@@ -405,7 +403,6 @@ namespace DevExpress.XtraEditors.Repository
         public override BaseEdit CreateEditor() => new RadioGroup();
     }
 
-    public enum RadioGroupItemsLayout { Default, Column, Flow }
 
     public class RepositoryItemTrackBar : RepositoryItem
     {

@@ -14,7 +14,6 @@ namespace DevExpress.XtraEditors
     public enum TileItemContentAlignment { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight, Manual }
     public enum TileHorizontalAlignment { Default, Left, Center, Right }
     public enum TileControlScrollMode { Default, None, ScrollBar, ScrollButtons, Touch }
-    public enum TileItemCheckMode { None, Single, Multiple }
 
     public class TileItemEventArgs : EventArgs
     {

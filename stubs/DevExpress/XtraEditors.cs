@@ -424,7 +424,6 @@ namespace DevExpress.XtraEditors
         public override void ClosePopup() { if (Combo != null && Combo.DroppedDown) Combo.DroppedDown = false; base.ClosePopup(); }
     }
 
-    public class ImageComboBoxEdit : ComboBoxEdit { }
 
     /// <summary>A date picker: EditValue is a DateTime or null.</summary>
     public class DateEdit : PopupBaseEdit
@@ -927,7 +926,6 @@ namespace DevExpress.XtraEditors
         public bool AllowHtmlString { get; set; }
         public LineLocation LineLocation { get; set; }
         public bool LineVisible { get; set; }
-        public LabelLineOrientation LineOrientation { get; set; }
         public LabelImageOptions ImageOptions { get; } = new LabelImageOptions();
         public ImageAlignToText ImageAlignToText { get; set; }
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
@@ -977,7 +975,6 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    public enum LabelLineOrientation { Default, Horizontal, Vertical }
 
     public class LabelImageOptions : ImageCollectionImageOptions
     {
@@ -1098,10 +1095,6 @@ namespace DevExpress.XtraEditors
         public void PerformClick() { if (CanSelect || Enabled) OnClick(EventArgs.Empty); }
     }
 
-    public class DropDownButton : SimpleButton
-    {
-        public object DropDownControl { get; set; }
-    }
 
     /// <summary>A panel with a DevExpress-style border.</summary>
     public class PanelControl : Panel, ISupportInitialize
@@ -1224,14 +1217,6 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
 
-    public class XtraMessageBoxArgs
-    {
-        public IWin32Window Owner { get; set; }
-        public string Text { get; set; }
-        public string Caption { get; set; }
-        public DialogResult[] Buttons { get; set; }
-        public Icon Icon { get; set; }
-    }
 
     /// <summary>A message box; Show returns the button the user pressed.</summary>
     public static class XtraMessageBox

@@ -102,7 +102,4 @@ namespace DevExpress.XtraTab
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
-    public enum TabHeaderLocation { Top, Bottom, Left, Right }
-    public enum TabOrientation { Default, Horizontal, Vertical }
-    public enum TabButtonShowMode { Default, Never, Always, WhenActiveAndHovered, OnMouseHover, OnlyInHeader }
 }

@@ -221,13 +221,7 @@ namespace DevExpress.XtraTreeList.Nodes
     }
 }
 
-namespace DevExpress.XtraTreeList.Nodes.Operations
-{
-    public abstract class TreeListOperation
-    {
-        public abstract void Execute(TreeListNode node);
-    }
-}
+namespace DevExpress.XtraTreeList.Nodes.Operations { internal static class Placeholder { } }
 
 namespace DevExpress.XtraTreeList
 {
