@@ -41,6 +41,10 @@ namespace ThinKiosk.Configuration.Profile
             profile.Appearance.RibbonStatusBar.Clock = Clock.Show24;
             profile.ThinKiosk.KioskBar.TimeFormat = Clock.Show24;
             profile.ThinKiosk.KioskBar.HoverTime = KioskBarHoverTime.Normal;
+            profile.ThinKiosk.KioskBar.Stacking = new ValueBool<int>(false, 1);
+            profile.AccessPolicies.Bandwidth.UseManagementServer = new ValueBool<int>(true, 1);
+            profile.EndPointProtection.WindowsUpdate.DetectionDays = 1;
+            profile.EndPointProtection.FirewallSettings.ReapplyFirewallSettings = new ValueBool<int>(false, 15);
             profile.ThinKiosk.Watermarking.TransparencyPercent = 50;
             profile.AccessPolicies.RepeatInterval = new ValueBool<int>(false, 15);
             profile.ComputerSettings.PowerOptions.WarningDuration = 60;

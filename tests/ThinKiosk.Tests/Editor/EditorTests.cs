@@ -1,0 +1,176 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using DevExpress.XtraEditors;
+using Newtonsoft.Json;
+using PrileRex.Core.DecisionEngine.Configuration;
+using PrileRex.Core.Products;
+using PrileRex.ExecutionProtection.AEP.Configuration;
+using PrileRex.Management.Interface;
+using ThinKiosk.Configuration;
+using ThinKiosk.Configuration.Controls;
+using ThinKiosk.Configuration.Controls.Preview;
+using ThinKiosk.Configuration.Dialogs;
+using ThinKiosk.Configuration.Profile;
+using ThinKiosk.Configuration.ProfileTabs;
+using ThinKiosk.EditorClient;
+using Xunit;
+
+namespace ThinKiosk.Tests.Editor
+{
+    // The editor's jobs as its host drives them: the pages are built when the control loads, so each test shows it.
+    public class EditorTests
+    {
+        static TKProfile Saveable()
+        {
+            var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            profile.Administration.UnlockPassword = "unlock-hash";
+            profile.ThinKiosk.KioskBar.TimeFormat = Clock.Hidden; // one clock, so saving raises no conflict dialog
+            return profile;
+        }
+
+        static void Shown(Control control, Action action)
+        {
+            using (var form = new Form())
+            {
+                form.Controls.Add(control);
+                form.Show();
+                action();
+            }
+        }
+
+        static T Find<T>(Control parent, string name) where T : Control => (T)parent.Controls.Find(name, true).First();
+
+        static object Call(object target, string method, params object[] args) =>
+            target.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance, null, args.Select(a => a.GetType()).ToArray(), null).Invoke(target, args);
+
+        [Fact]
+        public void ProfileFileEditedInTheHostFormReopensWithTheSameValues()
+        {
+            var file = Path.GetTempFileName();
+            File.WriteAllText(file, JsonConvert.SerializeObject(new DeviceProfile { ProfileName = "Kiosk A", ProfileRevision = 3, ProfileData = TKProfile.Export(Saveable()) }));
+            using (var host = new frmMain(file))
+            {
+                host.Show();
+                Find<CheckEdit>(host, "ceUseEmergencyShell").Checked = true;
+                Find<CheckEdit>(host, "ceCustomTitle").Checked = true;
+                Find<TextEdit>(host, "teCustomTitle").Text = "Front desk";
+                Assert.True(host.SaveProfile());
+                Assert.True(host.ProfileSaved);
+            }
+
+            using (var host = new frmMain(file))
+            {
+                host.Show();
+                Assert.True(Find<CheckEdit>(host, "ceUseEmergencyShell").Checked);
+                Assert.Equal("Front desk", Find<TextEdit>(host, "teCustomTitle").Text);
+            }
+
+            var saved = JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(file));
+            Assert.Equal("Kiosk A", saved.ProfileName);
+            Assert.Equal("unlock-hash", TKProfile.Import(saved.ProfileData, ProductType.ThinKiosk).Administration.UnlockPassword);
+        }
+
+        [Fact]
+        public void NewProfileIsRefusedUntilItsUnlockPasswordIsSet()
+        {
+            var editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.NewProfile("New");
+                Assert.Contains("unlock password", Assert.Throws<Exception>(() => editor.SaveProfile()).Message);
+
+                editor.LoadProfile("Loaded", 1, "notes", TKProfile.Export(Saveable()));
+                Assert.Equal("unlock-hash", TKProfile.Import(editor.SaveProfile(), ProductType.ThinKiosk).Administration.UnlockPassword);
+            });
+        }
+
+        [Fact]
+        public void TwoPagesExportedToAFileImportIntoAFreshProfile()
+        {
+            var file = Path.GetTempFileName();
+            var source = Saveable();
+            source.Appearance.CustomTitle = new ValueBool<string>(true, "Exported title");
+            source.ComputerSettings.LockScreen.Enabled = true;
+
+            var editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.LoadProfile("Source", 1, "", TKProfile.Export(source));
+                var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
+                Call(wizard, "SelectExportPages", false);
+                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>())
+                    tree.SetNodeCheckState(node, node[0] is ThinKiosk.Configuration.ProfileTabs.Appearance || node[0] is LockScreen ? CheckState.Checked : CheckState.Unchecked);
+                Call(wizard, "WriteExportPagesFile", file);
+            });
+            Assert.StartsWith("#", File.ReadAllText(file));
+
+            editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.LoadProfile("Fresh", 1, "", TKProfile.Export(Saveable()));
+                var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
+                var args = new object[] { file, null, null };
+                Assert.True((bool)wizard.GetType().GetMethod("TryLoadFileAsPages", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(wizard, args));
+                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                Assert.Equal(2, tree.Nodes.Count);
+                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>())
+                    tree.SetNodeCheckState(node, CheckState.Checked);
+                Call(wizard, "ImportPagesIntoCurrentProfile");
+                var imported = TKProfile.Import(editor.SaveProfile(), ProductType.ThinKiosk);
+                Assert.Equal("Exported title", imported.Appearance.CustomTitle.Data);
+                Assert.True(imported.ComputerSettings.LockScreen.Enabled);
+            });
+        }
+
+        [Fact]
+        public void ValidatorReportsAConflictThatItsFixClears()
+        {
+            var page = new LoginOptions(ProductType.ThinKiosk);
+            var profile = Saveable();
+            profile.Applications.LoginOptions.LogoffOnSessionLaunch = profile.Applications.LoginOptions.CloseSessionsOnLogoff = true;
+            var action = page.GetProfileValidators().Single(a => a.Group == ValidationActionGroup.LoginOptionRules);
+            Assert.True(action.Validator(profile));
+            action.Action(profile);
+            Assert.False(action.Validator(profile));
+        }
+
+        [Fact]
+        public void SearchHighlightsOnlyPagesWithTheTerm()
+        {
+            var page = new ThinKioskPage();
+            Assert.True(page.Filter("shell monitoring"));
+            Assert.False(page.Filter("no such setting anywhere"));
+        }
+
+        [Fact]
+        public void PastedItemGetsTheNextFreeCopyName()
+        {
+            var list = new ListView();
+            list.Items.Add("Mail");
+            list.Items.Add("MAIL (COPY 1)");
+            Assert.Equal("Mail (Copy 2)", ClipboardMenuHelper.FindNextName("Mail", list.Items, i => $" (Copy {i})", (item, name) => item.Text.Equals(name, StringComparison.OrdinalIgnoreCase)));
+        }
+
+        [Fact]
+        public void RulePreviewDrawsOneBoxPerAndGroup()
+        {
+            var conditions = new List<Condition<AEPConditionType>>
+            {
+                new Condition<AEPConditionType> { Type = AEPConditionType.ImageName, Data = "a.exe" },
+                new Condition<AEPConditionType> { Type = AEPConditionType.ImageName, Data = "b.exe", Relationship = ConditionRelationship.And },
+                new Condition<AEPConditionType> { Type = AEPConditionType.ImageName, Data = "c.exe", Relationship = ConditionRelationship.Or },
+            };
+            using (var preview = new GraphPreviewWindow<AEPConditionType>(new List<string> { "rule" }, new List<List<Condition<AEPConditionType>>> { conditions }, "Allow", "the program"))
+            {
+                var boxes = preview.Controls.Find("PanelPreview", true).Single().Controls.OfType<PreviewElementControl>().ToList();
+                Assert.Equal(new[] { 1, 3 }, boxes.Select(b => b.Rows.Count));
+                Assert.True(boxes[1].Height > boxes[0].Height);
+            }
+        }
+    }
+}
