@@ -140,7 +140,8 @@ namespace DevExpress.XtraBars.Ribbon
         public bool AllowCustomization { get; set; }
         public bool AutoSizeItems { get; set; }
         public RibbonQuickAccessToolbarLocation ToolbarLocation { get; set; }
-        public RibbonStatusBar StatusBar { get; set; }
+        RibbonStatusBar statusBar;
+        public RibbonStatusBar StatusBar { get => statusBar; set { statusBar = value; if (value != null && value.Ribbon != this) value.Ribbon = this; } }
         public Control ApplicationButtonDropDownControl { get; set; }
         public string ApplicationButtonText { get; set; } = "";
         public LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new LookAndFeel.UserLookAndFeel();
@@ -153,7 +154,7 @@ namespace DevExpress.XtraBars.Ribbon
 
         public RibbonPage SelectedPage
         {
-            get => selected ?? Pages.FirstOrDefault(p => p.Visible);
+            get => selected != null && selected.Visible && Pages.Contains(selected) ? selected : Pages.FirstOrDefault(p => p.Visible);
             set { if (selected == value) return; selected = value; Rebuild(); SelectedPageChanged?.Invoke(this, EventArgs.Empty); }
         }
 
@@ -177,7 +178,7 @@ namespace DevExpress.XtraBars.Ribbon
             }
             var right = new List<ToolStripItem>();
             foreach (var l in PageHeaderItemLinks) { var v = l.MakeView(false, false); v.Alignment = ToolStripItemAlignment.Right; headers.Items.Add(v); }
-            headers.Visible = showHeaders != ShowPageHeadersMode.Hide;
+            headers.Visible = HeadersShown;
 
             foreach (ToolStripItem i in body.Items.Cast<ToolStripItem>().ToList()) { body.Items.Remove(i); i.Dispose(); }
             if (page != null)
@@ -196,7 +197,8 @@ namespace DevExpress.XtraBars.Ribbon
             FitHeight();
         }
 
-        void FitHeight() => Height = (showHeaders != ShowPageHeadersMode.Hide ? headers.PreferredSize.Height : 0) + (!minimized ? Math.Max(body.PreferredSize.Height, 40) : 0);
+        bool HeadersShown => showHeaders != ShowPageHeadersMode.Hide && (showHeaders != ShowPageHeadersMode.ShowOnMultiplePages || Pages.Count(p => p.Visible) > 1);
+        void FitHeight() => Height = (HeadersShown ? headers.PreferredSize.Height : 0) + (!minimized ? Math.Max(body.PreferredSize.Height, 40) : 0);
 
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); if (Parent is RibbonForm f) f.SetRibbon(this); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Rebuild(); }
@@ -217,7 +219,7 @@ namespace DevExpress.XtraBars.Ribbon
             ItemLinks.CollectionChanged += (s, e) => Rebuild();
             Controls.Add(strip);
         }
-        public RibbonControl Ribbon { get => ribbon; set { ribbon = value; if (value != null) value.StatusBar = this; Rebuild(); } }
+        public RibbonControl Ribbon { get => ribbon; set { if (ribbon == value) return; ribbon = value; if (value != null) value.StatusBar = this; Rebuild(); } }
         public BarItemLinkCollection ItemLinks { get; }
         public bool ShowSizeGrip { get; set; } = true;
         internal void Rebuild()

@@ -110,7 +110,7 @@ namespace PrileRex.ExecutionProtection.AEP.Configuration
     [EditorDescription("File Hash (sha256)")]
     FileHashSha256,
 
-    // Used by the profile editor's offline rules (certificate browse).
+    // Used by the profile editor's offline rules (certificate browse) and the default Windows-apps rule.
     [EditorDescription("Certificate Name"), StringComparer(StringComparison.OrdinalIgnoreCase)]
     CertificateName,
 
