@@ -152,6 +152,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
         private (CheckEdit, TextEdit) AddCheckText(string caption)
         {
             var check = AddCheck(caption);
+            check.Width = 185;
             y -= 26;
             var text = new TextEdit { Location = new Point(200, y), Size = new Size(300, 20), Name = "te" + gcApplications.Controls.Count };
             gcApplications.Controls.Add(text);
