@@ -8,7 +8,6 @@ namespace ThinKiosk.Resources
 
     using ThinKiosk.Configuration;
     using ThinKiosk.Configuration.Profile;
-    using Macros = ThinKiosk.Configuration.Macros;
 
     using DevExpress.XtraEditors;
 
