@@ -212,7 +212,7 @@ Partial Friend Class frmWindow
     Private Sub bbiTouchKeyboard_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiTouchKeyboard.ItemClick
         ' File system redirection is turned off so that, from a 32-bit process, the system
         ' directory resolves to the native 64-bit copy of osk.exe.
-        Dim disableRedirResults = FileFolderHandler.DisableX64Redirection()
+        Dim disableRedirResults = PrileRex.Core.Utils.FileFolderHandler.DisableX64Redirection()
 
         ' path env variable
         Dim ProgramW6432 As String = Environment.ExpandEnvironmentVariables("%ProgramW6432%")
@@ -241,7 +241,7 @@ Partial Friend Class frmWindow
             ' The Finally also runs on the Exit Sub path above. It reverts redirection only if
             ' disabling it succeeded, passing back the state that was saved.
             If disableRedirResults.Item1 Then
-                FileFolderHandler.RevertX64Redirection(disableRedirResults.Item2)
+                PrileRex.Core.Utils.FileFolderHandler.RevertX64Redirection(disableRedirResults.Item2)
             End If
         End Try
 
