@@ -15,7 +15,7 @@ namespace ThinKiosk.Init
     using ThinKiosk.Init.UI.Dialogs;
     using ThinKiosk.Resources.Dialogs;
     using PrileRex.Core.Logging;
-    using CLogger = PrileRex.Core.Logging.Logger.CLogger;
+    using static PrileRex.Core.Logging.Logger;
 
     /// <summary>
     /// Runs the start-up security checks and folds each result into one action, where Exit outranks
