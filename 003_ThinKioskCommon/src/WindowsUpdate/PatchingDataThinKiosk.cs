@@ -20,6 +20,6 @@ namespace ThinKiosk.Common.WindowsUpdate.ClientResponse
         public bool CanDeferInstall { get; set; }
         public ContinueAction ContinueAction { get; set; }
         public List<WindowsPatch> PatchesAvailable { get; set; }
-        public List<WindowsPatch> PatchesMissing { get; set; }
+        public List<string> PatchesMissing { get; set; }
     }
 }
