@@ -15,6 +15,7 @@ namespace ThinKiosk.Resources
     using PrileRex.Core.Logging;
     using static PrileRex.Core.Logging.Logger;
     using PrileRex.Core.Products;
+    using Macros = ThinKiosk.Configuration.Macros;
 
     public static class ImageResourceHelper
     {
