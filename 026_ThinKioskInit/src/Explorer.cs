@@ -2,6 +2,7 @@ using Shared.Comms;
 using System.Diagnostics;
 using ThinKiosk.Common;
 using PrileRex.Core.Logging;
+using PrileRex.Core.Utils;
 
 namespace ThinKiosk.Init
 {
