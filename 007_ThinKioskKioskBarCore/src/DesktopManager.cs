@@ -5,7 +5,6 @@ using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using ThinKiosk.KioskBar.Core.AppFrame;
-using System.Windows.Threading;
 using ThinKiosk.KioskBar.Core.Controls;
 using ThinKiosk.KioskBar.Core.Internal;
 using ThinKiosk.KioskBar.Core.TrayModules;

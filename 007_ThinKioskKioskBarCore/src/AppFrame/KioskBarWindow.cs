@@ -21,6 +21,11 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
         public KioskBarWindow(Display display)
         {
             Display = display;
+            SharedInstanceHandler.RegisterKioskbarInstance();
+            if (ConfigurationHelper.ShowSystemTray)
+            {
+                SharedInstanceHandler.RegisterNotificationsInstance();
+            }
             FormBorderStyle = FormBorderStyle.None;
             ShowInTaskbar = false;
             StartPosition = FormStartPosition.Manual;
@@ -52,6 +57,11 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
             if (disposing)
             {
                 clockTimer.Dispose();
+                SharedInstanceHandler.UnregisterKioskbarInstance();
+                if (ConfigurationHelper.ShowSystemTray)
+                {
+                    SharedInstanceHandler.UnregisterNotificationsInstance();
+                }
             }
             base.Dispose(disposing);
         }
