@@ -138,13 +138,13 @@ namespace ThinKiosk.Configuration.ProfileTabs
             string dataString = string.Empty;
             string enabled = registryValue.Enabled ? "Yes" : "No";
 
-            // DWORD and String_expanded data is stored as a JSON string array and only its first
-            // element is shown; expanded strings are lower-cased for display only, while the Tag
-            // keeps the original. Other types show ValueData as is. Data that is not a JSON array
-            // makes DeserializeObject throw, and an empty array throws on [0].
-            if (registryValue.ValueType == RegistryValueType.DWORD) 
+            // Multi-string and binary data is stored by FrmAddRegistryValue as a JSON string array
+            // and only its first element is shown; binary data is lower-cased for display only,
+            // while the Tag keeps the original. Other types show ValueData as is. An empty array
+            // throws on [0].
+            if (registryValue.ValueType == RegistryValueType.REG_MULTI_SZ) 
                 dataString = JsonConvert.DeserializeObject<string[]>(registryValue.ValueData)[0];
-            else if(registryValue.ValueType == RegistryValueType.String_expanded)
+            else if(registryValue.ValueType == RegistryValueType.REG_BINARY)
                 dataString = JsonConvert.DeserializeObject<string[]>(registryValue.ValueData)[0].ToLower();
             else
                 dataString = registryValue.ValueData;

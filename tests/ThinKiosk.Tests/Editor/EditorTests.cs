@@ -140,6 +140,22 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
+        public void RegistryValuesOfEveryTypeTheDialogWritesShowAndSave()
+        {
+            var page = new RegistryValues(ProductType.ThinKiosk);
+            var profile = Saveable();
+            profile.ComputerSettings.RegistrySettings.Add(new RegistryValue { Hive = RegistryValueHive.CurrentUser, Key = "Software\\K", ValueName = "D", ValueType = RegistryValueType.REG_DWORD, ValueData = "5" });
+            profile.ComputerSettings.RegistrySettings.Add(new RegistryValue { Key = "Software\\K", ValueName = "M", ValueType = RegistryValueType.REG_MULTI_SZ, ValueData = "[\"a\",\"b\"]" });
+            page.LoadProfile(profile);
+            var list = Find<ListView>(page, "lvRegistryValues");
+            Assert.Equal(new[] { "5", "a" }, list.Items.Cast<ListViewItem>().Select(i => i.SubItems[2].Text));
+            Assert.StartsWith("HKEY_CURRENT_USER", list.Items[0].Text);
+            var saved = new TKProfile();
+            page.SaveProfile(saved);
+            Assert.Equal("5", saved.ComputerSettings.RegistrySettings[0].ValueData);
+        }
+
+        [Fact]
         public void SearchHighlightsOnlyPagesWithTheTerm()
         {
             var page = new ThinKioskPage();
