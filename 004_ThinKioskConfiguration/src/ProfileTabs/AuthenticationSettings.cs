@@ -22,6 +22,9 @@ namespace ThinKiosk.Configuration.ProfileTabs
 		/// </summary>
 		private sealed class ExportType
 		{
+			// Used when an exported or copied item is read back.
+			public ExportType() { }
+
 			public ExportType(LocalApplication localApplication) => LocalApplication = localApplication;
 
 			public ExportType(SecureBrowserSite secureBrowserSite) => SecureBrowserSite = secureBrowserSite;

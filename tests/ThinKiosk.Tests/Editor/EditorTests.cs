@@ -128,6 +128,42 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
+        public void ListItemsExportedAsRulesImportIntoAFreshProfile()
+        {
+            var file = Path.GetTempFileName();
+            var source = Saveable();
+            var app = new LocalApplication { Id = Guid.NewGuid(), Name = "Helper app", ApplicationPath = "app.exe" };
+            source.ComputerSettings.AuthenticationSettings.Applications.Add(app);
+            source.ComputerSettings.AuthenticationSettings.DisplayOrder.Add(app.Id);
+
+            var editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.LoadProfile("Source", 1, "", TKProfile.Export(source));
+                var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
+                Call(wizard, "SelectExportRules", false);
+                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>().SelectMany(n => n.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>()))
+                    tree.SetNodeCheckState(node, CheckState.Checked);
+                Call(wizard, "WriteExportRulesFile", file);
+            });
+
+            editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.LoadProfile("Fresh", 1, "", TKProfile.Export(Saveable()));
+                var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
+                Assert.True((bool)wizard.GetType().GetMethod("TryLoadFileAsRules", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(wizard, new object[] { file, null }));
+                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>().SelectMany(n => n.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>()))
+                    tree.SetNodeCheckState(node, CheckState.Checked);
+                Call(wizard, "ImportRulesIntoCurrentProfile");
+                var imported = TKProfile.Import(editor.SaveProfile(), ProductType.ThinKiosk);
+                Assert.Equal("Helper app", imported.ComputerSettings.AuthenticationSettings.Applications.Single().Name);
+            });
+        }
+
+        [Fact]
         public void ValidatorReportsAConflictThatItsFixClears()
         {
             var page = new LoginOptions(ProductType.ThinKiosk);
