@@ -58,7 +58,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
                     // Load continues after an unknown clock value. The problem is reported as a
                     // warning and does not throw.
                     Helper.AddLoadWarning("The selected clock setting is invalid and has been defaulted to 12 hour");
-                    rgClock.SelectedIndex = 1;
+                    rgClock.SelectedIndex = 0;
                     break;
             }
         }
