@@ -128,6 +128,42 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
+        public void ListItemsExportedAsRulesImportIntoAFreshProfile()
+        {
+            var file = Path.GetTempFileName();
+            var source = Saveable();
+            var app = new LocalApplication { Id = Guid.NewGuid(), Name = "Helper app", ApplicationPath = "app.exe" };
+            source.ComputerSettings.AuthenticationSettings.Applications.Add(app);
+            source.ComputerSettings.AuthenticationSettings.DisplayOrder.Add(app.Id);
+
+            var editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.LoadProfile("Source", 1, "", TKProfile.Export(source));
+                var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
+                Call(wizard, "SelectExportRules", false);
+                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>().SelectMany(n => n.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>()))
+                    tree.SetNodeCheckState(node, CheckState.Checked);
+                Call(wizard, "WriteExportRulesFile", file);
+            });
+
+            editor = new ProfileEditor(ProductType.ThinKiosk);
+            Shown(editor, () =>
+            {
+                editor.LoadProfile("Fresh", 1, "", TKProfile.Export(Saveable()));
+                var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
+                Assert.True((bool)wizard.GetType().GetMethod("TryLoadFileAsRules", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(wizard, new object[] { file, null }));
+                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>().SelectMany(n => n.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>()))
+                    tree.SetNodeCheckState(node, CheckState.Checked);
+                Call(wizard, "ImportRulesIntoCurrentProfile");
+                var imported = TKProfile.Import(editor.SaveProfile(), ProductType.ThinKiosk);
+                Assert.Equal("Helper app", imported.ComputerSettings.AuthenticationSettings.Applications.Single().Name);
+            });
+        }
+
+        [Fact]
         public void ValidatorReportsAConflictThatItsFixClears()
         {
             var page = new LoginOptions(ProductType.ThinKiosk);
@@ -137,6 +173,22 @@ namespace ThinKiosk.Tests.Editor
             Assert.True(action.Validator(profile));
             action.Action(profile);
             Assert.False(action.Validator(profile));
+        }
+
+        [Fact]
+        public void RegistryValuesOfEveryTypeTheDialogWritesShowAndSave()
+        {
+            var page = new RegistryValues(ProductType.ThinKiosk);
+            var profile = Saveable();
+            profile.ComputerSettings.RegistrySettings.Add(new RegistryValue { Hive = RegistryValueHive.CurrentUser, Key = "Software\\K", ValueName = "D", ValueType = RegistryValueType.REG_DWORD, ValueData = "5" });
+            profile.ComputerSettings.RegistrySettings.Add(new RegistryValue { Key = "Software\\K", ValueName = "M", ValueType = RegistryValueType.REG_MULTI_SZ, ValueData = "[\"a\",\"b\"]" });
+            page.LoadProfile(profile);
+            var list = Find<ListView>(page, "lvRegistryValues");
+            Assert.Equal(new[] { "5", "a" }, list.Items.Cast<ListViewItem>().Select(i => i.SubItems[2].Text));
+            Assert.StartsWith("HKEY_CURRENT_USER", list.Items[0].Text);
+            var saved = new TKProfile();
+            page.SaveProfile(saved);
+            Assert.Equal("5", saved.ComputerSettings.RegistrySettings[0].ValueData);
         }
 
         [Fact]
