@@ -147,7 +147,7 @@ namespace ThinKiosk.Connector
 			ServicePointManager.SecurityProtocol &= ~SecurityProtocolType.Tls;
 		}
 
-		public void AddConnector(Connector connector, bool useSecondary, string tempPath)
+		public void AddConnector(Configuration.Profile.Connector connector, bool useSecondary, string tempPath)
 		{
 			if (!connector.Enabled)
 			{

@@ -17,7 +17,12 @@ namespace PrileRex.Connector2
         AccountDisabled,
         AccountExpired,
         PasswordExpired,
-        MustChangePassword
+        MustChangePassword,
+        // the names the connector host (005 TSConnector, 011 frmWindow) uses
+        QuietException,
+        Locked = AccountLocked,
+        Disabled = AccountDisabled,
+        PasswordMustChange = MustChangePassword
     }
 
     /// <summary>
@@ -32,7 +37,12 @@ namespace PrileRex.Connector2
         CitrixAGBasic = 0x0008,
         SAML = 0x0010,
         oAuth = 0x0020,
-        Passcode = 0x0040
+        Passcode = 0x0040,
+        // the names the connector host (005 TSConnector) uses
+        CITRIX_EXPLICIT = ExplicitForms,
+        CITRIX_SSO = SingleSignOn,
+        CITRIX_SAML = SAML,
+        RDMI_MS_TOKEN = oAuth
     }
 
     public enum CallbackRequestType
@@ -40,7 +50,11 @@ namespace PrileRex.Connector2
         Login,
         StoreRDmiPublisher,
         RemoveRDmiPublisher,
-        Disclaimer
+        Disclaimer,
+        // the names the connector host (005 TSConnector) uses
+        LoginRequest = Login,
+        ConnectSuccess = StoreRDmiPublisher,
+        Disconnected = RemoveRDmiPublisher
     }
 
     /// <summary>

@@ -72,9 +72,40 @@ namespace PrileRex.Connector2
     public class CallbackData
     {
         public CallbackRequestType RequestType { get; set; }
-        public CallbackDataLoginTypes LoginTypes { get; set; }
-        public object LoginRequest { get; set; }
-        public object LoginResponse { get; set; }
-        public object RDmiPublisher { get; set; }
+        public CallbackLoginRequest LoginRequest { get; set; }
+        public CallbackLoginResponse LoginResponse { get; set; }
+        public RDmiPublisher RDmiPublisher { get; set; }
+    }
+
+    /// <summary>The sign-in types a broker offers.</summary>
+    public class CallbackLoginRequest
+    {
+        public CallbackDataLoginTypes AvailableLoginTypes { get; set; }
+    }
+
+    /// <summary>The host's answer to a sign-in request.</summary>
+    public class CallbackLoginResponse
+    {
+        public CallbackDataLoginTypes SelectedLoginType { get; set; }
+        public string Domain { get; set; }
+        public string Username { get; set; }
+        public string Password { get; set; }
+        public string Token { get; set; }
+    }
+
+    /// <summary>An RDmi feed the host stores on connect and removes on disconnect.</summary>
+    public class RDmiPublisher
+    {
+        public string Uri { get; set; }
+        public string Id { get; set; }
+        public string Name { get; set; }
+    }
+
+    /// <summary>A broker refused the sign-in; Reason says why.</summary>
+    public class AuthenticationException : Exception
+    {
+        public AuthenticationException(AuthFailedReason reason, string message) : base(message) { Reason = reason; }
+
+        public AuthFailedReason Reason { get; }
     }
 }
