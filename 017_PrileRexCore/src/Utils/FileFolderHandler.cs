@@ -1,19 +1,37 @@
 using System;
-using PrileRex.Core.Internal;
 
 namespace PrileRex.Core.Utils
 {
-    /// <summary>Turns the WOW64 file-system redirection of a 32-bit process off and back on.</summary>
+    /// <summary>
+    /// WOW64 file-system redirection around a launch, in the form the callers use: Disable gives
+    /// (disabled, handle) and Revert takes the handle back, on the same thread. The work is
+    /// FileSystemRedirection's.
+    /// </summary>
     public static class FileFolderHandler
     {
-        /// <summary>Item1: redirection was turned off; Item2: the value RevertX64Redirection takes to turn it back on.</summary>
+        [ThreadStatic]
+        private static FileSystemRedirection _redirection;
+
         public static Tuple<bool, IntPtr> DisableX64Redirection()
         {
-            IntPtr old = IntPtr.Zero;
-            bool disabled = NativeMethods.Wow64DisableWow64FsRedirection(ref old);
-            return Tuple.Create(disabled, old);
+            FileSystemRedirection redirection = FileSystemRedirection.Disable();
+            // Reverted by RevertX64Redirection on this thread, not by the finalizer on another.
+            GC.SuppressFinalize(redirection);
+            _redirection = redirection;
+            return Tuple.Create(redirection.IsDisabled, redirection.Handle);
         }
 
-        public static bool RevertX64Redirection(IntPtr old) => NativeMethods.Wow64RevertWow64FsRedirection(old);
+        public static bool RevertX64Redirection(IntPtr handle)
+        {
+            FileSystemRedirection redirection = _redirection;
+            if (redirection == null || redirection.Handle != handle)
+            {
+                return false;
+            }
+
+            redirection.Enable();
+            _redirection = null;
+            return !redirection.IsDisabled;
+        }
     }
 }
