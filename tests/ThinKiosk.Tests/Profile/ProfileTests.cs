@@ -17,7 +17,7 @@ namespace ThinKiosk.Tests.Profile
             profile.ThinKiosk.KioskBar.TimeFormat = Clock.Hidden;
             profile.Appearance.Theme = Theme.Office2007_Pink;
             profile.Applications.SolidColour = Color.FromArgb(10, 20, 30);
-            profile.Applications.VDIConnectors.Connectors.Add(new Connector { Type = ConnectorType.RDS, Primary = { Name = "farm" } });
+            profile.Applications.VDIConnectors.Connectors.Add(new Configuration.Profile.Connector { Type = ConnectorType.RDS, Primary = { Name = "farm" } });
             profile.SecureBrowser.Sites.Add(new SecureBrowserSite { Name = "intranet", BrowserEngine = new ValueBool<BrowserEngineTypes>(true, BrowserEngineTypes.Chromium) });
             profile.AccessPolicies.RepeatInterval = new ValueBool<int>(true, 30);
             profile.ComputerSettings.LogoffScript.Data.Add("logoff.bat");
