@@ -47,3 +47,16 @@ Friend Class frmAction
         Me._btnCancel = Me.SimpleButton1
     End Sub
 End Class
+
+Partial Class frmAction
+    ''' <summary>Raised with the reason and code of the unlock the dialog ran.</summary>
+    Public Event FinishedAction(reason As Integer, code As String)
+
+    ''' <summary>Runs a plain action on a worker thread while the dialog shows.</summary>
+    Public Overloads Function ShowDialogWithAction(action As Action, owner As IWin32Window) As DialogResult
+        Return ShowDialogWithAction(Function(ct) Task.Run(Function()
+                                                              action()
+                                                              Return True
+                                                          End Function), owner)
+    End Function
+End Class

@@ -52,7 +52,7 @@ Partial Class frmWindow
         If _launchingUsingSiteCred IsNot Nothing Then _thinkioskConector.SetCredentials(_launchingUsingSiteCred.username, _launchingUsingSiteCred.password, _launchingUsingSiteCred.domain, _launchingUsingSiteCredPrioritizeOverPC)
 
         'thinkiosk connectors
-        For Each connector In Globals.TKProfile.Applications.VDIConnectors.Connectors
+        For Each connector As Configuration.Profile.Connector In Globals.TKProfile.Applications.VDIConnectors.Connectors
             If connector.Enabled Then
                 ' WVD and AVD connectors are always added. Any other enabled connector is skipped
                 ' only when a WVD/AVD connector is enabled and AllowOtherConnectorsWithWVD is off.

@@ -1,3 +1,4 @@
+Imports ThinKiosk.UI.BrowserCode
 Imports System.Net
 Imports DevExpress.LookAndFeel
 Imports DevExpress.Skins

@@ -1,3 +1,4 @@
+Imports ThinKiosk.UI.BrowserCode
 Imports System.ComponentModel
 Imports System.IO
 Imports ThinKiosk.Common.Globals

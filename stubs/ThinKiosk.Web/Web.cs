@@ -129,6 +129,8 @@ namespace ThinKiosk.Web.Controls
         public string Url { get; set; }
         public UrlBlockedSourceEvent Source { get; set; }
         public string Html { get; set; }
+        public Action<string> Callback { get; set; }
+        public WebLayoutPage Browser { get; set; }
     }
 
     public class LinkSelectedEventArgs : EventArgs
@@ -193,6 +195,11 @@ namespace ThinKiosk.Web.Controls
             if (home != null) Navigate(home.Uri);
         }
 
+        /// <summary>Shows a page of the shell's own (e.g. the blocked-address page) in place of the address.</summary>
+        public void SetDocument(string html) { _address.Text = html; }
+
+        public void WebInterfaceLogoff() { _address.Text = ""; }
+
         public object RegisterAsPopUp(string url)
         {
             Navigate(url);
@@ -204,5 +211,6 @@ namespace ThinKiosk.Web.Controls
     public class WebLayout : WebLayoutPage
     {
         public void RegisterAsHost() { }
+        public WebLayoutPage ActiveBrowser => this;
     }
 }
