@@ -280,4 +280,35 @@ Module Misc
 
     End Function
 
+    ''' <summary>The top-level windows now open, as the launch detection compares them before and after a launch.</summary>
+    Public Class Windows
+        Private Delegate Function EnumWindowsProc(hWnd As IntPtr, lParam As IntPtr) As Boolean
+        <Runtime.InteropServices.DllImport("user32.dll")>
+        Private Shared Function EnumWindows(callback As EnumWindowsProc, lParam As IntPtr) As Boolean
+        End Function
+
+        Public Shared ReadOnly Property MainWindowHandles As List(Of ThinKiosk.Common.Windows.LaunchWindow)
+            Get
+                Return (From p In Process.GetProcesses() Where p.MainWindowHandle <> IntPtr.Zero Select New ThinKiosk.Common.Windows.LaunchWindow With {.Handle = p.MainWindowHandle, .IsMain = True}).ToList()
+            End Get
+        End Property
+
+        ''' <summary>The top-level windows that are no process's main window.</summary>
+        Public Shared ReadOnly Property ChildWindowHandles As List(Of IntPtr)
+            Get
+                Dim mains = MainWindowHandles.Select(Function(w) w.Handle).ToList()
+                Dim all As New List(Of IntPtr)
+                Try
+                    EnumWindows(Function(h, l)
+                                    If Not mains.Contains(h) Then all.Add(h)
+                                    Return True
+                                End Function, IntPtr.Zero)
+                Catch ex As Exception
+                    Writelog("Window enumeration failed - " & ex.Message, 3)
+                End Try
+                Return all
+            End Get
+        End Property
+    End Class
+
 End Module

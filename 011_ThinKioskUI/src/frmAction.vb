@@ -53,10 +53,10 @@ Partial Class frmAction
     Public Event FinishedAction(reason As Integer, code As String)
 
     ''' <summary>Runs a plain action on a worker thread while the dialog shows.</summary>
-    Public Overloads Function ShowDialogWithAction(action As Action, owner As IWin32Window) As DialogResult
+    Public Overloads Function ShowDialogWithAction(action As Action, owner As IWin32Window, Optional cancelDelay As Integer = 0) As DialogResult
         Return ShowDialogWithAction(Function(ct) Task.Run(Function()
                                                               action()
                                                               Return True
-                                                          End Function), owner)
+                                                          End Function), owner, cancelDelay)
     End Function
 End Class

@@ -29,7 +29,7 @@ Partial Class frmWindow
     ''' <summary>The admin page is shown and selected, the browser relaxed, and the service told.</summary>
     Private Sub UnlockOnAction(reason As UnlockReason, code As String)
         Writelog("Unlocking - " & reason.ToString(), 3)
-        ProcessComms.ServiceComms.ClientSend2(New [Shared].Comms.IPCData With {.Command = [Shared].Comms.IPCCommand.ADMINACTION, .i1 = CInt(reason), .s1 = code, .b1 = True}, 0)
+        ProcessComms.ServiceComms.ClientSend2(New IPCData With {.Command = [Shared].Comms.IPCCommand.ADMINACTION, .i1 = CInt(reason), .s1 = code, .b1 = True}, 0)
         Invoke(Sub()
                    rpAdmin.Visible = True
                    Ribbon.Minimized = False
@@ -41,7 +41,7 @@ Partial Class frmWindow
     ''' <summary>The admin page is hidden again and the browser settings restored from the profile.</summary>
     Private Sub LockOnAction()
         Writelog("Locking", 3)
-        ProcessComms.ServiceComms.ClientSend2(New [Shared].Comms.IPCData With {.Command = [Shared].Comms.IPCCommand.ADMINACTION, .b1 = False}, 0)
+        ProcessComms.ServiceComms.ClientSend2(New IPCData With {.Command = [Shared].Comms.IPCCommand.ADMINACTION, .b1 = False}, 0)
         Invoke(Sub()
                    Ribbon.SelectedPage = homeRibbonPage
                    rpAdmin.Visible = False
@@ -135,6 +135,12 @@ Partial Class frmWindow
         Next
         Return products
     End Function
+
+    ''' <summary>A launched session's window is up: the launch progress dialog closes.</summary>
+    Private Sub ShowLauncher()
+        If _connectordesktoplaunching Is Nothing OrElse _connectordesktoplaunching.IsDisposed Then Exit Sub
+        _connectordesktoplaunching.Invoke(Sub() _connectordesktoplaunching.DialogResult = DialogResult.OK)
+    End Sub
 
 End Class
 

@@ -257,7 +257,7 @@ Partial Friend Class frmWindow
                             ' These fields and AllowedToClose are set before Close so they are
                             ' already in place while the form closes.
                             ClosePowerActionEnabled = True
-                            ClosePowerAction = TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Data
+                            ClosePowerAction = Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Data
                             AllowedToClose = True
                             Me.Close()
                         Case PowerAction.LockScreen

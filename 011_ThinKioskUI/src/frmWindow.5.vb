@@ -57,12 +57,12 @@ Partial Friend Class frmWindow
 
                             Dim message As String = ConvertUserMessage(Globals.TKProfile.EndPointSecurity.WiFiAdapter.Message.Default, Nothing, Nothing)
 
-                            Dim Dialog = New frmWarningMessage(TKProfile.EndPointSecurity.WiFiAdapter.Message.Default.Title, message, True, 5, True, False, Point.Empty, Nothing, Nothing)
+                            Dim Dialog = New frmWarningMessage(Globals.TKProfile.EndPointSecurity.WiFiAdapter.Message.Default.Title, message, True, 5, True, False, Point.Empty, Nothing, Nothing)
 
                             AddHandler Dialog.FormClosed, Sub(sender2 As Object, e2 As EventArgs)
                                                               _wifiAdapterDialogActive = False
 
-                                                              If TKProfile.EndPointSecurity.WiFiAdapter.MessageAction = ContinueAction.CloseTK Then
+                                                              If Globals.TKProfile.EndPointSecurity.WiFiAdapter.MessageAction = ContinueAction.CloseTK Then
                                                                   DesktopHandler.CloseDesktops(True)
                                                                   AllowedToClose = True
                                                                   Me.Close()
@@ -100,7 +100,7 @@ Partial Friend Class frmWindow
                         ' modal loop. Those ticks must not start another check.
                         _securityCentreDialogActive = True
 
-                        Dim dialog = New frmWarningMessage(TKProfile.EndPointProtection.SecurityCentre.Message.Default.Title, message, True, 5, True, False, Point.Empty, Nothing, Nothing)
+                        Dim dialog = New frmWarningMessage(Globals.TKProfile.EndPointProtection.SecurityCentre.Message.Default.Title, message, True, 5, True, False, Point.Empty, Nothing, Nothing)
 
                         dialog.ShowDialog()
                         _securityCentreDialogActive = False

@@ -389,7 +389,7 @@ Partial Friend Class frmWindow
                     ' At most one update window is open at a time. A new one is created only
                     ' after the previous one was closed or hidden.
                     If _frmWindowsUpdate Is Nothing OrElse Not _frmWindowsUpdate.Visible Then
-                        _frmWindowsUpdate = New frmWindowsUpdate(False, _isRestart, _allowDefer, True)
+                        _frmWindowsUpdate = New frmWindowsUpdate(False, _isRestart, _allowDefer, True, Me.Location)
                         _frmWindowsUpdate.Show()
                         Return
                     End If

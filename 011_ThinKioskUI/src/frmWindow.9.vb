@@ -180,7 +180,7 @@ Partial Friend Class frmWindow
     ''' </summary>
     Private Function ConnectorLaunchDetection(className As String, includeChildWindows As Boolean, PreLaunchList As List(Of LaunchWindow)) As Task
         Return Task.Factory.StartNew(Sub()
-                                         Threading.Thread.Sleep(1000)
+                                         Thread.Sleep(1000)
                                          ' With detection off or no pre-launch list, the task
                                          ' only waits one second and completes.
                                          If Globals.TKProfile.Applications.VDIConnectors.LaunchAppDetection AndAlso PreLaunchList IsNot Nothing Then
@@ -684,11 +684,11 @@ Rechecklist:
             ' "-connectUSBOnStartup True".
             If Globals.TKProfile.Applications.VDIConnectors.USBStartOptions <> HorizonUSBOptions.NotSet Then
                 Dim b As Boolean = (Globals.TKProfile.Applications.VDIConnectors.USBStartOptions = HorizonUSBOptions.Enabled)
-                ld.HorizonData.Add(String.Format("-connectUSBOnStartup {0}", b))
+                ld.HorizonData &= String.Format(" -connectUSBOnStartup {0}", b)
             End If
             If Globals.TKProfile.Applications.VDIConnectors.USBInsertOptions <> HorizonUSBOptions.NotSet Then
                 Dim bi As Boolean = (Globals.TKProfile.Applications.VDIConnectors.USBInsertOptions = HorizonUSBOptions.Enabled)
-                ld.HorizonData.Add(String.Format("-connectUSBOnInsert {0}", bi))
+                ld.HorizonData &= String.Format(" -connectUSBOnInsert {0}", bi)
             End If
 
         Else

@@ -47,6 +47,8 @@ namespace PrileRex.Connector2
         ResourceType ResourceType { get; }
         ResourceIconCollection Icons { get; }
         bool PowerOffAvailable { get; }
+        /// <summary>True when the user has a session of this resource that can be reconnected.</summary>
+        bool ReconnectAvailable { get; }
         PowerControlStates PowerControlStates { get; }
 
         /// <summary>Starts the resource; returns "OK" or the broker's error text.</summary>

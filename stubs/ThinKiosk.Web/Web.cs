@@ -214,3 +214,29 @@ namespace ThinKiosk.Web.Controls
         public WebLayoutPage ActiveBrowser => this;
     }
 }
+
+namespace ThinKiosk.Web
+{
+    /// <summary>The downloads the browser has started, one line each.</summary>
+    public static class DownloadsWindow
+    {
+        static readonly List<DownloadDetails> Downloads = new List<DownloadDetails>();
+        static Form _window;
+
+        static DownloadsWindow() { DownloadManager.DownloadStarted += d => Downloads.Add(d); }
+
+        public static void ShowWindow(IWin32Window owner)
+        {
+            if (_window == null || _window.IsDisposed)
+            {
+                _window = new Form { Text = "Downloads", Size = new System.Drawing.Size(400, 250), StartPosition = FormStartPosition.CenterParent };
+                _window.Controls.Add(new ListBox { Dock = DockStyle.Fill });
+            }
+            var list = (ListBox)_window.Controls[0];
+            list.Items.Clear();
+            foreach (var d in Downloads) list.Items.Add(d.FileName + "  " + d.Url);
+            if (!_window.Visible) _window.Show(owner);
+            _window.Activate();
+        }
+    }
+}

@@ -12,6 +12,8 @@ namespace ThinKiosk.Common.Hardware
     public class AudioEndpoint
     {
         public AudioDeviceRole Role { get; set; }
+        public string Description { get; set; }
+        public AudioDeviceType Type { get; set; }
     }
 
     public class AudioDevice

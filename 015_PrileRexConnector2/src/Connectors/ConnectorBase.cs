@@ -169,6 +169,7 @@ namespace PrileRex.Connector2
         public ResourceIconCollection Icons { get; } = new ResourceIconCollection();
         public bool PowerOffAvailable => !string.IsNullOrEmpty(PowerOffUrl);
         public PowerControlStates PowerControlStates { get; set; } = PowerControlStates.Unknown;
+        public bool ReconnectAvailable { get; set; }
         public string LaunchUrl { get; set; }
         public string PowerOffUrl { get; set; }
 
