@@ -544,7 +544,8 @@ Partial Friend Class frmWindow
 
 
 
-        reghotkey()
+        ' RegisterHotKey is user32's: where no user32 exists (Mono) the window loads without its hot keys.
+        Try : reghotkey() : Catch ex As EntryPointNotFoundException : End Try
 
         tmrTicker.Enabled = True
         tmrTicker.Start()
