@@ -58,7 +58,8 @@ Namespace Shell
                                                    Else
                                                        typed = True
                                                        form.Controls.Find("teUnlockPassword", True)(0).Text = password
-                                                       CType(form.Controls.Find("btnOk", True)(0), DevExpress.XtraEditors.SimpleButton).PerformClick()
+                                                       Dim ok = CType(form.Controls.Find("btnOk", True)(0), DevExpress.XtraEditors.SimpleButton)
+                                                       form.BeginInvoke(New Action(AddressOf ok.PerformClick)) ' after this tick: a refusal's message box is modal
                                                    End If
                                                ElseIf form.GetType().Name.Contains("MessageBox") Then
                                                    form.Close()
