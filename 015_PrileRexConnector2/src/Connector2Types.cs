@@ -12,7 +12,12 @@ namespace PrileRex.Connector2
 
     public enum LaunchResult { Success, Retry, Failed }
 
-    public enum ResourceRebootResult { Success, Failed, NotSupported }
+    /// <summary>What a power-off request gave: success, or the broker's reason.</summary>
+    public class ResourceRebootResult
+    {
+        public bool Success { get; set; }
+        public string ResultReason { get; set; }
+    }
 
     /// <summary>One icon of a resource, as the broker sends it.</summary>
     public class ResourceIcon
@@ -47,6 +52,9 @@ namespace PrileRex.Connector2
         ResourceType ResourceType { get; }
         ResourceIconCollection Icons { get; }
         bool PowerOffAvailable { get; }
+
+        /// <summary>The user has a session on it that can be reconnected.</summary>
+        bool ReconnectAvailable { get; }
         PowerControlStates PowerControlStates { get; }
 
         /// <summary>Starts the resource; returns "OK" or the broker's error text.</summary>

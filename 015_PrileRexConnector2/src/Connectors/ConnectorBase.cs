@@ -131,7 +131,7 @@ namespace PrileRex.Connector2
             }
         }
 
-        public Task<List<IResource>> GetResourcesAsync() => GetResourcesAsync(false);
+        public Task<List<IResource>> GetResourcesAsync() => GetResourcesAsync(true);
 
         public abstract Task<List<IResource>> GetResourcesAsync(bool includeActiveSessions);
 
@@ -139,7 +139,7 @@ namespace PrileRex.Connector2
 
         public virtual Task<LaunchData> ReconnectResourceAsync(IResource resource) => LaunchResourceAsync(resource);
 
-        public virtual Task<ResourceRebootResult> PowerOffResourceAsync(IResource resource) => Task.FromResult(ResourceRebootResult.NotSupported);
+        public virtual Task<ResourceRebootResult> PowerOffResourceAsync(IResource resource) => Task.FromResult(new ResourceRebootResult { ResultReason = "Power off is not supported" });
 
         public virtual bool PasswordExpiring(ref int days) => false;
 
@@ -169,6 +169,7 @@ namespace PrileRex.Connector2
         public ResourceIconCollection Icons { get; } = new ResourceIconCollection();
         public bool PowerOffAvailable => !string.IsNullOrEmpty(PowerOffUrl);
         public PowerControlStates PowerControlStates { get; set; } = PowerControlStates.Unknown;
+        public bool ReconnectAvailable { get; set; }
         public string LaunchUrl { get; set; }
         public string PowerOffUrl { get; set; }
 
@@ -190,7 +191,7 @@ namespace PrileRex.Connector2
             try
             {
                 var result = Connector.PowerOffResourceAsync(this).GetAwaiter().GetResult();
-                return result == ResourceRebootResult.Success ? "OK" : result.ToString();
+                return result.Success ? "OK" : result.ResultReason;
             }
             catch (Exception e)
             {

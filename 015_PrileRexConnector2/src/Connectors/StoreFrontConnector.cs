@@ -66,6 +66,15 @@ namespace PrileRex.Connector2
                 }
                 list.Add(resource);
             }
+            if (includeActiveSessions)
+            {
+                var sessionParams = new SessionParams { ClientName = Environment.MachineName, DeviceId = Environment.MachineName, IncludeActiveSessions = true };
+                var state = FromXml<SessionState>(await SendAsync(HttpMethod.Post, _storeUrl + "/sessions/v1/available", ToXml(sessionParams)).ConfigureAwait(false));
+                foreach (var session in state.Sessions?.Session ?? new List<Session>())
+                {
+                    list.OfType<BrokerResource>().Where(r => r.ResourceId == session.Initialappresourceid).ToList().ForEach(r => r.ReconnectAvailable = true);
+                }
+            }
             return list;
         }
 
@@ -98,11 +107,11 @@ namespace PrileRex.Connector2
             var url = ((BrokerResource)resource).PowerOffUrl;
             if (string.IsNullOrEmpty(url))
             {
-                return ResourceRebootResult.NotSupported;
+                return await base.PowerOffResourceAsync(resource).ConfigureAwait(false);
             }
             await SignInAsync().ConfigureAwait(false);
             var result = FromXml<SFPowerOffResult>(await SendAsync(HttpMethod.Post, Absolute(url), ToXml(new PowerOffParams { ClientName = Environment.MachineName })).ConfigureAwait(false));
-            return string.Equals(result.Status, "success", StringComparison.OrdinalIgnoreCase) ? ResourceRebootResult.Success : ResourceRebootResult.Failed;
+            return new ResourceRebootResult { Success = string.Equals(result.Status, "success", StringComparison.OrdinalIgnoreCase), ResultReason = result.ErrorId ?? result.Status };
         }
 
         public override Task LogoutAsync()
