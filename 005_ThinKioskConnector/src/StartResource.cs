@@ -20,11 +20,11 @@ namespace ThinKiosk.Connector
 			return file;
 		}
 
-		private static bool Start(string fileName, string arguments)
+		private static bool Start(string fileName, string arguments, bool shellExecute = false)
 		{
 			try
 			{
-				Process.Start(new ProcessStartInfo(fileName, arguments) { UseShellExecute = true });
+				Process.Start(new ProcessStartInfo(fileName, arguments) { UseShellExecute = shellExecute });
 				return true;
 			}
 			catch (Exception e)
@@ -37,7 +37,7 @@ namespace ThinKiosk.Connector
 		public static bool StoreFront(LaunchData ld, string tempPath)
 		{
 			// the .ica file opens with the client registered for it
-			return Start(WriteFile(tempPath, ".ica", ld.IcaData.Split('\n')), "");
+			return Start(WriteFile(tempPath, ".ica", ld.IcaData.Split('\n')), "", true);
 		}
 
 		public static bool RDS(LaunchData ld, string tempPath)

@@ -80,6 +80,21 @@ namespace PrileRex.Connector2
             });
         }
 
+        /// <summary>Opens the item through the View client's vmware-view: link.</summary>
+        protected internal override bool StartClient(LaunchData ld)
+        {
+            try
+            {
+                var name = ld.HorizonData.Split('"')[1];
+                System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("vmware-view://" + new Uri(BaseUrl).Host + "/" + Uri.EscapeDataString(name)) { UseShellExecute = true });
+                return true;
+            }
+            catch (Exception)
+            {
+                return false;
+            }
+        }
+
         public override async Task LogoutAsync()
         {
             if (Credentials != null)

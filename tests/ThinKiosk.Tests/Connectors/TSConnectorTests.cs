@@ -59,7 +59,7 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
-        public async Task RdsFeedResourcesAreListedAndLaunchGivesTheRdpFile()
+        public async Task RdsFeedResourcesAreListedAndLaunchWritesTheRdpFile()
         {
             using (var listener = Serve(out var url))
             {
@@ -71,6 +71,11 @@ namespace ThinKiosk.Tests.Connectors
                 var launch = await connector.LaunchResourceAsync(resources.First(r => r.Name == "Calculator"));
                 Assert.Equal(LaunchResult.Success, launch.Result);
                 Assert.Contains("full address:s:ts1", launch.RDPData);
+
+                // the .rdp file gets the user's name; no RDP client here, so the start fails
+                var dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString());
+                Assert.False(connector.StartResource(launch, dir));
+                Assert.Contains("username:s:ann", System.IO.File.ReadAllLines(System.IO.Directory.GetFiles(dir, "*.rdp").Single()));
             }
         }
 
