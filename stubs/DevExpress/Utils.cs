@@ -275,7 +275,7 @@ namespace DevExpress.LookAndFeel
 {
     public enum LookAndFeelStyle { Flat, UltraFlat, Style3D, Office2003, Skin }
 
-    public class UserLookAndFeel
+    public class UserLookAndFeel : Skins.ISkinProvider
     {
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
         string skinName = "DevExpress Style";
@@ -285,6 +285,7 @@ namespace DevExpress.LookAndFeel
         public bool UseWindowsXPTheme { get; set; }
         public UserLookAndFeel ActiveLookAndFeel => UseDefaultLookAndFeel && this != Default ? Default : this;
         public string ActiveSkinName => UseDefaultLookAndFeel && this != Default ? Default.ActiveSkinName : SkinName;
+        string Skins.ISkinProvider.SkinName => ActiveSkinName;
         public void SetSkinStyle(string skinName) { Style = LookAndFeelStyle.Skin; UseDefaultLookAndFeel = false; SkinName = skinName; }
         public void Assign(UserLookAndFeel other)
         {
@@ -321,6 +322,12 @@ namespace DevExpress.Skins
         public static void EnableFormSkins() => FormSkinsEnabled = true;
     }
 
+    /// <summary>Whatever names the skin in use.</summary>
+    public interface ISkinProvider
+    {
+        string SkinName { get; }
+    }
+
     /// <summary>A skin: a named set of colours.</summary>
     public class Skin
     {
@@ -343,9 +350,9 @@ namespace DevExpress.Skins
     public static class CommonSkins
     {
         static readonly Dictionary<string, Skin> skins = new Dictionary<string, Skin>();
-        public static Skin GetSkin(LookAndFeel.UserLookAndFeel lookAndFeel)
+        public static Skin GetSkin(ISkinProvider provider)
         {
-            var name = lookAndFeel?.ActiveSkinName ?? "";
+            var name = provider?.SkinName ?? "";
             if (!skins.TryGetValue(name, out var s)) skins[name] = s = new Skin { Name = name };
             return s;
         }

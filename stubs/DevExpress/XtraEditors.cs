@@ -1207,6 +1207,7 @@ namespace DevExpress.XtraEditors
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public FormIconOptions IconOptions { get; } = new FormIconOptions();
         public FormBorderEffect FormBorderEffect { get; set; }
+        public bool EnableAcrylicAccent { get; set; }
         public bool CloseBox { get => ControlBox; set => ControlBox = value; }
         protected override void OnLoad(EventArgs e) { Appearance.ApplyTo(this); base.OnLoad(e); }
     }
