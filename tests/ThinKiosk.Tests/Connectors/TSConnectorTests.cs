@@ -95,6 +95,52 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
+        public async Task StoreFrontResourcesAreReadWithTheTokenAndMarkedForReconnect()
+        {
+            var tcp = new TcpListener(IPAddress.Loopback, 0);
+            tcp.Start();
+            var url = "http://127.0.0.1:" + ((IPEndPoint)tcp.LocalEndpoint).Port + "/";
+            tcp.Stop();
+            using (var listener = new HttpListener())
+            {
+                listener.Prefixes.Add(url);
+                listener.Start();
+                _ = Task.Run(() =>
+                {
+                    while (listener.IsListening)
+                    {
+                        var ctx = listener.GetContext();
+                        var path = ctx.Request.Url.AbsolutePath;
+                        var auth = ctx.Request.Headers["Authorization"];
+                        string body = null;
+                        if (path == "/Citrix/Store/auth/v1/token" && auth == "Basic " + Convert.ToBase64String(Encoding.UTF8.GetBytes("ann:pw")))
+                            body = "<requesttokenresponse xmlns='http://citrix.com/delivery-services/1-0/auth/requesttokenresponse'><expiry>" +
+                                DateTime.UtcNow.AddHours(1).ToString("s") + "Z</expiry><token>tok</token></requesttokenresponse>";
+                        else if (path == "/Citrix/Store/resources/v2" && auth == "CitrixAuth tok")
+                            body = "<resources xmlns='http://citrix.com/delivery-services/2-0/resources'><resource><id>app1</id><title>Word</title>" +
+                                "<resourcetype>Citrix.MPS.Application</resourcetype><launchica><url>launch/app1.ica</url></launchica></resource></resources>";
+                        else if (path == "/Citrix/Store/sessions/v1/available" && auth == "CitrixAuth tok")
+                            body = "<sessionState xmlns='http://citrix.com/delivery-services/1-0/sessionstate'><sessions><session id='s1'><initialappresourceid>app1</initialappresourceid></session></sessions></sessionState>";
+                        ctx.Response.StatusCode = body == null ? 401 : 200;
+                        var bytes = Encoding.UTF8.GetBytes(body ?? "");
+                        ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
+                        ctx.Response.Close();
+                    }
+                });
+                var connector = new TSConnector(null);
+                connector.AddConnector(new Configuration.Profile.Connector { Type = ConnectorType.StoreFront, Enabled = true, Primary = new ConnectorSettings { Name = "SF", ConnectionURI = url + "Citrix/Store" } }, false, System.IO.Path.GetTempPath());
+                connector.SetCredentials("ann", "pw", "", null);
+
+                var resources = await connector.GetResourcesAsync();
+
+                Assert.Empty(connector.Exceptions);
+                var word = Assert.Single(resources);
+                Assert.Equal("Word", word.Name);
+                Assert.True(word.ReconnectAvailable);
+            }
+        }
+
+        [Fact]
         public void WindowsCredentialRefusesSecretsOver512Bytes()
         {
             Assert.Throws<ArgumentOutOfRangeException>(() => WindowsCredential.AddWindowsCredential(CredentialType.Generic, "host", "ann", new byte[513]));
