@@ -59,7 +59,7 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
-        public async Task RdsFeedResourcesAreListedAndLaunchGivesTheRdpFile()
+        public async Task RdsFeedResourcesAreListedAndLaunchWritesTheRdpFile()
         {
             using (var listener = Serve(out var url))
             {
@@ -71,6 +71,11 @@ namespace ThinKiosk.Tests.Connectors
                 var launch = await connector.LaunchResourceAsync(resources.First(r => r.Name == "Calculator"));
                 Assert.Equal(LaunchResult.Success, launch.Result);
                 Assert.Contains("full address:s:ts1", launch.RDPData);
+
+                // the .rdp file gets the user's name; no RDP client here, so the start fails
+                var dir = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString());
+                Assert.False(connector.StartResource(launch, dir));
+                Assert.Contains("username:s:ann", System.IO.File.ReadAllLines(System.IO.Directory.GetFiles(dir, "*.rdp").Single()));
             }
         }
 
@@ -86,6 +91,52 @@ namespace ThinKiosk.Tests.Connectors
                 Assert.True(connector.AuthenticationFailedAllConnectors);
                 Assert.Equal(AuthFailedReason.BadCredentials, connector.AuthenticationFailedReason);
                 Assert.IsType<AuthenticationException>(Assert.Single(connector.Exceptions).Exception);
+            }
+        }
+
+        [Fact]
+        public async Task StoreFrontResourcesAreReadWithTheTokenAndMarkedForReconnect()
+        {
+            var tcp = new TcpListener(IPAddress.Loopback, 0);
+            tcp.Start();
+            var url = "http://127.0.0.1:" + ((IPEndPoint)tcp.LocalEndpoint).Port + "/";
+            tcp.Stop();
+            using (var listener = new HttpListener())
+            {
+                listener.Prefixes.Add(url);
+                listener.Start();
+                _ = Task.Run(() =>
+                {
+                    while (listener.IsListening)
+                    {
+                        var ctx = listener.GetContext();
+                        var path = ctx.Request.Url.AbsolutePath;
+                        var auth = ctx.Request.Headers["Authorization"];
+                        string body = null;
+                        if (path == "/Citrix/Store/auth/v1/token" && auth == "Basic " + Convert.ToBase64String(Encoding.UTF8.GetBytes("ann:pw")))
+                            body = "<requesttokenresponse xmlns='http://citrix.com/delivery-services/1-0/auth/requesttokenresponse'><expiry>" +
+                                DateTime.UtcNow.AddHours(1).ToString("s") + "Z</expiry><token>tok</token></requesttokenresponse>";
+                        else if (path == "/Citrix/Store/resources/v2" && auth == "CitrixAuth tok")
+                            body = "<resources xmlns='http://citrix.com/delivery-services/2-0/resources'><resource><id>app1</id><title>Word</title>" +
+                                "<resourcetype>Citrix.MPS.Application</resourcetype><launchica><url>launch/app1.ica</url></launchica></resource></resources>";
+                        else if (path == "/Citrix/Store/sessions/v1/available" && auth == "CitrixAuth tok")
+                            body = "<sessionState xmlns='http://citrix.com/delivery-services/1-0/sessionstate'><sessions><session id='s1'><initialappresourceid>app1</initialappresourceid></session></sessions></sessionState>";
+                        ctx.Response.StatusCode = body == null ? 401 : 200;
+                        var bytes = Encoding.UTF8.GetBytes(body ?? "");
+                        ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
+                        ctx.Response.Close();
+                    }
+                });
+                var connector = new TSConnector(null);
+                connector.AddConnector(new Configuration.Profile.Connector { Type = ConnectorType.StoreFront, Enabled = true, Primary = new ConnectorSettings { Name = "SF", ConnectionURI = url + "Citrix/Store" } }, false, System.IO.Path.GetTempPath());
+                connector.SetCredentials("ann", "pw", "", null);
+
+                var resources = await connector.GetResourcesAsync();
+
+                Assert.Empty(connector.Exceptions);
+                var word = Assert.Single(resources);
+                Assert.Equal("Word", word.Name);
+                Assert.True(word.ReconnectAvailable);
             }
         }
 
