@@ -142,10 +142,10 @@ Partial Class frmWindow
 
             'Power off
             Dim result As PrileRex.Connector2.ResourceRebootResult = Await _thinkioskConector.PowerOffResource(currentResource)
-            If result = PrileRex.Connector2.ResourceRebootResult.Success Then
+            If result.Success Then
                 Return True
             Else
-                _powerOffFailureReason = result.ToString()
+                _powerOffFailureReason = result.ResultReason
                 Return False
             End If
         Catch ex As Exception
