@@ -50,6 +50,7 @@ namespace ThinKiosk.Tests.Editor
         [Fact]
         public void ProfileFileEditedInTheHostFormReopensWithTheSameValues()
         {
+            ProductManager.SetProduct(ProductType.ThinKiosk); // as the shell does before it opens the host
             var file = Path.GetTempFileName();
             File.WriteAllText(file, JsonConvert.SerializeObject(new DeviceProfile { ProfileName = "Kiosk A", ProfileRevision = 3, ProfileData = TKProfile.Export(Saveable()) }));
             using (var host = new frmMain(file))
