@@ -21,7 +21,12 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Editor
 {
+    // WinForms under Mono: the editor's windows are not shown while other tests run theirs.
+    [CollectionDefinition("Editor", DisableParallelization = true)]
+    public class EditorCollection { }
+
     // The editor's jobs as its host drives them: the pages are built when the control loads, so each test shows it.
+    [Collection("Editor")]
     public class EditorTests
     {
         static TKProfile Saveable()
