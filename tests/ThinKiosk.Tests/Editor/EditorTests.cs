@@ -21,7 +21,12 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Editor
 {
+    // WinForms under Mono: the editor's windows are not shown while other tests run theirs.
+    [CollectionDefinition("Editor", DisableParallelization = true)]
+    public class EditorCollection { }
+
     // The editor's jobs as its host drives them: the pages are built when the control loads, so each test shows it.
+    [Collection("Editor")]
     public class EditorTests
     {
         static TKProfile Saveable()
@@ -50,6 +55,7 @@ namespace ThinKiosk.Tests.Editor
         [Fact]
         public void ProfileFileEditedInTheHostFormReopensWithTheSameValues()
         {
+            ProductManager.SetProduct(ProductType.ThinKiosk); // as the shell does before it opens the host
             var file = Path.GetTempFileName();
             File.WriteAllText(file, JsonConvert.SerializeObject(new DeviceProfile { ProfileName = "Kiosk A", ProfileRevision = 3, ProfileData = TKProfile.Export(Saveable()) }));
             using (var host = new frmMain(file))
