@@ -50,7 +50,14 @@ Namespace Shell
                 f.tmrTicker.Stop() ' its battery read is a Windows host call
                 Dim typed As Boolean = False
                 Using t As New Timer With {.Interval = 200}
+                    Dim ticks As Integer = 0
                     AddHandler t.Tick, Sub()
+                                           ticks += 1
+                                           If ticks > 50 Then ' no answer within 10 s: every dialog is closed, the test fails instead of hanging
+                                               For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                   If form IsNot f Then form.Close()
+                                               Next
+                                           End If
                                            For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
                                                If TypeOf form Is ThinKiosk.Resources.Dialogs.frmUnlock Then
                                                    If typed Then
