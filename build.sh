@@ -4,9 +4,12 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build ThinKiosk.sln -nologo -v q -clp:NoSummary
-test=(dotnet test ThinKiosk.sln --no-build -nologo -v q)
-if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then
-  xvfb-run -a "${test[@]}"
-else
-  "${test[@]}"
-fi
+# The two test projects run one after the other: WinForms tests share the display.
+for project in tests/ThinKiosk.Tests/ThinKiosk.Tests.csproj tests/ThinKiosk.VB.Tests/ThinKiosk.VB.Tests.vbproj; do
+  test=(dotnet test "$project" --no-build -nologo -v q)
+  if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then
+    xvfb-run -a "${test[@]}"
+  else
+    "${test[@]}"
+  fi
+done

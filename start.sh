@@ -6,6 +6,7 @@ name="${1:?usage: ./start.sh NAME [args]}"; shift
 case "$name" in
   DeviceAnalytics) exe="out/PrileRex.Device.Analytics.exe" ;;
   VDAClient) exe="out/PrileRex.VDA.exe" ;;
+  ProfileEditor) exe="out/ThinKiosk.ProfileEditor.exe" ;;
   *) exe="out/$name.exe" ;;
 esac
 [ -f "$exe" ] || dotnet build ThinKiosk.sln -nologo -v q -clp:NoSummary >/dev/null
