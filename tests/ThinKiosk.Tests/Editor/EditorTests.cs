@@ -29,6 +29,9 @@ namespace ThinKiosk.Tests.Editor
     [Collection("Editor")]
     public class EditorTests
     {
+        // The product the shell sets before it opens the editor; some pages read it rather than the editor's.
+        public EditorTests() => ProductManager.SetProduct(ProductType.ThinKiosk);
+
         static TKProfile Saveable()
         {
             var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
@@ -55,7 +58,6 @@ namespace ThinKiosk.Tests.Editor
         [Fact]
         public void ProfileFileEditedInTheHostFormReopensWithTheSameValues()
         {
-            ProductManager.SetProduct(ProductType.ThinKiosk); // as the shell does before it opens the host
             var file = Path.GetTempFileName();
             File.WriteAllText(file, JsonConvert.SerializeObject(new DeviceProfile { ProfileName = "Kiosk A", ProfileRevision = 3, ProfileData = TKProfile.Export(Saveable()) }));
             using (var host = new frmMain(file))
