@@ -1,3 +1,4 @@
+Imports ThinKiosk.UI.BrowserCode
 Imports System.Net
 Imports DevExpress.LookAndFeel
 Imports DevExpress.Skins
@@ -256,7 +257,7 @@ Partial Friend Class frmWindow
                             ' These fields and AllowedToClose are set before Close so they are
                             ' already in place while the form closes.
                             ClosePowerActionEnabled = True
-                            ClosePowerAction = TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Data
+                            ClosePowerAction = Globals.TKProfile.Applications.WorkspaceControl.EndOfSessionAction.Data
                             AllowedToClose = True
                             Me.Close()
                         Case PowerAction.LockScreen
@@ -543,7 +544,8 @@ Partial Friend Class frmWindow
 
 
 
-        reghotkey()
+        ' RegisterHotKey is user32's: where no user32 exists (Mono) the window loads without its hot keys.
+        Try : reghotkey() : Catch ex As EntryPointNotFoundException : End Try
 
         tmrTicker.Enabled = True
         tmrTicker.Start()

@@ -12,7 +12,12 @@ namespace PrileRex.Connector2
 
     public enum LaunchResult { Success, Retry, Failed }
 
-    public enum ResourceRebootResult { Success, Failed, NotSupported }
+    /// <summary>What a power-off request gave: success, or the broker's reason.</summary>
+    public class ResourceRebootResult
+    {
+        public bool Success { get; set; }
+        public string ResultReason { get; set; }
+    }
 
     /// <summary>One icon of a resource, as the broker sends it.</summary>
     public class ResourceIcon
@@ -47,6 +52,9 @@ namespace PrileRex.Connector2
         ResourceType ResourceType { get; }
         ResourceIconCollection Icons { get; }
         bool PowerOffAvailable { get; }
+
+        /// <summary>The user has a session on it that can be reconnected.</summary>
+        bool ReconnectAvailable { get; }
         PowerControlStates PowerControlStates { get; }
 
         /// <summary>Starts the resource; returns "OK" or the broker's error text.</summary>
@@ -72,9 +80,40 @@ namespace PrileRex.Connector2
     public class CallbackData
     {
         public CallbackRequestType RequestType { get; set; }
-        public CallbackDataLoginTypes LoginTypes { get; set; }
-        public object LoginRequest { get; set; }
-        public object LoginResponse { get; set; }
-        public object RDmiPublisher { get; set; }
+        public CallbackLoginRequest LoginRequest { get; set; }
+        public CallbackLoginResponse LoginResponse { get; set; }
+        public RDmiPublisher RDmiPublisher { get; set; }
+    }
+
+    /// <summary>The sign-in types a broker offers.</summary>
+    public class CallbackLoginRequest
+    {
+        public CallbackDataLoginTypes AvailableLoginTypes { get; set; }
+    }
+
+    /// <summary>The host's answer to a sign-in request.</summary>
+    public class CallbackLoginResponse
+    {
+        public CallbackDataLoginTypes SelectedLoginType { get; set; }
+        public string Domain { get; set; }
+        public string Username { get; set; }
+        public string Password { get; set; }
+        public string Token { get; set; }
+    }
+
+    /// <summary>An RDmi feed the host stores on connect and removes on disconnect.</summary>
+    public class RDmiPublisher
+    {
+        public string Uri { get; set; }
+        public string Id { get; set; }
+        public string Name { get; set; }
+    }
+
+    /// <summary>A broker refused the sign-in; Reason says why.</summary>
+    public class AuthenticationException : Exception
+    {
+        public AuthenticationException(AuthFailedReason reason, string message) : base(message) { Reason = reason; }
+
+        public AuthFailedReason Reason { get; }
     }
 }

@@ -129,6 +129,8 @@ namespace ThinKiosk.Web.Controls
         public string Url { get; set; }
         public UrlBlockedSourceEvent Source { get; set; }
         public string Html { get; set; }
+        public Action<string> Callback { get; set; }
+        public WebLayoutPage Browser { get; set; }
     }
 
     public class LinkSelectedEventArgs : EventArgs
@@ -193,6 +195,11 @@ namespace ThinKiosk.Web.Controls
             if (home != null) Navigate(home.Uri);
         }
 
+        /// <summary>Shows a page of the shell's own (e.g. the blocked-address page) in place of the address.</summary>
+        public void SetDocument(string html) { _address.Text = html; }
+
+        public void WebInterfaceLogoff() { _address.Text = ""; }
+
         public object RegisterAsPopUp(string url)
         {
             Navigate(url);
@@ -204,5 +211,32 @@ namespace ThinKiosk.Web.Controls
     public class WebLayout : WebLayoutPage
     {
         public void RegisterAsHost() { }
+        public WebLayoutPage ActiveBrowser => this;
+    }
+}
+
+namespace ThinKiosk.Web
+{
+    /// <summary>The downloads the browser has started, one line each.</summary>
+    public static class DownloadsWindow
+    {
+        static readonly List<DownloadDetails> Downloads = new List<DownloadDetails>();
+        static Form _window;
+
+        static DownloadsWindow() { DownloadManager.DownloadStarted += d => Downloads.Add(d); }
+
+        public static void ShowWindow(IWin32Window owner)
+        {
+            if (_window == null || _window.IsDisposed)
+            {
+                _window = new Form { Text = "Downloads", Size = new System.Drawing.Size(400, 250), StartPosition = FormStartPosition.CenterParent };
+                _window.Controls.Add(new ListBox { Dock = DockStyle.Fill });
+            }
+            var list = (ListBox)_window.Controls[0];
+            list.Items.Clear();
+            foreach (var d in Downloads) list.Items.Add(d.FileName + "  " + d.Url);
+            if (!_window.Visible) _window.Show(owner);
+            _window.Activate();
+        }
     }
 }
