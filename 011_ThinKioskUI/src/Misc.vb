@@ -210,6 +210,12 @@ Module Misc
         'log it
         CoreLogger.Log(message, CType(Math.Min(Math.Max(severity, 0), 5), LoggingSeverity), sFunction)
 
+        ' The recent lines that an export of the logs writes out when the debug window is not open.
+        SyncLock DebugLog
+            If DebugLog.Count >= 1000 Then DebugLog.RemoveAt(0)
+            DebugLog.Add(New DebugEntry With {.Severity = severity, .datetime = Now, .Message = message})
+        End SyncLock
+
         If DebugMode Then
             Dim DebugStr As String = Now & " [" & severity & "] - " & message
             Eventy.RaiseDebugLog(DebugStr)

@@ -52,8 +52,9 @@ namespace MachineService
                     reply.i1 = reply.i2 = (int?)profile?["ProductType"] ?? 0;
                     break;
                 case IPCCommand.ReplaceProfileFile:
+                    // The shell's editor may have saved over the served file itself: then it is already replaced.
                     reply.Success = File.Exists(request.s1);
-                    if (reply.Success) File.Copy(request.s1, ProfileFile, true);
+                    if (reply.Success && Path.GetFullPath(request.s1) != ProfileFile) File.Copy(request.s1, ProfileFile, true);
                     Broadcast(new IPCData { Command = IPCCommand.PipeRaiseVisibilityRedraw });
                     break;
                 case IPCCommand.GetBrokerStatus:
@@ -67,6 +68,10 @@ namespace MachineService
                     break;
                 case IPCCommand.CMD_DRELAUNCH:
                     Relaunch(request.i1);
+                    break;
+                case IPCCommand.TASK_EXPLORER:
+                    // An administrator starts Explorer from the shell: this session keeps it running.
+                    Log("Explorer allowed for " + Environment.UserName);
                     break;
                 case IPCCommand.DisableAutoLogon:
                     using (var key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"))
