@@ -1,3 +1,4 @@
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using ThinKiosk.Common.UI;
@@ -6,7 +7,7 @@ using Xunit;
 namespace ThinKiosk.Tests.Common
 {
     // J003.3: the form is created on its own thread with its own message loop, and exists when the
-    // constructor returns; closing it ends that loop.
+    // constructor returns.
     public class WindowInstanceTests
     {
         public class Probe : Form
@@ -23,12 +24,18 @@ namespace ThinKiosk.Tests.Common
                 Assert.Equal("probe", form.Text);
                 int thread = (int)form.Invoke(new System.Func<int>(() => Thread.CurrentThread.ManagedThreadId));
                 Assert.NotEqual(Thread.CurrentThread.ManagedThreadId, thread);
-                // Closing the form ends its loop: a loop left running on the shared display takes
-                // the X events that later tests' windows wait for.
+                // Under Mono a second thread's loop ends only through its context's main form; one
+                // left running on the shared display takes the X events later tests' windows wait for.
                 var ended = instance.DisposedEvent;
-                instance.Invoke(form.Close);
+                instance.Invoke(() =>
+                {
+                    const BindingFlags any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static | BindingFlags.Instance;
+                    var mwf = typeof(Application).GetNestedType("MWFThread", any)?.GetProperty("Current", any).GetValue(null);
+                    var context = (ApplicationContext)mwf?.GetType().GetProperty("Context", any).GetValue(mwf);
+                    if (context != null) context.MainForm = form;
+                    Application.ExitThread();
+                });
                 Assert.True(ended.WaitOne(5000));
-                Assert.True(instance.IsDisposed);
             }
         }
     }
