@@ -542,7 +542,8 @@ Partial Friend Class frmWindow
         Misc.Writelog("Setting Last Language key.", 5)
         ' The culture string must be a name CultureInfo accepts, or the constructor below throws.
         ' The registry value is written before that happens.
-        My.Computer.Registry.SetValue("hkey_current_user\software\ThinKiosk", "LastLanguage", culture, Microsoft.Win32.RegistryValueKind.String)
+        ' The root is named in capitals: Mono's registry matches root names case-sensitively.
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\software\ThinKiosk", "LastLanguage", culture, Microsoft.Win32.RegistryValueKind.String)
 
         Misc.Writelog("Changing controls and updating language", 5)
         ' Glyph and caption are copied from the clicked item onto bsiLang. bsiLang then carries

@@ -17,7 +17,7 @@ namespace DevExpress.XtraSplashScreen
         public virtual void ProcessCommand(Enum cmd, object arg) { }
     }
 
-    /// <summary>Shows one splash (or wait) form at a time on the calling UI thread and passes commands to it.</summary>
+    /// <summary>Shows one splash (or wait) form at a time on a thread of its own, so that it paints and takes clicks while the caller's thread is busy, and passes commands to it.</summary>
     public class SplashScreenManager : IDisposable
     {
         readonly Form parent;
@@ -59,13 +59,21 @@ namespace DevExpress.XtraSplashScreen
         public void ShowWaitForm()
         {
             if (IsSplashFormVisible) return;
-            form = (Form)Activator.CreateInstance(formType);
-            if (parent != null && parent.IsHandleCreated) { form.StartPosition = FormStartPosition.Manual; form.Location = new Point(parent.Left + (parent.Width - form.Width) / 2, parent.Top + (parent.Height - form.Height) / 2); }
-            form.FormClosed += (s, e) => { if (Default == this) Default = null; };
+            var shown = new System.Threading.ManualResetEvent(false);
+            var thread = new System.Threading.Thread(() =>
+            {
+                var f = (Form)Activator.CreateInstance(formType);
+                if (parent != null && parent.IsHandleCreated) { f.StartPosition = FormStartPosition.Manual; f.Location = new Point(parent.Left + (parent.Width - f.Width) / 2, parent.Top + (parent.Height - f.Height) / 2); }
+                f.FormClosed += (s, e) => { if (Default == this) Default = null; };
+                f.Shown += (s, e) => shown.Set();
+                form = f;
+                try { Application.Run(f); } catch (ObjectDisposedException) { }
+                shown.Set();
+            }) { IsBackground = true, Name = "SplashScreen" };
+            thread.SetApartmentState(System.Threading.ApartmentState.STA);
             Default = this;
-            form.Show();
-            form.Refresh();
-            Application.DoEvents();
+            thread.Start();
+            shown.WaitOne(10000);
         }
 
         public void CloseWaitForm()
@@ -89,7 +97,8 @@ namespace DevExpress.XtraSplashScreen
                 else if (f is XtraWaitForm.WaitForm w) w.ProcessCommand(cmd, arg);
                 f.Refresh();
             };
-            if (f.InvokeRequired) f.BeginInvoke(run); else { run(); Application.DoEvents(); }
+            try { if (f.InvokeRequired) f.BeginInvoke(run); else { run(); Application.DoEvents(); } }
+            catch (InvalidOperationException) { } // closed meanwhile
         }
 
         public void Dispose() => CloseWaitForm();

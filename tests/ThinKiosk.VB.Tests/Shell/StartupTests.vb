@@ -1,0 +1,203 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Threading
+Imports System.Windows.Forms
+Imports DevExpress.XtraSplashScreen
+Imports Microsoft.Win32
+Imports Newtonsoft.Json
+Imports PrileRex.Core.Products
+Imports ThinKiosk.Common
+Imports ThinKiosk.Configuration.Profile
+Imports ThinKiosk.UI
+
+Namespace Shell
+
+    ' The shell's start and life cycle: splash, load, the service's callbacks, close, relaunch, language, exit.
+    <Collection("ShellWindow")>
+    Public Class StartupTests
+
+        Private Shared Function NewWindow() As frmWindow
+            Misc.SetupLogging()
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
+            ProcessComms.ServiceComms = New ProcessComms(Function(data, timeout) Nothing)
+            ThinKiosk.UI.Variables.AllowedToClose = False
+            ThinKioskStartup._frmWindow = New frmWindow()
+            ThinKioskStartup._frmWindow.Show()
+            ThinKioskStartup._frmWindow.tmrTicker.Stop() ' its battery read is a Windows host call
+            Return ThinKioskStartup._frmWindow
+        End Function
+
+        ' Runs a click whose handler asks Yes/No; a timer gives the answer, and after 10 s closes every dialog so the test fails instead of hanging.
+        Private Shared Sub ClickAnswering(click As Action, answer As DialogResult)
+            Using t As New System.Windows.Forms.Timer With {.Interval = 200}
+                Dim ticks As Integer = 0
+                AddHandler t.Tick, Sub()
+                                       ticks += 1
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If form.Modal Then form.DialogResult = If(ticks > 50, DialogResult.Cancel, answer)
+                                       Next
+                                   End Sub
+                t.Start()
+                click()
+                t.Stop()
+            End Using
+            Application.DoEvents()
+        End Sub
+
+        <Fact>
+        Public Sub SplashShowsStatusAndItsCancelEndsTheNetworkWait()
+            Misc.SetupLogging()
+            Startup.bwaitfornetwork = True
+            SplashScreenManager.ShowForm(GetType(frmSplashScreen))
+            Try
+                Dim splash = Application.OpenForms.OfType(Of frmSplashScreen)().Single()
+                Misc.Writelog("Waiting for a network connection...", 9)
+                SplashScreenManager.Default.SendCommand(frmSplashScreen.SplashScreenCommand.CancelVisibility, True)
+                splash.Invoke(New Action(AddressOf splash.sbCancel.PerformClick)) ' the splash has a thread of its own
+                Assert.Equal("Waiting for a network connection...", splash.Invoke(Function() CType(splash.Controls.Find("progressPanel1", True)(0), DevExpress.XtraWaitForm.ProgressPanel).Caption))
+                Assert.False(Startup.bwaitfornetwork)
+                Assert.False(splash.sbCancel.Enabled)
+            Finally
+                SplashScreenManager.CloseDefaultSplashScreen()
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub StartLoadsTheProfileAndLoadingTheWindowClosesTheSplash()
+            Dim profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
+            profile.Appearance.Language.UseLanguage.Enabled = True
+            profile.Appearance.Language.UseLanguage.Data = LanguageCode.DE
+            Globals.LocalProfileFilename = Path.GetTempFileName()
+            File.WriteAllText(Globals.LocalProfileFilename, JsonConvert.SerializeObject(New PrileRex.Management.Interface.DeviceProfile With {.ProfileName = "Lobby", .ProfileData = TKProfile.Export(profile)}))
+            Dim culture = Thread.CurrentThread.CurrentUICulture
+            Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.GetCultureInfo("en-US") ' a user's UI language, not Mono's invariant one
+            Registry.CurrentUser.CreateSubKey("Software\ThinKiosk").SetValue("StartupDebug", 1)
+            Try
+                ThinKioskStartup.AcceptOtherInstances = False
+                Using f = ThinKioskStartup.Start({})
+                    Assert.NotNull(SplashScreenManager.Default)
+                    Assert.Equal("Lobby", ThinKiosk.UI.Variables.ActiveProfileName)
+                    Assert.Equal("de", Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName)
+                    f.Show()
+                    f.tmrTicker.Stop()
+                    Assert.Null(SplashScreenManager.Default)
+                    Assert.True(ThinKiosk.UI.Variables.DebugMode)
+                    Assert.True(Application.OpenForms.OfType(Of frmDebug)().Single().Visible)
+                    Assert.True(ThinKioskStartup.AcceptOtherInstances)
+                    ThinKioskStartup.AfterClose()
+                End Using
+            Finally
+                Registry.CurrentUser.CreateSubKey("Software\ThinKiosk").DeleteValue("StartupDebug", False)
+                ThinKiosk.UI.Variables.DebugMode = False
+                ThinKiosk.UI.Variables.startupDebug = False
+                For Each d In Application.OpenForms.OfType(Of frmDebug)().ToList() : d.Close() : Next
+                Thread.CurrentThread.CurrentUICulture = culture
+                File.Delete(Globals.LocalProfileFilename)
+            End Try
+        End Sub
+
+        ' The service's requests arrive on a pool thread, as the comms channel hands them on.
+        Private Shared Function FromService(request As IPCData) As IPCData
+            Return FromService(JsonConvert.SerializeObject(request))
+        End Function
+
+        Private Shared Function FromService(json As String) As IPCData
+            Dim answer = Task.Run(Function() ClientPipeServerCallback.DoPipeServerCallback2(json))
+            Dim deadline = Date.Now.AddSeconds(10)
+            While Not answer.IsCompleted AndAlso Date.Now < deadline
+                Application.DoEvents()
+            End While
+            Application.DoEvents()
+            Return JsonConvert.DeserializeObject(Of IPCData)(answer.Result)
+        End Function
+
+        <Fact>
+        Public Sub ServiceCallbacksUnlockLockSetTheBrokerIconAndClose()
+            Using f = NewWindow()
+                Assert.True(FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseBrokerStatus, .b1 = True}).Success)
+                Assert.Equal(6, f.bbiConnection.ImageIndex)
+                FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseAdminAction, .i1 = PrileRex.Management.Interface.AdminAction.UnlockScreen})
+                Assert.True(f.rpAdmin.Visible)
+                FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseAdminAction, .i1 = PrileRex.Management.Interface.AdminAction.LockScreen})
+                Assert.False(f.rpAdmin.Visible)
+                Assert.False(FromService("not json").Success)
+                FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseCloseDown})
+                Assert.False(f.Visible)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub CloseIsRefusedUnlessExitIsConfirmed()
+            Using f = NewWindow()
+                f.Close()
+                Assert.True(f.Visible)
+                ClickAnswering(AddressOf f.bbiExit.PerformClick, DialogResult.No)
+                Assert.True(f.Visible)
+                ClickAnswering(AddressOf f.bbiExit.PerformClick, DialogResult.Yes)
+                Assert.False(f.Visible)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AdminRestartAsksTheServiceToRelaunchThenCloses()
+            Using f = NewWindow()
+                Dim sent As New List(Of IPCData)
+                Dim encoding As New Text.UnicodeEncoding(False, False)
+                Dim answer As Boolean = False
+                ProcessComms.ServiceComms = New ProcessComms(Function(data, timeout)
+                                                                 Dim request = JsonConvert.DeserializeObject(Of IPCData)(encoding.GetString(data))
+                                                                 sent.Add(request)
+                                                                 Return If(answer, encoding.GetBytes(JsonConvert.SerializeObject(New IPCData With {.Command = request.Command, .Success = True})), Nothing)
+                                                             End Function)
+                ClickAnswering(AddressOf f.bbiRestartThinKiosk.PerformClick, DialogResult.Yes)
+                Assert.True(f.Visible) ' no service answered: the shell keeps running
+                answer = True
+                ClickAnswering(AddressOf f.bbiRestartThinKiosk.PerformClick, DialogResult.Yes)
+                Assert.False(f.Visible)
+                Dim relaunch = sent.Last()
+                Assert.Equal([Shared].Comms.IPCCommand.CMD_DRELAUNCH, relaunch.Command)
+                Assert.Equal(Process.GetCurrentProcess().Id, relaunch.i1)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub LanguageButtonSavesTheChoiceAndRebuildsTheWindow()
+            Dim culture = Thread.CurrentThread.CurrentUICulture
+            Try
+                Using f = NewWindow()
+                    Dim before = f.bbiLangFrench
+                    f.bbiLangFrench.PerformClick()
+                    Assert.Equal("fr", Registry.CurrentUser.OpenSubKey("Software\ThinKiosk").GetValue("LastLanguage"))
+                    Assert.Equal("fr", Thread.CurrentThread.CurrentUICulture.Name)
+                    Assert.NotSame(before, f.bbiLangFrench)
+                    Assert.Equal(f.bbiLangFrench.Caption, f.bsiLang.Hint)
+                End Using
+                ' A later start with RetainLastLanguage takes it up again.
+                Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.GetCultureInfo("en-US")
+                Misc.SetupLogging()
+                Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
+                Globals.TKProfile.Appearance.Language.RetainLastLanguage = True
+                Using New frmWindow()
+                    Assert.Equal("fr", Thread.CurrentThread.CurrentUICulture.Name)
+                End Using
+            Finally
+                Thread.CurrentThread.CurrentUICulture = culture
+                Registry.CurrentUser.CreateSubKey("Software\ThinKiosk").DeleteValue("LastLanguage", False)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ExitFromALaterInstanceClosesTheLoadedWindow()
+            Using f = NewWindow()
+                ThinKioskStartup.AcceptOtherInstances = False
+                ThinKioskStartup.NextInstance({"-exit"})
+                Assert.True(f.Visible) ' still starting: ignored
+                ThinKioskStartup.AcceptOtherInstances = True
+                ThinKioskStartup.NextInstance({"-exit"})
+                Assert.False(f.Visible)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
