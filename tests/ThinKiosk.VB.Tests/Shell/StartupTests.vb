@@ -18,6 +18,7 @@ Namespace Shell
 
         Private Shared Function NewWindow() As frmWindow
             Misc.SetupLogging()
+            SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext()) ' as the program's message loop has: awaits come back to the window's thread
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
             ProcessComms.ServiceComms = New ProcessComms(Function(data, timeout) Nothing)
             ThinKiosk.UI.Variables.AllowedToClose = False
@@ -27,14 +28,15 @@ Namespace Shell
             Return ThinKioskStartup._frmWindow
         End Function
 
-        ' Runs a click whose handler asks Yes/No; a timer gives the answer, and after 10 s closes every dialog so the test fails instead of hanging.
+        ' Runs a click whose handler asks Yes/No; a timer gives the answer (None: the dialog closes itself, the ticks keep its loop awake)
+        ' and after 10 s closes every dialog, so the test fails instead of hanging.
         Private Shared Sub ClickAnswering(click As Action, answer As DialogResult)
             Using t As New System.Windows.Forms.Timer With {.Interval = 200}
                 Dim ticks As Integer = 0
                 AddHandler t.Tick, Sub()
                                        ticks += 1
                                        For Each form As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If form.Modal Then form.DialogResult = If(ticks > 50, DialogResult.Cancel, answer)
+                                           If form.Modal AndAlso (answer <> DialogResult.None OrElse ticks > 50) Then form.DialogResult = If(ticks > 50, DialogResult.Cancel, answer)
                                        Next
                                    End Sub
                 t.Start()
@@ -102,12 +104,15 @@ Namespace Shell
         End Function
 
         Private Shared Function FromService(json As String) As IPCData
-            Dim answer = Task.Run(Function() ClientPipeServerCallback.DoPipeServerCallback2(json))
-            Dim deadline = Date.Now.AddSeconds(10)
-            While Not answer.IsCompleted AndAlso Date.Now < deadline
-                Application.DoEvents()
-            End While
-            Application.DoEvents()
+            Dim answer As Task(Of String) = Nothing
+            ClickAnswering(Sub()
+                               answer = Task.Run(Function() ClientPipeServerCallback.DoPipeServerCallback2(json))
+                               Dim deadline = Date.Now.AddSeconds(12)
+                               While Not answer.IsCompleted AndAlso Date.Now < deadline
+                                   Application.DoEvents()
+                                   Thread.Sleep(10)
+                               End While
+                           End Sub, DialogResult.None) ' the progress dialogs the commands show close themselves
             Return JsonConvert.DeserializeObject(Of IPCData)(answer.Result)
         End Function
 
