@@ -1,0 +1,99 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Windows.Forms
+Imports PrileRex.Core.Products
+Imports Newtonsoft.Json
+Imports ThinKiosk.Common
+Imports ThinKiosk.Configuration.Profile
+Imports ThinKiosk.UI
+
+Namespace Shell
+
+    ' The Home page and the status bar of the main window, on the default profile, with the
+    ' machine service replaced by a recorder of what the window sends.
+    <Collection("ShellWindow")>
+    Public Class HomeTests
+
+        Private ReadOnly _sent As New List(Of IPCData)
+
+        Private Function NewWindow() As frmWindow
+            Misc.SetupLogging()
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
+            Globals.IsEnterpriseLicensed = False
+            ThinKiosk.UI.Variables._osv = New PrileRex.Core.Utils.OSDetection()
+            ProcessComms.ServiceComms = New ProcessComms(Function(data, timeout)
+                                                             _sent.Add(JsonConvert.DeserializeObject(Of IPCData)(Text.Encoding.Unicode.GetString(data)))
+                                                             Return Nothing
+                                                         End Function)
+            ThinKioskStartup._frmWindow = New frmWindow()
+            Return ThinKioskStartup._frmWindow
+        End Function
+
+        ' Runs a click while a timer answers its dialogs: answer(form) is called for each open form
+        ' but the main one on every tick; after 15 s every such form is closed, so the test fails
+        ' instead of hanging.
+        Private Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
+            Using t As New Timer With {.Interval = 200}
+                Dim ticks As Integer = 0
+                AddHandler t.Tick, Sub()
+                                       ticks += 1
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main).ToList()
+                                           If ticks > 75 Then form.Close() Else answer(form)
+                                       Next
+                                   End Sub
+                t.Start()
+                click()
+                t.Stop()
+            End Using
+        End Sub
+
+        ' The Windows applets are host programs: stand-ins of the same names on PATH write down how
+        ' they were started.
+        Private Shared Function WithFakeApplets(run As Action) As String
+            Dim dir = Path.Combine(Path.GetTempPath(), "applets" & Guid.NewGuid().ToString("N"))
+            Directory.CreateDirectory(dir)
+            Dim log = Path.Combine(dir, "log")
+            For Each name In {"control", "rundll32", "rundll32.exe", "explorer.exe"}
+                File.WriteAllText(Path.Combine(dir, name), "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & log & vbLf)
+                Process.Start("chmod", "+x " & Path.Combine(dir, name)).WaitForExit(5000)
+            Next
+            Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+            Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
+            Try
+                run()
+                Threading.Thread.Sleep(500)
+                Return If(File.Exists(log), File.ReadAllText(log), "")
+            Finally
+                Environment.SetEnvironmentVariable("PATH", oldPath)
+            End Try
+        End Function
+
+        <Fact>
+        Public Sub PreferenceButtonsStartTheirAppletsOrDialogs()
+            Using f = NewWindow()
+                Dim log = WithFakeApplets(Sub()
+                                              f.bbiSound.PerformClick()
+                                              f.bbiDateTime.PerformClick()
+                                              f.bbiDisplay.PerformClick()
+                                              f.bbiKeyboard.PerformClick()
+                                              f.bbiMouse.PerformClick()
+                                              f.bbiWifi.PerformClick()
+                                              f.bbiBluetooth.PerformClick()
+                                              f.bbiTouchKeyboard.PerformClick() ' no on-screen keyboard here: logged, nothing started
+                                          End Sub)
+                For Each line In {"rundll32 shell32.dll,Control_RunDLL mmsys.cpl", "control timedate.cpl", "control desk.cpl",
+                                  "rundll32.exe shell32.dll,Control_RunDLL input.dll", "control main.cpl",
+                                  "explorer.exe shell:::{1FA9085F-25A2-489B-85D4-86326EEDCD87}", "control bthprops.cpl"}
+                    Assert.Contains(line, log)
+                Next
+                f.bbiPrinters.PerformClick()
+                Dim printers = Application.OpenForms.OfType(Of frmPrinters).Single()
+                printers.Close()
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
