@@ -5,6 +5,7 @@ Imports System.Net.Sockets
 Imports System.Windows.Forms
 Imports PrileRex.Core.Products
 Imports Newtonsoft.Json
+Imports [Shared].Comms.IPCCommand
 Imports ThinKiosk.Common
 Imports ThinKiosk.Configuration.Profile
 Imports ThinKiosk.UI
@@ -55,7 +56,7 @@ Namespace Shell
             Dim dir = Path.Combine(Path.GetTempPath(), "applets" & Guid.NewGuid().ToString("N"))
             Directory.CreateDirectory(dir)
             Dim log = Path.Combine(dir, "log")
-            For Each name In {"control", "rundll32", "rundll32.exe", "explorer.exe"}
+            For Each name In {"control", "rundll32", "rundll32.exe", "explorer.exe", "shutdown.exe"}
                 File.WriteAllText(Path.Combine(dir, name), "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & log & vbLf)
                 Process.Start("chmod", "+x " & Path.Combine(dir, name)).WaitForExit(5000)
             Next
@@ -91,6 +92,31 @@ Namespace Shell
                 f.bbiPrinters.PerformClick()
                 Dim printers = Application.OpenForms.OfType(Of frmPrinters).Single()
                 printers.Close()
+            End Using
+        End Sub
+
+        ' Restart asks first; on Yes the service hears of it, the window closes with the action and
+        ' the start carries it out. Log off answered No does nothing; Lock locks at once.
+        <Fact>
+        Public Sub PowerButtonsConfirmTellTheServiceAndCloseWithTheAction()
+            Using f = NewWindow()
+                f.Show()
+                f.tmrTicker.Stop()
+                Drive(f, AddressOf f.bbiLogoff.PerformClick, Sub(form) form.Close())
+                Assert.Empty(_sent.Where(Function(d) d.Command = ExecuteProfileChange))
+                Assert.True(f.Visible)
+
+                Dim log = WithFakeApplets(Sub()
+                                              f.bbiLock.PerformClick()
+                                              Drive(f, AddressOf f.bbiRestart.PerformClick, Sub(form) If form.GetType().Name.Contains("MessageBox") Then form.DialogResult = DialogResult.Yes)
+                                              ThinKioskStartup.AfterClose()
+                                          End Sub)
+                Dim sent = _sent.Single(Function(d) d.Command = ExecuteProfileChange)
+                Assert.Equal(CInt(ProfileChangeAction.RebootShutdown), sent.i1)
+                Assert.Equal(CInt(PowerAction.Restart), sent.i2)
+                Assert.True(f.IsDisposed)
+                Assert.Contains("rundll32.exe user32.dll,LockWorkStation", log)
+                Assert.Contains("shutdown.exe /r /f /t 0", log)
             End Using
         End Sub
 
