@@ -120,6 +120,77 @@ Namespace Shell
             End Using
         End Sub
 
+        ' An SMTP server on 127.0.0.1 for one message: what the client sent, up to QUIT.
+        Private Shared Function ReceiveOneMail(listener As TcpListener) As Task(Of String)
+            Return Task.Run(Function()
+                                Dim all As New Text.StringBuilder()
+                                Using client = listener.AcceptTcpClient(), stream = client.GetStream(),
+                                      reader As New StreamReader(stream), writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
+                                    client.ReceiveTimeout = 10000
+                                    writer.WriteLine("220 test")
+                                    Dim inData = False
+                                    Do
+                                        Dim line = reader.ReadLine()
+                                        If line Is Nothing Then Exit Do
+                                        all.AppendLine(line)
+                                        If inData Then
+                                            If line = "." Then inData = False : writer.WriteLine("250 queued")
+                                        ElseIf line.StartsWith("DATA") Then
+                                            inData = True : writer.WriteLine("354 go on")
+                                        ElseIf line.StartsWith("QUIT") Then
+                                            writer.WriteLine("221 bye") : Exit Do
+                                        Else
+                                            writer.WriteLine("250 ok")
+                                        End If
+                                    Loop
+                                End Using
+                                Return all.ToString()
+                            End Function)
+        End Function
+
+        ' The screenshot dialog zooms to 1:1 on a click, copies, and mails the picture as a JPEG to
+        ' the profile's SMTP server.
+        <Fact>
+        Public Sub ScreenshotIsZoomedCopiedAndMailedAsJpeg()
+            Dim listener As New TcpListener(IPAddress.Loopback, 0)
+            listener.Start()
+            Dim mail = ReceiveOneMail(listener)
+            Environment.SetEnvironmentVariable("temp", Path.GetTempPath()) ' as start.sh sets it
+            Using f = NewWindow()
+                With Globals.TKProfile.Administration.ScreenCapture
+                    .SMTPServerName = "127.0.0.1"
+                    .SMTPServerPort = CType(listener.LocalEndpoint, IPEndPoint).Port
+                    .FromAddress = "kiosk@example.org"
+                    .ToAddress = "helpdesk@example.org"
+                    .Subject = "Kiosk screen"
+                End With
+                Dim zoomed As ImageLayout = ImageLayout.Zoom, copied = False, sent = False
+                Drive(f, AddressOf f.bbiScreenShot.PerformClick,
+                      Sub(form)
+                          Dim shot = TryCast(form, frmScreenShot)
+                          If shot Is Nothing Then
+                              If form.GetType().Name.Contains("MessageBox") Then form.Close()
+                          ElseIf Not sent Then
+                              sent = True
+                              GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(shot.pbScreenShot, {EventArgs.Empty})
+                              zoomed = shot.pbScreenShot.BackgroundImageLayout
+                              shot.bbiCopyToClipboard.PerformClick()
+                              copied = Clipboard.ContainsImage()
+                              shot.meBody.Text = "It froze."
+                              shot.BeginInvoke(New Action(AddressOf shot.sbSend.PerformClick))
+                          End If
+                      End Sub)
+                Assert.Equal(ImageLayout.None, zoomed)
+                Assert.True(copied)
+            End Using
+            Assert.True(mail.Wait(10000))
+            listener.Stop()
+            Assert.Contains("Subject: Kiosk screen", mail.Result)
+            Assert.Contains("It froze.", mail.Result)
+            Assert.Matches("name=.*ScreenShot__.*\.jpg", mail.Result)
+            Assert.Contains("/9j/", mail.Result) ' a JPEG's first bytes in base64
+        End Sub
+
     End Class
 
 End Namespace
