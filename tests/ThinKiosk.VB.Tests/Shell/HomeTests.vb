@@ -191,6 +191,22 @@ Namespace Shell
             Assert.Contains("/9j/", mail.Result) ' a JPEG's first bytes in base64
         End Sub
 
+        <Fact>
+        Public Sub AboutShowsHostUserProfileAndFileVersions()
+            Using f = NewWindow()
+                ThinKiosk.UI.Variables.ActiveProfileName = "Lobby"
+                ThinKiosk.UI.Variables.ActiveProfileRevision = 7
+                f.bbiAbout.PerformClick()
+                Using about = Application.OpenForms.OfType(Of frmAbout).Single()
+                    Assert.Equal(Dns.GetHostName(), about.lcComputerName.Text)
+                    Assert.Equal(System.Security.Principal.WindowsIdentity.GetCurrent().Name, about.lcUser.Text)
+                    Assert.Equal("Lobby", about.lcProfileName.Text)
+                    Assert.Equal("7", about.lcProfileRevision.Text)
+                    Assert.Contains(about.lv.Items.Cast(Of ListViewItem), Function(i) i.Text.EndsWith("ThinKiosk.exe") AndAlso i.SubItems(1).Text <> "")
+                End Using
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
