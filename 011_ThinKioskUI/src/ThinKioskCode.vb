@@ -273,7 +273,17 @@ Module ThinKioskCode
         If nobattery = False Then
 
 
-            Dim ps As PowerStatus = SystemInformation.PowerStatus
+            Dim ps As PowerStatus
+            Try
+                ps = SystemInformation.PowerStatus
+            Catch ex As NotImplementedException
+                ' The platform has no power status to read (Mono's X11 driver): treated as a
+                ' machine without a battery.
+                Writelog("Battery status unavailable: " & ex.Message, 2)
+                nobattery = True
+                ThinKioskStartup._frmWindow.bbiBattery.Visibility = BarItemVisibility.Never
+                Return
+            End Try
 
             Select Case ps.BatteryChargeStatus
                 ' x = (x Or Charging) holds whenever the Charging bit is set, so this matches any

@@ -207,6 +207,30 @@ Namespace Shell
             End Using
         End Sub
 
+        ' The 1.5 s ticker writes the clock, reads the battery (no battery reading here: the item is
+        ' hidden) and goes on to switch the Wi-Fi poll on.
+        <Fact>
+        Public Sub TickerShowsTheClockAndGetsPastTheBattery()
+            Using f = NewWindow()
+                Globals.TKProfile.Appearance.RibbonStatusBar.Clock = Clock.time
+                Dim before = Date.Now.ToString("h:mm tt", Globalization.CultureInfo.InvariantCulture)
+                f.Show()
+                f.bsiTime.Caption = ""
+                Dim deadline = Date.Now.AddSeconds(8)
+                Do While Not f.tmrWifi.Enabled AndAlso Date.Now < deadline
+                    Application.DoEvents()
+                    For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot f).ToList()
+                        form.Close() ' an error dialog of the tick
+                    Next
+                    Threading.Thread.Sleep(50)
+                Loop
+                f.tmrTicker.Stop()
+                Assert.Contains(f.bsiTime.Caption, {before, Date.Now.ToString("h:mm tt", Globalization.CultureInfo.InvariantCulture)})
+                Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Never, f.bbiBattery.Visibility)
+                Assert.True(f.tmrWifi.Enabled)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
