@@ -231,6 +231,31 @@ Namespace Shell
             End Using
         End Sub
 
+        ' No wireless adapter here: the Wi-Fi poll shows the LAN icon (63) or no network (64);
+        ' a click opens the network picker.
+        <Fact>
+        Public Sub WifiPollShowsTheNetworkIconAndAClickOpensThePicker()
+            Using f = NewWindow()
+                Globals.IsEnterpriseLicensed = True ' a test may set the flags behind the licence check
+                Dim expected = If(PrileRex.Core.Utils.Environment.GetLocalIPAddress(True, True) IsNot Nothing, 63, 64)
+                f.Show()
+                f.tmrTicker.Stop()
+                Assert.Equal(expected, f.bbiwifistatus.ImageIndex)
+                f.bbiwifistatus.ImageIndex = -1
+                f.tmrWifi.Interval = 100
+                f.tmrWifi.Start()
+                Dim deadline = Date.Now.AddSeconds(3)
+                Do While f.bbiwifistatus.ImageIndex = -1 AndAlso Date.Now < deadline
+                    Application.DoEvents()
+                Loop
+                f.tmrWifi.Stop()
+                Assert.Equal(expected, f.bbiwifistatus.ImageIndex)
+                f.bbiwifistatus.PerformClick()
+                Application.OpenForms.OfType(Of ThinKiosk.WiFi.frmWiFi).Single().Close()
+                Globals.IsEnterpriseLicensed = False
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
