@@ -132,7 +132,10 @@ Friend Class frmScreenShot
 
                                              ' Always written as JPEG, whatever the source image
                                              ' format.
-                                             img.Save(filename, Imaging.ImageFormat.Jpeg)
+                                             ' Through a file stream, which maps the path as the attachment's read below does.
+                                             Using jpeg = IO.File.Create(filename)
+                                                 img.Save(jpeg, Imaging.ImageFormat.Jpeg)
+                                             End Using
 
                                              Dim attachment = New System.Net.Mail.Attachment(filename)
                                              Emailmessage.Attachments.Add(attachment)
