@@ -794,10 +794,12 @@ namespace DevExpress.XtraEditors
             }
         }
 
+        // The index picked last, for items that share a value (such as the null of RadioGroupItem(null, text)).
+        int selected = -1;
         public int SelectedIndex
         {
-            get => Properties.Items.GetItemIndexByValue(EditValue);
-            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
+            get => selected >= 0 && selected < Properties.Items.Count && Equals(Properties.Items[selected].Value, EditValue) ? selected : Properties.Items.GetItemIndexByValue(EditValue);
+            set { selected = value; EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null; ShowValue(); RaiseIndexChanged(); }
         }
 
         public event EventHandler SelectedIndexChanged;
@@ -805,6 +807,11 @@ namespace DevExpress.XtraEditors
         protected override void OnEditValueChanged()
         {
             base.OnEditValueChanged();
+            RaiseIndexChanged();
+        }
+
+        void RaiseIndexChanged()
+        {
             var i = SelectedIndex;
             if (i != lastIndex) { lastIndex = i; SelectedIndexChanged?.Invoke(this, EventArgs.Empty); Properties.RaiseSelectedIndexChanged(this); }
         }

@@ -41,6 +41,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
             }
 
             meStartupScript.Lines = tkProfile.ComputerSettings.StartupScript.Data.ToArray();
+            teStartupScriptTimeout.Text = tkProfile.ComputerSettings.StartupScript.Timeout.ToString();
         }
 
         public override void SaveProfile(TKProfile tkProfile)
