@@ -55,12 +55,17 @@ Namespace Shell
                 Dim splash = Application.OpenForms.OfType(Of frmSplashScreen)().Single()
                 Misc.Writelog("Waiting for a network connection...", 9)
                 SplashScreenManager.Default.SendCommand(frmSplashScreen.SplashScreenCommand.CancelVisibility, True)
-                splash.Invoke(New Action(AddressOf splash.sbCancel.PerformClick)) ' the splash has a thread of its own
+                splash.BeginInvoke(New Action(AddressOf splash.sbCancel.PerformClick)) ' clicked while the start's thread sleeps in the wait
+                Dim deadline = Date.Now.AddSeconds(5)
+                While Startup.bwaitfornetwork AndAlso Date.Now < deadline
+                    Thread.Sleep(100)
+                End While
                 Assert.Equal("Waiting for a network connection...", splash.Invoke(Function() CType(splash.Controls.Find("progressPanel1", True)(0), DevExpress.XtraWaitForm.ProgressPanel).Caption))
                 Assert.False(Startup.bwaitfornetwork)
                 Assert.False(splash.sbCancel.Enabled)
             Finally
                 SplashScreenManager.CloseDefaultSplashScreen()
+                Startup.bwaitfornetwork = True
             End Try
         End Sub
 
@@ -69,6 +74,7 @@ Namespace Shell
             Dim profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
             profile.Appearance.Language.UseLanguage.Enabled = True
             profile.Appearance.Language.UseLanguage.Data = LanguageCode.DE
+            Dim profileFile = Globals.LocalProfileFilename
             Globals.LocalProfileFilename = Path.GetTempFileName()
             File.WriteAllText(Globals.LocalProfileFilename, JsonConvert.SerializeObject(New PrileRex.Management.Interface.DeviceProfile With {.ProfileName = "Lobby", .ProfileData = TKProfile.Export(profile)}))
             Dim culture = Thread.CurrentThread.CurrentUICulture
@@ -95,6 +101,7 @@ Namespace Shell
                 For Each d In Application.OpenForms.OfType(Of frmDebug)().ToList() : d.Close() : Next
                 Thread.CurrentThread.CurrentUICulture = culture
                 File.Delete(Globals.LocalProfileFilename)
+                Globals.LocalProfileFilename = profileFile
             End Try
         End Sub
 
@@ -172,6 +179,7 @@ Namespace Shell
                 Using f = NewWindow()
                     Dim before = f.bbiLangFrench
                     f.bbiLangFrench.PerformClick()
+                    f.tmrTicker.Stop() ' restarted by the rebuild
                     Assert.Equal("fr", Registry.CurrentUser.OpenSubKey("Software\ThinKiosk").GetValue("LastLanguage"))
                     Assert.Equal("fr", Thread.CurrentThread.CurrentUICulture.Name)
                     Assert.NotSame(before, f.bbiLangFrench)
