@@ -273,6 +273,11 @@ Partial Friend Class frmWindow
     End Sub
 
     Public Sub HandleResize()
+        ' Raised on the pipe's and the system events' threads as well.
+        If Me.InvokeRequired Then
+            Me.Invoke(Sub() HandleResize())
+            Exit Sub
+        End If
         DoResize(Globals.TKProfile.Appearance.ShowMaximised)
     End Sub
 

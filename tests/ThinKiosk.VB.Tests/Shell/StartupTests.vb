@@ -124,7 +124,7 @@ Namespace Shell
         End Function
 
         <Fact>
-        Public Sub ServiceCallbacksUnlockLockSetTheBrokerIconAndClose()
+        Public Sub ServiceCallbacksSetTheBrokerIconUnlockLockRedrawAndClose()
             Using f = NewWindow()
                 Assert.True(FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseBrokerStatus, .b1 = True}).Success)
                 Assert.Equal(6, f.bbiConnection.ImageIndex)
@@ -133,6 +133,10 @@ Namespace Shell
                 FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseAdminAction, .i1 = PrileRex.Management.Interface.AdminAction.LockScreen})
                 Assert.False(f.rpAdmin.Visible)
                 Assert.False(FromService("not json").Success)
+                Globals.TKProfile.Appearance.ShowMaximised = False
+                Globals.TKProfile.Appearance.WindowPercent = 50
+                FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseVisibilityRedraw})
+                Assert.InRange(f.Width, Screen.GetWorkingArea(f).Width \ 2 - 10, Screen.GetWorkingArea(f).Width \ 2) ' half the screen, less the new border
                 FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseCloseDown})
                 Assert.False(f.Visible)
             End Using
