@@ -794,10 +794,17 @@ namespace DevExpress.XtraEditors
             }
         }
 
+        // Items often share one value (null), so the chosen index is kept while EditValue still equals its value.
+        int selected = -1;
         public int SelectedIndex
         {
-            get => Properties.Items.GetItemIndexByValue(EditValue);
-            set => EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
+            get => selected >= 0 && selected < Properties.Items.Count && Equals(Properties.Items[selected].Value, EditValue) ? selected : Properties.Items.GetItemIndexByValue(EditValue);
+            set
+            {
+                selected = value;
+                EditValue = value >= 0 && value < Properties.Items.Count ? Properties.Items[value].Value : null;
+                if (SelectedIndex != lastIndex) { lastIndex = SelectedIndex; ShowValue(); SelectedIndexChanged?.Invoke(this, EventArgs.Empty); Properties.RaiseSelectedIndexChanged(this); }
+            }
         }
 
         public event EventHandler SelectedIndexChanged;

@@ -200,7 +200,7 @@ namespace ThinKiosk.Configuration.Dialogs
                 {
                     string[] portRanges = partPortList.Split('-');
 
-                    if (!int.TryParse(portRanges[0], out portMin))
+                    if (portRanges.Length != 2 || !int.TryParse(portRanges[0], out portMin))
                     {
                         return false;
                     }

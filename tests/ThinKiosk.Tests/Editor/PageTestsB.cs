@@ -1,0 +1,426 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using DevExpress.XtraEditors;
+using PrileRex.Core.DataTypes;
+using PrileRex.Core.Products;
+using ThinKiosk.Configuration;
+using ThinKiosk.Configuration.Controls;
+using ThinKiosk.Configuration.Dialogs;
+using ThinKiosk.Configuration.Profile;
+using ThinKiosk.Configuration.ProfileTabs;
+using Xunit;
+
+namespace ThinKiosk.Tests.Editor
+{
+    // Pages J004.31-J004.52: each is reached in the editor of its edition, shows a profile value, and what a user
+    // sets on it comes back from the editor's SaveProfile; a page's own refusal of bad input is checked too.
+    [Collection("Editor")]
+    public class PageTestsB : IClassFixture<PageTestsB.Editors>
+    {
+        // One shown editor per edition for the whole class (building one takes seconds); a test run on another thread
+        // gets its own, as WinForms controls belong to the thread that made them.
+        public class Editors : IDisposable
+        {
+            readonly Dictionary<ProductType, (Thread, Form, ProfileEditor)> open = new Dictionary<ProductType, (Thread, Form, ProfileEditor)>();
+
+            public ProfileEditor For(ProductType product)
+            {
+                ProductManager.SetProduct(product);
+                if (!open.TryGetValue(product, out var entry) || entry.Item1 != Thread.CurrentThread)
+                {
+                    var editor = new ProfileEditor(product);
+                    var form = new Form();
+                    form.Controls.Add(editor);
+                    form.Show();
+                    open[product] = entry = (Thread.CurrentThread, form, editor);
+                }
+                return entry.Item3;
+            }
+
+            public void Dispose() => open.Values.ToList().ForEach(entry => entry.Item2.Dispose());
+        }
+
+        static Editors editors;
+
+        public PageTestsB(Editors fixture) => editors = fixture;
+
+        static TKProfile Saveable()
+        {
+            var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            profile.Administration.UnlockPassword = "unlock-hash";
+            profile.ThinKiosk.KioskBar.TimeFormat = Clock.Hidden;
+            return profile;
+        }
+
+        // Loads the profile into the edition's editor, lets the test use page T, and returns what the editor saves.
+        static TKProfile Edit<T>(TKProfile profile, Action<T> use, ProductType product = ProductType.ThinKiosk) where T : ProfileTabControl
+        {
+            var editor = editors.For(product);
+            editor.LoadProfile("Test", 1, "", TKProfile.Export(profile));
+            var pages = (List<ProfileTabControl>)typeof(ProfileEditor).GetField("profilePages", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(editor);
+            use(pages.SelectMany(p => p is ProfileTabContainer c ? c.Pages : new[] { p }).OfType<T>().First());
+            return TKProfile.Import(editor.SaveProfile(), product);
+        }
+
+        static string Refused<T>(TKProfile profile, Action<T> use, ProductType product = ProductType.ThinKiosk) where T : ProfileTabControl =>
+            Assert.Throws<Exception>(() => Edit(profile, use, product)).Message;
+
+        static C Get<C>(Control parent, string name) where C : Control => (C)parent.Controls.Find(name, true).First();
+
+        static void Press(object target, string handler) =>
+            target.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, new object[] { null, EventArgs.Empty });
+
+        // Runs open while a timer answers its modal dialogs: each step goes to the dialog T in turn, and once the steps
+        // are used up T is closed; any other window (a message box, a preview) is recorded and closed with boxResult.
+        // After 8 s every modal window is closed, so a test fails instead of hanging.
+        static List<string> Answer<T>(Action open, DialogResult boxResult, params Action<T>[] steps) where T : Form
+        {
+            var others = new List<string>();
+            int ticks = 0, step = 0;
+            using (var timer = new System.Windows.Forms.Timer { Interval = 100 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    var modal = Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToList();
+                    if (++ticks > 80) { modal.ForEach(f => f.Close()); return; }
+                    var other = modal.LastOrDefault(f => !(f is T));
+                    if (other != null) { others.Add(other.GetType().Name + ": " + other.Text); other.DialogResult = boxResult; return; }
+                    var dialog = modal.OfType<T>().FirstOrDefault();
+                    if (dialog == null) return;
+                    if (step < steps.Length) { var next = steps[step++]; dialog.BeginInvoke((Action)(() => next(dialog))); }
+                    else dialog.Close();
+                };
+                timer.Start();
+                open();
+            }
+            return others;
+        }
+
+        static List<string> Answer<T>(Action open, params Action<T>[] steps) where T : Form => Answer(open, DialogResult.OK, steps);
+
+        [Fact]
+        public void SessionSettingsShowAndSaveVolumeScreensaverAndRehookWindows()
+        {
+            var profile = Saveable();
+            var session = profile.ComputerSettings.SessionSettings;
+            session.SetLocalVolume = new ValueBool<int>(true, 30);
+            session.MagicFilter.RehookWindows = new ValueBool<List<string>>(true, new List<string> { "a", "b" });
+            var saved = Edit<SessionSettings>(profile, page =>
+            {
+                Assert.Equal(30, Get<TrackBarControl>(page, "tbcVolume").Value);
+                Assert.Equal("a;b;", Get<TextEdit>(page, "teRehookWindows").Text);
+                Get<CheckEdit>(page, "ceControlScreenSaver").Checked = true;
+                Get<TextEdit>(page, "teScreensaverTimeout").Text = "600";
+            }).ComputerSettings.SessionSettings;
+            Assert.Equal(30, saved.SetLocalVolume.Data);
+            Assert.Equal(new[] { "a", "b" }, saved.MagicFilter.RehookWindows.Data);
+            Assert.True(saved.ControlScreenSaver.Enabled);
+            Assert.Equal(600, saved.ControlScreenSaver.Data);
+
+            Assert.Contains("screen saver timeout", Refused<SessionSettings>(Saveable(), page =>
+            {
+                Get<CheckEdit>(page, "ceControlScreenSaver").Checked = true;
+                Get<TextEdit>(page, "teScreensaverTimeout").Text = "ten minutes";
+            }));
+        }
+
+        [Fact]
+        public void SessionSecurityShowsTheIdleActionAndSavesTheCloseAction()
+        {
+            var profile = Saveable();
+            profile.ComputerSettings.SessionSecurity.PerformIdleAction = new ValueBool<int>(true, 300);
+            profile.ComputerSettings.SessionSecurity.PerformIdleActionAction = PowerAction.Lock;
+            var saved = Edit<SessionSecurity>(profile, page =>
+            {
+                Assert.Equal(3, Get<RadioGroup>(page, "rgIdleAction").SelectedIndex);
+                Get<CheckEdit>(page, "ceThinKioskCloseAction").Checked = true;
+                Get<RadioGroup>(page, "rgThinKioskCloseAction").SelectedIndex = 2;
+            }).ComputerSettings.SessionSecurity;
+            Assert.Equal(PowerAction.Lock, saved.PerformIdleActionAction);
+            Assert.Equal(300, saved.PerformIdleAction.Data);
+            Assert.Equal(PowerAction.Shutdown, saved.ThinKioskShutdownAction.Data);
+            Assert.True(saved.ThinKioskShutdownAction.Enabled);
+
+            Assert.Contains("idle action", Refused<SessionSecurity>(profile, page => Get<TextEdit>(page, "teIdleAction").Text = ""));
+        }
+
+        [Fact]
+        public void PowerOptionsShowTheShutdownTimeAndSaveTheMonitorTimeout()
+        {
+            var profile = Saveable();
+            profile.ComputerSettings.PowerOptions.ShutdownAt = new ValueBool<long>(true, new TimeSpan(9, 30, 0).Ticks);
+            var saved = Edit<PowerOptions>(profile, page =>
+            {
+                Assert.Equal(new TimeSpan(9, 30, 0), page.tmrEditTime.Time.TimeOfDay);
+                page.ceTurnOffMonitor.Checked = true;
+                page.teMonitorTimeout.Text = "300";
+            }).ComputerSettings.PowerOptions;
+            Assert.Equal(new TimeSpan(9, 30, 0).Ticks, saved.ShutdownAt.Data);
+            Assert.Equal(300, saved.TurnMonitorOffAfter.Data);
+            Assert.True(saved.TurnMonitorOffAfter.Enabled);
+
+            Assert.Contains("power warning", Refused<PowerOptions>(profile, page => page.tePowerWarningTime.Text = "soon"));
+        }
+
+        [Fact]
+        public void SharedProxyAddressAndPortFillEveryProtocol()
+        {
+            var profile = Saveable();
+            var proxy = profile.ComputerSettings.ProxyServerSettings;
+            proxy.UseSameProxy = true;
+            proxy.ProxyAddress = "proxy.local";
+            proxy.HTTPPort = 8080;
+            var saved = Edit<ProxyServerSettings>(profile, page =>
+            {
+                Assert.Equal("proxy.local", Get<TextEdit>(page, "teSecureProxy").Text);
+                Get<TextEdit>(page, "teHTTPPort").Text = "3128";
+            }).ComputerSettings.ProxyServerSettings;
+            Assert.Equal("proxy.local", saved.FTPProxyAddress);
+            Assert.Equal(new[] { 3128, 3128, 3128 }, new[] { saved.Port, saved.SecurePort, saved.FTPPort });
+        }
+
+        [Fact]
+        public void PrivacyCombosShowAndSaveTheirSettingsAndResetAll()
+        {
+            var profile = Saveable();
+            profile.ComputerSettings.PrivacySettings.Camera = PrivacySettingValues.Deny;
+            var saved = Edit<ThinKiosk.Configuration.ProfileTabs.PrivacySettings>(profile, page =>
+            {
+                Assert.Equal(PrivacySettingValues.Deny, Get<ComboBoxEdit>(page, "ComboCamera").ToEnum<PrivacySettingValues>());
+                Get<ComboBoxEdit>(page, "ComboMicrophone").SetValue(PrivacySettingValues.Allow);
+            }).ComputerSettings.PrivacySettings;
+            Assert.Equal(PrivacySettingValues.Deny, saved.Camera);
+            Assert.Equal(PrivacySettingValues.Allow, saved.Microphone);
+
+            saved = Edit<ThinKiosk.Configuration.ProfileTabs.PrivacySettings>(profile, page => Press(page, "ButtonResetAll_Click")).ComputerSettings.PrivacySettings;
+            Assert.Equal(PrivacySettingValues.NotConfigured, saved.Camera);
+        }
+
+        [Fact]
+        public void LockScreenShowsAndSavesItsAllowances()
+        {
+            var profile = Saveable();
+            profile.ComputerSettings.LockScreen.Enabled = profile.ComputerSettings.LockScreen.AllowRestart = true;
+            var saved = Edit<LockScreen>(profile, page =>
+            {
+                Assert.True(Get<CheckEdit>(page, "ceLSAllowRestart").Checked);
+                Get<CheckEdit>(page, "ceLSAllowLogoff").Checked = true;
+            }).ComputerSettings.LockScreen;
+            Assert.True(saved.Enabled && saved.AllowRestart && saved.AllowLogoff);
+            Assert.False(saved.AllowShutdown);
+        }
+
+        static void Click(Control parent, string name) => ((IButtonControl)Get<Control>(parent, name)).PerformClick();
+
+        static Action<FrmUserMessage> Message(string title, string body) => dialog =>
+        {
+            Get<TextEdit>(dialog, "teTitle").Text = title;
+            Get<MemoEdit>(dialog, "meMessage").Text = body;
+            Click(dialog, "sbOK");
+        };
+
+        [Fact]
+        public void HelperWindowListsItsItemsInOrderAndAddsAnApplication()
+        {
+            var profile = Saveable();
+            var auth = profile.ComputerSettings.AuthenticationSettings;
+            auth.HelperWindowEnabled = true;
+            var site = new SecureBrowserSite { Guid = Guid.NewGuid(), Name = "Portal", Uri = "https://portal.example" };
+            var app = new LocalApplication { Id = Guid.NewGuid(), Name = "Notes", ApplicationPath = "notes.exe" };
+            auth.Sites.Add(site);
+            auth.Applications.Add(app);
+            auth.DisplayOrder.AddRange(new[] { site.Guid, app.Id });
+            var saved = Edit<AuthenticationSettings>(profile, page =>
+            {
+                Assert.Equal(new[] { "Portal", "Notes" }, Get<ListView>(page, "lvApps").Items.Cast<ListViewItem>().Select(i => i.Text));
+                Answer<AddEditSimpleApplication>(() => Press(page, "sbAddApp_Click"), dialog =>
+                {
+                    Get<TextEdit>(dialog, "teDisplayName").Text = "Calculator";
+                    Get<TextEdit>(dialog, "teCmdLine").Text = "calc.exe";
+                    Click(dialog, "btnAdd");
+                });
+            }).ComputerSettings.AuthenticationSettings;
+            Assert.Equal(3, saved.DisplayOrder.Distinct().Count());
+            Assert.Equal(saved.DisplayOrder[2], saved.Applications.Single(a => a.Name == "Calculator").Id);
+            Assert.Equal("https://portal.example", saved.Sites.Single().Uri);
+        }
+
+        [Fact]
+        public void SecurityCentreMessageEditedInItsDialogIsSavedAndAnEmptyTitleRefused()
+        {
+            var profile = Saveable();
+            var centre = profile.EndPointProtection.SecurityCentre;
+            centre.Enabled = centre.DisplayMessage = centre.AVEnabled = true;
+            centre.MessageAction = ContinueAction.Continue;
+            var saved = Edit<EndPointProtection>(profile, page =>
+            {
+                Assert.True(Get<CheckEdit>(page, "ceSecurityCentreAfterContinue").Checked);
+                Answer(() => Press(page, "sbSecurityCentreEditMessage_Click"), Message("Unhealthy", "Antivirus is off"));
+            }).EndPointProtection.SecurityCentre;
+            Assert.Equal("Unhealthy", saved.Message.Default.Title);
+            Assert.Equal(new[] { "Antivirus is off" }, saved.Message.Default.Message);
+            Assert.Equal(ContinueAction.Continue, saved.MessageAction);
+            Assert.True(saved.AVEnabled);
+
+            Assert.Contains("Security Centre Message title", Refused<EndPointProtection>(profile, page => { }));
+        }
+
+        [Fact]
+        public void PatchManagementShowsItsServerAndSavesTheNotificationMessage()
+        {
+            var profile = Saveable();
+            var update = profile.EndPointProtection.WindowsUpdate;
+            update.Enabled = true;
+            update.UseWSUSServer = new ValueBool<string>(true, "http://wsus.example");
+            update.DetectionDays = 3;
+            var saved = Edit<WindowsPatchManagement>(profile, page =>
+            {
+                Assert.Equal("http://wsus.example", Get<TextEdit>(page, "teWULocation").Text);
+                Get<CheckEdit>(page, "ceWPEnableUserNotification").Checked = true;
+                Answer(() => Press(page, "sbWPEditUserNotification_Click"), Message("Updates ready", "Please install"));
+            }).EndPointProtection.WindowsUpdate;
+            Assert.Equal(3, saved.DetectionDays);
+            Assert.Equal("http://wsus.example", saved.UseWSUSServer.Data);
+            Assert.True(saved.UserNotificationEnabled);
+            Assert.Equal("Updates ready", saved.UserNotificationMessage.Default.Title);
+
+            Assert.Contains("cannot be blank", Refused<WindowsPatchManagement>(profile, page => Get<TextEdit>(page, "teWULocation").Text = ""));
+        }
+
+        [Fact]
+        public void FirewallRuleAddedInItsDialogIsSavedAndABadPortRangeRefused()
+        {
+            var profile = Saveable();
+            var firewall = profile.EndPointProtection.FirewallSettings;
+            firewall.Enabled = firewall.ApplyCustomRules = true;
+            firewall.FirewallRules.Add(new FirewallRule { Name = "Block telnet", Protocol = 6, Profile = FirewallProfile.Public });
+            Action<FrmAddFirewallRule> rule(string ports) => dialog =>
+            {
+                Get<TextEdit>(dialog, "teDisplayName").Text = "Allow web";
+                Get<ComboBoxEdit>(dialog, "cbeProtocol").SelectedIndex = 1;
+                Get<CheckEdit>(dialog, "ceLocalPorts").Checked = true;
+                Get<TextEdit>(dialog, "teLocalPorts").Text = ports;
+                Click(dialog, "sbOk");
+            };
+            var boxes = new List<string>();
+            var saved = Edit<WindowsFirewallControl>(profile, page =>
+            {
+                Assert.Equal("Block telnet", Get<ListView>(page, "lvRules").Items[0].Text);
+                boxes = Answer(() => Press(page, "tsmiAddFirewallRule_Click"), rule("1-2-99999"));
+                Answer(() => Press(page, "tsmiAddFirewallRule_Click"), rule("80,443"));
+            }).EndPointProtection.FirewallSettings;
+            Assert.Single(boxes);
+            Assert.Equal(2, saved.FirewallRules.Count);
+            var added = saved.FirewallRules.Single(r => r.Name == "Allow web");
+            Assert.Equal(6, added.Protocol);
+            Assert.Equal("80,443", added.LocalPorts.Data);
+            Assert.Equal(FirewallProfile.Public, saved.FirewallRules.Single(r => r.Name == "Block telnet").Profile);
+        }
+
+        [Fact]
+        public void EndpointSecurityMessagesAndUsbBlockAreSavedAndAnEmptyTitleRefused()
+        {
+            var profile = Saveable();
+            profile.EndPointSecurity.USB.BlockMassStorageDevices = true;
+            profile.EndPointSecurity.VMDetection.MessageAction = ContinueAction.Continue;
+            var saved = Edit<EndPointSecurity>(profile, page =>
+            {
+                Assert.True(Get<CheckEdit>(page, "ceBlockUSBAccess").Checked);
+                Get<CheckEdit>(page, "ceWifiAdapterDisplayMessage").Checked = true;
+                Answer(() => Press(page, "sbWifiAdapterEditMessage_Click"), Message("Wi-Fi found", "Disable the adapter"));
+            }).EndPointSecurity;
+            Assert.True(saved.USB.BlockMassStorageDevices);
+            Assert.Equal(ContinueAction.Continue, saved.VMDetection.MessageAction);
+            Assert.True(saved.WiFiAdapter.DisplayMessage);
+            Assert.Equal("Wi-Fi found", saved.WiFiAdapter.Message.Default.Title);
+
+            Assert.Contains("Virtual Machine Detection Message title", Refused<EndPointSecurity>(profile, page => Get<CheckEdit>(page, "ceVMDetectionDisplayMessage").Checked = true));
+        }
+
+        [Fact]
+        public void UnlockPasswordIsSavedAsASaltedHashAndAnEmptyUserListRefused()
+        {
+            var profile = Saveable();
+            profile.Administration.PromptToCloseWhenUser = new ValueBool<List<string>>(true, new List<string> { "kiosk", "guest" });
+            var saved = Edit<Administration>(profile, page =>
+            {
+                Assert.Equal("kiosk,guest,", Get<TextEdit>(page, "tePromptCloseOnUserLogin").Text);
+                Answer<PasswordEntry>(() => Press(page, "sbSetUnlockPassword_Click"), dialog =>
+                {
+                    Get<TextEdit>(dialog, "tePassword").Text = Get<TextEdit>(dialog, "tePassword2").Text = "s3cret";
+                    Click(dialog, "sbOK");
+                });
+            }).Administration;
+            Assert.NotEqual("s3cret", saved.UnlockPassword);
+            Assert.True(PrileRex.Core.Security.Squiggles.CompareHashWithSalt(saved.UnlockPassword, "s3cret"));
+            Assert.Equal(new[] { "kiosk", "guest" }, saved.PromptToCloseWhenUser.Data);
+
+            Assert.Contains("users to prompt to close", Refused<Administration>(profile, page => Get<TextEdit>(page, "tePromptCloseOnUserLogin").Text = ""));
+        }
+
+        [Fact]
+        public void ScreenCaptureSmtpSettingsAreSavedAndCredentialsRequiredWhenTicked()
+        {
+            var profile = Saveable();
+            var capture = profile.Administration.ScreenCapture;
+            capture.Enabled = true;
+            capture.SMTPServerName = "mail.example";
+            capture.SMTPServerPort = 2525;
+            var saved = Edit<ScreenCapture>(profile, page =>
+            {
+                Assert.Equal("2525", Get<TextEdit>(page, "teSMTPPort").Text);
+                Get<TextEdit>(page, "teSMTPTo").Text = "help@example.com";
+            }).Administration.ScreenCapture;
+            Assert.Equal("mail.example", saved.SMTPServerName);
+            Assert.Equal(2525, saved.SMTPServerPort);
+            Assert.Equal("help@example.com", saved.ToAddress);
+
+            Assert.Contains("Username and Password", Refused<ScreenCapture>(profile, page => Get<CheckEdit>(page, "ceSMTPCredsRequired").Checked = true));
+        }
+
+        [Fact]
+        public void PackageInstallationDeferCountIsSavedAndZeroRefused()
+        {
+            var profile = Saveable();
+            profile.SoftwarePackageInstallation.InstallOnUILaunch = true;
+            profile.SoftwarePackageInstallation.CanDefer = new ValueBool<int>(true, 5);
+            var saved = Edit<SoftwarePackageInstallation>(profile, page =>
+            {
+                Assert.True(Get<CheckEdit>(page, "ceSPIDontInstallOnProfileRefresh").Checked);
+                Assert.Equal("5", Get<TextEdit>(page, "teSPIDeferInstallation").Text);
+                Get<TextEdit>(page, "teSPIDeferInstallation").Text = "7";
+            }).SoftwarePackageInstallation;
+            Assert.Equal(7, saved.CanDefer.Data);
+            Assert.True(saved.InstallOnUILaunch && saved.DontInstallOnProfileRefresh);
+
+            Assert.Contains("deferred", Refused<SoftwarePackageInstallation>(profile, page => Get<TextEdit>(page, "teSPIDeferInstallation").Text = "0"));
+        }
+
+        [Fact]
+        public void ClientPathsAndAgentOptionsAreShownAndSaved()
+        {
+            var profile = Saveable();
+            profile.ClientPaths.CitrixApplication = @"C:\Citrix\wfica32.exe";
+            profile.PrileRexVDA.Enabled = true;
+            var saved = Edit<ClientPaths>(profile, page =>
+            {
+                Assert.Equal(@"C:\Citrix\wfica32.exe", page.teICAPath.Text);
+                page.teRDPIconPath.Text = @"C:\Icons\rdp";
+            });
+            Assert.Equal(@"C:\Citrix\wfica32.exe", saved.ClientPaths.CitrixApplication);
+            Assert.Equal(@"C:\Icons\rdp", saved.ClientPaths.MicrosoftIcons);
+
+            saved = Edit<PrileRexVDA>(profile, page =>
+            {
+                Assert.True(Get<CheckEdit>(page, "ceDontSendBattery").Enabled);
+                Get<CheckEdit>(page, "ceUpdateDeviceName").Checked = Get<CheckEdit>(page, "ceUpdateDeviceNameIncludeDomain").Checked = true;
+            });
+            Assert.True(saved.PrileRexVDA.Enabled);
+            Assert.True(saved.PrileRexVDA.UpdateDeviceName.Enabled && saved.PrileRexVDA.UpdateDeviceName.Data);
+        }
+    }
+}
