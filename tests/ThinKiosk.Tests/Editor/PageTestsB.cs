@@ -6,12 +6,19 @@ using System.Threading;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
 using PrileRex.Core.DataTypes;
+using PrileRex.Core.DecisionEngine.Configuration;
+using PrileRex.ExecutionProtection.AEP.Configuration;
+using PrileRex.ExecutionProtection.AMP.Configuration;
+using PrileRex.ExecutionProtection.DEP.Configuration;
+using PrileRex.ExecutionProtection.PES.Configuration;
+using PrileRex.ExecutionProtection.SEP.Configuration;
 using PrileRex.Core.Products;
 using ThinKiosk.Configuration;
 using ThinKiosk.Configuration.Controls;
 using ThinKiosk.Configuration.Dialogs;
 using ThinKiosk.Configuration.Profile;
 using ThinKiosk.Configuration.ProfileTabs;
+using Newtonsoft.Json;
 using Xunit;
 
 namespace ThinKiosk.Tests.Editor
@@ -63,7 +70,10 @@ namespace ThinKiosk.Tests.Editor
             editor.LoadProfile("Test", 1, "", TKProfile.Export(profile));
             var pages = (List<ProfileTabControl>)typeof(ProfileEditor).GetField("profilePages", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(editor);
             use(pages.SelectMany(p => p is ProfileTabContainer c ? c.Pages : new[] { p }).OfType<T>().First());
-            return TKProfile.Import(editor.SaveProfile(), product);
+            string saved = null;
+            var conflicts = Answer(() => saved = editor.SaveProfile()); // an unexpected conflict dialog is cancelled, not left open
+            Assert.True(saved != null, string.Join(", ", conflicts));
+            return TKProfile.Import(saved, product);
         }
 
         static string Refused<T>(TKProfile profile, Action<T> use, ProductType product = ProductType.ThinKiosk) where T : ProfileTabControl =>
@@ -71,15 +81,19 @@ namespace ThinKiosk.Tests.Editor
 
         static C Get<C>(Control parent, string name) where C : Control => (C)parent.Controls.Find(name, true).First();
 
-        static void Press(object target, string handler) =>
-            target.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, new object[] { null, EventArgs.Empty });
-
-        // Runs open while a timer answers its modal dialogs: each step goes to the dialog T in turn, and once the steps
-        // are used up T is closed; any other window (a message box, a preview) is recorded and closed with boxResult.
-        // After 8 s every modal window is closed, so a test fails instead of hanging.
-        static List<string> Answer<T>(Action open, DialogResult boxResult, params Action<T>[] steps) where T : Form
+        static void Press(object target, string handler)
         {
-            var others = new List<string>();
+            var type = target.GetType();
+            while (type.GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.DeclaredOnly) == null) type = type.BaseType;
+            type.GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.DeclaredOnly).Invoke(target, new object[] { null, EventArgs.Empty });
+        }
+
+        // Runs open while a timer answers the modal windows it opens: each step in turn goes to the topmost one; once the
+        // steps are used up, any modal window left (a message box, a preview, a refused dialog) is noted and closed with
+        // boxResult. After 8 s every modal window is closed, so a test fails instead of hanging.
+        static List<string> Answer(Action open, DialogResult boxResult, params Action<Form>[] steps)
+        {
+            var closed = new List<string>();
             int ticks = 0, step = 0;
             using (var timer = new System.Windows.Forms.Timer { Interval = 100 })
             {
@@ -87,20 +101,18 @@ namespace ThinKiosk.Tests.Editor
                 {
                     var modal = Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToList();
                     if (++ticks > 80) { modal.ForEach(f => f.Close()); return; }
-                    var other = modal.LastOrDefault(f => !(f is T));
-                    if (other != null) { others.Add(other.GetType().Name + ": " + other.Text); other.DialogResult = boxResult; return; }
-                    var dialog = modal.OfType<T>().FirstOrDefault();
-                    if (dialog == null) return;
-                    if (step < steps.Length) { var next = steps[step++]; dialog.BeginInvoke((Action)(() => next(dialog))); }
-                    else dialog.Close();
+                    var top = modal.LastOrDefault();
+                    if (top == null) return;
+                    if (step < steps.Length) { var next = steps[step++]; top.BeginInvoke((Action)(() => next(top))); }
+                    else { closed.Add(top.GetType().Name + ": " + top.Text); top.DialogResult = boxResult; }
                 };
                 timer.Start();
                 open();
             }
-            return others;
+            return closed;
         }
 
-        static List<string> Answer<T>(Action open, params Action<T>[] steps) where T : Form => Answer(open, DialogResult.OK, steps);
+        static List<string> Answer(Action open, params Action<Form>[] steps) => Answer(open, DialogResult.Cancel, steps);
 
         [Fact]
         public void SessionSettingsShowAndSaveVolumeScreensaverAndRehookWindows()
@@ -216,7 +228,7 @@ namespace ThinKiosk.Tests.Editor
 
         static void Click(Control parent, string name) => ((IButtonControl)Get<Control>(parent, name)).PerformClick();
 
-        static Action<FrmUserMessage> Message(string title, string body) => dialog =>
+        static Action<Form> Message(string title, string body) => dialog =>
         {
             Get<TextEdit>(dialog, "teTitle").Text = title;
             Get<MemoEdit>(dialog, "meMessage").Text = body;
@@ -237,7 +249,7 @@ namespace ThinKiosk.Tests.Editor
             var saved = Edit<AuthenticationSettings>(profile, page =>
             {
                 Assert.Equal(new[] { "Portal", "Notes" }, Get<ListView>(page, "lvApps").Items.Cast<ListViewItem>().Select(i => i.Text));
-                Answer<AddEditSimpleApplication>(() => Press(page, "sbAddApp_Click"), dialog =>
+                Answer(() => Press(page, "sbAddApp_Click"), dialog =>
                 {
                     Get<TextEdit>(dialog, "teDisplayName").Text = "Calculator";
                     Get<TextEdit>(dialog, "teCmdLine").Text = "calc.exe";
@@ -298,7 +310,7 @@ namespace ThinKiosk.Tests.Editor
             var firewall = profile.EndPointProtection.FirewallSettings;
             firewall.Enabled = firewall.ApplyCustomRules = true;
             firewall.FirewallRules.Add(new FirewallRule { Name = "Block telnet", Protocol = 6, Profile = FirewallProfile.Public });
-            Action<FrmAddFirewallRule> rule(string ports) => dialog =>
+            Action<Form> rule(string ports) => dialog =>
             {
                 Get<TextEdit>(dialog, "teDisplayName").Text = "Allow web";
                 Get<ComboBoxEdit>(dialog, "cbeProtocol").SelectedIndex = 1;
@@ -313,7 +325,7 @@ namespace ThinKiosk.Tests.Editor
                 boxes = Answer(() => Press(page, "tsmiAddFirewallRule_Click"), rule("1-2-99999"));
                 Answer(() => Press(page, "tsmiAddFirewallRule_Click"), rule("80,443"));
             }).EndPointProtection.FirewallSettings;
-            Assert.Single(boxes);
+            Assert.Equal(new[] { "MessageBoxForm: PrileRex Profile Editor", "FrmAddFirewallRule: Add Firewall Rule" }, boxes);
             Assert.Equal(2, saved.FirewallRules.Count);
             var added = saved.FirewallRules.Single(r => r.Name == "Allow web");
             Assert.Equal(6, added.Protocol);
@@ -349,7 +361,7 @@ namespace ThinKiosk.Tests.Editor
             var saved = Edit<Administration>(profile, page =>
             {
                 Assert.Equal("kiosk,guest,", Get<TextEdit>(page, "tePromptCloseOnUserLogin").Text);
-                Answer<PasswordEntry>(() => Press(page, "sbSetUnlockPassword_Click"), dialog =>
+                Answer(() => Press(page, "sbSetUnlockPassword_Click"), dialog =>
                 {
                     Get<TextEdit>(dialog, "tePassword").Text = Get<TextEdit>(dialog, "tePassword2").Text = "s3cret";
                     Click(dialog, "sbOK");
@@ -421,6 +433,162 @@ namespace ThinKiosk.Tests.Editor
             });
             Assert.True(saved.PrileRexVDA.Enabled);
             Assert.True(saved.PrileRexVDA.UpdateDeviceName.Enabled && saved.PrileRexVDA.UpdateDeviceName.Data);
+        }
+
+        static TKProfile Srw()
+        {
+            var profile = Saveable();
+            profile.ComputerSettings.LockScreen.Enabled = true; // the session lock the edition asks for
+            return profile;
+        }
+
+        static Rule<TC, TA> OneRule<TC, TA>(string name, TC type, TA action) where TC : struct where TA : struct => new Rule<TC, TA>
+        {
+            Name = name, Enabled = true, Action = action,
+            Conditions = { new Condition<TC> { Enabled = true, Type = type, Operator = ConditionOperator.Equal, Data = "x.exe" } }
+        };
+
+        [Fact]
+        public void DualPersonaWritableLocationsAndTempStorageVolumeAreSavedAndABadSizeRefused()
+        {
+            var profile = Srw();
+            var dual = profile.EndPointSecurity.DualPersona;
+            dual.Enabled = true;
+            dual.WritableLocations = new List<string> { @"C:\Data", @"c:\data" };
+            profile.EndPointSecurity.TempStorage.VolumeSize = 512;
+            profile.EndPointSecurity.TempStorage.VolumeSizeIsMB = true;
+            var saved = Edit<DualPersona>(profile, page =>
+            {
+                Assert.Equal(1, Get<DevExpress.XtraTreeList.TreeList>(page, "tlWritableLocations").Nodes.Count);
+                Get<TextEdit>(page, "teWritableLocation").Text = @"\\server\share";
+                Click(page, "sbWritableLocationAdd");
+            }, ProductType.SecureRemoteWorker).EndPointSecurity;
+            Assert.Equal(new[] { @"C:\Data", @"\\server\share" }, saved.DualPersona.WritableLocations);
+            Assert.Equal(512, saved.TempStorage.VolumeSize);
+            Assert.True(saved.TempStorage.VolumeSizeIsMB);
+
+            Assert.Contains("Temporary Storage volume size", Refused<TempStorage>(profile, page =>
+            {
+                Get<CheckEdit>(page, "ceTSEnable").Checked = true;
+                Get<TextEdit>(page, "teTSVolumeSize").Text = "big";
+            }, ProductType.SecureRemoteWorker));
+        }
+
+        [Fact]
+        public void ValidationToolSavesTheSitePasswordHashedAndRefusesAnUploadWithoutServer()
+        {
+            var profile = Srw();
+            profile.ValidationToolSettings.WindowTitle = "Device check";
+            profile.ValidationToolSettings.ManagementServerDetails = new ValidationToolSettings.ManagementServer { IsEnabled = true, Uri = "https://manage.example" };
+            var saved = Edit<ValidationTool>(profile, page =>
+            {
+                Assert.Equal("Device check", Get<TextEdit>(page, "teValWindowTitle").Text);
+                Get<CheckEdit>(page, "ceConnectConfiguredSite").Checked = true;
+                Get<TextEdit>(page, "teValMgmtSiteUsername").Text = "uploader";
+                Answer(() => Press(page, "sbValMgmtPass_Click"), dialog =>
+                {
+                    Get<TextEdit>(dialog, "tePassword").Text = Get<TextEdit>(dialog, "tePassword2").Text = "site-pass";
+                    Click(dialog, "sbOK");
+                });
+            }, ProductType.SecureRemoteWorker).ValidationToolSettings;
+            Assert.Equal("Device check", saved.WindowTitle);
+            Assert.Equal("uploader", saved.ManagementServerDetails.Username);
+            Assert.True(PrileRex.Core.Security.Squiggles.CompareHashWithSalt(saved.ManagementServerDetails.Password, "site-pass"));
+
+            Assert.Contains("management server URI", Refused<ValidationTool>(profile, page => Get<TextEdit>(page, "teValManagementUri").Text = "", ProductType.SecureRemoteWorker));
+        }
+
+        [Fact]
+        public void BlockingByDefaultOffersTheWindowsAppsRule()
+        {
+            var profile = Saveable();
+            profile.EndPointSecurity.AEP.Enabled = true;
+            profile.EndPointSecurity.AEP.Rules.Add(OneRule("Tools", AEPConditionType.ImageName, AEPRuleAction.Allow));
+            var prompts = new List<string>();
+            var saved = Edit<ApplicationExecutionPrevention>(profile, page =>
+            {
+                Assert.Equal(1, Get<DevExpress.XtraTreeList.TreeList>(page, "tlRules").Nodes.Count);
+                prompts = Answer(() => Get<CheckEdit>(page, "CustomCheckBox").Checked = true, DialogResult.Yes);
+            }).EndPointSecurity.AEP;
+            Assert.Single(prompts);
+            Assert.Equal(AEPRuleAction.Block, saved.DefaultAction);
+            Assert.Equal(new[] { "Tools", TKProfile.CreateDefaultWindowsAppsRule().Name }, saved.Rules.Select(r => r.Name));
+        }
+
+        [Fact]
+        public void RuleBuiltInTheRuleEditorIsPreviewedAndSaved()
+        {
+            var profile = Saveable();
+            profile.EndPointSecurity.AEP.Enabled = true;
+            string preview = null;
+            var saved = Edit<ApplicationExecutionPrevention>(profile, page => Answer(() => Press(page, "tsmiRulesAdd_Click"),
+                dialog =>
+                {
+                    Get<TextEdit>(dialog, "teRuleName").Text = "Block games";
+                    Get<ComboBoxEdit>(dialog, "cbeRuleAction").SetValue(AEPRuleAction.Block);
+                    Get<ComboBoxEdit>(dialog, "cbeConditionType").SetValue(AEPConditionType.ImageName);
+                    Get<ComboBoxEdit>(dialog, "cbeData").Text = "solitaire.exe";
+                    Click(dialog, "sbAdd");
+                    Click(dialog, "sbPreview");
+                },
+                window => { preview = window.GetType().Name; window.Close(); },
+                dialog => Click(dialog, "sbOK"))).EndPointSecurity.AEP;
+            Assert.StartsWith("GraphPreviewWindow", preview);
+            var rule = saved.Rules.Single();
+            Assert.Equal(("Block games", AEPRuleAction.Block), (rule.Name, rule.Action));
+            Assert.Equal(new[] { (AEPConditionType.ImageName, "solitaire.exe") }, rule.Conditions.Select(c => (c.Type, c.Data)));
+        }
+
+        [Fact]
+        public void OfflineModuleDriverAndProcessRuleListsAreShownAndSaved()
+        {
+            var profile = Srw();
+            var security = profile.EndPointSecurity;
+            security.AEPOffline.Rules.Add(OneRule("Offline", AEPConditionType.ImageName, AEPRuleAction.Allow));
+            security.AMP.Rules.Add(OneRule("Module", AMPConditionType.ImageName, AMPRuleAction.Block));
+            security.DEP.Rules.Add(OneRule("Driver", AMPConditionType.ImageName, DEPRuleAction.Block));
+            security.PES.Rules.Add(OneRule("Process", PESConditionType.ImageName, PESRuleAction.CreateThread));
+            void Enable<T>(T page) where T : ProfileTabControl
+            {
+                Assert.Equal(1, Get<DevExpress.XtraTreeList.TreeList>(page, "tlRules").Nodes.Count);
+                Get<CheckEdit>(page, "ceEnabled").Checked = true;
+            }
+            var saved = Edit<ApplicationExecutionPreventionOffline>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
+            Assert.True(saved.AEPOffline.Enabled);
+            Assert.Equal("Offline", saved.AEPOffline.Rules.Single().Name);
+            saved = Edit<ApplicationModuleProtection>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
+            Assert.True(saved.AMP.Enabled);
+            Assert.Equal("Module", saved.AMP.Rules.Single().Name);
+            saved = Edit<DriverExecutionProtection>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
+            Assert.True(saved.DEP.Enabled);
+            Assert.Equal(DEPRuleAction.Block, saved.DEP.Rules.Single().Action);
+            saved = Edit<ProcessExecutionSecurity>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
+            Assert.True(saved.PES.Enabled);
+            Assert.Equal(PESRuleAction.CreateThread, saved.PES.Rules.Single().Action);
+        }
+
+        [Fact]
+        public void ServiceRuleKeepsWhenItAppliesAndNeedsAtLeastOneMoment()
+        {
+            var profile = Saveable();
+            profile.EndPointSecurity.SEP.Enabled = true;
+            bool okWithoutMoment = true;
+            var saved = Edit<ServiceExecutionPrevention>(profile, page => Answer(() => Press(page, "tsmiRulesAdd_Click"), dialog =>
+            {
+                Get<TextEdit>(dialog, "teRuleName").Text = "Spooler";
+                Get<ComboBoxEdit>(dialog, "cbeConditionType").SetValue(SEPConditionType.ProcessName);
+                Get<ComboBoxEdit>(dialog, "cbeData").Text = "spoolsv.exe";
+                Click(dialog, "sbAdd");
+                Get<CheckEdit>(dialog, "ceApplyStartup").Checked = Get<CheckEdit>(dialog, "ceApplyRepeat").Checked = false;
+                okWithoutMoment = Get<Control>(dialog, "sbOK").Enabled;
+                Get<CheckEdit>(dialog, "ceApplyLogout").Checked = true;
+                Click(dialog, "sbOK");
+            })).EndPointSecurity.SEP;
+            Assert.False(okWithoutMoment);
+            var rule = saved.Rules.Single();
+            Assert.Equal(("Spooler", "spoolsv.exe"), (rule.Name, rule.Conditions.Single().Data));
+            var moments = JsonConvert.DeserializeObject<SEPAdditionalData>((string)rule.CustomData);
+            Assert.Equal((false, false, true), (moments.IsStartup, moments.IsRepeat, moments.IsLogout));
         }
     }
 }
