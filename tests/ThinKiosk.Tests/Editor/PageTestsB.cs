@@ -1,5 +1,10 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading.Tasks;
 using System.Linq;
 using System.Reflection;
 using System.Threading;
@@ -374,24 +379,74 @@ namespace ThinKiosk.Tests.Editor
             Assert.Contains("users to prompt to close", Refused<Administration>(profile, page => Get<TextEdit>(page, "tePromptCloseOnUserLogin").Text = ""));
         }
 
-        [Fact]
-        public void ScreenCaptureSmtpSettingsAreSavedAndCredentialsRequiredWhenTicked()
+        // A one-message SMTP server on this machine for the page's Test button; it gives up after 5 s.
+        static string ReceiveOneMail(TcpListener listener)
         {
+            using (var client = listener.AcceptTcpClient())
+            using (var stream = client.GetStream())
+            {
+                client.ReceiveTimeout = 5000;
+                var reader = new StreamReader(stream);
+                var writer = new StreamWriter(stream) { AutoFlush = true, NewLine = "\r\n" };
+                var mail = new StringBuilder();
+                writer.WriteLine("220 test");
+                for (string line; (line = reader.ReadLine()) != null;)
+                {
+                    if (line.StartsWith("DATA")) { writer.WriteLine("354 go"); while ((line = reader.ReadLine()) != "." && line != null) mail.AppendLine(line); }
+                    if (line != null && line.StartsWith("QUIT")) { writer.WriteLine("221 bye"); break; }
+                    writer.WriteLine("250 ok");
+                }
+                return mail.ToString();
+            }
+        }
+
+        [Fact]
+        public void ScreenCaptureSmtpSettingsAreSavedTestedAndCredentialsRequiredWhenTicked()
+        {
+            var listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            var port = ((IPEndPoint)listener.LocalEndpoint).Port;
+            var received = Task.Run(() => ReceiveOneMail(listener));
             var profile = Saveable();
             var capture = profile.Administration.ScreenCapture;
             capture.Enabled = true;
-            capture.SMTPServerName = "mail.example";
-            capture.SMTPServerPort = 2525;
+            capture.SMTPServerName = "localhost";
+            capture.SMTPServerPort = port;
+            capture.FromAddress = "kiosk@example.com";
+            capture.Subject = "Screen capture";
+            var boxes = new List<string>();
             var saved = Edit<ScreenCapture>(profile, page =>
             {
-                Assert.Equal("2525", Get<TextEdit>(page, "teSMTPPort").Text);
+                Assert.Equal(port.ToString(), Get<TextEdit>(page, "teSMTPPort").Text);
                 Get<TextEdit>(page, "teSMTPTo").Text = "help@example.com";
+                boxes = Answer(() => Press(page, "sbTestEmailSettings_Click"));
             }).Administration.ScreenCapture;
-            Assert.Equal("mail.example", saved.SMTPServerName);
-            Assert.Equal(2525, saved.SMTPServerPort);
-            Assert.Equal("help@example.com", saved.ToAddress);
+            listener.Stop();
+            Assert.True(received.Wait(5000));
+            Assert.Contains("Subject: Screen capture", received.Result);
+            Assert.Single(boxes);
+            Assert.Equal(("localhost", port, "help@example.com"), (saved.SMTPServerName, saved.SMTPServerPort, saved.ToAddress));
 
             Assert.Contains("Username and Password", Refused<ScreenCapture>(profile, page => Get<CheckEdit>(page, "ceSMTPCredsRequired").Checked = true));
+        }
+
+        [Fact]
+        public void RegistryValueAddedInItsDialogIsSavedOnceItsDataIsANumber()
+        {
+            bool acceptedText = true;
+            var saved = Edit<RegistryValues>(Saveable(), page => Answer(() => Press(page, "tsmRegAdd_Click"), dialog =>
+            {
+                Get<ComboBoxEdit>(dialog, "cbeLocation").SelectedIndex = 1;
+                Get<ComboBoxEdit>(dialog, "cbeValueType").SelectedIndex = 3;
+                Get<TextEdit>(dialog, "teKey").Text = @"Software\Kiosk";
+                Get<TextEdit>(dialog, "teValueName").Text = "Retries";
+                Get<TextEdit>(dialog, "teValueData").Text = "three";
+                acceptedText = Get<Control>(dialog, "sbOK").Enabled;
+                Get<TextEdit>(dialog, "teValueData").Text = "3";
+                Click(dialog, "sbOK");
+            })).ComputerSettings.RegistrySettings.Single();
+            Assert.False(acceptedText);
+            Assert.Equal((RegistryValueHive.CurrentUser, RegistryValueType.REG_DWORD, "Retries", "3"), (saved.Hive, saved.ValueType, saved.ValueName, saved.ValueData));
         }
 
         [Fact]
