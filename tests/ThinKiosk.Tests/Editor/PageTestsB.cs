@@ -287,7 +287,7 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
-        public void PatchManagementShowsItsServerAndSavesTheNotificationMessage()
+        public void PatchManagementShowsItsServerAndSavesTheNotificationMessageAndIgnoreList()
         {
             var profile = Saveable();
             var update = profile.EndPointProtection.WindowsUpdate;
@@ -299,7 +299,14 @@ namespace ThinKiosk.Tests.Editor
                 Assert.Equal("http://wsus.example", Get<TextEdit>(page, "teWULocation").Text);
                 Get<CheckEdit>(page, "ceWPEnableUserNotification").Checked = true;
                 Answer(() => Press(page, "sbWPEditUserNotification_Click"), Message("Updates ready", "Please install"));
+                Get<CheckEdit>(page, "ceIgnoreUpdates").Checked = true;
+                Answer(() => Press(page, "sbIgnoreList_Click"),
+                    list => Click(list, "sbAddUpdate"),
+                    add => { Get<TextEdit>(add, "teUpdateName").Text = "KB5001"; Press(add, "sbAddEdit_Click"); },
+                    list => Click(list, "sbClose"));
             }).EndPointProtection.WindowsUpdate;
+            Assert.Equal(new[] { "KB5001" }, saved.IgnoreUpdates.Data);
+            Assert.True(saved.IgnoreUpdates.Enabled);
             Assert.Equal(3, saved.DetectionDays);
             Assert.Equal("http://wsus.example", saved.UseWSUSServer.Data);
             Assert.True(saved.UserNotificationEnabled);
