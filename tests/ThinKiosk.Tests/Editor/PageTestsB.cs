@@ -537,14 +537,16 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
-        public void ValidationToolSavesTheSitePasswordHashedAndRefusesAnUploadWithoutServer()
+        public void ValidationToolShowsItsJsonExampleSavesTheSitePasswordHashedAndRefusesAnUploadWithoutServer()
         {
             var profile = Srw();
             profile.ValidationToolSettings.WindowTitle = "Device check";
             profile.ValidationToolSettings.ManagementServerDetails = new ValidationToolSettings.ManagementServer { IsEnabled = true, Uri = "https://manage.example" };
+            string example = null;
             var saved = Edit<ValidationTool>(profile, page =>
             {
                 Assert.Equal("Device check", Get<TextEdit>(page, "teValWindowTitle").Text);
+                Answer(() => Press(page, "SimpleButton1_Click"), window => { example = Get<Control>(window, "meText").Text; window.Close(); });
                 Get<CheckEdit>(page, "ceConnectConfiguredSite").Checked = true;
                 Get<TextEdit>(page, "teValMgmtSiteUsername").Text = "uploader";
                 Answer(() => Press(page, "sbValMgmtPass_Click"), dialog =>
@@ -554,6 +556,7 @@ namespace ThinKiosk.Tests.Editor
                 });
             }, ProductType.SecureRemoteWorker).ValidationToolSettings;
             Assert.Equal("Device check", saved.WindowTitle);
+            Assert.Contains("\"WindowTitle\": \"Device check\"", example);
             Assert.Equal("uploader", saved.ManagementServerDetails.Username);
             Assert.True(PrileRex.Core.Security.Squiggles.CompareHashWithSalt(saved.ManagementServerDetails.Password, "site-pass"));
 
