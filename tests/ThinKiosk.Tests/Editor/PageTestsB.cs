@@ -53,7 +53,13 @@ namespace ThinKiosk.Tests.Editor
                 return entry.Item3;
             }
 
-            public void Dispose() => open.Values.ToList().ForEach(entry => entry.Item2.Dispose());
+            readonly ProductType before = ProductManager.Product;
+
+            public void Dispose()
+            {
+                open.Values.ToList().ForEach(entry => entry.Item2.Dispose());
+                ProductManager.SetProduct(before);
+            }
         }
 
         static Editors editors;
