@@ -34,8 +34,8 @@ namespace ThinKiosk.Tests.Connectors
                 while (listener.IsListening)
                 {
                     var ctx = listener.GetContext();
-                    var id = (HttpListenerBasicIdentity)ctx.User.Identity;
-                    if (id.Name != "ann" || id.Password != "pw")
+                    var id = ctx.User?.Identity as HttpListenerBasicIdentity; // none when the client sent no credentials yet
+                    if (id?.Name != "ann" || id.Password != "pw")
                     {
                         ctx.Response.StatusCode = 401;
                         ctx.Response.AddHeader("WWW-Authenticate", "Basic realm=\"feed\"");
