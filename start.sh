@@ -12,7 +12,7 @@ esac
 [ -f "$exe" ] || dotnet build ThinKiosk.sln -nologo -v q -clp:NoSummary >/dev/null
 export MONO_IOMAP=all
 # Windows folders the programs read through Environ (case-sensitive on Linux); userinit.exe's stand-in is out/system32.
-export systemroot="${systemroot:-$PWD/out}" appdata="${appdata:-$HOME/.config}"
+export systemroot="${systemroot:-$PWD/out}" appdata="${appdata:-$HOME/.config}" temp="${temp:-${TMPDIR:-/tmp}}"
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a mono "$exe" "$@"
 else
