@@ -586,28 +586,37 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal(new[] { "Tools", TKProfile.CreateDefaultWindowsAppsRule().Name }, saved.Rules.Select(r => r.Name));
         }
 
+        static void AddCondition(Form dialog, AEPConditionType type, string data)
+        {
+            Get<ComboBoxEdit>(dialog, "cbeConditionType").SetValue(type);
+            Get<ComboBoxEdit>(dialog, "cbeData").Text = data;
+            Click(dialog, "sbAdd");
+        }
+
         [Fact]
-        public void RuleBuiltInTheRuleEditorIsPreviewedAndSaved()
+        public void RuleWithAParentRuleIsPreviewedAndSaved()
         {
             var profile = Saveable();
             profile.EndPointSecurity.AEP.Enabled = true;
-            string preview = null;
+            int previewBoxes = 0;
             var saved = Edit<ApplicationExecutionPrevention>(profile, page => Answer(() => Press(page, "tsmiRulesAdd_Click"),
                 dialog =>
                 {
                     Get<TextEdit>(dialog, "teRuleName").Text = "Block games";
                     Get<ComboBoxEdit>(dialog, "cbeRuleAction").SetValue(AEPRuleAction.Block);
-                    Get<ComboBoxEdit>(dialog, "cbeConditionType").SetValue(AEPConditionType.ImageName);
-                    Get<ComboBoxEdit>(dialog, "cbeData").Text = "solitaire.exe";
-                    Click(dialog, "sbAdd");
-                    Click(dialog, "sbPreview");
+                    AddCondition(dialog, AEPConditionType.ImageName, "solitaire.exe");
+                    Click(dialog, "sbParentAdd");
                 },
-                window => { preview = window.GetType().Name; window.Close(); },
+                parent => { AddCondition(parent, AEPConditionType.ImageName, "explorer.exe"); Click(parent, "sbOK"); },
+                dialog => Click(dialog, "sbPreview"),
+                preview => { previewBoxes = Get<Control>(preview, "PanelPreview").Controls.OfType<Configuration.Controls.Preview.PreviewElementControl>().Count(); preview.Close(); },
                 dialog => Click(dialog, "sbOK"))).EndPointSecurity.AEP;
-            Assert.StartsWith("GraphPreviewWindow", preview);
+            Assert.Equal(2, previewBoxes); // the program's conditions and its parent's
             var rule = saved.Rules.Single();
             Assert.Equal(("Block games", AEPRuleAction.Block), (rule.Name, rule.Action));
             Assert.Equal(new[] { (AEPConditionType.ImageName, "solitaire.exe") }, rule.Conditions.Select(c => (c.Type, c.Data)));
+            var parentRule = JsonConvert.DeserializeObject<Rule<AEPConditionType, AEPRuleAction>>(rule.Extender.FirstOrDefault(RuleExtenderTypes.ParentRuleData));
+            Assert.Equal(("Block games Parent Rule", "explorer.exe"), (parentRule.Name, parentRule.Conditions.Single().Data));
         }
 
         [Fact]
