@@ -47,7 +47,7 @@ Namespace Shell
         End Sub
 
         <Fact>
-        Public Sub SplashShowsStatusAndItsCancelEndsTheNetworkWait()
+        Public Sub SplashShowsStatusItsCancelEndsTheNetworkWaitAndWiFiOpensThePicker()
             Misc.SetupLogging()
             Startup.bwaitfornetwork = True
             SplashScreenManager.ShowForm(GetType(frmSplashScreen))
@@ -63,6 +63,11 @@ Namespace Shell
                 Assert.Equal("Waiting for a network connection...", splash.Invoke(Function() CType(splash.Controls.Find("progressPanel1", True)(0), DevExpress.XtraWaitForm.ProgressPanel).Caption))
                 Assert.False(Startup.bwaitfornetwork)
                 Assert.False(splash.sbCancel.Enabled)
+                ThinKiosk.UI.Variables._osv = New PrileRex.Core.Utils.OSDetection()
+                SplashScreenManager.Default.SendCommand(frmSplashScreen.SplashScreenCommand.WifiVisibility, True)
+                splash.Invoke(New Action(AddressOf splash.sbWiFi.PerformClick))
+                Dim picker = Application.OpenForms.OfType(Of ThinKiosk.WiFi.frmWiFi)().Single()
+                picker.Invoke(New Action(AddressOf picker.Close))
             Finally
                 SplashScreenManager.CloseDefaultSplashScreen()
                 Startup.bwaitfornetwork = True
