@@ -13,6 +13,8 @@ esac
 export MONO_IOMAP=all
 # Windows folders the programs read through Environ (case-sensitive on Linux); userinit.exe's stand-in is out/system32.
 export systemroot="${systemroot:-$PWD/out}" appdata="${appdata:-$HOME/.config}" temp="${temp:-${TMPDIR:-/tmp}}"
+# A Windows user always has a UI culture; under the C locale Mono has none.
+case "${LANG:-C}" in C|C.*|POSIX) export LANG=en_US.UTF-8 ;; esac
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a mono "$exe" "$@"
 else
