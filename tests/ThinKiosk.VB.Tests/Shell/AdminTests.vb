@@ -89,17 +89,23 @@ Namespace Shell
         <Fact>
         Public Sub ExportLogsZipsTheLogsTheInventoryAndTheProfile()
             Dim appdata = TempFolder(), zip = Path.Combine(appdata, "logs.zip")
+            Dim oldAppdata = {Environment.GetEnvironmentVariable("Appdata"), Environment.GetEnvironmentVariable("appdata")}
             Environment.SetEnvironmentVariable("Appdata", appdata)
             Environment.SetEnvironmentVariable("appdata", appdata)
-            Using f = NewWindow()
-                Misc.Writelog("export probe", 3)
-                ' The save dialog is answered as a user picks a file: its name is set and confirmed.
-                WithDialogs(f, Sub(dialog)
-                                   f.sfdLogs.FileName = zip
-                                   GetType(FileDialog).GetMethod("OnFileOk", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.sfdLogs, {New System.ComponentModel.CancelEventArgs()})
-                                   dialog.Close()
-                               End Sub, AddressOf f.BBIExportLogs.PerformClick)
-            End Using
+            Try
+                Using f = NewWindow()
+                    Misc.Writelog("export probe", 3)
+                    ' The save dialog is answered as a user picks a file: its name is set and confirmed.
+                    WithDialogs(f, Sub(dialog)
+                                       f.sfdLogs.FileName = zip
+                                       GetType(FileDialog).GetMethod("OnFileOk", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.sfdLogs, {New System.ComponentModel.CancelEventArgs()})
+                                       dialog.Close()
+                                   End Sub, AddressOf f.BBIExportLogs.PerformClick)
+                End Using
+            Finally
+                Environment.SetEnvironmentVariable("Appdata", oldAppdata(0))
+                Environment.SetEnvironmentVariable("appdata", oldAppdata(1))
+            End Try
             Using archive = IO.Compression.ZipFile.OpenRead(zip)
                 Dim text = Function(name As String) New StreamReader(archive.GetEntry(name).Open()).ReadToEnd()
                 Assert.Contains("export probe", text("debugwindow.txt"))
