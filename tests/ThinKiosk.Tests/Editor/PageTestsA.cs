@@ -55,9 +55,11 @@ namespace ThinKiosk.Tests.Editor
 
         // Runs act while a timer hands each window it opens, in turn, to the next step (which fills it and presses a button);
         // a window with no step left (a message box) is closed and its text kept. After 15 s every new window is closed, so nothing hangs.
+        // The dialogs are disposed here, on their own thread, rather than left to the finalizer.
         static List<string> Dialogs(Action act, params Action<Form>[] steps)
         {
-            var handled = new HashSet<Form>(Application.OpenForms.Cast<Form>());
+            var before = Application.OpenForms.Cast<Form>().ToList();
+            var handled = new HashSet<Form>(before);
             var messages = new List<string>();
             int ticks = 0, next = 0;
             using (var timer = new Timer { Interval = 100 })
@@ -76,6 +78,7 @@ namespace ThinKiosk.Tests.Editor
                 timer.Start();
                 act();
             }
+            foreach (var form in handled.Except(before)) form.Dispose();
             return messages;
         }
 
