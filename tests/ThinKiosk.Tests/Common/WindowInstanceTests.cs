@@ -6,7 +6,7 @@ using Xunit;
 namespace ThinKiosk.Tests.Common
 {
     // J003.3: the form is created on its own thread with its own message loop, and exists when the
-    // constructor returns.
+    // constructor returns; closing it ends the loop.
     public class WindowInstanceTests
     {
         public class Probe : Form
@@ -23,6 +23,10 @@ namespace ThinKiosk.Tests.Common
                 Assert.Equal("probe", form.Text);
                 int thread = (int)form.Invoke(new System.Func<int>(() => Thread.CurrentThread.ManagedThreadId));
                 Assert.NotEqual(Thread.CurrentThread.ManagedThreadId, thread);
+                // Closing the form ends its message loop; a loop left running would take X events from the other tests' windows.
+                var ended = instance.DisposedEvent;
+                instance.Invoke(form.Close);
+                Assert.True(ended.WaitOne(5000));
             }
         }
     }
