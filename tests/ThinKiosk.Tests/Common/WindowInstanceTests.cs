@@ -1,3 +1,4 @@
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using ThinKiosk.Common.UI;
@@ -24,8 +25,15 @@ namespace ThinKiosk.Tests.Common
                 int thread = (int)form.Invoke(new System.Func<int>(() => Thread.CurrentThread.ManagedThreadId));
                 Assert.NotEqual(Thread.CurrentThread.ManagedThreadId, thread);
                 // Closing the form ends its message loop; a loop left running would take X events from the other tests' windows.
+                // Mono posts the quit of a loop with no main form to the process's first UI thread, so the loop is given its form first.
                 var ended = instance.DisposedEvent;
-                instance.Invoke(form.Close);
+                instance.Invoke(() =>
+                {
+                    var thread = typeof(Application).GetNestedType("MWFThread", BindingFlags.NonPublic)?.GetProperty("Current", BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic)?.GetValue(null);
+                    var context = (ApplicationContext)thread?.GetType().GetProperty("Context", BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic)?.GetValue(thread);
+                    if (context != null) context.MainForm = form;
+                    form.Close();
+                });
                 Assert.True(ended.WaitOne(5000));
             }
         }

@@ -393,7 +393,7 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
-        public void UrlFilteringAddsARuleThroughItsDialogWhichRefusesAnEmptyFilter()
+        public void UrlFilteringAddsARuleThroughItsDialogWhichRefusesAnEmptyFilterAndEditsTheBlockedMessage()
         {
             var saved = RoundTrip(new UrlFiltering(ProductType.ThinKiosk), Default(), page =>
             {
@@ -406,7 +406,14 @@ namespace ThinKiosk.Tests.Editor
                     Click(f, "sbOK");
                 });
                 Assert.Equal(new[] { "Please enter a filter." }, messages);
+                Dialogs(() => Click(page, "sbEditMessage"), f =>
+                {
+                    C<TextEdit>(f, "teTitle").Text = "Blocked";
+                    C<MemoEdit>(f, "meMessage").Text = "Ask the front desk";
+                    Click(f, "sbOK");
+                });
             });
+            Assert.Equal(("Blocked", "Ask the front desk"), (saved.SecureBrowser.UrlFilters.BlockedUrlTitle, saved.SecureBrowser.UrlFilters.BlockedUrlMessage));
             var rule = saved.SecureBrowser.UrlFilters.Rules.Single();
             Assert.Equal(("Ads", "ads.example", UrlFilterAction.Block), (rule.Name, rule.Filter, rule.Action));
             Assert.True(saved.SecureBrowser.UrlFilters.Enabled);
@@ -459,7 +466,7 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
-        public void APWindowsUpdateSavesAnIgnoredUpdateAddedInItsListDialogs()
+        public void APWindowsUpdateSavesAnIgnoredUpdateAndAFailedCheckMessageWhoseDialogRefusesAnEmptyTitle()
         {
             var saved = RoundTrip(new APWindowsUpdate(), Default(), page =>
             {
@@ -468,7 +475,17 @@ namespace ThinKiosk.Tests.Editor
                 Dialogs(() => Click(page, "sbIgnoreList"),
                     list => { Click(list, "sbAddUpdate"); Click(list, "sbClose"); },
                     add => { C<TextEdit>(add, "teUpdateName").Text = "KB5000001"; Click(add, "sbAddEdit"); });
+                var messages = Dialogs(() => Click(page, "sbWPEditFailedUpdateCheck"), f =>
+                {
+                    C<TextEdit>(f, "teTitle").Text = "";
+                    Click(f, "sbOK");
+                    C<TextEdit>(f, "teTitle").Text = "Updates failed";
+                    C<MemoEdit>(f, "meMessage").Lines = new[] { "Call the help desk" };
+                    Click(f, "sbOK");
+                });
+                Assert.Equal(new[] { "Please enter a title and a message." }, messages);
             });
+            Assert.Equal(("Updates failed", "Call the help desk"), (saved.AccessPolicies.WindowsUpdate.FailedUpdateCheckMessage.Default.Title, saved.AccessPolicies.WindowsUpdate.FailedUpdateCheckMessage.Default.Message.Single()));
             Assert.Equal(new[] { "KB5000001" }, saved.AccessPolicies.WindowsUpdate.IgnoreUpdates.Data);
             Assert.True(saved.AccessPolicies.WindowsUpdate.IgnoreUpdates.Enabled);
             Assert.Equal(30, saved.AccessPolicies.WindowsUpdate.UpdatesOlderThan.Data);
