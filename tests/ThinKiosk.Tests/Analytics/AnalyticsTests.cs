@@ -225,9 +225,16 @@ namespace ThinKiosk.Tests.Analytics
 
         private static void WaitFor(Func<bool> condition)
         {
-            for (int i = 0; i < 100 && !condition(); i++)
+            for (int i = 0; i < 100 && !Holds(condition); i++)
                 Thread.Sleep(100);
             Assert.True(condition());
+        }
+
+        // A read that meets the service's write lock is tried again.
+        private static bool Holds(Func<bool> condition)
+        {
+            try { return condition(); }
+            catch (SQLiteException) { return false; }
         }
 
         private static int FreePort()
