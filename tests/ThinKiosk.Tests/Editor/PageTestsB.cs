@@ -106,6 +106,8 @@ namespace ThinKiosk.Tests.Editor
         {
             var closed = new List<string>();
             int ticks = 0, step = 0;
+            Form lastTop = null;
+            bool running = false;
             using (var timer = new System.Windows.Forms.Timer { Interval = 100 })
             {
                 timer.Tick += (s, e) =>
@@ -113,8 +115,14 @@ namespace ThinKiosk.Tests.Editor
                     var modal = Application.OpenForms.Cast<Form>().Where(f => f.Modal && f.Visible).ToList();
                     if (++ticks > 80) { modal.ForEach(f => f.Close()); return; }
                     var top = modal.LastOrDefault();
-                    if (top == null) return;
-                    if (step < steps.Length) { var next = steps[step++]; top.BeginInvoke((Action)(() => next(top))); }
+                    if (top == null || (running && top == lastTop)) return; // the last step is still at work in this window
+                    if (step < steps.Length)
+                    {
+                        var next = steps[step++];
+                        lastTop = top;
+                        running = true;
+                        top.BeginInvoke((Action)(() => { try { next(top); } finally { running = false; } }));
+                    }
                     else { closed.Add(top.GetType().Name + ": " + top.Text); top.DialogResult = boxResult; }
                 };
                 timer.Start();
