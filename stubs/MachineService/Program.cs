@@ -69,10 +69,6 @@ namespace MachineService
                 case IPCCommand.CMD_DRELAUNCH:
                     Relaunch(request.i1);
                     break;
-                case IPCCommand.TASK_EXPLORER:
-                    // An administrator starts Explorer from the shell: this session keeps it running.
-                    Log("Explorer allowed for " + Environment.UserName);
-                    break;
                 case IPCCommand.DisableAutoLogon:
                     using (var key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"))
                         key.SetValue("AutoAdminLogon", "0");
