@@ -6,6 +6,7 @@ using System.Net.Sockets;
 using System.Threading;
 using System.Windows.Forms;
 using Microsoft.VisualBasic.Devices;
+using Microsoft.Win32;
 using Newtonsoft.Json;
 using PrileRex.Core.Products;
 using PrileRex.Management.Interface;
@@ -41,8 +42,8 @@ namespace PrileRex.VDA
         {
             var resp = new GetFixedDataResponse
             {
-                ProductType = ProductType.ThinKiosk,
                 Version = typeof(Client).Assembly.GetName().Version,
+                DeviceId = GetDeviceId(),
                 UIRunning = System.Diagnostics.Process.GetProcessesByName("ThinKiosk").Length > 0
             };
 
@@ -51,11 +52,19 @@ namespace PrileRex.VDA
             if (File.Exists(fileName))
             {
                 var profile = JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(fileName));
+                resp.ProductType = profile.ProductType;
                 resp.ProfileName = profile.ProfileName;
                 resp.ProfileGuid = profile.ProfileId;
                 resp.ProfileRevision = profile.ProfileRevision;
             }
             return resp;
+        }
+
+        /// <summary>This machine's id, as the shell names it: Windows' MachineGuid (empty where there is none).</summary>
+        private static Guid GetDeviceId()
+        {
+            using (var key = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\Microsoft\Cryptography"))
+                return Guid.TryParse(key?.GetValue("MachineGuid") as string, out var id) ? id : Guid.Empty;
         }
 
         private static GetDynamicDataResponse GetDynamicData()

@@ -51,10 +51,10 @@ namespace ThinKiosk.Tests.Vda
             JsonConvert.DeserializeObject<Response>(Send(JsonConvert.SerializeObject(new Request { Type = type, Key = key })));
 
         [Fact]
-        public void FixedDataIsEncryptedUnderTheKeySentByTheRequesterAndNamesTheActiveProfile()
+        public void FixedDataIsEncryptedUnderTheKeySentByTheRequesterAndNamesTheActiveProfileAndItsProduct()
         {
             var file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LocalProfile.json");
-            var profile = new DeviceProfile { ProfileId = Guid.NewGuid(), ProfileName = "Ward 3", ProfileRevision = 4 };
+            var profile = new DeviceProfile { ProfileId = Guid.NewGuid(), ProductType = ProductType.SecureRemoteWorker, ProfileName = "Ward 3", ProfileRevision = 4 };
             File.WriteAllText(file, JsonConvert.SerializeObject(profile));
             try
             {
@@ -62,7 +62,7 @@ namespace ThinKiosk.Tests.Vda
 
                 Assert.Equal(ResponseStatus.Success, response.Status);
                 var data = VdaServer.Decrypt<GetFixedDataResponse>(response);
-                Assert.Equal(ProductType.ThinKiosk, data.ProductType);
+                Assert.Equal(ProductType.SecureRemoteWorker, data.ProductType);
                 Assert.Equal(typeof(Client).Assembly.GetName().Version, data.Version);
                 Assert.Equal((profile.ProfileName, profile.ProfileId, 4), (data.ProfileName, data.ProfileGuid, data.ProfileRevision));
             }
