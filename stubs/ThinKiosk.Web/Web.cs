@@ -1,13 +1,19 @@
-// Stand-in for the kiosk's secure-browser library (ThinKiosk.Web), which is not in the tree: a browser
-// engine host is not rebuilt here. The browser control shows the address it is sent to and raises
-// LinkSelected for a site; it renders no page. Only the members the kiosk shell calls are present.
+// The kiosk's secure-browser library (ThinKiosk.Web), which is not in the tree, with only the members the
+// kiosk shell calls. Its own logic is real: the browser configuration and URL filter rules from the profile,
+// the filter check of every navigation and download (UrlBlocked with its source), home, sites, popups, web
+// logoff and the address shown. The page renderer (a browser engine host) stays a stand-in that lays out no
+// page: it shows the address, and the text of a page the shell sets (e.g. the blocked-URL page); it takes an
+// address whose file name has a download type (DownloadTypes) for a download.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
+using System.Net;
+using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using Microsoft.Win32;
 using ThinKiosk.Configuration.Profile;
+using ThinKiosk.Web.UrlFiltering;
 
 namespace ThinKiosk.Web
 {
@@ -20,6 +26,7 @@ namespace ThinKiosk.Web
         public bool HideHomeButton { get; set; }
         public bool HideCloseButton { get; set; }
         public bool HideDownloadButton { get; set; }
+        public bool BlockFileDownloads { get; set; }
         public bool ShowClearButton { get; set; }
         public bool ShowBrowserToolbar { get; set; }
         public bool DisableSciptingErrors { get; set; }
@@ -34,10 +41,11 @@ namespace ThinKiosk.Web
             return copy;
         }
 
-        /// <summary>The browser settings of a profile; tabbed browsing needs a licence.</summary>
+        /// <summary>The browser settings and URL filter rules of a profile; tabbed browsing needs a licence.</summary>
         public static BrowserConfiguration FromProfile(TKProfile profile, bool licensed)
         {
             var b = profile.SecureBrowser;
+            UrlFilterManager.Load(b.UrlFilters);
             return new BrowserConfiguration
             {
                 Sites = b.Sites.Where(s => !s.Hide).ToList(),
@@ -48,7 +56,8 @@ namespace ThinKiosk.Web
                 EnableContextMenu = b.EnableContextMenu,
                 EnableShortcutKeys = b.EnableShortcutKeys,
                 DisableSciptingErrors = b.DisableSciptingErrors,
-                HideDownloadButton = b.BlockFileDownloads,
+                HideDownloadButton = b.HideDownloadButton,
+                BlockFileDownloads = b.BlockFileDownloads,
                 EnableTabbedBrowsing = licensed && b.EnableTabbedBrowsing,
             };
         }
@@ -56,7 +65,16 @@ namespace ThinKiosk.Web
 
     public static class WebManager
     {
-        public static BrowserConfiguration DefaultConfiguration { get; set; } = new BrowserConfiguration();
+        static BrowserConfiguration _defaultConfiguration = new BrowserConfiguration();
+
+        /// <summary>The configuration of new browsers and of the registered host (the shell's browser tab).</summary>
+        public static BrowserConfiguration DefaultConfiguration
+        {
+            get => _defaultConfiguration;
+            set { _defaultConfiguration = value; DefaultConfigurationChanged?.Invoke(null, EventArgs.Empty); }
+        }
+
+        internal static event EventHandler DefaultConfigurationChanged;
 
         public static event EventHandler SystemBrowserUpdate;
 
@@ -77,9 +95,24 @@ namespace ThinKiosk.Web
 
     public static class DownloadManager
     {
+        /// <summary>The file types the stand-in renderer saves rather than shows.</summary>
+        internal static readonly HashSet<string> DownloadTypes = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
+            { ".exe", ".msi", ".zip", ".7z", ".rar", ".iso", ".doc", ".docx", ".xls", ".xlsx", ".ppt", ".pptx", ".csv", ".ica", ".rdp" };
+
+        internal static readonly List<DownloadDetails> Downloads = new List<DownloadDetails>();
+
         public static event Action<DownloadDetails> DownloadStarted;
 
-        internal static void Start(DownloadDetails d) => DownloadStarted?.Invoke(d);
+        internal static void Start(DownloadDetails d)
+        {
+            Downloads.Add(d);
+            DownloadStarted?.Invoke(d);
+        }
+
+        /// <summary>The file name of an address that is a download, else null.</summary>
+        internal static string FileName(string url) =>
+            Uri.TryCreate(url, UriKind.Absolute, out var uri) && DownloadTypes.Contains(System.IO.Path.GetExtension(uri.AbsolutePath))
+                ? Uri.UnescapeDataString(System.IO.Path.GetFileName(uri.AbsolutePath)) : null;
     }
 
     public static class InternetSecurityManager
@@ -96,10 +129,51 @@ namespace ThinKiosk.Web
 
 namespace ThinKiosk.Web.UrlFiltering
 {
+    /// <summary>
+    /// The profile's URL filter: when it is on, the first enabled rule that matches an address decides,
+    /// else the default action; passive mode blocks nothing.
+    /// </summary>
     public static class UrlFilterManager
     {
+        static UrlFiltersConfig _filters = new UrlFiltersConfig();
+        static List<(UrlFilterRule Rule, Regex Pattern)> _rules = new List<(UrlFilterRule, Regex)>();
+
         public static string BlockedUrlTitle { get; set; }
         public static string BlockedUrlMessage { get; set; }
+
+        /// <summary>Takes the profile's filter; a rule's invalid regular expression throws.</summary>
+        internal static void Load(UrlFiltersConfig filters)
+        {
+            _rules = filters.Rules.Where(r => r.Enabled)
+                .Select(r => (r, r.FilterType == UrlFilterType.RegularExpression ? new Regex(r.Filter, RegexOptions.IgnoreCase) : null)).ToList();
+            _filters = filters;
+            BlockedUrlTitle = filters.BlockedUrlTitle;
+            BlockedUrlMessage = filters.BlockedUrlMessage;
+        }
+
+        internal static bool IsBlocked(string url)
+        {
+            if (!_filters.Enabled || _filters.PassiveMode) return false;
+            Uri.TryCreate(url, UriKind.Absolute, out var uri);
+            var match = _rules.FirstOrDefault(r => Matches(r.Rule, r.Pattern, uri, url));
+            return (match.Rule?.Action ?? _filters.DefaultAction) == UrlFilterAction.Block;
+        }
+
+        /// <summary>A domain matches its host and the hosts under it ("example.org" and "*.example.org" alike).</summary>
+        static bool Matches(UrlFilterRule rule, Regex pattern, Uri uri, string url)
+        {
+            var filter = rule.Filter?.Trim() ?? "";
+            switch (rule.FilterType)
+            {
+                case UrlFilterType.Domain:
+                    var domain = filter.TrimStart('*', '.');
+                    return uri != null && domain.Length > 0 && (uri.Host.Equals(domain, StringComparison.OrdinalIgnoreCase) || uri.Host.EndsWith("." + domain, StringComparison.OrdinalIgnoreCase));
+                case UrlFilterType.UrlPrefix:
+                    return filter.Length > 0 && url.StartsWith(filter, StringComparison.OrdinalIgnoreCase);
+                default:
+                    return pattern.IsMatch(url);
+            }
+        }
     }
 }
 
@@ -150,21 +224,34 @@ namespace ThinKiosk.Web.Controls
     public class BrowserSetWidthEventArgs : EventArgs { public int Width { get; set; } }
     public class BrowserSetHeightEventArgs : EventArgs { public int Height { get; set; } }
 
-    /// <summary>One browser page: an address line in place of a rendered page.</summary>
+    /// <summary>One browser page: an address line, and the text of a page the shell sets, in place of a rendered page.</summary>
     public class WebLayoutPage : UserControl
     {
-        readonly TextBox _address = new TextBox { Dock = DockStyle.Top, ReadOnly = true };
+        readonly TextBox _address = new TextBox { Dock = DockStyle.Top };
+        readonly TextBox _document = new TextBox { Dock = DockStyle.Fill, ReadOnly = true, Multiline = true };
 
         public WebLayoutPage() : this(WebManager.DefaultConfiguration) { }
 
         public WebLayoutPage(BrowserConfiguration configuration)
         {
-            Configuration = configuration;
+            Controls.Add(_document);
             Controls.Add(_address);
+            _address.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter && !_address.ReadOnly) Navigate(_address.Text); };
+            Configure(configuration);
         }
 
-        public BrowserConfiguration Configuration { get; }
+        public BrowserConfiguration Configuration { get; private set; }
         public string Url => _address.Text;
+        /// <summary>The text of the page the shell set, tags left out.</summary>
+        public string DocumentText => _document.Text;
+
+        /// <summary>The address bar follows the configuration: hidden, or read-only.</summary>
+        protected void Configure(BrowserConfiguration configuration)
+        {
+            Configuration = configuration;
+            _address.Visible = !configuration.HideAddressBar;
+            _address.ReadOnly = configuration.ReadOnlyAddressBar;
+        }
 
         public event EventHandler<BrowserTitleChangedEventArgs> TitleChanged;
         public event EventHandler<BrowserPopUpEventArgs> BrowserPopUp;
@@ -176,8 +263,28 @@ namespace ThinKiosk.Web.Controls
 
         public virtual void Navigate(string url)
         {
+            if (Filtered(url)) return;
             _address.Text = url;
+            _document.Text = "";
             TitleChanged?.Invoke(this, new BrowserTitleChangedEventArgs { Title = url });
+        }
+
+        /// <summary>
+        /// The filter check of a navigation: a blocked address raises UrlBlocked for the page; an address that
+        /// is a download raises it for the download when downloads or the address are blocked, else starts it.
+        /// True when the page is not opened.
+        /// </summary>
+        bool Filtered(string url)
+        {
+            var fileName = DownloadManager.FileName(url);
+            var blocked = UrlFilterManager.IsBlocked(url);
+            if (fileName == null && !blocked) return false;
+            if (fileName == null) _address.Text = url;
+            if (blocked || Configuration.BlockFileDownloads)
+                UrlBlocked?.Invoke(this, new UrlBlockedEventArgs { Url = url, Browser = this, Source = fileName == null ? UrlBlockedSourceEvent.WebPage : UrlBlockedSourceEvent.FileDownload });
+            else
+                DownloadManager.Start(new DownloadDetails { Url = url, FileName = fileName });
+            return true;
         }
 
         public void Navigate(SecureBrowserSite site, bool popup = false)
@@ -189,16 +296,24 @@ namespace ThinKiosk.Web.Controls
                 Navigate(site.Uri);
         }
 
+        /// <summary>The home page is the first site of the configuration.</summary>
         public void NavigateHome()
         {
-            var home = WebManager.DefaultConfiguration.Sites.FirstOrDefault();
+            var home = Configuration.Sites.FirstOrDefault();
             if (home != null) Navigate(home.Uri);
         }
 
-        /// <summary>Shows a page of the shell's own (e.g. the blocked-address page) in place of the address.</summary>
-        public void SetDocument(string html) { _address.Text = html; }
+        /// <summary>Shows a page of the shell's own (e.g. the blocked-URL page): its title, and its text without tags.</summary>
+        public void SetDocument(string html)
+        {
+            var title = Regex.Match(html, "<title>(.*?)</title>", RegexOptions.IgnoreCase | RegexOptions.Singleline);
+            var body = Regex.Replace(Regex.Replace(html, "<title>.*?</title>", "", RegexOptions.IgnoreCase | RegexOptions.Singleline), "<br ?/?>|</h1>|</p>", "\r\n", RegexOptions.IgnoreCase);
+            _document.Text = WebUtility.HtmlDecode(Regex.Replace(body, "<[^>]*>", "")).Trim();
+            if (title.Success) TitleChanged?.Invoke(this, new BrowserTitleChangedEventArgs { Title = WebUtility.HtmlDecode(title.Groups[1].Value) });
+        }
 
-        public void WebInterfaceLogoff() { _address.Text = ""; }
+        /// <summary>The web interface's session ends with the page: the browser goes back to its home (logon) page.</summary>
+        public void WebInterfaceLogoff() => NavigateHome();
 
         public object RegisterAsPopUp(string url)
         {
@@ -207,10 +322,24 @@ namespace ThinKiosk.Web.Controls
         }
     }
 
-    /// <summary>The shell's browser tab.</summary>
+    /// <summary>The shell's browser tab: once registered as the host it follows WebManager.DefaultConfiguration.</summary>
     public class WebLayout : WebLayoutPage
     {
-        public void RegisterAsHost() { }
+        public void RegisterAsHost()
+        {
+            WebManager.DefaultConfigurationChanged -= OnDefaultConfigurationChanged;
+            WebManager.DefaultConfigurationChanged += OnDefaultConfigurationChanged;
+            Configure(WebManager.DefaultConfiguration);
+        }
+
+        void OnDefaultConfigurationChanged(object sender, EventArgs e) => Configure(WebManager.DefaultConfiguration);
+
+        protected override void Dispose(bool disposing)
+        {
+            WebManager.DefaultConfigurationChanged -= OnDefaultConfigurationChanged;
+            base.Dispose(disposing);
+        }
+
         public WebLayoutPage ActiveBrowser => this;
     }
 }
@@ -220,10 +349,7 @@ namespace ThinKiosk.Web
     /// <summary>The downloads the browser has started, one line each.</summary>
     public static class DownloadsWindow
     {
-        static readonly List<DownloadDetails> Downloads = new List<DownloadDetails>();
         static Form _window;
-
-        static DownloadsWindow() { DownloadManager.DownloadStarted += d => Downloads.Add(d); }
 
         public static void ShowWindow(IWin32Window owner)
         {
@@ -234,7 +360,7 @@ namespace ThinKiosk.Web
             }
             var list = (ListBox)_window.Controls[0];
             list.Items.Clear();
-            foreach (var d in Downloads) list.Items.Add(d.FileName + "  " + d.Url);
+            foreach (var d in DownloadManager.Downloads) list.Items.Add(d.FileName + "  " + d.Url);
             if (!_window.Visible) _window.Show(owner);
             _window.Activate();
         }
