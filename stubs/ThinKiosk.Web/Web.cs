@@ -242,8 +242,6 @@ namespace ThinKiosk.Web.Controls
 
         public BrowserConfiguration Configuration { get; private set; }
         public string Url => _address.Text;
-        /// <summary>The text of the page the shell set, tags left out.</summary>
-        public string DocumentText => _document.Text;
 
         /// <summary>The address bar follows the configuration: hidden, or read-only.</summary>
         protected void Configure(BrowserConfiguration configuration)
@@ -279,7 +277,7 @@ namespace ThinKiosk.Web.Controls
             var fileName = DownloadManager.FileName(url);
             var blocked = UrlFilterManager.IsBlocked(url);
             if (fileName == null && !blocked) return false;
-            if (fileName == null) _address.Text = url;
+            if (fileName == null) { _address.Text = url; _document.Text = ""; }
             if (blocked || Configuration.BlockFileDownloads)
                 UrlBlocked?.Invoke(this, new UrlBlockedEventArgs { Url = url, Browser = this, Source = fileName == null ? UrlBlockedSourceEvent.WebPage : UrlBlockedSourceEvent.FileDownload });
             else

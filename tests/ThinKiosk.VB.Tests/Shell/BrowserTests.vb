@@ -78,6 +78,11 @@ Namespace Shell
             Return browser.Controls.OfType(Of TextBox)().Single(Function(t) Not t.Multiline)
         End Function
 
+        ' The page's text, as the stand-in renderer shows it.
+        Private Shared Function Document(browser As WebLayoutPage) As String
+            Return browser.Controls.OfType(Of TextBox)().Single(Function(t) t.Multiline).Text
+        End Function
+
         ' J011.27: home on start; a site button opens its popup, whose blocked address shows the profile's
         ' page; the choice is logged; the main browser keeps the filter's rule order.
         <Fact>
@@ -91,16 +96,16 @@ Namespace Shell
                 Dim page = popup.Controls.OfType(Of WebLayoutPage).Single()
                 Assert.Equal(Games, page.Url)
                 Assert.Equal("Not on this kiosk", popup.Text)
-                Assert.Equal("Not on this kiosk" & vbCrLf & "Ask the front desk about " & Games & ".", page.DocumentText)
+                Assert.Equal("Not on this kiosk" & vbCrLf & "Ask the front desk about " & Games & ".", Document(page))
                 popup.Close()
                 Assert.Contains(_sent, Function(d) d.Command = [Shared].Comms.IPCCommand.Log AndAlso d.i1 = 18 AndAlso d.s1 = "Games" AndAlso d.s2 = Games)
                 Assert.Contains(_sent, Function(d) d.Command = [Shared].Comms.IPCCommand.webevent AndAlso d.i1 = 37 AndAlso d.s1 = Games)
 
                 f.webBrowserControl.Navigate("https://www.example.org/admin/users") ' the first rule blocks before the second allows
-                Assert.Contains("Ask the front desk about https://www.example.org/admin/users.", f.webBrowserControl.DocumentText)
+                Assert.Contains("Ask the front desk about https://www.example.org/admin/users.", Document(f.webBrowserControl))
                 f.webBrowserControl.Navigate("https://mail.example.org/")
                 Assert.Equal("https://mail.example.org/", f.webBrowserControl.Url)
-                Assert.Equal("", f.webBrowserControl.DocumentText)
+                Assert.Equal("", Document(f.webBrowserControl))
             End Using
         End Sub
 
