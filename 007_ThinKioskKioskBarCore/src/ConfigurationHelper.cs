@@ -103,7 +103,7 @@ namespace ThinKiosk.KioskBar.Core
                     DebugHelper.WriteLog("Connecting comms: " + identifier, "LoadSettings");
                     // The same handler is passed as the server-closed callback, so the stored
                     // instance is closed and cleared when the host goes away.
-                    ProcessComms commInstance = new ProcessComms(identifier, OnServerclosed);
+                    ProcessComms commInstance = new ProcessComms(identifier, OnServerclosed, OnHostRequest);
 
                     // load profile
                     IPCData data = new IPCData { Command = IPCCommand.NotifyProfileRequest };
@@ -314,6 +314,39 @@ namespace ThinKiosk.KioskBar.Core
         {
             CommsInstance?.Close();
             CommsInstance = null;
+        }
+
+        /// <summary>
+        /// Answers the host's requests: a close-down ends the bar's message loop, after which the
+        /// program gives the desktop back; other commands are answered as not supported.
+        /// </summary>
+        internal static string OnHostRequest(string incoming)
+        {
+            IPCData response = new IPCData { Command = IPCCommand.None, Success = true };
+            try
+            {
+                IPCData request = JsonConvert.DeserializeObject<IPCData>(incoming);
+                response.Command = request.Command;
+                DebugHelper.WriteLog($"Host request {request.Command}", "OnHostRequest");
+
+                switch (request.Command)
+                {
+                    case IPCCommand.PipeRaiseCloseDown:
+                    case IPCCommand.PipeRaiseCloseAllFromInit:
+                        DesktopManager.SafeInvoke(System.Windows.Forms.Application.ExitThread);
+                        break;
+
+                    default:
+                        response.Success = false;
+                        break;
+                }
+            }
+            catch (Exception ex)
+            {
+                DebugHelper.WriteLog("Exception answering host request", ex, "OnHostRequest");
+                response.Success = false;
+            }
+            return JsonConvert.SerializeObject(response);
         }
 
         #endregion

@@ -49,6 +49,7 @@ namespace ThinKiosk.KioskBar.Core
                     // WriteLog uses Critical, so this threshold keeps those entries; Error and
                     // Debug entries from the other methods may be filtered by the logger.
                     PrileRex.Core.Logging.Logger.CLogger.LoggingSeverity = LoggingSeverity.Critical;
+                    System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(path));
                     PrileRex.Core.Logging.Logger.CLogger.EnableFileTracing(path, true);
                 }
                 else

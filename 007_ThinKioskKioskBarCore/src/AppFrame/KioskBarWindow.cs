@@ -9,7 +9,8 @@ using ThinKiosk.KioskBar.Core.Controls;
 namespace ThinKiosk.KioskBar.Core.AppFrame
 {
     /// <summary>
-    /// The bar on one display: the task buttons across its bottom edge and the clock at the right.
+    /// The bar on one display: the task buttons across its bottom edge and the clock at the right,
+    /// which opens the calendar unless the profile blocks it.
     /// </summary>
     internal sealed class KioskBarWindow : XtraForm
     {
@@ -35,6 +36,8 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
             clock.Visible = ConfigurationHelper.TimeFormat != ClockTimeFormat.None || ConfigurationHelper.DateFormat != ClockDateFormat.None;
             Controls.Add(taskButtons);
             Controls.Add(clock);
+            taskButtons.RegisterInstance();
+            clock.Click += OnClockClick;
             clockTimer.Tick += (s, e) => UpdateClock();
             UpdateClock();
             clockTimer.Start();
@@ -52,11 +55,20 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
             clock.Text = (time + Environment.NewLine + date).Trim();
         }
 
+        private void OnClockClick(object sender, EventArgs e)
+        {
+            if (!ConfigurationHelper.BlockCalendar)
+            {
+                CalendarWindow.ShowWindow(this);
+            }
+        }
+
         protected override void Dispose(bool disposing)
         {
             if (disposing)
             {
                 clockTimer.Dispose();
+                taskButtons.UnregisterInstance();
                 SharedInstanceHandler.UnregisterKioskbarInstance();
                 if (ConfigurationHelper.ShowSystemTray)
                 {

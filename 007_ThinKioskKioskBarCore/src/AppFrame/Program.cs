@@ -4,8 +4,8 @@ using System.Windows.Forms;
 namespace ThinKiosk.KioskBar.Core.AppFrame
 {
     /// <summary>
-    /// The kiosk bar program, started by the shell with the pipe id as its second argument: the
-    /// kiosk desktop is taken over until the bar is closed, then given back.
+    /// The kiosk bar program, started by the shell with the pipe id as its first argument: the
+    /// kiosk desktop is taken over until the host asks the bar to close, then given back.
     /// </summary>
     internal static class Program
     {
@@ -14,9 +14,15 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
+            // The theme is read from the profile, so the settings (and the logging flag) are
+            // loaded before the log is opened.
             ThemeHelper.SetTheme();
+            DebugHelper.InitializeLogging();
             DesktopManager.Select();
+            DisplayWatcher.Initialize();
+            // Runs until the host's close request ends the loop (ConfigurationHelper.OnHostRequest).
             Application.Run();
+            DisplayWatcher.Dispose();
             DesktopManager.Dispose();
         }
     }

@@ -1,0 +1,296 @@
+extern alias KioskBarCore;
+
+using System;
+using System.Drawing;
+using System.IO.Pipes;
+using System.Linq;
+using System.Reflection;
+using System.Text;
+using System.Threading.Tasks;
+using System.Windows.Forms;
+using DevExpress.LookAndFeel;
+using DevExpress.XtraEditors;
+using Newtonsoft.Json;
+using Shared.Comms;
+using ThinKiosk.Configuration.Profile;
+using KioskBarCore::ThinKiosk.KioskBar.Core;
+using KioskBarCore::ThinKiosk.KioskBar.Core.AppFrame;
+using KioskBarCore::ThinKiosk.KioskBar.Core.Controls;
+using KioskBarCore::ThinKiosk.KioskBar.Core.Shell.SystemTray;
+using KioskBarCore::ThinKiosk.KioskBar.Core.Shell.Windows;
+using KioskBarCore::ThinKiosk.KioskBar.Core.TrayModules;
+using Xunit;
+
+namespace ThinKiosk.Tests.KioskBarCore
+{
+    /// <summary>
+    /// The kiosk bar's jobs as its program joins them, each up to the user32 entry where Windows
+    /// takes over (under Mono user32 has none of them).
+    /// </summary>
+    public class KioskBarTests
+    {
+        static readonly UnicodeEncoding Utf16 = new UnicodeEncoding(false, false);
+        static readonly Rectangle Screen1 = new Rectangle(0, 0, 1280, 1024);
+
+        /// <summary>
+        /// J007.1: Select starts by looking for the Windows taskbars; the host's close-down ends
+        /// the bar's loop (another command is refused), and the end restores the work areas.
+        /// </summary>
+        [Fact]
+        public void SelectLooksForTheTaskbarsAndTheHostsCloseDownEndsTheBarGivingThemBack()
+        {
+            BarThread.Run(() =>
+            {
+                BarThread.AssertStopsAtUser32("EnumWindows", Record.Exception(() => DesktopManager.Select()));
+
+                string pipe = "tk-bar-" + Guid.NewGuid().ToString("N");
+                using (var server = new NamedPipeServerStream(pipe, PipeDirection.InOut, 1, PipeTransmissionMode.Byte, PipeOptions.Asynchronous))
+                {
+                    var accepted = server.BeginWaitForConnection(null, null);
+                    var bar = new ProcessComms(pipe, () => { }, ConfigurationHelper.OnHostRequest);
+                    server.EndWaitForConnection(accepted);
+                    var host = new CommsChannel(server, null, null);
+                    IPCData Send(IPCCommand command) =>
+                        JsonConvert.DeserializeObject<IPCData>(Utf16.GetString(host.Send(Utf16.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 10000)));
+
+                    var other = Send(IPCCommand.PipeRaiseVisibilityRedraw);
+                    var closeDown = Task.Run(() => Send(IPCCommand.PipeRaiseCloseDown));
+                    var guard = new Timer { Interval = 15000 };
+                    guard.Tick += (s, e) => Application.ExitThread();
+                    guard.Start();
+                    Application.Run();
+                    guard.Dispose();
+
+                    Assert.True(closeDown.Wait(5000));
+                    Assert.True(closeDown.Result.Success);
+                    Assert.Equal(IPCCommand.PipeRaiseCloseDown, closeDown.Result.Command);
+                    Assert.False(other.Success);
+                    bar.Close();
+                }
+
+                // Restore walks the monitors before it shows the taskbars again.
+                BarThread.AssertStopsAtUser32("EnumDisplayMonitors", Record.Exception(() => DesktopManager.Dispose()));
+            });
+        }
+
+        /// <summary>J007.2: the watcher starts from the current monitor list.</summary>
+        [Fact]
+        public void TheDisplayWatcherStartsFromTheMonitorList()
+        {
+            BarThread.Run(() =>
+            {
+                BarThread.AssertStopsAtUser32("EnumDisplayMonitors", Record.Exception(() => DisplayWatcher.Initialize()));
+                DisplayWatcher.Dispose();
+            });
+        }
+
+        /// <summary>
+        /// J007.4: a bar's monitor starts only once the bar's start completes with the kiosk bar on,
+        /// and stops when the last bar goes.
+        /// </summary>
+        [Fact]
+        public void TheWindowMonitorStartsWhenABarsStartCompletesAndStopsWithTheLastBar()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("ShowKioskBar", true)))
+                {
+                    SharedInstanceHandler.RegisterKioskbarInstance();
+                    SharedInstanceHandler.RegisterKioskbarInstance();
+                    Assert.False(SharedInstanceHandler.TaskWindowwActive);
+
+                    BarThread.AssertStopsAtUser32("RegisterWindowMessage", Record.Exception(() => SharedInstanceHandler.RegisterKioskbarStartComplete()));
+                    Assert.True(SharedInstanceHandler.TaskWindowwActive);
+
+                    SharedInstanceHandler.UnregisterKioskbarInstance();
+                    Assert.True(SharedInstanceHandler.TaskWindowwActive);
+                    SharedInstanceHandler.UnregisterKioskbarInstance();
+                    Assert.False(SharedInstanceHandler.TaskWindowwActive);
+                }
+            });
+        }
+
+        /// <summary>
+        /// J007.5: the window manager hooks the shell through its window monitor; stopping empties
+        /// its three containers.
+        /// </summary>
+        [Fact]
+        public void TheWindowManagerHooksTheShellAndStoppingEmptiesItsContainers()
+        {
+            BarThread.Run(() =>
+            {
+                BarThread.AssertStopsAtUser32("RegisterWindowMessage", Record.Exception(() => ActiveWindowManager.StartMonitor()));
+
+                ActiveWindowManager.DefaultContainer.Add(BarThread.Window(0x501, "Notepad", "/usr/bin/notepad.exe"));
+                ActiveWindowManager.TasksContainer.Add(BarThread.Window(0x501, "Notepad", "/usr/bin/notepad.exe"));
+                ActiveWindowManager.StopMonitor();
+                Assert.Equal(0, ActiveWindowManager.DefaultContainer.Count + ActiveWindowManager.TasksContainer.Count + ActiveWindowManager.SystemContainer.Count);
+            });
+        }
+
+        /// <summary>
+        /// J007.6: the bar's task buttons follow the windows the manager lists; a click selects
+        /// the window; once the bar is gone its buttons no longer follow.
+        /// </summary>
+        [Fact]
+        public void TheBarsTaskButtonsFollowTheWindowsAndAClickSelectsTheWindow()
+        {
+            BarThread.Run(() =>
+            {
+                var bar = new KioskBarWindow(BarThread.Display(Screen1));
+                try
+                {
+                    bar.Show();
+                    BarThread.PumpUntil(() => bar.Visible);
+
+                    // The button is made; then the group looks at the foreground window.
+                    var added = Record.Exception(() => ActiveWindowManager.TasksContainer.Add(BarThread.Window(0x601, "Report.txt - Notepad", "/usr/bin/notepad.exe")));
+                    BarThread.AssertStopsAtUser32("GetForegroundWindow", added);
+                    var button = Descendants(bar).OfType<SimpleButton>().Single(b => b.Text == "Report.txt - Notepad");
+
+                    BarThread.AssertStopsAtUser32("IsWindow", Record.Exception(() => button.PerformClick()));
+                }
+                finally
+                {
+                    bar.Dispose();
+                }
+
+                Assert.Null(Record.Exception(() => ActiveWindowManager.TasksContainer.Add(BarThread.Window(0x602, "Calc", "/usr/bin/calc.exe"))));
+                ActiveWindowManager.TasksContainer.Clear();
+            });
+        }
+
+        /// <summary>J007.7: a tray instance's start takes over the notification area.</summary>
+        [Fact]
+        public void ATrayInstancesStartTakesOverTheNotificationArea()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("ShowSystemTray", true)))
+                {
+                    SharedInstanceHandler.RegisterNotificationsInstance();
+                    BarThread.AssertStopsAtUser32("RegisterWindowMessage", Record.Exception(() => SharedInstanceHandler.RegisterKioskbarStartComplete()));
+                    Assert.True(SharedInstanceHandler.NotificationsActive);
+
+                    Record.Exception(() => SharedInstanceHandler.UnregisterNotificationsInstance());
+                    Assert.False(SharedInstanceHandler.NotificationsActive);
+                }
+            });
+        }
+
+        /// <summary>
+        /// J007.8: a blocked balloon times out straight away; a shown one first names its owner's
+        /// program; the balloon window signals when shown and when its close button is clicked.
+        /// </summary>
+        [Fact]
+        public void BalloonsTimeOutWhenBlockedAndTheBalloonWindowSignalsShowAndClose()
+        {
+            BarThread.Run(() =>
+            {
+                var blocked = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Done" };
+                bool timedOut = false;
+                blocked.TimeOut += (s, e) => timedOut = true;
+                using (BarThread.Settings(("BlockBalloonTips", true)))
+                {
+                    Assert.True(BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x701), 1) { BalloonTip = blocked }));
+                }
+                Assert.True(timedOut);
+
+                var tip = new NotificationBalloonTip { InfoTipTitle = "Update ready", InfoTip = "Restart to finish", Flags = NotifyIconInfoTipFlags.Info };
+                BarThread.AssertStopsAtUser32("GetWindowThreadProcessId", Record.Exception(() => BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x702), 2) { BalloonTip = tip })));
+
+                bool shown = false, hidden = false;
+                tip.Show += (s, e) => shown = true;
+                tip.Hide += (s, e) => hidden = true;
+                var window = new BalloonTipWindow(tip, "updater.exe");
+                window.ShowBalloonTip();
+                Assert.True(BarThread.PumpUntil(() => shown));
+                Assert.Contains(Descendants(window), c => c.Text == "Update ready");
+
+                Descendants(window).OfType<SimpleButton>().Single().PerformClick();
+                Assert.True(hidden);
+                Assert.True(BarThread.PumpUntil(() => window.IsDisposed || !window.Visible));
+                window.Dispose();
+            });
+        }
+
+        /// <summary>J007.9: clicking the bar's clock opens the calendar above it, unless blocked.</summary>
+        [Fact]
+        public void TheClockOpensTheCalendarUnlessTheProfileBlocksIt()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("TimeFormat", ClockTimeFormat.Show24)))
+                {
+                    var bar = new KioskBarWindow(BarThread.Display(Screen1));
+                    try
+                    {
+                        bar.Show();
+                        BarThread.PumpUntil(() => bar.Visible);
+                        var clock = Descendants(bar).OfType<LabelControl>().Single();
+
+                        using (BarThread.Settings(("BlockCalendar", true)))
+                        {
+                            Click(clock);
+                        }
+                        Assert.Empty(Application.OpenForms.OfType<CalendarWindow>());
+
+                        Click(clock);
+                        var calendar = Application.OpenForms.OfType<CalendarWindow>().Single();
+                        Assert.Same(bar, calendar.Owner);
+                        Assert.True(calendar.Bottom <= bar.Top);
+                        Assert.Equal(DateTime.Now.ToLongDateString(), calendar.Controls.Find("HyperlinkDate", true).Single().Text);
+                        calendar.Close();
+                    }
+                    finally
+                    {
+                        bar.Dispose();
+                    }
+                }
+            });
+        }
+
+        /// <summary>J007.10: the tray's keyboard icon starts from the installed layouts.</summary>
+        [Fact]
+        public void TheKeyboardLayoutIconStartsFromTheInstalledLayouts()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("ShowSystemTray", true), ("ShowKeyboardLayout", true)))
+                {
+                    BarThread.AssertStopsAtUser32("GetKeyboardLayoutList", Record.Exception(() => TrayModuleManager.ShowIcons()));
+                }
+            });
+        }
+
+        /// <summary>
+        /// J007.11: the profile's theme picks the skin, and its wallpaper fills the kiosk
+        /// background window.
+        /// </summary>
+        [Fact]
+        public void TheProfileThemePicksTheSkinAndTheBackgroundWallpaper()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("Theme", Theme.Office2016Dark), ("WallPaperType", WallPaperType.Theme), ("WallPaperColour", WallPaperColour.Dark)))
+                {
+                    ThemeHelper.SetTheme(true);
+                    Assert.Equal("DevExpress Dark Style", UserLookAndFeel.Default.SkinName);
+
+                    using (var background = new DesktopWindow(BarThread.Display(Screen1)))
+                    {
+                        Assert.Equal(ThinKiosk.Resources.Images.tkdark.Size, background.BackgroundImage.Size);
+                        Assert.Equal(Screen1, background.Bounds);
+                    }
+                }
+                ThemeHelper.SetTheme(true);
+            });
+        }
+
+        static System.Collections.Generic.IEnumerable<Control> Descendants(Control control) =>
+            control.Controls.Cast<Control>().SelectMany(child => new[] { child }.Concat(Descendants(child)));
+
+        static void Click(Control control) =>
+            typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
+    }
+}
