@@ -48,6 +48,7 @@ namespace ThinKiosk.Tests.KioskBarCore
                 {
                     var accepted = server.BeginWaitForConnection(null, null);
                     var bar = new ProcessComms(pipe, () => { }, ConfigurationHelper.OnHostRequest);
+                    Assert.True(accepted.AsyncWaitHandle.WaitOne(10000));
                     server.EndWaitForConnection(accepted);
                     var host = new CommsChannel(server, null, null);
                     IPCData Send(IPCCommand command) =>
@@ -55,11 +56,15 @@ namespace ThinKiosk.Tests.KioskBarCore
 
                     var other = Send(IPCCommand.PipeRaiseVisibilityRedraw);
                     var closeDown = Task.Run(() => Send(IPCCommand.PipeRaiseCloseDown));
-                    var guard = new Timer { Interval = 15000 };
-                    guard.Tick += (s, e) => Application.ExitThread();
-                    guard.Start();
-                    Application.Run();
-                    guard.Dispose();
+                    // Under Mono ExitThread's quit goes to the loop's main form, or else to the
+                    // thread that started WinForms in this process: the test's loop has one.
+                    using (var main = new Form { ShowInTaskbar = false, StartPosition = FormStartPosition.Manual, Bounds = new Rectangle(-10, -10, 1, 1) })
+                    using (var guard = new Timer { Interval = 15000 })
+                    {
+                        guard.Tick += (s, e) => Application.ExitThread();
+                        guard.Start();
+                        Application.Run(new ApplicationContext(main));
+                    }
 
                     Assert.True(closeDown.Wait(5000));
                     Assert.True(closeDown.Result.Success);
