@@ -287,11 +287,6 @@ namespace ThinKiosk.Connector
 			return resources;
 		}
 
-		public void GetAllResources(List<IResource> resources, bool removeWVDV2)
-		{
-			resources.AddRange(GetResourcesAsync(removeWVDV2).GetAwaiter().GetResult());
-		}
-
 		public void SetCredentials(string username, string password, string domain, string code)
 		{
 			Username = username;

@@ -29,6 +29,8 @@ Friend Module ThinKioskStartup
         ConnectService()
 
         SplashScreenManager.ShowForm(GetType(frmSplashScreen))
+        ' The window's first requests need the service up (a Windows service: under Mono the wait times out).
+        Startup.WaitForService()
         _frmWindow = New frmWindow()
         _frmWindow.ProcessCommandLine(args, True)
         Return _frmWindow

@@ -60,22 +60,43 @@ Partial Class frmWindow
         ClientApplicationHandler(sender, e)
     End Sub
 
-    ''' <summary>The connection file gets the typed credentials and is started.</summary>
+    ''' <summary>
+    ''' The connection file loses the credentials it holds (unless the profile keeps them), gets the typed
+    ''' ones and is started as the passthrough launches start it.
+    ''' </summary>
     Private Sub LoginHandler(app As LocalApplication, username As String, password As String, domain As String)
-        Dim lines As New List(Of String)(app.ConnectionFile)
-        Dim ext As String = ".ica"
-        If app.Type = LocalApplicationType.RDP Then
-            ext = ".rdp"
-            lines.Add("username:s:" & username)
-            lines.Add("domain:s:" & domain)
-        Else
-            lines.Add("Username=" & username)
-            lines.Add("Domain=" & domain)
-            lines.Add("ClearPassword=" & password)
-        End If
-        Dim file As String = IO.Path.Combine(ConnectionFileLocation, app.Id.ToString() & ext)
+        Dim keep As Boolean = ThinKiosk.Common.Globals.TKProfile.Applications.LoginOptions.DontScrubCredentials
+        Dim lines As List(Of String)
+        Dim file As String
+        Dim start As New ProcessStartInfo
+        Select Case app.Type
+            Case LocalApplicationType.RDPFile
+                lines = If(keep, New List(Of String)(app.ConnectionFile), scrubrdpfile(app.ConnectionFile))
+                lines.Add("username:s:" & username)
+                lines.Add("domain:s:" & domain)
+                Dim encrypted As String = ThinKiosk.Connector.RDPEncrypt.EncryptRDPFilePassword(password)
+                If encrypted IsNot Nothing Then lines.Add("password 51:b:" & encrypted)
+                file = ConnectionFileLocation & "\" & app.Id.ToString() & ".rdp"
+                start.FileName = "c:\windows\system32\mstsc.exe"
+                start.Arguments = """" & file & """"
+            Case LocalApplicationType.HorizonFile
+                lines = If(keep, New List(Of String)(app.ConnectionFile), scrubviewfile(app.ConnectionFile))
+                lines.Add("-userName " & username)
+                lines.Add("-password " & password)
+                lines.Add("-domainName " & domain)
+                file = ConnectionFileLocation & "\" & app.Name & ".ini"
+                start.FileName = getviewpath()
+                start.Arguments = "-file """ & file & """"
+            Case Else
+                lines = If(keep, New List(Of String)(app.ConnectionFile), scrubicafile(app.ConnectionFile))
+                lines.Add("Username=" & username)
+                lines.Add("Domain=" & domain)
+                lines.Add("ClearPassword=" & password)
+                file = ConnectionFileLocation & "\" & app.Id.ToString() & ".ica"
+                start.FileName = file
+        End Select
         IO.File.WriteAllLines(file, lines)
-        Process.Start(file)
+        Process.Start(start)
     End Sub
 
     ''' <summary>Maps the drive, asking for credentials when the share refuses the user's own.</summary>

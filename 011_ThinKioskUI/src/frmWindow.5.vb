@@ -329,6 +329,8 @@ Partial Friend Class frmWindow
             isStartingUp = False
 
             If IsEnterpriseLicensed Then
+                ' A user in an excluded group, or in none of the included ones, gets the kiosk unlocked.
+                If checkexclusiongroups() OrElse checkinclusiongroups() Then UnlockForm(UnlockReason.Group, Nothing)
                 If _showDracDialog Then
                     ' show menu (if selected, restart DRAC TK)
                     Dim frm As New frmAdminChoice

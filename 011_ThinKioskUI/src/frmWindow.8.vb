@@ -350,7 +350,9 @@ Partial Class frmWindow
             frmAction.SetCaption(Strings.ResourceEnum)
 
             If frmAction.ShowDialogWithAction(Sub()
-                                                  _thinkioskConector.GetAllResources(AsyncResources, removeWVDV2)
+                                                  _forceRefresh = removeWVDV2
+                                                  RefreshResources(Threading.CancellationToken.None).Wait()
+                                                  AsyncResources.AddRange(_resourcesList)
                                               End Sub,
                                               Me, 0) = DialogResult.OK Then
                 If Not removeWVDV2 Then

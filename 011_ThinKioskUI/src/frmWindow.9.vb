@@ -407,6 +407,8 @@ Rechecklist:
     ''' </summary>
     Private Sub ConnectorPowerOffResource(Resource As IResource)
         Dim fl As New frmConnectorLaunch
+        _connectordesktoplaunching = fl
+        _launchingResource = New LaunchClosure With {.ParentWindow = Me, .Resource = Resource, .Progress = fl}
         Dim icon = Resource.Icons.FindBestIconMatch(48)
         If icon IsNot Nothing Then fl.SetImage(icon.ImageData)
 
@@ -423,9 +425,10 @@ Rechecklist:
                                                  Return Task.FromResult(True)
                                              End If
 
-                                             poweroff = Resource.PowerOff()
-
-                                             Return Task.FromResult(poweroff = "OK")
+                                             Return TryPowerOffResource(ct).ContinueWith(Function(t)
+                                                                                             poweroff = _powerOffFailureReason
+                                                                                             Return t.Result
+                                                                                         End Function, TaskContinuationOptions.ExecuteSynchronously)
 
                                          End Function, Me, 0)
         If dr = DialogResult.Abort Then
@@ -472,6 +475,8 @@ Rechecklist:
         End Try
 
         Dim fl As New frmConnectorLaunch
+        _connectordesktoplaunching = fl
+        _launchingResource = New LaunchClosure With {.ParentWindow = Me, .Resource = Resource, .Progress = fl, .RetryCount = 1}
         Dim launch As String = ""
         Dim icon = Resource.Icons.FindBestIconMatch(48)
         If icon IsNot Nothing Then fl.SetImage(icon.ImageData)
@@ -571,12 +576,11 @@ Rechecklist:
 
                                              Else
                                                  'Don't retry, just try once....
-                                                 launch = Resource.Launch()
-
-                                                 If launch = "OK" Then
-                                                     Return Task.FromResult(True)
-                                                 End If
-                                                 Return Task.FromResult(False)
+                                                 Dim closure = _launchingResource
+                                                 Return closure.LaunchAsync(ct).ContinueWith(Function(t)
+                                                                                                 launch = closure.ErrorReason
+                                                                                                 Return t.Result
+                                                                                             End Function, TaskContinuationOptions.ExecuteSynchronously)
                                              End If
 
                                          End Function, Me, 0)

@@ -94,7 +94,7 @@ Partial Friend Class frmWindow
     ''' ReadOnly means this can only be assigned in a constructor or initializer, so every method
     ''' sees the same connector instance for the form's lifetime.
     ''' </summary>
-    Private ReadOnly _thinkioskConector As TSConnector
+    Private ReadOnly _thinkioskConector As New TSConnector(Me)
     Private _motdShown As Boolean
 
 

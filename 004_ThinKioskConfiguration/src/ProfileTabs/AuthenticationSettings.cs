@@ -61,6 +61,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
 				CopyDataHandler = () => (LocalApplication)lvApps.SelectedItems[0]?.Tag,
 				PasteDataHandler = (localApplication) =>
 				{
+					// The copy gets its own Id: DisplayOrder is keyed by it.
+					localApplication.Id = Guid.NewGuid();
 					// The pasted copy is renamed against the current item texts using a
 					// case-insensitive comparison and a " (Copy n)" suffix.
 					localApplication.Name = ClipboardMenuHelper.FindNextName(
@@ -83,6 +85,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
 				CopyDataHandler = () => (SecureBrowserSite)lvApps.SelectedItems[0]?.Tag,
 				PasteDataHandler = (browserSite) =>
 				{
+					browserSite.Guid = Guid.NewGuid();
 					browserSite.Name = ClipboardMenuHelper.FindNextName(
 						browserSite.Name,
 						lvApps.Items,

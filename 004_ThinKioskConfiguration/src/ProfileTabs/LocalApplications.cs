@@ -47,6 +47,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
                     CopyDataHandler = () => (Profile.LocalApplication)this.lvApps.SelectedItems[0]?.Tag,
                     PasteDataHandler = localApplication =>
                     {
+                        // The copy gets its own Id: the shell names connection files by it.
+                        localApplication.Id = System.Guid.NewGuid();
                         // Change name so there are no duplicates (at app level)
                         localApplication.Name = Configuration.Controls.ClipboardMenuHelper.FindNextName(
                             localApplication.Name,

@@ -16,6 +16,7 @@ namespace PrileRex.Connector2
     {
         private readonly string _storeUrl;
         private readonly SFToken _token = new SFToken();
+        private int? _passwordExpiryDays;
 
         public StoreFrontConnector(string name, ConnectorCallback callback, string url, string store, string tempPath, bool logging, bool ignoreSSLErrors, object userData)
             : base(name, callback, url, tempPath, logging, ignoreSSLErrors, userData)
@@ -39,6 +40,9 @@ namespace PrileRex.Connector2
             var request = new RequestToken { ForService = _storeUrl, ForServiceUrl = _storeUrl + "/", RequestedLifetime = "0.08:00:00" };
             var response = FromXml<RequestTokenResponse>(await SendAsync(HttpMethod.Post, _storeUrl + "/auth/v1/token", ToXml(request)).ConfigureAwait(false));
             _token.SetToken(response.Token, response.Expiry.ToUniversalTime());
+            // the sign-in answer carries the days left when the password expires soon
+            var days = response.Any?.FirstOrDefault(e => e.LocalName == "password-expiry-days")?.InnerText;
+            _passwordExpiryDays = int.TryParse(days, out var d) ? d : (int?)null;
             Http.DefaultRequestHeaders.Remove("Authorization");
             _token.AddToken(Http);
         }
@@ -114,9 +118,20 @@ namespace PrileRex.Connector2
             return new ResourceRebootResult { Success = string.Equals(result.Status, "success", StringComparison.OrdinalIgnoreCase), ResultReason = result.ErrorId ?? result.Status };
         }
 
+        public override bool PasswordExpiring(ref int days)
+        {
+            if (_passwordExpiryDays == null)
+            {
+                return false;
+            }
+            days = _passwordExpiryDays.Value;
+            return true;
+        }
+
         public override Task LogoutAsync()
         {
             _token.ClearToken();
+            _passwordExpiryDays = null;
             return base.LogoutAsync();
         }
 
