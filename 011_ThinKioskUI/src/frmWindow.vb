@@ -37,7 +37,7 @@ Partial Friend Class frmWindow
     Friend WithEvents webBrowserControl As Web.Controls.WebLayout
 
     Private _frmSplashScreen As frmSplashScreen
-    Private _UseSecondaryBrokers As List(Of ThinKiosk.Configuration.Profile.Connector)
+    Private _UseSecondaryBrokers As New List(Of ThinKiosk.Configuration.Profile.Connector)
 
 
     'Closing power actions

@@ -1,0 +1,276 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Windows.Forms
+Imports Broker
+Imports PrileRex.Core.Products
+Imports Newtonsoft.Json
+Imports [Shared].Comms.IPCCommand
+Imports ThinKiosk.Common
+Imports ThinKiosk.Configuration.Profile
+Imports ThinKiosk.UI
+
+Namespace Shell
+
+    ' The Apps tab's broker connectors (J011.18-J011.25, J011.55), against the broker stand-in on
+    ' 127.0.0.1: an RD Web feed and a StoreFront store. Each test begins behind the licence check.
+    <Collection("ShellWindow")>
+    Public Class ConnectorTests
+        Implements IDisposable
+
+        Private ReadOnly _sent As New List(Of IPCData)
+        Private ReadOnly _broker As BrokerServer
+        Private ReadOnly _clients As String = Path.Combine(Path.GetTempPath(), "clients" & Guid.NewGuid().ToString("N"))
+
+        Public Sub New()
+            Dim config = BrokerConfig.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Broker.json"))
+            _broker = New BrokerServer(config)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _broker.Dispose()
+            Globals.IsEnterpriseLicensed = False
+        End Sub
+
+        Private Function NewWindow(Optional storeFront As Boolean = True, Optional rds As Boolean = True) As frmWindow
+            Misc.SetupLogging()
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
+            With Globals.TKProfile.Applications
+                .LoginOptions.DontAutoLoginAtStartup = True
+                .VDIConnectors.PromptWhenPasswordExpiring = True
+                .WorkspaceControl.DontAutoLaunchSingleResource = True
+                .WorkspaceControl.DontAutoReconnectSingleActiveSession = True
+                .WorkspaceControl.DontDisplayActiveSessionReconnect = True
+                .VDIConnectors.AllowDesktopRestart = True
+                If rds Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.RDS, .Enabled = True,
+                    .Primary = New ConnectorSettings With {.Name = "Feed", .ConnectionURI = _broker.BaseUrl & "/RDWeb/Feed/webfeed.aspx", .DisplayDesktops = True, .DisplayApplications = True}})
+                If storeFront Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.StoreFront, .Enabled = True,
+                    .Primary = New ConnectorSettings With {.Name = "Store", .ConnectionURI = _broker.BaseUrl & "/Citrix/Store", .DisplayDesktops = True, .DisplayApplications = True}})
+            End With
+            Globals.IsEnterpriseLicensed = False
+            ThinKiosk.UI.Variables._osv = New PrileRex.Core.Utils.OSDetection()
+            ThinKiosk.UI.Variables.ConnectionFileLocation = Path.Combine(_clients, "ConnectionFiles")
+            ProcessComms.ServiceComms = New ProcessComms(Function(data, timeout)
+                                                             SyncLock _sent
+                                                                 _sent.Add(JsonConvert.DeserializeObject(Of IPCData)(Text.Encoding.Unicode.GetString(data)))
+                                                             End SyncLock
+                                                             Return Nothing
+                                                         End Function)
+            ThinKioskStartup._frmWindow = New frmWindow()
+            ThinKioskStartup._frmWindow.Show()
+            ThinKioskStartup._frmWindow.tmrTicker.Stop()
+            Globals.IsEnterpriseLicensed = True ' a test begins behind the licence check
+            Return ThinKioskStartup._frmWindow
+        End Function
+
+        ' Runs a click while a timer answers the dialogs it opens (every open form but the main
+        ' one, the progress dialogs left to finish); after 20 s each is closed so the test fails
+        ' instead of hanging.
+        Private Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
+            Using t As New Timer With {.Interval = 200}
+                Dim ticks As Integer = 0
+                AddHandler t.Tick, Sub()
+                                       ticks += 1
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main AndAlso x.Visible AndAlso Not TypeOf x Is AsyncDialog).ToList()
+                                           answer(form)
+                                       Next
+                                       If ticks > 100 Then
+                                           For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main).ToList()
+                                               form.Close()
+                                           Next
+                                       End If
+                                   End Sub
+                t.Start()
+                click()
+                t.Stop()
+            End Using
+        End Sub
+
+        ' The logon dialog gets the user's name and password; message boxes are read and closed.
+        Private Shared Function Answer(user As String, password As String, messages As List(Of String)) As Action(Of Form)
+            Return Sub(form)
+                       Dim login = TryCast(form, frmConnectorLogin)
+                       If login IsNot Nothing Then
+                           login.txtuser.Text = user
+                           login.txtpassword.Text = password
+                           login.sbOk.PerformClick()
+                       ElseIf form.GetType().Name.Contains("MessageBox") Then
+                           messages.Add(AllText(form))
+                           form.Close()
+                       End If
+                   End Sub
+        End Function
+
+        ' A message box's text (Mono draws it, no control holds it).
+        Private Shared Function AllText(box As Form) As String
+            Return CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box))
+        End Function
+
+        Private Shared Function Tiles(group As DevExpress.XtraEditors.TileGroup) As String()
+            Return group.Items.Cast(Of DevExpress.XtraEditors.TileItem).Select(Function(t) CType(t.Tag, PrileRex.Connector2.IResource).Connector.ConnectorName & ":" & t.Name).OrderBy(Function(s) s).ToArray()
+        End Function
+
+        Private Function LogOn(f As frmWindow, Optional password As String = "Kiosk-1") As List(Of String)
+            Dim messages As New List(Of String)
+            Drive(f, AddressOf f.bbiReceiverLogin.PerformClick, Answer("CORP\ann", password, messages))
+            Return messages
+        End Function
+
+        ' The host programs of the VDI clients: stand-ins of the same names on PATH write down how
+        ' they were started and the connection file they were given.
+        Private Function WithFakeClients(run As Action) As String
+            Directory.CreateDirectory(_clients)
+            Dim log = Path.Combine(_clients, "log")
+            For Each name In {"mstsc.exe", "c:\windows\system32\mstsc.exe"}
+                Dim file = Path.Combine(_clients, Path.GetFileName(name.Replace("\", "/")))
+                IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & log & vbLf & "cat ""$1"" >> " & log & vbLf)
+                Process.Start("chmod", "+x " & file).WaitForExit(5000)
+            Next
+            Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+            Environment.SetEnvironmentVariable("PATH", _clients & ":" & oldPath)
+            Try
+                run()
+                Threading.Thread.Sleep(500)
+                Return If(IO.File.Exists(log), IO.File.ReadAllText(log), "")
+            Finally
+                Environment.SetEnvironmentVariable("PATH", oldPath)
+            End Try
+        End Function
+
+        ' J011.18: the user logs on; the broker's desktops and apps of both kinds become tiles, the
+        ' StoreFront answer's days to expiry are reported, the user is shown and the service told.
+        <Fact>
+        Public Sub LogonShowsTheBrokersResourcesAndThePasswordExpiry()
+            Using f = NewWindow()
+                Dim messages = LogOn(f)
+
+                Assert.Equal({"Feed:Office Desktop", "Store:Office Desktop"}, Tiles(f.tgResources))
+                Assert.Equal({"Feed:Calculator", "Feed:Word", "Store:Calculator", "Store:Word"}, Tiles(f.tgRemoteApps))
+                Assert.Contains(messages, Function(m) m.Contains(" 5 "))
+                Assert.Equal("CORP\ann", f.BSISFUsername.Caption)
+                Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, f.bbireceiverlogoff.Visibility)
+                Assert.Contains(_sent, Function(d) d.Command = SetConnectorUserName AndAlso d.s1 = "CORP\ann")
+            End Using
+        End Sub
+
+        ' A wrong password is refused by both brokers: an error, no tiles, still logged off.
+        <Fact>
+        Public Sub WrongPasswordIsRefusedAndNoTilesAreShown()
+            Using f = NewWindow()
+                Dim messages = LogOn(f, "wrong")
+
+                Assert.Empty(f.tgResources.Items)
+                Assert.Empty(f.tgRemoteApps.Items)
+                Assert.NotEmpty(messages)
+                Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Never, f.bbireceiverlogoff.Visibility)
+            End Using
+        End Sub
+
+        ' Unlicensed, the logon button only tells the user why.
+        <Fact>
+        Public Sub LogonNeedsTheEnterpriseLicence()
+            Using f = NewWindow()
+                Globals.IsEnterpriseLicensed = False
+                Dim messages = LogOn(f)
+
+                Assert.Single(messages)
+                Assert.Empty(f.tgResources.Items)
+            End Using
+        End Sub
+
+        ' J011.19, J011.55: a click on a feed app gets its .rdp file from the broker, completes it
+        ' with the user's name and starts the remote-desktop client (a Windows host) on it.
+        <Fact>
+        Public Sub TileClickWritesTheConnectionFileAndStartsTheClient()
+            Using f = NewWindow(storeFront:=False)
+                Globals.TKProfile.Applications.VDIConnectors.DisableRDPConnectionBar = True
+                LogOn(f)
+                Dim word = f.tgRemoteApps.Items.Cast(Of DevExpress.XtraEditors.TileItem).Single(Function(t) t.Name = "Word")
+                Dim log = WithFakeClients(Sub() Drive(f, AddressOf word.PerformItemClick, Answer("", "", New List(Of String))))
+
+                Assert.Contains("mstsc.exe", log)
+                Assert.Contains("full address:s:rdsh-01.corp.test", log)
+                Assert.Contains("remoteapplicationprogram:s:||word", log)
+                Assert.Contains("username:s:ann", log)
+                Assert.Contains("displayconnectionbar:i:0", log)
+                Assert.Contains(_sent, Function(d) d.Command = WriteEventLog AndAlso d.i1 = 14 AndAlso d.s2 = "Word")
+            End Using
+        End Sub
+
+        ' J011.20: Restart on a StoreFront desktop powers its machine off, then launches it again;
+        ' the broker answers "starting" once, the launch waits and tries again.
+        <Fact>
+        Public Sub RestartPowersTheDesktopOffAndRelaunchesIt()
+            Using f = NewWindow(rds:=False)
+                LogOn(f)
+                Dim desktop = f.tgResources.Items.Cast(Of DevExpress.XtraEditors.TileItem).Single()
+                Dim resource = CType(desktop.Tag, PrileRex.Connector2.IResource)
+                Assert.True(resource.PowerOffAvailable)
+                GetType(DevExpress.XtraEditors.TileItem).GetMethod("PerformRightItemClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(desktop, Nothing)
+                Assert.Same(resource, f.menuContextTile.Tag)
+                f.menuContextTile.HidePopup()
+
+                Drive(f, AddressOf f.menuTileRestartVDI.PerformClick, Answer("", "", New List(Of String)))
+
+                Assert.Contains(_sent, Function(d) d.Command = WriteEventLog AndAlso d.i1 = 14 AndAlso d.s2 = "Office Desktop")
+                Assert.Equal("On", _broker.MachineState(New BrokerResource With {.Machine = "vdi-01.corp.test"}))
+                Assert.Single(Directory.GetFiles(ThinKiosk.UI.Variables.ConnectionFileLocation.Replace("\", "/"), "*.ica"))
+            End Using
+        End Sub
+
+        ' J011.21: Refresh lists the resources again; a launched app now has a session to reconnect.
+        <Fact>
+        Public Sub RefreshReloadsTheTiles()
+            Using f = NewWindow(rds:=False)
+                LogOn(f)
+                Dim word = f.tgRemoteApps.Items.Cast(Of DevExpress.XtraEditors.TileItem).Single(Function(t) t.Name = "Word")
+                Drive(f, AddressOf word.PerformItemClick, Answer("", "", New List(Of String)))
+
+                Drive(f, AddressOf f.bbiReceiverRefresh.PerformClick, Answer("", "", New List(Of String)))
+
+                Dim again = f.tgRemoteApps.Items.Cast(Of DevExpress.XtraEditors.TileItem).Single(Function(t) t.Name = "Word")
+                Assert.NotSame(word, again)
+                Assert.True(CType(again.Tag, PrileRex.Connector2.IResource).ReconnectAvailable)
+                Assert.Equal(2, f.tgRemoteApps.Items.Count)
+            End Using
+        End Sub
+
+        ' J011.22: logoff clears the tiles, tells the service and offers the logon again.
+        <Fact>
+        Public Sub LogoffClearsTheTilesAndTellsTheService()
+            Using f = NewWindow()
+                LogOn(f)
+                f.bbireceiverlogoff.PerformClick()
+
+                Assert.Empty(f.tgResources.Items)
+                Assert.Empty(f.tgRemoteApps.Items)
+                Assert.Contains(_sent, Function(d) d.Command = StatusCleanup AndAlso d.i1 = 11)
+                Assert.Contains(_sent, Function(d) d.Command = EndConnectorSi2edSession)
+                Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, f.bbiReceiverLogin.Visibility)
+            End Using
+        End Sub
+
+        ' J011.25: the logoff interval ends the connector session (the logoff button) and shows
+        ' the logon again.
+        <Fact>
+        Public Sub LogoffIntervalLogsTheConnectorOff()
+            Using f = NewWindow()
+                Globals.TKProfile.Applications.LoginOptions.LogoffInterval.Enabled = True
+                Globals.TKProfile.Applications.LoginOptions.LogoffInterval.Data = 2
+                LogOn(f)
+                Assert.True(f.tmrConnectorLogoff.Enabled)
+                Assert.Equal(2000, f.tmrConnectorLogoff.Interval)
+
+                Dim deadline = Date.Now.AddSeconds(6)
+                Do While f.tgResources.Items.Count > 0 AndAlso Date.Now < deadline
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(20)
+                Loop
+
+                Assert.Empty(f.tgResources.Items)
+                Assert.False(f.tmrConnectorLogoff.Enabled)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
