@@ -271,6 +271,77 @@ Namespace Shell
             End Using
         End Sub
 
+        ' J011.23: Change password (prefilled from the connector session) asks the directory
+        ' (Ldap.ChangeUserADPassword, an LDAP host: none here), shows its answer and tells the
+        ' service; the session stays as it was.
+        <Fact>
+        Public Sub ChangePasswordAsksTheDirectoryAndReportsTheResult()
+            Using f = NewWindow(rds:=False)
+                Globals.TKProfile.Applications.LDAPIntegration.Domains.Add("CORP")
+                LogOn(f)
+                Dim user As String = Nothing, messages As New List(Of String)
+                Drive(f, AddressOf f.bbiChgPwd.PerformClick,
+                      Sub(form)
+                          Dim change = TryCast(form, frmChangePwd)
+                          If change IsNot Nothing AndAlso user Is Nothing Then
+                              user = change.teusername.Text
+                              change.tecurpassword.Text = "Kiosk-1"
+                              change.tenewpassword.Text = "Kiosk-9"
+                              change.tenewpassword2.Text = "Kiosk-9"
+                              change.sbOk.PerformClick()
+                          ElseIf change IsNot Nothing AndAlso messages.Count > 0 Then
+                              change.Close()
+                          ElseIf form.GetType().Name.Contains("MessageBox") Then
+                              messages.Add(AllText(form))
+                              form.Close()
+                          End If
+                      End Sub)
+
+                Assert.Equal("ann", user)
+                Assert.Single(messages)
+                Dim result = _sent.Single(Function(d) d.Command = RunActionComplete)
+                Assert.Equal("ann", result.s1)
+                Assert.NotEqual("Success", result.s3)
+                Assert.NotEmpty(f.tgResources.Items)
+            End Using
+        End Sub
+
+        ' J011.26, J011.25: a remote client starting hides the shell and, as configured, starts the
+        ' connector logoff; when the last one ends the shell shows again and the connection files
+        ' are scrubbed.
+        <Fact>
+        Public Sub RemoteClientStartHidesTheShellAndItsEndScrubsTheFiles()
+            Using f = NewWindow()
+                Globals.TKProfile.Applications.LoginOptions.LogoffOnSessionLaunch = True
+                Directory.CreateDirectory(_clients)
+                Dim client = Path.Combine(_clients, "mstsc")
+                IO.File.Copy("/bin/sleep", client)
+                Dim files = ThinKiosk.UI.Variables.ConnectionFileLocation.Replace("\", "/")
+                Directory.CreateDirectory(files)
+                IO.File.WriteAllText(Path.Combine(files, "old.rdp"), "username:s:ann")
+                DesktopHandler.desktops.Clear()
+                DesktopHandler.haslauncheddesktop = False
+                Using p = Process.Start(client, "30")
+                    Threading.Thread.Sleep(300)
+                    DesktopHandler.ProcessDesktops()
+                    Assert.False(f.Visible)
+                    Assert.True(f.tmrLogoff.Enabled)
+                    f.tmrLogoff.Stop()
+                    p.Kill()
+                    p.WaitForExit()
+                End Using
+                Dim deadline = Date.Now.AddSeconds(10)
+                Do While Not f.Visible AndAlso Date.Now < deadline
+                    DesktopHandler.ProcessDesktops()
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(100)
+                Loop
+
+                Assert.True(f.Visible)
+                Assert.Empty(Directory.GetFiles(files))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
