@@ -1,59 +1,38 @@
 using System;
 using System.Linq;
-using System.Net;
-using System.Net.Sockets;
-using System.Text;
 using System.Threading.Tasks;
 using PrileRex.Connector2;
 using ThinKiosk.Configuration.Profile;
 using ThinKiosk.Connector;
 using ThinKiosk.Connector.CredentialManager;
+using Broker;
 using Xunit;
 
 namespace ThinKiosk.Tests.Connectors
 {
     public class TSConnectorTests
     {
-        private const string Feed = "<ResourceCollection xmlns='http://schemas.microsoft.com/ts/2007/05/tswf'><Publisher Name='Farm' ID='f'><Resources>" +
-            "<Resource ID='calc' Title='Calculator' LastUpdated='2026-01-01T10:00:00Z' Type='RemoteApp'><HostingTerminalServers><HostingTerminalServer>" +
-            "<ResourceFile FileExtension='.rdp' URL='/calc.rdp' /></HostingTerminalServer></HostingTerminalServers></Resource>" +
-            "<Resource ID='desk' Title='Desktop' LastUpdated='2026-01-01T10:00:00Z' Type='Desktop' /></Resources></Publisher></ResourceCollection>";
-
-        /// <summary>An RD Web feed on 127.0.0.1 that only user ann (password pw) may read.</summary>
-        private static HttpListener Serve(out string url)
+        /// <summary>The broker stand-in on 127.0.0.1: user ann (password pw, 3 days to expiry) sees a desktop and an app.</summary>
+        private static BrokerServer Serve(out string url)
         {
-            var tcp = new TcpListener(IPAddress.Loopback, 0);
-            tcp.Start();
-            url = "http://127.0.0.1:" + ((IPEndPoint)tcp.LocalEndpoint).Port + "/";
-            tcp.Stop();
-            var listener = new HttpListener { AuthenticationSchemes = AuthenticationSchemes.Basic };
-            listener.Prefixes.Add(url);
-            listener.Start();
-            Task.Run(() =>
+            var server = new BrokerServer(new BrokerConfig
             {
-                while (listener.IsListening)
+                Users = { new BrokerUser { Name = "ann", Password = "pw", PasswordExpiresInDays = 3 } },
+                Resources =
                 {
-                    var ctx = listener.GetContext();
-                    var id = ctx.User?.Identity as HttpListenerBasicIdentity; // none when the client sent no credentials yet
-                    if (id?.Name != "ann" || id.Password != "pw")
-                    {
-                        ctx.Response.StatusCode = 401;
-                        ctx.Response.AddHeader("WWW-Authenticate", "Basic realm=\"feed\"");
-                        ctx.Response.Close();
-                        continue;
-                    }
-                    var body = Encoding.UTF8.GetBytes(ctx.Request.Url.AbsolutePath.EndsWith(".rdp") ? "full address:s:ts1\r\nremoteapplicationname:s:calc" : Feed);
-                    ctx.Response.OutputStream.Write(body, 0, body.Length);
-                    ctx.Response.Close();
+                    new Broker.BrokerResource { Id = "calc", Title = "Calculator", Type = "Application", Machine = "ts1", Users = { "ann" } },
+                    new Broker.BrokerResource { Id = "desk", Title = "Desktop", Type = "Desktop", Machine = "vdi1", Users = { "ann" } }
                 }
             });
-            return listener;
+            url = server.BaseUrl + "/";
+            return server;
         }
 
-        private static TSConnector Connect(string url, string password)
+        private static TSConnector Connect(string url, string password, ConnectorType type = ConnectorType.RDS)
         {
             var connector = new TSConnector(null);
-            connector.AddConnector(new Configuration.Profile.Connector { Type = ConnectorType.RDS, Enabled = true, Primary = new ConnectorSettings { Name = "RDS", ConnectionURI = url + "feed" } }, false, System.IO.Path.GetTempPath());
+            var uri = url + (type == ConnectorType.RDS ? "RDWeb/Feed/webfeed.aspx" : "Citrix/Store");
+            connector.AddConnector(new Configuration.Profile.Connector { Type = type, Enabled = true, Primary = new ConnectorSettings { Name = type.ToString(), ConnectionURI = uri } }, false, System.IO.Path.GetTempPath());
             connector.SetCredentials("ann", password, "", null);
             return connector;
         }
@@ -61,7 +40,7 @@ namespace ThinKiosk.Tests.Connectors
         [Fact]
         public async Task RdsFeedResourcesAreListedAndLaunchWritesTheRdpFile()
         {
-            using (var listener = Serve(out var url))
+            using (var broker = Serve(out var url))
             {
                 var connector = Connect(url, "pw");
                 var resources = await connector.GetResourcesAsync();
@@ -82,7 +61,7 @@ namespace ThinKiosk.Tests.Connectors
         [Fact]
         public async Task RefusedCredentialsFlagAnAuthenticationFailure()
         {
-            using (var listener = Serve(out var url))
+            using (var broker = Serve(out var url))
             {
                 var connector = Connect(url, "wrong");
                 var resources = await connector.GetResourcesAsync();
@@ -95,48 +74,22 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
-        public async Task StoreFrontResourcesAreReadWithTheTokenAndMarkedForReconnect()
+        public async Task StoreFrontResourcesAreReadWithTheTokenMarkedForReconnectAndTheExpiryReported()
         {
-            var tcp = new TcpListener(IPAddress.Loopback, 0);
-            tcp.Start();
-            var url = "http://127.0.0.1:" + ((IPEndPoint)tcp.LocalEndpoint).Port + "/";
-            tcp.Stop();
-            using (var listener = new HttpListener())
+            using (var broker = Serve(out var url))
             {
-                listener.Prefixes.Add(url);
-                listener.Start();
-                _ = Task.Run(() =>
-                {
-                    while (listener.IsListening)
-                    {
-                        var ctx = listener.GetContext();
-                        var path = ctx.Request.Url.AbsolutePath;
-                        var auth = ctx.Request.Headers["Authorization"];
-                        string body = null;
-                        if (path == "/Citrix/Store/auth/v1/token" && auth == "Basic " + Convert.ToBase64String(Encoding.UTF8.GetBytes("ann:pw")))
-                            body = "<requesttokenresponse xmlns='http://citrix.com/delivery-services/1-0/auth/requesttokenresponse'><expiry>" +
-                                DateTime.UtcNow.AddHours(1).ToString("s") + "Z</expiry><token>tok</token></requesttokenresponse>";
-                        else if (path == "/Citrix/Store/resources/v2" && auth == "CitrixAuth tok")
-                            body = "<resources xmlns='http://citrix.com/delivery-services/2-0/resources'><resource><id>app1</id><title>Word</title>" +
-                                "<resourcetype>Citrix.MPS.Application</resourcetype><launchica><url>launch/app1.ica</url></launchica></resource></resources>";
-                        else if (path == "/Citrix/Store/sessions/v1/available" && auth == "CitrixAuth tok")
-                            body = "<sessionState xmlns='http://citrix.com/delivery-services/1-0/sessionstate'><sessions><session id='s1'><initialappresourceid>app1</initialappresourceid></session></sessions></sessionState>";
-                        ctx.Response.StatusCode = body == null ? 401 : 200;
-                        var bytes = Encoding.UTF8.GetBytes(body ?? "");
-                        ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
-                        ctx.Response.Close();
-                    }
-                });
-                var connector = new TSConnector(null);
-                connector.AddConnector(new Configuration.Profile.Connector { Type = ConnectorType.StoreFront, Enabled = true, Primary = new ConnectorSettings { Name = "SF", ConnectionURI = url + "Citrix/Store" } }, false, System.IO.Path.GetTempPath());
-                connector.SetCredentials("ann", "pw", "", null);
+                var connector = Connect(url, "pw", ConnectorType.StoreFront);
+                var calc = (await connector.GetResourcesAsync()).Single(r => r.Name == "Calculator");
+                Assert.False(calc.ReconnectAvailable);
+                Assert.Equal(LaunchResult.Success, (await connector.LaunchResourceAsync(calc)).Result);
 
                 var resources = await connector.GetResourcesAsync();
 
                 Assert.Empty(connector.Exceptions);
-                var word = Assert.Single(resources);
-                Assert.Equal("Word", word.Name);
-                Assert.True(word.ReconnectAvailable);
+                Assert.True(resources.Single(r => r.Name == "Calculator").ReconnectAvailable);
+                int days = 0;
+                Assert.True(connector.PasswordExpiring(ref days));
+                Assert.Equal(3, days);
             }
         }
 
