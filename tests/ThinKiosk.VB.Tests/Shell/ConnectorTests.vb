@@ -70,7 +70,7 @@ Namespace Shell
                 Dim ticks As Integer = 0
                 AddHandler t.Tick, Sub()
                                        ticks += 1
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main AndAlso x.Visible AndAlso Not TypeOf x Is AsyncDialog).ToList()
+                                       For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main AndAlso Not TypeOf x Is AsyncDialog).ToList()
                                            answer(form)
                                        Next
                                        If ticks > 100 Then
