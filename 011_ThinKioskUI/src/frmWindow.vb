@@ -37,7 +37,7 @@ Partial Friend Class frmWindow
     Friend WithEvents webBrowserControl As Web.Controls.WebLayout
 
     Private _frmSplashScreen As frmSplashScreen
-    Private _UseSecondaryBrokers As List(Of ThinKiosk.Configuration.Profile.Connector)
+    Private _UseSecondaryBrokers As New List(Of ThinKiosk.Configuration.Profile.Connector)
 
 
     'Closing power actions
@@ -94,7 +94,7 @@ Partial Friend Class frmWindow
     ''' ReadOnly means this can only be assigned in a constructor or initializer, so every method
     ''' sees the same connector instance for the form's lifetime.
     ''' </summary>
-    Private ReadOnly _thinkioskConector As TSConnector
+    Private ReadOnly _thinkioskConector As New TSConnector(Me)
     Private _motdShown As Boolean
 
 
