@@ -1,4 +1,5 @@
 using System;
+using System.Net.NetworkInformation;
 using System.Threading;
 using System.Windows.Forms;
 
@@ -32,27 +33,90 @@ namespace ThinKiosk.Init
 
             ServiceComms = new ProcessComms(CommsChannel.ServicePipeName, () => InitShutdownEvent.Set(), PipeCallbackService.PipeCallback);
 
-            var profile = new IPCData { Command = IPCCommand.ProfileRequest };
-            if (ServiceComms.ClientSend2WithResult(ref profile) && !string.IsNullOrEmpty(profile.s1))
+            // This start reads the profile itself: the service's load events for it are no change.
+            IgnoreProfileLoadEvents = true;
+            var profile = RequestProfile();
+            if (profile.Success && string.IsNullOrEmpty(profile.s1))
             {
+                // The service has no profile loaded yet (one of several is being chosen): the start
+                // waits until the service reports the profile loaded.
+                WaitForMultipleProfileLoaded = true;
+                Logger.CLogger.Log("Waiting for the profile to be loaded", "Main");
+                WaitHandle.WaitAny(new WaitHandle[] { MultipleProfileLoaded, InitShutdownEvent });
+                profile = RequestProfile();
+            }
+            if (profile.Success && !string.IsNullOrEmpty(profile.s1))
+            {
+                ProductManager.SetProduct((ProductType)profile.i1);
                 Globals.TKProfile = TKProfile.Import(profile.s1, (ProductType)profile.i1);
             }
 
             new Thread(AdminActionHandler) { IsBackground = true, Name = "AdminAction" }.Start();
 
             SplashScreenManager.ShowForm(typeof(frmSplashScreen));
-            var whatNext = StartupChecks.DoStartupChecks(false);
+            WaitForTheNetwork(NetworkInterface.GetIsNetworkAvailable);
+            var whatNext = ContinueAction.Continue;
+            if (Globals.TKProfile.ThinKiosk.KioskMode == KioskMode.SRW)
+            {
+                // The session reinitializer's session starts only once the user agrees to its log out.
+                SRWSessionActive = SRW.ShowStartupMessage();
+                if (!SRWSessionActive)
+                {
+                    whatNext = ContinueAction.Exit;
+                }
+            }
+            if (whatNext == ContinueAction.Continue)
+            {
+                whatNext = StartupChecks.DoStartupChecks(false);
+            }
             SplashScreenManager.CloseForm();
             Logger.CLogger.Log($"Start-up checks: {whatNext}", "Main");
 
             if (whatNext == ContinueAction.Continue)
             {
                 StartupCompleted = true;
+                IgnoreProfileLoadEvents = false;
+                SEPUserHandler.SetServiceMonitorState(true);
+                APUserHandler.SetRepeatScanState(true);
                 InitShutdownEvent.WaitOne();
+                APUserHandler.SetRepeatScanState(false);
+                SEPUserHandler.SetServiceMonitorState(false);
+                SEPUserHandler.RequestUndoOnClose();
             }
 
             ServiceComms.Close();
             return whatNext == ContinueAction.Continue ? 0 : 1;
+        }
+
+        private static IPCData RequestProfile()
+        {
+            var profile = new IPCData { Command = IPCCommand.ProfileRequest };
+            ServiceComms.ClientSend2WithResult(ref profile);
+            return profile ?? new IPCData();
+        }
+
+        /// <summary>
+        /// While no network is up, the splash offers Cancel (and the Wi-Fi picker where the device
+        /// has a wireless adapter) and the start waits, at most 90 s, for a network or the Cancel.
+        /// </summary>
+        internal static void WaitForTheNetwork(Func<bool> isNetworkAvailable)
+        {
+            frmSplashScreen.WaitForNetwork = !isNetworkAvailable();
+            if (!frmSplashScreen.WaitForNetwork)
+            {
+                return;
+            }
+            LogWithSplash("Waiting for a network connection...");
+            SplashScreenManager.Default?.SendCommand(frmSplashScreen.SplashScreenCommand.CancelVisibility, true);
+            SplashScreenManager.Default?.SendCommand(frmSplashScreen.SplashScreenCommand.WifiVisibility, Networking.WiFi.Utils.IsWiFiAdapterEnabled());
+            for (var time = 0; frmSplashScreen.WaitForNetwork && !isNetworkAvailable() && time < 90; time++)
+            {
+                Thread.Sleep(1000);
+            }
+            Logger.CLogger.Log(frmSplashScreen.WaitForNetwork ? "Network wait ended" : "Network wait cancelled", "WaitForTheNetwork");
+            frmSplashScreen.WaitForNetwork = false;
+            SplashScreenManager.Default?.SendCommand(frmSplashScreen.SplashScreenCommand.WifiVisibility, false);
+            SplashScreenManager.Default?.SendCommand(frmSplashScreen.SplashScreenCommand.CancelVisibility, false);
         }
 
         /// <summary>Asks the user about each signalled admin action; the answer goes back to the waiting pipe callback.</summary>

@@ -1,6 +1,10 @@
 using System.Diagnostics;
 using System.IO;
+using System.IO.Pipes;
+using System.Text;
 using System.Threading;
+
+using Newtonsoft.Json;
 
 using PrileRex.Core.Logging;
 using PrileRex.Management.DataObjects;
@@ -55,18 +59,59 @@ namespace ThinKiosk.Init
         }
 
         /// <summary>
-        /// Starts the secure desktop (re-authentication) program when show is set; it finds this
-        /// user's session through the machine service.
+        /// Starts the secure desktop (re-authentication) program when show is set, and hosts the
+        /// pipe it names: its requests (profile, sign-in checks, power actions) are passed on to the
+        /// machine service and the answers handed back. When show is clear, a running secure desktop
+        /// is asked to close.
         /// </summary>
         public static void ShowSecureDesktop(bool show)
         {
-            if (!show)
+            lock (secureDesktopLock)
             {
-                return;
+                if (!show)
+                {
+                    secureDesktopChannel?.Send(PipeEncoding.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.Close })), 5000);
+                    return;
+                }
+                if (secureDesktop != null)
+                {
+                    return;
+                }
+                var pipeName = "CacheSize=" + Process.GetCurrentProcess().Id;
+                var server = new NamedPipeServerStream(pipeName, PipeDirection.InOut, 1, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
+                var program = Path.Combine(Path.GetDirectoryName(typeof(AppInit).Assembly.Location), "ThinKiosk.SecureDesktop.exe");
+                Logger.CLogger.Log("Starting secure desktop " + program, "ShowSecureDesktop");
+                var process = secureDesktop = Process.Start(program, pipeName);
+                new Thread(() =>
+                {
+                    try
+                    {
+                        if (server.WaitForConnectionAsync().Wait(60000))
+                        {
+                            lock (secureDesktopLock)
+                            {
+                                secureDesktopChannel = new CommsChannel(server, null, request => ServiceComms.RawSend(request) ?? PipeEncoding.GetBytes(JsonConvert.SerializeObject(new IPCData { Success = false })));
+                            }
+                        }
+                        process.WaitForExit();
+                        Logger.CLogger.Log($"Secure desktop ended: {(process.ExitCode == 0 ? "unlocked" : "exit code " + process.ExitCode)}", "ShowSecureDesktop");
+                    }
+                    finally
+                    {
+                        lock (secureDesktopLock)
+                        {
+                            secureDesktopChannel = null;
+                            secureDesktop = null;
+                        }
+                        server.Dispose();
+                    }
+                }) { IsBackground = true, Name = "SecureDesktop" }.Start();
             }
-            var program = Path.Combine(Path.GetDirectoryName(typeof(AppInit).Assembly.Location), "ThinKiosk.SecureDesktop.exe");
-            Logger.CLogger.Log("Starting secure desktop " + program, "ShowSecureDesktop");
-            Process.Start(program, "CacheSize=" + Process.GetCurrentProcess().Id);
         }
+
+        private static readonly object secureDesktopLock = new object();
+        private static readonly UnicodeEncoding PipeEncoding = new UnicodeEncoding(false, false);
+        private static CommsChannel secureDesktopChannel;
+        private static Process secureDesktop;
     }
 }

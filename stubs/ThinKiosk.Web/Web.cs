@@ -151,7 +151,7 @@ namespace ThinKiosk.Web.Controls
     public class BrowserSetHeightEventArgs : EventArgs { public int Height { get; set; } }
 
     /// <summary>One browser page: an address line in place of a rendered page.</summary>
-    public class WebLayoutPage : UserControl
+    public partial class WebLayoutPage : UserControl
     {
         readonly TextBox _address = new TextBox { Dock = DockStyle.Top, ReadOnly = true };
 
@@ -178,6 +178,7 @@ namespace ThinKiosk.Web.Controls
         {
             _address.Text = url;
             TitleChanged?.Invoke(this, new BrowserTitleChangedEventArgs { Title = url });
+            Request(url);
         }
 
         public void Navigate(SecureBrowserSite site, bool popup = false)

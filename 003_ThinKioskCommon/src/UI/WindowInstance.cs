@@ -36,7 +36,9 @@ namespace ThinKiosk.Common.UI
                 this.Window.FormClosed += (object sender, FormClosedEventArgs eventArgs) =>
                 {
                     // Clearing Window makes IsDisposed true once the user closes the form, and
-                    // ends the message loop.
+                    // ends the message loop. The closing form becomes the loop's main form first:
+                    // Mono sends the quit of a loop without one to the first UI thread instead.
+                    context.MainForm = (Form)sender;
                     this.Window = default(TUnknownType);
                     context.Close();
                 };

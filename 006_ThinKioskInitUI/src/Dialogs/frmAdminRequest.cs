@@ -3,6 +3,7 @@ using System.Windows.Forms;
 
 using DevExpress.XtraEditors;
 
+using ThinKiosk.Configuration;
 using ThinKiosk.Init.UI.Language;
 using ThinKiosk.Init.UI.Properties;
 
@@ -52,6 +53,12 @@ namespace ThinKiosk.Init.UI.Dialogs
                     lblextended.Visible = false;
                     break;
             }
+
+            // Titled with the product name where the designer gives no title, as Init's other
+            // messages are; the texts name the product through its macros.
+            if (string.IsNullOrEmpty(Text))
+                Text = "%PRODUCT_NAME%";
+            this.ExpandMacros();
 
             pbcProgress.Properties.Maximum = timeout;
             tmrPowerWarning.Enabled = true;
