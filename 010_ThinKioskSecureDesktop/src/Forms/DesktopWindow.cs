@@ -37,9 +37,11 @@ internal sealed class DesktopWindow : XtraForm
         panel.Location = new Point((Width - panel.Width) / 2, (Height - panel.Height) / 2);
         var pbProfile = new PictureBox { Size = DefaultStyleRenderer.ProfileImageSize, BackColor = Color.Transparent, Image = DefaultStyleRenderer.ProfileImageBackground };
         pbProfile.Location = new Point((panel.Width - pbProfile.Width) / 2, 20);
-        var lblUser = new LabelControl { Text = ProfileHelper.DisplayUserName, Location = new Point(85, 240) };
+        var lblUser = new LabelControl { Text = ProfileHelper.DisplayUserName, Location = new Point(85, 240), ForeColor = DefaultStyleRenderer.GetFrameColorForTheme(DefaultStyleRenderer.Theme) };
+        lblMessage.ForeColor = lblUser.ForeColor;
         tePassword.Location = new Point(85, 280);
         tePassword.Properties.PasswordChar = '●';
+        tePassword.BackColor = Color.White;
         // Azure and Okta sign in on their web page; LDAP takes the password here.
         var isWebSignIn = ProfileHelper.Provider?.Type == AuthProviderType.Azure || ProfileHelper.Provider?.Type == AuthProviderType.Okta;
         tePassword.Visible = !isWebSignIn;
