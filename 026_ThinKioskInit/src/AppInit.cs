@@ -93,7 +93,8 @@ namespace ThinKiosk.Init
                                 secureDesktopChannel = new CommsChannel(server, null, request => ServiceComms.RawSend(request) ?? PipeEncoding.GetBytes(JsonConvert.SerializeObject(new IPCData { Success = false })));
                             }
                         }
-                        process.WaitForExit();
+                        // The process handle stays the Process object's: the wrapper does not close it.
+                        new MyWaitHandle(process.Handle).WaitOne();
                         Logger.CLogger.Log($"Secure desktop ended: {(process.ExitCode == 0 ? "unlocked" : "exit code " + process.ExitCode)}", "ShowSecureDesktop");
                     }
                     finally

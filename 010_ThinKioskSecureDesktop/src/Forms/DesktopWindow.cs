@@ -18,7 +18,7 @@ namespace ThinKiosk.SecureDesktop.Forms;
 internal sealed class DesktopWindow : XtraForm
 {
     private readonly TextEdit tePassword = new TextEdit { Name = "tePassword", Width = 300 };
-    private readonly LabelControl lblMessage = new LabelControl { AutoSizeMode = LabelAutoSizeMode.None, Width = 300, Height = 40 };
+    private readonly LabelControl lblMessage = new LabelControl { Name = "lblMessage", AutoSizeMode = LabelAutoSizeMode.None, Width = 300, Height = 40 };
     private readonly Panel powerMenu = new Panel { BackColor = Color.Transparent, Visible = false };
     private readonly ButtonFocusHandler focusHandler;
 
@@ -37,7 +37,7 @@ internal sealed class DesktopWindow : XtraForm
         panel.Location = new Point((Width - panel.Width) / 2, (Height - panel.Height) / 2);
         var pbProfile = new PictureBox { Size = DefaultStyleRenderer.ProfileImageSize, BackColor = Color.Transparent, Image = DefaultStyleRenderer.ProfileImageBackground };
         pbProfile.Location = new Point((panel.Width - pbProfile.Width) / 2, 20);
-        var lblUser = new LabelControl { Text = ProfileHelper.DisplayUserName, Location = new Point(85, 240), ForeColor = DefaultStyleRenderer.GetFrameColorForTheme(DefaultStyleRenderer.Theme) };
+        var lblUser = new LabelControl { Name = "lblUser", Text = ProfileHelper.DisplayUserName, Location = new Point(85, 240), ForeColor = DefaultStyleRenderer.GetFrameColorForTheme(DefaultStyleRenderer.Theme) };
         lblMessage.ForeColor = lblUser.ForeColor;
         tePassword.Location = new Point(85, 280);
         tePassword.Properties.PasswordChar = '●';
