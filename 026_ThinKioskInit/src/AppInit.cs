@@ -1,3 +1,4 @@
+using System;
 using System.Diagnostics;
 using System.IO;
 using System.IO.Pipes;
@@ -79,9 +80,12 @@ namespace ThinKiosk.Init
                 }
                 var pipeName = "CacheSize=" + Process.GetCurrentProcess().Id;
                 var server = new NamedPipeServerStream(pipeName, PipeDirection.InOut, 1, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
-                var program = Path.Combine(Path.GetDirectoryName(typeof(AppInit).Assembly.Location), "ThinKiosk.SecureDesktop.exe");
+                var program = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ThinKiosk.SecureDesktop.exe");
                 Logger.CLogger.Log("Starting secure desktop " + program, "ShowSecureDesktop");
-                var process = secureDesktop = Process.Start(program, pipeName);
+                // Under Mono a program is started through the runtime.
+                var process = secureDesktop = Type.GetType("Mono.Runtime") != null
+                    ? Process.Start(new ProcessStartInfo("mono", $"\"{program}\" {pipeName}") { UseShellExecute = false })
+                    : Process.Start(new ProcessStartInfo(program, pipeName) { UseShellExecute = false });
                 new Thread(() =>
                 {
                     try

@@ -20,17 +20,18 @@ using Xunit;
 
 namespace ThinKiosk.Tests.SecureDesktop
 {
-    /// <summary>The host of the lock screen's pipe (Init, or the machine service): answers each request and records it.</summary>
+    /// <summary>The host of a pipe (Init or the machine service for the lock screen, the machine service for Init): answers each request and records it.</summary>
     internal sealed class LockHost : IDisposable
     {
         static readonly UnicodeEncoding Encoding = new UnicodeEncoding(false, false);
         readonly NamedPipeServerStream _server;
         CommsChannel _channel;
         public readonly List<IPCData> Requests = new List<IPCData>();
-        public readonly string Id = "CacheSize=" + new Random().Next(100000, 999999);
+        public readonly string Id;
 
-        public LockHost(Func<IPCData, IPCData> answer)
+        public LockHost(Func<IPCData, IPCData> answer, string name = "CacheSize=")
         {
+            Id = name + new Random().Next(100000, 999999);
             _server = new NamedPipeServerStream(Id, PipeDirection.InOut, 1, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
             _server.BeginWaitForConnection(ar =>
             {
@@ -47,6 +48,18 @@ namespace ThinKiosk.Tests.SecureDesktop
         }
 
         public void Send(IPCCommand command) => Task.Run(() => _channel.Send(Encoding.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 5000));
+
+        /// <summary>Waits until a request of the command has come.</summary>
+        public bool Received(IPCCommand command, int timeout = 20000)
+        {
+            var deadline = DateTime.Now.AddMilliseconds(timeout);
+            while (DateTime.Now < deadline)
+            {
+                lock (Requests) if (Requests.Any(r => r.Command == command)) return true;
+                System.Threading.Thread.Sleep(50);
+            }
+            return false;
+        }
 
         public void Dispose()
         {
