@@ -225,7 +225,7 @@ namespace ThinKiosk.Web.Controls
     public class BrowserSetHeightEventArgs : EventArgs { public int Height { get; set; } }
 
     /// <summary>One browser page: an address line, and the text of a page the shell sets, in place of a rendered page.</summary>
-    public class WebLayoutPage : UserControl
+    public partial class WebLayoutPage : UserControl
     {
         readonly TextBox _address = new TextBox { Dock = DockStyle.Top };
         readonly TextBox _document = new TextBox { Dock = DockStyle.Fill, ReadOnly = true, Multiline = true };
@@ -265,6 +265,7 @@ namespace ThinKiosk.Web.Controls
             _address.Text = url;
             _document.Text = "";
             TitleChanged?.Invoke(this, new BrowserTitleChangedEventArgs { Title = url });
+            Request(url);
         }
 
         /// <summary>
