@@ -1,43 +1,60 @@
 // Stand-in for the kiosk's machine service, a Windows service that is not part of the tree.
 // It listens on the pipe the kiosk processes connect to (CommsChannel.ServicePipeName) and answers
-// each IPCData command from the request, this machine's files and registry and LocalProfile.json
-// beside it. Power actions are logged, not carried out.
+// each IPCData command from the request, this machine, the account list beside it
+// (MachineService.Accounts.json, see Accounts.cs) and LocalProfile.json beside it. Power actions are
+// logged, not carried out; work that only Windows does (firewall, Windows Update, display scaling,
+// the Explorer shell) is answered as not done and logged.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.IO.Pipes;
+using System.Linq;
+using System.Net.Sockets;
 using System.Text;
 using System.Threading;
 using Microsoft.Win32;
 using Newtonsoft.Json;
-using Newtonsoft.Json.Linq;
+using PrileRex.Core.Products;
+using LicenseHandler = PrileRex.Core.Utils.LicenseHandler;
+using PrileRex.Management.Interface;
 using Shared.Comms;
+using ThinKiosk.Configuration.Profile;
 
 namespace MachineService
 {
     public static class Program
     {
         static readonly UnicodeEncoding Encoding = new UnicodeEncoding(false, false);
-        static readonly string Folder = AppDomain.CurrentDomain.BaseDirectory;
         static readonly List<CommsChannel> Clients = new List<CommsChannel>();
+        static readonly Dictionary<string, IPCData> Status = new Dictionary<string, IPCData>();
+        static Timer _repeatScan;
+
+        /// <summary>The folder of the served profile, the account list and the log.</summary>
+        public static string Folder { get; set; } = AppDomain.CurrentDomain.BaseDirectory;
 
         public static void Main(string[] args)
         {
-            string pipeName = args.Length > 0 ? args[0] : CommsChannel.ServicePipeName;
+            SepCheck.StartMonitor(ReadProfile()?.EndPointSecurity.SEP);
+            Serve(args.Length > 0 ? args[0] : CommsChannel.ServicePipeName);
+        }
+
+        /// <summary>Accepts the kiosk processes on the pipe, one channel each, for as long as the process runs.</summary>
+        public static void Serve(string pipeName)
+        {
             Log("Listening on pipe " + pipeName);
             while (true)
             {
                 var server = new NamedPipeServerStream(pipeName, PipeDirection.InOut, NamedPipeServerStream.MaxAllowedServerInstances, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
                 server.WaitForConnection();
                 CommsChannel channel = null;
-                channel = new CommsChannel(server, () => { lock (Clients) Clients.Remove(channel); }, data => Encoding.GetBytes(Answer(Encoding.GetString(data))));
+                channel = new CommsChannel(server, () => { lock (Clients) Clients.Remove(channel); }, data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
                 lock (Clients) Clients.Add(channel);
             }
         }
 
-        /// <summary>Answers one JSON IPCData request with the JSON of the reply.</summary>
-        public static string Answer(string json)
+        /// <summary>Answers one JSON IPCData request from the channel <paramref name="from"/> with the JSON of the reply.</summary>
+        public static string Answer(string json, CommsChannel from = null)
         {
             var request = JsonConvert.DeserializeObject<IPCData>(json);
             var reply = new IPCData { Command = request.Command, Success = true };
@@ -46,10 +63,18 @@ namespace MachineService
             {
                 case IPCCommand.ProfileRequest:
                 case IPCCommand.NotifyProfileRequest:
-                    var profile = ReadProfile();
-                    reply.Success = profile != null;
-                    reply.s1 = (string)profile?["ProfileData"];
-                    reply.i1 = reply.i2 = (int?)profile?["ProductType"] ?? 0;
+                    var device = ReadDeviceProfile();
+                    reply.Success = device != null;
+                    reply.s1 = device?.ProfileData;
+                    reply.i1 = reply.i2 = (int)(device?.ProductType ?? 0);
+                    if (request.Command == IPCCommand.ProfileRequest)
+                        Accounts.Read().FillSession(reply);
+                    break;
+                case IPCCommand.ValidateLogin:
+                    Accounts.Read().ValidateLogin(request, reply);
+                    break;
+                case IPCCommand.ValidateLoginV2:
+                    Accounts.Read().ValidateLoginV2(request, reply);
                     break;
                 case IPCCommand.ReplaceProfileFile:
                     // The shell's editor may have saved over the served file itself: then it is already replaced.
@@ -58,24 +83,111 @@ namespace MachineService
                     Broadcast(new IPCData { Command = IPCCommand.PipeRaiseVisibilityRedraw });
                     break;
                 case IPCCommand.GetBrokerStatus:
-                    // No management server is reached from here: the broker is offline.
-                    reply.b1 = false;
+                    reply.b1 = BrokerOnline(ReadProfile());
                     break;
                 case IPCCommand.ExeExclusions:
-                    // b1: the signed-in user is listed in the machine's excluded users.
-                    var excluded = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\ThinKiosk")?.GetValue("ExcludedUsers") as string ?? "";
-                    reply.b1 = Array.IndexOf(excluded.ToLowerInvariant().Split(';'), Environment.UserName.ToLowerInvariant()) >= 0;
+                    reply.b1 = IsUserExcluded();
+                    break;
+                case IPCCommand.TKInitAPIsEnabled:
+                    var policies = ReadProfile()?.AccessPolicies;
+                    var names = policies != null ? new AccessPolicyGraph(policies, request.b1).RuleNames : new List<string>();
+                    reply.b1 = policies != null && policies.Enabled && names.Count > 0;
+                    reply.s1 = JsonConvert.SerializeObject(names);
+                    break;
+                case IPCCommand.TKInitAPIPerformStartup:
+                    var startup = ReadProfile()?.AccessPolicies;
+                    reply.Success = startup != null && from != null;
+                    if (reply.Success)
+                        new Thread(() => new AccessPolicyGraph(startup, false).Scan(new MachineAccessState(startup), data => SendTo(from, data))) { IsBackground = true }.Start();
+                    break;
+                case IPCCommand.TKInitAPISetRepeatScanState:
+                    Keep(request);
+                    SetRepeatScans(request.b1, from);
+                    break;
+                case IPCCommand.SEP_STARTUP_CHECK:
+                    var sep = ReadProfile()?.EndPointSecurity.SEP;
+                    reply.b1 = sep != null && sep.Enabled;
+                    if (reply.b1 && from != null)
+                        new Thread(() => SendTo(from, new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = JsonConvert.SerializeObject(SepCheck.StartupCheck(sep)) })) { IsBackground = true }.Start();
+                    break;
+                case IPCCommand.SEP_POLL_PROGRESS:
+                    reply.i1 = SepCheck.Progress;
+                    break;
+                case IPCCommand.SET_SEP_NOTIFY_ENABLED:
+                    SepCheck.NotifyEnabled = request.b1;
+                    Keep(request);
+                    break;
+                case IPCCommand.WindowsResizeRequest:
+                    // The bar has taken its place: the shell fits itself to the new work area.
+                    reply.Success = PassOn(new IPCData { Command = IPCCommand.PipeRaiseVisibilityRedraw }, from).Count > 0;
+                    break;
+                case IPCCommand.Close:
+                case IPCCommand.DOCLOSETHINKIOSK:
+                    reply.Success = PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, from).Count > 0;
+                    break;
+                case IPCCommand.RESTARTAPP:
+                    var shells = PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, from);
+                    reply.Success = shells.Count > 0;
+                    foreach (var shell in shells)
+                        Relaunch(() => { while (shell.IsConnected) Thread.Sleep(200); });
                     break;
                 case IPCCommand.CMD_DRELAUNCH:
-                    Relaunch(request.i1);
+                    Relaunch(() => { try { Process.GetProcessById(request.i1).WaitForExit(); } catch { } });
                     break;
                 case IPCCommand.DisableAutoLogon:
                     using (var key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"))
                         key.SetValue("AutoAdminLogon", "0");
                     break;
+                case IPCCommand.ExecuteProfileChange:
+                    // Power actions are logged, not carried out; the task button state is kept.
+                    if (request.i1 == 2) Log("Power action " + (PowerAction)request.i2 + " requested (not carried out)");
+                    Keep(request);
+                    break;
+                case IPCCommand.StatusCleanup:
+                case IPCCommand.EndConnectorSi2edSession:
+                    lock (Status)
+                        foreach (var name in new[] { nameof(IPCCommand.SetConnectorUserName), nameof(IPCCommand.SetCustomVariableByConnectorLogon), nameof(IPCCommand.VDIItem) })
+                            Status.Remove(name);
+                    break;
+                case IPCCommand.ADMINACTION:
+                case IPCCommand.RunActionComplete:
+                case IPCCommand.SetConnectorUserName:
+                case IPCCommand.SetCustomVariableByConnectorLogon:
+                case IPCCommand.VDIItem:
+                case IPCCommand.SecurityCentreSettings:
+                case IPCCommand.TKInitExplorerRunning:
+                case IPCCommand.TKInitPersonalityStartingUI:
+                case IPCCommand.REQUEST_SEP_UNDO_ONCLOSE:
+                    reply = Keep(request);
+                    break;
+                case IPCCommand.Log:
+                case IPCCommand.WriteEventLog:
+                case IPCCommand.webevent:
+                case IPCCommand.DisplayNotifAlert:
+                case IPCCommand.GenericMessage:
+                    Log($"{request.Command}: {request.s1} {request.s2} {request.s3}");
+                    break;
+                case IPCCommand.GetFirewallSettingsApplying:
+                case IPCCommand.GetFirewallSettingsSuccessfullyApplied:
                 case IPCCommand.GetCurrentPatchData:
                 case IPCCommand.GetPatchingData:
-                    reply.s1 = string.Empty; // no updates are managed on this machine
+                case IPCCommand.WindowsUpdateDefer:
+                case IPCCommand.WindowsUpdateInstall:
+                case IPCCommand.WindowsUpdateInstallDefer:
+                case IPCCommand.WindowsUpdateRecheck:
+                case IPCCommand.WindowsUpdateRestart:
+                case IPCCommand.doupdate:
+                case IPCCommand.ddupdate:
+                case IPCCommand.restart:
+                case IPCCommand.ddrestart:
+                case IPCCommand.SetPrimaryDisplayScale:
+                case IPCCommand.TASK_EXPLORER:
+                    reply.Success = false;
+                    Log(request.Command + ": Windows-only work (firewall, Windows Update, display driver, Explorer shell), not done on this machine");
+                    break;
+                default:
+                    reply.Success = false;
+                    Log(request.Command + ": not supported by the machine service");
                     break;
             }
             return JsonConvert.SerializeObject(reply);
@@ -83,7 +195,90 @@ namespace MachineService
 
         static string ProfileFile => Path.Combine(Folder, "LocalProfile.json");
 
-        static JObject ReadProfile() => File.Exists(ProfileFile) ? JObject.Parse(File.ReadAllText(ProfileFile)) : null;
+        static DeviceProfile ReadDeviceProfile() => File.Exists(ProfileFile) ? JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(ProfileFile)) : null;
+
+        static TKProfile ReadProfile()
+        {
+            var device = ReadDeviceProfile();
+            return device == null ? null : TKProfile.Import(device.ProfileData, device.ProductType);
+        }
+
+        /// <summary>
+        /// A status report is kept under its command (and kind, i1, for the Security Centre reports);
+        /// a report that carries nothing asks for the one kept, which comes back as the reply.
+        /// </summary>
+        static IPCData Keep(IPCData request)
+        {
+            var name = request.Command + (request.Command == IPCCommand.SecurityCentreSettings ? "." + request.i1 : "");
+            var empty = JsonConvert.SerializeObject(new IPCData { Command = request.Command, i1 = request.i1 });
+            lock (Status)
+            {
+                if (JsonConvert.SerializeObject(request) == empty)
+                    return Status.TryGetValue(name, out var kept) ? kept : new IPCData { Command = request.Command, Success = false };
+                request.Success = true;
+                Status[name] = request;
+                File.WriteAllText(Path.Combine(Folder, "MachineService.status.json"), JsonConvert.SerializeObject(Status, Formatting.Indented));
+            }
+            return request;
+        }
+
+        /// <summary>Online when a server that an enabled connector of the profile names accepts a connection.</summary>
+        static bool BrokerOnline(TKProfile profile)
+        {
+            var servers = profile?.Applications.VDIConnectors.Connectors.Where(c => c.Enabled)
+                .SelectMany(c => c.SecondaryEnabled ? new[] { c.Primary, c.Secondary } : new[] { c.Primary })
+                .Select(s => Uri.TryCreate(s.ConnectionURI, UriKind.Absolute, out var uri) ? uri : null).Where(u => u != null) ?? Enumerable.Empty<Uri>();
+            foreach (var uri in servers)
+            {
+                try
+                {
+                    using (var client = new TcpClient())
+                        if (client.ConnectAsync(uri.Host, uri.Port).Wait(3000) && client.Connected)
+                            return true;
+                }
+                catch (Exception e) { Log("Broker " + uri + " not reached: " + e.GetBaseException().Message); }
+            }
+            return false;
+        }
+
+        /// <summary>
+        /// The session's user is excluded when one of the account's groups is among the profile's
+        /// excluded policy groups, or none is among its included ones; an Enterprise licence of the
+        /// served profile is needed, as for the shell's own group check.
+        /// </summary>
+        static bool IsUserExcluded()
+        {
+            var device = ReadDeviceProfile();
+            if (device == null) return false;
+            var license = new LicenseHandler(device.ProductType == ProductType.None ? ProductType.ThinKiosk : device.ProductType, null);
+            if (!license.ValidateLicense(device.LicenseString ?? "") || !license.IsEnterpriseLicensed)
+            {
+                Log("Policy groups not applied: the profile is not Enterprise licensed");
+                return false;
+            }
+            var admin = TKProfile.Import(device.ProfileData, device.ProductType).Administration;
+            var groups = Accounts.Read().SessionAccount.Groups.Select(g => g.ToLowerInvariant()).ToList();
+            bool In(ValueBool<List<string>> list) => list.Data.Any(g => groups.Contains(g.ToLowerInvariant()));
+            return admin.ExcludedPolicyGroups.Enabled && In(admin.ExcludedPolicyGroups)
+                || admin.IncludedPolicyGroups.Enabled && admin.IncludedPolicyGroups.Data.Count > 0 && !In(admin.IncludedPolicyGroups);
+        }
+
+        /// <summary>Repeat scans every RepeatInterval minutes while Init asks for them: INITREPEATSCAN, then the scan's messages.</summary>
+        static void SetRepeatScans(bool enabled, CommsChannel init)
+        {
+            _repeatScan?.Dispose();
+            _repeatScan = null;
+            var policies = ReadProfile()?.AccessPolicies;
+            if (!enabled || init == null || policies == null || !policies.Enabled || !policies.RepeatInterval.Enabled || policies.RepeatInterval.Data <= 0)
+                return;
+            var period = TimeSpan.FromMinutes(policies.RepeatInterval.Data);
+            _repeatScan = new Timer(_ =>
+            {
+                var graph = new AccessPolicyGraph(policies, true);
+                if (graph.RuleNames.Count > 0 && SendTo(init, new IPCData { Command = IPCCommand.INITREPEATSCAN, s1 = JsonConvert.SerializeObject(graph.RuleNames) }))
+                    graph.Scan(new MachineAccessState(policies), data => SendTo(init, data));
+            }, null, period, period);
+        }
 
         /// <summary>Sends a command to every connected kiosk process.</summary>
         public static void Broadcast(IPCData data)
@@ -94,19 +289,36 @@ namespace MachineService
                 ThreadPool.QueueUserWorkItem(_ => c.Send(Encoding.GetBytes(JsonConvert.SerializeObject(data)), 5000));
         }
 
-        /// <summary>Waits for the process to end, then starts its program again.</summary>
-        static void Relaunch(int pid)
+        /// <summary>Sends a command to one process and tells whether it took it.</summary>
+        static bool SendTo(CommsChannel channel, IPCData data)
+        {
+            var answer = channel.Send(Encoding.GetBytes(JsonConvert.SerializeObject(data)), 5000);
+            return answer != null && answer.Length > 0 && JsonConvert.DeserializeObject<IPCData>(Encoding.GetString(answer)).Success;
+        }
+
+        /// <summary>Passes a command meant for another process to the others; returns the channels of those that took it.</summary>
+        static List<CommsChannel> PassOn(IPCData data, CommsChannel from)
+        {
+            CommsChannel[] clients;
+            lock (Clients) clients = Clients.Where(c => c != from).ToArray();
+            var took = clients.AsParallel().Where(c => SendTo(c, data)).ToList();
+            Log($"{data.Command} passed on to {took.Count} of {clients.Length} process(es)");
+            return took;
+        }
+
+        /// <summary>Starts the shell again once the wait for its end returns.</summary>
+        static void Relaunch(Action waitForEnd)
         {
             new Thread(() =>
             {
-                try { Process.GetProcessById(pid).WaitForExit(); } catch { }
+                waitForEnd();
                 var program = Path.Combine(Folder, "ThinKiosk.exe");
                 Log("Relaunching " + program);
                 Process.Start(new ProcessStartInfo(Type.GetType("Mono.Runtime") != null ? "mono" : program, Type.GetType("Mono.Runtime") != null ? "\"" + program + "\"" : "") { UseShellExecute = false });
             }) { IsBackground = false }.Start();
         }
 
-        static void Log(string line)
+        internal static void Log(string line)
         {
             Console.WriteLine(line);
             try { File.AppendAllText(Path.Combine(Folder, "MachineService.log"), DateTime.Now.ToString("s") + " " + line + Environment.NewLine); } catch { }
