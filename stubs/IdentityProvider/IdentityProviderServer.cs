@@ -7,8 +7,8 @@
 //   /okta/oauth2/{server}/.well-known/openid-configuration, /okta/oauth2[/{server}]/v1/{authorize|token|keys|revoke},
 //   /okta/api/v1/users/{uid}[/groups]
 // authorize signs in the user named by login_hint (else the first user), as a browser sign-in would end,
-// and sends the code back (form_post or query); token exchanges a code (PKCE checked) or client
-// credentials for a signed JWT; revoke records the token's jti. Start: IdentityProvider.exe [port].
+// and sends the code back (form_post or query); a login_hint it does not know gets the OAuth error answer;
+// token exchanges a code (PKCE checked) or client credentials for a signed JWT; revoke records the token's jti. Start: IdentityProvider.exe [port] [login=group,group ...].
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
@@ -66,10 +66,19 @@ namespace IdentityProvider
         {
             using (var server = new IdentityProviderServer(args.Length > 0 ? int.Parse(args[0]) : 0))
             {
+                // Further arguments add users, or groups to a user: login=group,group (each group gets an id, its name is the one given).
+                foreach (var arg in args.Skip(1))
+                {
+                    var user = server.Users.FirstOrDefault(u => u.Login == arg.Split('=')[0]);
+                    if (user == null)
+                        server.Users.Add(user = new StubUser { Login = arg.Split('=')[0] });
+                    foreach (var group in arg.Contains("=") ? arg.Substring(arg.IndexOf('=') + 1).Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries) : new string[0])
+                        user.Groups["00g" + Guid.NewGuid().ToString("N").Substring(0, 17)] = group;
+                }
                 Console.WriteLine("Identity provider stand-in on " + server.BaseUrl);
                 Console.WriteLine("Azure discovery: " + server.AzureDiscoveryUrl("{tenant-guid}"));
                 Console.WriteLine("Okta discovery:  " + server.OktaDiscoveryUrl + "  (OktaDomain " + server.OktaDomain + ")");
-                Console.WriteLine("Graph: " + server.BaseUrl + "/graph (set PRILEREX_GRAPH_URL to it). Users: " + string.Join(", ", server.Users.Select(u => u.Login)));
+                Console.WriteLine("Graph: " + server.BaseUrl + "/graph (set PRILEREX_GRAPH_URL to it). Users: " + string.Join(", ", server.Users.Select(u => u.Login + " (" + string.Join(", ", u.Groups.Select(g => g.Value + " " + g.Key)) + ")")));
                 Console.WriteLine("Press Enter to stop (without a console it runs until it is ended).");
                 if (Console.ReadLine() == null)
                     System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
@@ -172,23 +181,35 @@ namespace IdentityProvider
                 Send(response, 400, new { error = "invalid_request", error_description = "response_type=code, client_id and redirect_uri are required" });
                 return;
             }
-            var user = Users.FirstOrDefault(u => u.Login == query["login_hint"]) ?? Users.First();
-            var code = Guid.NewGuid().ToString("N");
-            _codes[code] = new Dictionary<string, string>
+            string hint = query["login_hint"];
+            var user = string.IsNullOrEmpty(hint) ? Users.First() : Users.FirstOrDefault(u => u.Login == hint);
+            var answer = new Dictionary<string, string>();
+            if (user == null)
             {
-                ["client_id"] = clientId, ["redirect_uri"] = redirectUri, ["scope"] = query["scope"] ?? "", ["user"] = user.Id,
-                ["code_challenge"] = query["code_challenge"], ["flavor"] = flavor, ["issuer"] = issuer, ["tenant"] = segments[1]
-            };
-            string state = query["state"] ?? "";
+                // An unknown user is refused with the OAuth error answer (RFC 6749 4.1.2.1), sent back as a code would be.
+                answer["error"] = "access_denied";
+                answer["error_description"] = "The user " + hint + " is not known to this identity provider.";
+            }
+            else
+            {
+                var code = Guid.NewGuid().ToString("N");
+                _codes[code] = new Dictionary<string, string>
+                {
+                    ["client_id"] = clientId, ["redirect_uri"] = redirectUri, ["scope"] = query["scope"] ?? "", ["user"] = user.Id,
+                    ["code_challenge"] = query["code_challenge"], ["flavor"] = flavor, ["issuer"] = issuer, ["tenant"] = segments[1]
+                };
+                answer["code"] = code;
+            }
+            answer["state"] = query["state"] ?? "";
             if (query["response_mode"] == "form_post")
             {
                 var html = $"<html><body onload=\"document.forms[0].submit()\"><form method=\"post\" action=\"{HttpUtility.HtmlAttributeEncode(redirectUri)}\">" +
-                           $"<input type=\"hidden\" name=\"code\" value=\"{code}\"/><input type=\"hidden\" name=\"state\" value=\"{HttpUtility.HtmlAttributeEncode(state)}\"/></form></body></html>";
+                           string.Concat(answer.Select(a => $"<input type=\"hidden\" name=\"{a.Key}\" value=\"{HttpUtility.HtmlAttributeEncode(a.Value)}\"/>")) + "</form></body></html>";
                 SendText(response, 200, "text/html", html);
             }
             else
             {
-                response.Redirect(redirectUri + (redirectUri.Contains("?") ? "&" : "?") + "code=" + code + "&state=" + Uri.EscapeDataString(state));
+                response.Redirect(redirectUri + (redirectUri.Contains("?") ? "&" : "?") + string.Join("&", answer.Select(a => a.Key + "=" + Uri.EscapeDataString(a.Value))));
                 response.Close();
             }
         }

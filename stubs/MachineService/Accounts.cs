@@ -106,16 +106,25 @@ namespace MachineService
                 result = null;
             else if (provider.Type == AuthProviderType.Azure || provider.Type == AuthProviderType.Okta)
             {
-                var idp = new FactoryProvider(provider).GetFactory().BuildIdP();
-                using (var http = new HttpClient())
+                // Server validation reads the user at the identity provider with the server's own client (ServerProperties).
+                if ((provider.Type == AuthProviderType.Azure ? (object)provider.Details?.Azure?.ServerProperties : provider.Details?.Okta?.ServerProperties) == null)
                 {
-                    var validation = idp.ValidateTokenAsync(request.s2, true, http).GetAwaiter().GetResult();
-                    user = idp.GetUserPrincipalName();
-                    Program.Log($"ValidateLoginV2 token of {user}: {validation.ValidationResult} {validation.ErrorType} {validation.Description} groups: {string.Join(",", idp.GetUserGroups())}");
-                    result = validation.ValidationResult ? ClientAuthRequestResult.Success
-                        : validation.ErrorType == ValidationErrorType.CommunicationError ? null
-                        : validation.ErrorType == ValidationErrorType.InvalidUser || validation.ErrorType == ValidationErrorType.GroupsRetrievalFailure ? ClientAuthRequestResult.NotAuthorised
-                        : ClientAuthRequestResult.BadCredentials;
+                    Program.Log($"ValidateLoginV2: provider {provider.AuthProviderId} has no server properties");
+                    result = ClientAuthRequestResult.Failed;
+                }
+                else
+                {
+                    var idp = new FactoryProvider(provider).GetFactory().BuildIdP();
+                    using (var http = new HttpClient())
+                    {
+                        var validation = idp.ValidateTokenAsync(request.s2, true, http).GetAwaiter().GetResult();
+                        user = idp.GetUserPrincipalName();
+                        Program.Log($"ValidateLoginV2 token of {user}: {validation.ValidationResult} {validation.ErrorType} {validation.Description} groups: {string.Join(",", idp.GetUserGroups())}");
+                        result = validation.ValidationResult ? ClientAuthRequestResult.Success
+                            : validation.ErrorType == ValidationErrorType.CommunicationError ? null
+                            : validation.ErrorType == ValidationErrorType.InvalidUser || validation.ErrorType == ValidationErrorType.GroupsRetrievalFailure ? ClientAuthRequestResult.NotAuthorised
+                            : ClientAuthRequestResult.BadCredentials;
+                    }
                 }
             }
             else

@@ -1,0 +1,74 @@
+using System;
+using System.Collections.Generic;
+using IdentityProvider;
+using Newtonsoft.Json;
+using PrileRex.Authentication.AuthProviderDetails.OAuthServerSide.Azure;
+using PrileRex.Core.Products;
+using ThinKiosk.Configuration.Profile;
+using ThinKiosk.SecureDesktop.AppFrame;
+using ThinKiosk.Tests.Authentication;
+using ThinKiosk.Tests.MachineService;
+using Xunit;
+using static ThinKiosk.SecureDesktop.AppFrame.AuthenticationHelper;
+
+namespace ThinKiosk.Tests.SecureDesktop
+{
+    /// <summary>The secure desktop's start and sign-in (010) against the machine service it is given.</summary>
+    public class SignInTests : IDisposable
+    {
+        public void Dispose() => CommsHelper.Dispose();
+
+        /// <summary>Opens the secure desktop's pipe to a service with these accounts and loads what it answers, as Program.Main does.</summary>
+        private static string[] Start(string accounts)
+        {
+            var id = "CacheSize=" + (uint)Guid.NewGuid().GetHashCode();
+            ServiceHost.Start(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk), accounts, id);
+            typeof(CommandLineHelper).GetProperty(nameof(CommandLineHelper.Id)).SetValue(null, id);
+            Assert.True(CommsHelper.Initialise(out var data, out var product));
+            Assert.Equal(ProductType.ThinKiosk, product);
+            Assert.True(ProfileHelper.LoadProfile(data[0]));
+            ProfileHelper.LoadProvider(new[] { data[1], null, data[2], data[3] });
+            return data;
+        }
+
+        [Fact]
+        public void ProfileRequestBringsTheSessionsProviderAndUser()
+        {
+            Start(ServiceHost.LdapAccounts());
+            Assert.Equal("corp-ldap", ProfileHelper.Provider.AuthProviderId);
+            Assert.Equal("Alice Example", ProfileHelper.DisplayUserName);
+            Assert.Equal("alice", ProfileHelper.LastUserName);
+        }
+
+        [Fact]
+        public void LdapPasswordIsCheckedAtTheService()
+        {
+            Start(ServiceHost.LdapAccounts());
+            ProfileHelper.AuthProviderId = ProfileHelper.Provider.AuthProviderId;
+            Assert.Equal(AuthenticationResult.BadCredentials, CompleteLdapAuthentication(CommsHelper.Comms, "letmein18"));
+            Assert.Equal(AuthenticationResult.Success, CompleteLdapAuthentication(CommsHelper.Comms, "letmein17"));
+        }
+
+        [Fact]
+        public void AzureTokenIsValidatedAtTheServiceWithTheUsersGroups()
+        {
+            using (var idp = new IdentityProviderServer())
+            {
+                Environment.SetEnvironmentVariable("PRILEREX_GRAPH_URL", idp.BaseUrl + "/graph");
+                var provider = Auth.Azure(idp);
+                provider.AuthProviderId = "corp-azure";
+                provider.Details.Azure.IsServerValidationEnabled = true;
+                provider.Details.Azure.ServerProperties = new AuthProviderDetailsAzureServer { ClientId = "server-app", ClientSecretId = "secret", GroupAuthorisation = new List<string>(idp.Users[0].Groups.Keys) };
+                Start("{'Session':'kiosk.user@example.test','Providers':[" + JsonConvert.SerializeObject(provider) + "],'Users':[{'Provider':'corp-azure','User':'kiosk.user@example.test'}]}");
+                Assert.Null(ProfileHelper.Provider.Details.Azure.ServerProperties);
+
+                var (ok, info) = Auth.SignIn(ProfileHelper.Provider);
+                Assert.True(ok, info?.Error);
+                Assert.Equal(AuthenticationResult.Success, CompleteOAuthProcess(CommsHelper.Comms, true, info));
+
+                idp.Users[0].Groups.Clear();
+                Assert.Equal(AuthenticationResult.NotAuthorised, CompleteOAuthProcess(CommsHelper.Comms, true, Auth.SignIn(ProfileHelper.Provider).info));
+            }
+        }
+    }
+}
