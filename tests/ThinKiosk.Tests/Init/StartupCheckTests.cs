@@ -3,6 +3,7 @@ using System.Linq;
 using System.Reflection;
 using System.Threading;
 using System.Threading.Tasks;
+using System.Windows.Forms;
 using IdentityProvider;
 using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.Core.Products;
@@ -51,7 +52,15 @@ namespace ThinKiosk.Tests.Init
                     Assert.Equal((APState.Evaluated, "Closed on a quick network"), context.Items["Quick network"]);
                     Assert.Equal("Not evaluated: Security Centre is a Windows host", context.Items["Firewall off"].Item2);
                     Thread.Sleep(500);
-                    context.Instance.Invoke(() => context.Instance.Window.Close());
+                    context.Instance.Invoke(() =>
+                    {
+                        // Under Mono a second thread's loop ends only through its context's main form (see WindowInstanceTests).
+                        const BindingFlags any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static | BindingFlags.Instance;
+                        var mwf = typeof(Application).GetNestedType("MWFThread", any)?.GetProperty("Current", any).GetValue(null);
+                        var loop = (ApplicationContext)mwf?.GetType().GetProperty("Context", any).GetValue(mwf);
+                        if (loop != null) loop.MainForm = context.Instance.Window;
+                        context.Instance.Window.Close();
+                    });
                     Assert.True(scan.Wait(20000));
                     Assert.Equal(ContinueAction.Close, scan.Result);
                 }
