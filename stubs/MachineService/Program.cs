@@ -36,6 +36,13 @@ namespace MachineService
         public static void Main(string[] args)
         {
             SepCheck.StartMonitor(ReadProfile()?.EndPointSecurity.SEP);
+            // The session's lock and unlock are Windows' events: "lock" or "unlock" typed here stands in for them.
+            new Thread(() =>
+            {
+                for (var line = Console.ReadLine(); line != null; line = Console.ReadLine())
+                    if (line.Trim() == "lock" || line.Trim() == "unlock")
+                        Broadcast(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = line.Trim() == "lock" });
+            }) { IsBackground = true }.Start();
             Serve(args.Length > 0 ? args[0] : CommsChannel.ServicePipeName);
         }
 
@@ -137,6 +144,15 @@ namespace MachineService
                 case IPCCommand.DisableAutoLogon:
                     using (var key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"))
                         key.SetValue("AutoAdminLogon", "0");
+                    break;
+                case IPCCommand.DOPOWERACTION:
+                    // Sign out and lock are the user session's: sent to its processes, the asking one too (Init carries
+                    // them out; it relays the secure desktop's requests). Restart and shut down are the machine's, which
+                    // this stand-in does not carry out.
+                    var power = (PowerAction)request.i1;
+                    lock (Clients) reply.Success = (power == PowerAction.Logoff || power == PowerAction.Lock) && Clients.Count > 0;
+                    if (reply.Success) Broadcast(request);
+                    if (!reply.Success) Log("Power action " + power + " not carried out");
                     break;
                 case IPCCommand.ExecuteProfileChange:
                     // Power actions are logged, not carried out; the task button state is kept.
