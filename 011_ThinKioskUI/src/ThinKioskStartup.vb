@@ -23,6 +23,9 @@ Friend Module ThinKioskStartup
 
     Friend Function Start(args As String()) As frmWindow
         SetupLogging()
+        ' The event engine exists before anything logs or the service calls: a -debug switch below
+        ' sends every log line to it, and the window's Load makes the one its handlers join.
+        Eventy = New ClientEventEngine()
         ProductManager.SetProduct(ProductType.ThinKiosk)
         _osv = New OSDetection()
         LoadProfile(Globals.LocalProfileFilename)

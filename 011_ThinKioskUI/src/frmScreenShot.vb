@@ -66,11 +66,12 @@ Friend Class frmScreenShot
                                  End Function, Me, 0)
 
         If bSendSuccessful = False Then
+            Writelog("Screenshoot was not sent: " & failerror, 1)
             RaiseMsgBox(Language.Strings.EmailErrTitle, Language.Strings.EmailErrorEx & failerror, DialogTypeEnum.MSGBoxError)
         Else
+            Writelog("Screenshoot sent successfully...", 5)
             Close()
         End If
-        Writelog("Screenshoot sent successfully...", 5)
 
     End Sub
     Private Sub sbCancel_Click(sender As Object, e As EventArgs) Handles sbCancel.Click
