@@ -21,8 +21,11 @@ namespace ThinKiosk.WiFi
             Text = "Wi-Fi";
             FormBorderStyle = FormBorderStyle.FixedToolWindow;
             StartPosition = FormStartPosition.Manual;
-            Location = new Point(x, y);
             Size = new Size(320, 240);
+            // (x, y) is the clicked item's corner: the picker opens below it, or above it where
+            // below would leave the screen (a status-bar item), kept within the screen's width.
+            var area = Screen.GetWorkingArea(new Point(x, y));
+            Location = new Point(Math.Max(area.Left, Math.Min(x, area.Right - Width)), y + Height > area.Bottom ? Math.Max(area.Top, y - Height) : y);
             TopMost = true;
             ShowInTaskbar = false;
             _disconnect.Visible = !dontAllowChanges && wifiAvailable;

@@ -55,6 +55,14 @@ Public Module ClientPipeServerCallback
 					Writelog("UI resize event received", 3)
 					Eventy.RaiseResize()
 
+				Case Comms.IPCCommand.SecurityCentreSettings
+					' The security centre's state (i1 = 21, as Init reports it) changed: the next
+					' tick checks the products.
+					If request.i1 = 21 AndAlso _frmWindow IsNot Nothing Then
+						Writelog("Security centre notification received", 3)
+						_frmWindow.SecurityCentreNotificationRecevied = True
+					End If
+
 				' Unknown commands are only logged and are still answered with Success = True.
 				Case Else
 					Writelog($"Pipe Message NOT supported {request.Command}", 1)

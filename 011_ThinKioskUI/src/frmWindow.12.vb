@@ -12,9 +12,9 @@ Partial Class frmWindow
     Private _launchingUsingSiteCredPrioritizeOverPC As String
     Private _resourcesList As List(Of PrileRex.Connector2.IResource)
     Private _forceRefresh As Boolean
-    ''' <summary>Set from the -drac switch: the first show offers the admin choice.</summary>
-    Private _showDracDialog As Boolean
-    ''' <summary>Set by the service's security centre notification, cleared by the tick that checks.</summary>
+    ''' <summary>Nothing in the program asks for the first show's admin choice, so it is never offered.</summary>
+    Private Const _showDracDialog As Boolean = False
+    ''' <summary>Set by the service's security centre notification (ClientPipeServerCallback), cleared by the tick that checks.</summary>
     Friend SecurityCentreNotificationRecevied As Boolean
 
     Partial Friend NotInheritable Class LaunchClosure

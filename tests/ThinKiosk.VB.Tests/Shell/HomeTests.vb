@@ -32,6 +32,17 @@ Namespace Shell
             Return ThinKioskStartup._frmWindow
         End Function
 
+        ' A control a user clicks lies inside every parent up to its visible form.
+        Private Shared Function CanBeClicked(c As Control) As Boolean
+            Dim bounds = c.RectangleToScreen(c.ClientRectangle)
+            Dim p = c.Parent
+            Do While p IsNot Nothing
+                If Not p.RectangleToScreen(p.ClientRectangle).Contains(bounds) Then Return False
+                p = p.Parent
+            Loop
+            Return c.Visible AndAlso c.FindForm().Visible
+        End Function
+
         ' Runs a click while a timer answers its dialogs: answer(form) is called for each open form
         ' but the main one on every tick; after 15 s every such form is closed, so the test fails
         ' instead of hanging.
@@ -164,7 +175,7 @@ Namespace Shell
                     .ToAddress = "helpdesk@example.org"
                     .Subject = "Kiosk screen"
                 End With
-                Dim zoomed As ImageLayout = ImageLayout.Zoom, copied = False, sent = False
+                Dim zoomed As ImageLayout = ImageLayout.Zoom, copied = False, sent = False, clickable = False
                 Drive(f, AddressOf f.bbiScreenShot.PerformClick,
                       Sub(form)
                           Dim shot = TryCast(form, frmScreenShot)
@@ -177,11 +188,13 @@ Namespace Shell
                               shot.bbiCopyToClipboard.PerformClick()
                               copied = Clipboard.ContainsImage()
                               shot.meBody.Text = "It froze."
+                              clickable = CanBeClicked(shot.sbSend) AndAlso CanBeClicked(shot.txtTo) AndAlso CanBeClicked(shot.meBody)
                               shot.BeginInvoke(New Action(AddressOf shot.sbSend.PerformClick))
                           End If
                       End Sub)
                 Assert.Equal(ImageLayout.None, zoomed)
                 Assert.True(copied)
+                Assert.True(clickable)
             End Using
             Assert.True(mail.Wait(10000))
             listener.Stop()
@@ -189,6 +202,39 @@ Namespace Shell
             Assert.Contains("It froze.", mail.Result)
             Assert.Matches("name=.*ScreenShot__.*\.jpg", mail.Result)
             Assert.Contains("/9j/", mail.Result) ' a JPEG's first bytes in base64
+        End Sub
+
+        ' A send that fails shows the error, keeps the dialog open and logs the failure.
+        <Fact>
+        Public Sub ScreenshotSendThatFailsIsLoggedAsFailed()
+            Dim closed As New TcpListener(IPAddress.Loopback, 0)
+            closed.Start()
+            Dim port = CType(closed.LocalEndpoint, IPEndPoint).Port
+            closed.Stop() ' nothing listens there
+            Using f = NewWindow()
+                With Globals.TKProfile.Administration.ScreenCapture
+                    .SMTPServerName = "127.0.0.1"
+                    .SMTPServerPort = port
+                    .FromAddress = "kiosk@example.org"
+                    .ToAddress = "helpdesk@example.org"
+                End With
+                SyncLock Misc.DebugLog : Misc.DebugLog.Clear() : End SyncLock
+                Dim sent = False, errorShown = False
+                Drive(f, AddressOf f.bbiScreenShot.PerformClick,
+                      Sub(form)
+                          Dim shot = TryCast(form, frmScreenShot)
+                          If shot Is Nothing Then
+                              If form.GetType().Name.Contains("MessageBox") Then errorShown = True : form.Close() : Application.OpenForms.OfType(Of frmScreenShot).Single().Close()
+                          ElseIf Not sent Then
+                              sent = True
+                              shot.BeginInvoke(New Action(AddressOf shot.sbSend.PerformClick))
+                          End If
+                      End Sub)
+                Assert.True(errorShown)
+                Dim lines = Misc.DebugLog.Select(Function(d) d.Message).ToList()
+                Assert.Contains(lines, Function(l) l.StartsWith("Screenshoot was not sent"))
+                Assert.DoesNotContain(lines, Function(l) l.Contains("sent successfully"))
+            End Using
         End Sub
 
         <Fact>
@@ -251,7 +297,9 @@ Namespace Shell
                 f.tmrWifi.Stop()
                 Assert.Equal(expected, f.bbiwifistatus.ImageIndex)
                 f.bbiwifistatus.PerformClick()
-                Application.OpenForms.OfType(Of ThinKiosk.WiFi.frmWiFi).Single().Close()
+                Dim picker = Application.OpenForms.OfType(Of ThinKiosk.WiFi.frmWiFi).Single()
+                Assert.True(Screen.GetWorkingArea(picker).Contains(picker.Bounds)) ' opened from the status bar at the screen's foot
+                picker.Close()
                 Globals.IsEnterpriseLicensed = False
             End Using
         End Sub

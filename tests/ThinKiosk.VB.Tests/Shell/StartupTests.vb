@@ -110,6 +110,28 @@ Namespace Shell
             End Try
         End Sub
 
+        ' `ThinKiosk -debug`: the switch is read before the window loads, whose first lines are
+        ' logged to the debug window it opens.
+        <Fact>
+        Public Sub DebugSwitchStartsWithTheDebugWindow()
+            Dim profileFile = Globals.LocalProfileFilename
+            Globals.LocalProfileFilename = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".json") ' none: the default profile
+            Try
+                Using f = ThinKioskStartup.Start({"-debug"})
+                    f.Show()
+                    f.tmrTicker.Stop()
+                    Assert.True(Application.OpenForms.OfType(Of frmDebug)().Single().Visible)
+                    ThinKioskStartup.AfterClose()
+                End Using
+            Finally
+                ThinKiosk.UI.Variables.DebugMode = False
+                ThinKiosk.UI.Variables.IHaveNoProfile = False
+                For Each d In Application.OpenForms.OfType(Of frmDebug)().ToList() : d.Close() : Next
+                SplashScreenManager.CloseDefaultSplashScreen()
+                Globals.LocalProfileFilename = profileFile
+            End Try
+        End Sub
+
         ' The service's requests arrive on a pool thread, as the comms channel hands them on.
         Private Shared Function FromService(request As IPCData) As IPCData
             Return FromService(JsonConvert.SerializeObject(request))
@@ -138,6 +160,10 @@ Namespace Shell
                 FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseAdminAction, .i1 = PrileRex.Management.Interface.AdminAction.LockScreen})
                 Assert.False(f.rpAdmin.Visible)
                 Assert.False(FromService("not json").Success)
+                FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.SecurityCentreSettings, .i1 = 24})
+                Assert.False(f.SecurityCentreNotificationRecevied) ' Init's Wi-Fi report, not the security centre's
+                FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.SecurityCentreSettings, .i1 = 21})
+                Assert.True(f.SecurityCentreNotificationRecevied) ' kept for the ticker's check
                 Globals.TKProfile.Appearance.ShowMaximised = False
                 Globals.TKProfile.Appearance.WindowPercent = 50
                 FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseVisibilityRedraw})
