@@ -207,10 +207,14 @@ Namespace Shell
         ' A send that fails shows the error, keeps the dialog open and logs the failure.
         <Fact>
         Public Sub ScreenshotSendThatFailsIsLoggedAsFailed()
-            Dim closed As New TcpListener(IPAddress.Loopback, 0)
-            closed.Start()
-            Dim port = CType(closed.LocalEndpoint, IPEndPoint).Port
-            closed.Stop() ' nothing listens there
+            Dim refusing As New TcpListener(IPAddress.Loopback, 0)
+            refusing.Start()
+            Dim port = CType(refusing.LocalEndpoint, IPEndPoint).Port
+            Dim server = Threading.Tasks.Task.Run(Sub()
+                                                       Using client = refusing.AcceptTcpClient(), writer As New StreamWriter(client.GetStream())
+                                                           writer.Write("554 no mail service here" & vbCrLf) ' a server that refuses the session
+                                                       End Using
+                                                   End Sub)
             Using f = NewWindow()
                 With Globals.TKProfile.Administration.ScreenCapture
                     .SMTPServerName = "127.0.0.1"
@@ -235,6 +239,7 @@ Namespace Shell
                 Assert.Contains(lines, Function(l) l.StartsWith("Screenshoot was not sent"))
                 Assert.DoesNotContain(lines, Function(l) l.Contains("sent successfully"))
             End Using
+            refusing.Stop()
         End Sub
 
         <Fact>
