@@ -165,6 +165,11 @@ namespace MachineService
                         foreach (var name in new[] { nameof(IPCCommand.SetConnectorUserName), nameof(IPCCommand.SetCustomVariableByConnectorLogon), nameof(IPCCommand.VDIItem) })
                             Status.Remove(name);
                     break;
+                case IPCCommand.SecurityCentreSettings when request.i1 == 21 && request.s1 != null:
+                    // Init's report of the security centre's products: kept, and the shell is told to check them.
+                    reply = Keep(request);
+                    ThreadPool.QueueUserWorkItem(_ => PassOn(new IPCData { Command = IPCCommand.SecurityCentreSettings, i1 = 21 }, from));
+                    break;
                 case IPCCommand.ADMINACTION:
                 case IPCCommand.RunActionComplete:
                 case IPCCommand.SetConnectorUserName:
