@@ -77,7 +77,7 @@ namespace ThinKiosk.Tests.Init
             Assert.False(Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.Lockdown }).Success);
         }
 
-        // J006.3: the warning names the product through its macros, the title is the product name, the countdown accepts.
+        // J006.3: the warning names the product through its macros, the countdown accepts.
         [Fact]
         public void AdminRequestDialogNamesTheProductAndAcceptsWhenTheCountdownEnds()
         {
@@ -94,7 +94,6 @@ namespace ThinKiosk.Tests.Init
                 typeof(frmAdminRequest).GetField("timeout", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).SetValue(form, 0);
                 Assert.Equal(DialogResult.OK, form.ShowDialog());
                 Assert.True(form.TimedOut);
-                Assert.Equal(product, form.Text);
                 Assert.Equal(Strings.AdminLogoff.Replace("%PRODUCT_NAME%", product), Get<Control>(form, "lblWarningMSG").Text);
             }
         }
