@@ -172,7 +172,8 @@ namespace ThinKiosk.Tests.Init
                 Send(new IPCData { Command = IPCCommand.SCANSTARTING });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANUPDATE, s1 = "Rule A", i1 = (int)APState.Evaluated, s2 = "Allowed" });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Logout });
-                var window = Application.OpenForms.OfType<frmAccessPoliciesScan>().Single();
+                frmAccessPoliciesScan window = null;
+                Assert.True(SpinWait.SpinUntil(() => (window = Application.OpenForms.OfType<frmAccessPoliciesScan>().SingleOrDefault()) != null, 10000));
                 var row = (string)window.Invoke(new Func<string>(() => string.Join("|", window.Controls.OfType<ListView>().Single().Items[0].SubItems.Cast<ListViewItem.ListViewSubItem>().Select(i => i.Text))));
                 Assert.Equal("Rule A|Evaluated|Allowed", row);
                 window.Invoke(new Action(window.Close));
