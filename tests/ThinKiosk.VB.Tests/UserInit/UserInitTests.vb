@@ -104,6 +104,10 @@ Namespace UserInit
             Environment.SetEnvironmentVariable("appdata", _dir)
             Vars.oktoclose = False
             Dim refused As Boolean = False
+            ' Mono's WinForms synchronization context posts to one control, made by the first thread
+            ' that asks for it: the test's thread, which lives on, not the form's, which ends (the
+            ' async work of later tests would wait for it for ever).
+            Dim unused As New WindowsFormsSynchronizationContext()
             Dim ui As New Thread(
                 Sub()
                     Dim form As New StartupProgressForm()
