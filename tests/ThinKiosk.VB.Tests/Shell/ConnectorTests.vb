@@ -342,6 +342,55 @@ Namespace Shell
             End Using
         End Sub
 
+        ' The remote-desktop client as its installer registers it (a per-machine product under the
+        ' client's upgrade code, in packed form, and its install folder), with a script for msrdcw.exe
+        ' that writes down how it was started.
+        Private Function InstallRemoteDesktopClient() As String
+            Directory.CreateDirectory(_clients)
+            Dim log = Path.Combine(_clients, "msrdcw.log"), client = Path.Combine(_clients, "msrdcw.exe")
+            IO.File.WriteAllText(client, "#!/bin/sh" & vbLf & "echo ""$*"" >> " & log & vbLf)
+            Process.Start("chmod", "+x " & client).WaitForExit(5000)
+            Using codes = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Classes\Installer\UpgradeCodes\15E4D53F33F0C6248B8AE3FCA4BDCFF5")
+                codes.SetValue("11111111222233334444555555555555", "")
+            End Using
+            Using product = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\{11111111-2222-3333-4444-555555555555}")
+                product.SetValue("InstallLocation", _clients & "/")
+            End Using
+            Return log
+        End Function
+
+        ' J011.24: Subscribe ends the running client, subscribes through it and logs on again with
+        ' the Windows session (which the broker refuses: no password); Unsubscribe resets the client,
+        ' offers Subscribe and lists the resources again.
+        <Fact>
+        Public Sub SubscribeAndResetRunTheRemoteDesktopClientAndLogOnAgain()
+            Dim log = InstallRemoteDesktopClient()
+            Try
+                Using f = NewWindow(storeFront:=False)
+                    Dim running = Path.Combine(_clients, "msrdcw")
+                    IO.File.Copy("/bin/sleep", running)
+                    Dim messages As New List(Of String)
+                    Using p = Process.Start(running, "30")
+                        Drive(f, AddressOf f.bbiSubscribe.PerformClick, Answer("", "", messages))
+                        Assert.True(p.WaitForExit(5000))
+                    End Using
+                    Assert.Equal({"ms-rd:subscribe"}, IO.File.ReadAllLines(log))
+                    Assert.Contains(_sent, Function(d) d.Command = DisplayNotifAlert AndAlso d.i1 = 10)
+                    Assert.NotEmpty(messages)
+
+                    LogOn(f)
+                    Drive(f, AddressOf f.bbiUnsubscribe.PerformClick, Answer("", "", New List(Of String)))
+                    Assert.Equal({"ms-rd:subscribe", "/reset /f"}, IO.File.ReadAllLines(log))
+                    Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Never, f.bbiUnsubscribe.Visibility)
+                    Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, f.bbiSubscribe.Visibility)
+                    Assert.Equal(3, f.tgResources.Items.Count + f.tgRemoteApps.Items.Count)
+                End Using
+            Finally
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Classes\Installer\UpgradeCodes\15E4D53F33F0C6248B8AE3FCA4BDCFF5", False)
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\{11111111-2222-3333-4444-555555555555}", False)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
