@@ -102,23 +102,6 @@ Namespace Shell
             Return group.Items.Cast(Of TileItem).Single(Function(t) t.Text = name)
         End Function
 
-        ' Runs a click while a timer hands every other open form to answer; after 15 s each is
-        ' closed, so the test fails instead of hanging.
-        Private Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
-            Using t As New Timer With {.Interval = 200}
-                Dim ticks As Integer = 0
-                AddHandler t.Tick, Sub()
-                                       ticks += 1
-                                       For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main).ToList()
-                                           If ticks > 75 Then form.Close() Else answer(form)
-                                       Next
-                                   End Sub
-                t.Start()
-                click()
-                t.Stop()
-            End Using
-        End Sub
-
         ' The credentials dialog gets a user and password; its title is kept.
         Private Shared Function Credentials(titles As List(Of String)) As Action(Of Form)
             Return Sub(form)
@@ -155,7 +138,7 @@ Namespace Shell
             Program("horizon-client.exe", "cat ""$(echo ""$2"" | tr '\\' /)"" >> " & Path.Combine(_dir, "log"))
             Using f = NewWindow(AppsProfile(New LocalApplication With {.Type = LocalApplicationType.HorizonFile, .Name = "Desk", .ConnectionFile = New List(Of String) From {"-serverURL vdi.corp.test", "-password old"}}))
                 Dim titles As New List(Of String)
-                Drive(f, AddressOf Tile(f.tgApps, "Desk").PerformItemClick, Credentials(titles))
+                HomeTests.Drive(f, AddressOf Tile(f.tgApps, "Desk").PerformItemClick, Credentials(titles))
 
                 Assert.Equal({"Launching: Desk"}, titles)
                 Dim lines = WaitForLines(5)
@@ -172,7 +155,7 @@ Namespace Shell
         Public Sub DriveTileMapsTheShareAskingForCredentialsWhenRefused()
             Using f = NewWindow(AppsProfile(New LocalApplication With {.Type = LocalApplicationType.NetworkDrive, .Name = "Share", .UNCPath = "\\files.corp.test\share\", .DriveLetter = "S:"}))
                 Dim titles As New List(Of String)
-                Drive(f, AddressOf Tile(f.tgApps, "Share").PerformItemClick, Credentials(titles))
+                HomeTests.Drive(f, AddressOf Tile(f.tgApps, "Share").PerformItemClick, Credentials(titles))
 
                 Assert.Equal({"Mapping: Share"}, titles)
                 Assert.Contains(_sent, Function(d) d.Command = Log AndAlso d.i1 = 28 AndAlso d.s2 = "\\files.corp.test\share\")
@@ -210,7 +193,7 @@ Namespace Shell
 
                 Dim share = f.bsiCustomAdmin.ItemLinks.Cast(Of BarItemLink).Select(Function(l) l.Item).Single(Function(i) i.Caption = "Share")
                 Dim titles As New List(Of String)
-                Drive(f, AddressOf share.PerformClick, Credentials(titles))
+                HomeTests.Drive(f, AddressOf share.PerformClick, Credentials(titles))
                 Assert.Equal({"Mapping: Share"}, titles)
             End Using
         End Sub

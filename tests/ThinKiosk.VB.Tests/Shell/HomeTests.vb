@@ -35,7 +35,7 @@ Namespace Shell
         ' Runs a click while a timer answers its dialogs: answer(form) is called for each open form
         ' but the main one on every tick; after 15 s every such form is closed, so the test fails
         ' instead of hanging.
-        Private Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
+        Friend Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
             Using t As New Timer With {.Interval = 200}
                 Dim ticks As Integer = 0
                 AddHandler t.Tick, Sub()
