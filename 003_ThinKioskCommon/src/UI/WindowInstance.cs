@@ -35,12 +35,13 @@ namespace ThinKiosk.Common.UI
                 IntPtr handle = this.Window.Handle;
                 this.Window.FormClosed += (object sender, FormClosedEventArgs eventArgs) =>
                 {
-                    // Clearing Window makes IsDisposed true once the user closes the form, and
-                    // ends the message loop. The closing form becomes the loop's main form first:
-                    // Mono sends the quit of a loop without one to the first UI thread instead.
+                    // Clearing Window makes IsDisposed true once the user closes the form; the
+                    // closing form made the loop's main form ends the message loop when its window
+                    // goes. (Under Mono, ExitThread on a loop without a main form posts its quit to
+                    // the first UI thread, and with one it posts a second quit that ends the next
+                    // loop on this thread at once.)
                     context.MainForm = (Form)sender;
                     this.Window = default(TUnknownType);
-                    context.Close();
                 };
                 // Reset before releasing the constructor, so waiters see the loop as running.
                 DisposedEvent.Reset();
