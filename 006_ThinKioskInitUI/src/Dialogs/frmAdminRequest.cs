@@ -54,10 +54,7 @@ namespace ThinKiosk.Init.UI.Dialogs
                     break;
             }
 
-            // Titled with the product name where the designer gives no title, as Init's other
-            // messages are; the texts name the product through its macros.
-            if (string.IsNullOrEmpty(Text))
-                Text = "%PRODUCT_NAME%";
+            // The texts name the product through its macros.
             this.ExpandMacros();
 
             pbcProgress.Properties.Maximum = timeout;

@@ -87,7 +87,8 @@ namespace ThinKiosk.Init.UI.Dialogs
             this.SetDescription("Waiting for ThinKiosk to exit...");
 
             // The poll runs on the thread pool so the UI stays responsive, capped at 30 × 500 ms =
-            // 15 s. After the await, Close runs back on the UI thread.
+            // 15 s. Close is then invoked on this form's thread: the awaiting context may belong
+            // to another UI thread (under Mono, the first one), which may have ended.
             await System.Threading.Tasks.Task.Factory.StartNew(() =>
             {
                 for (int i = 0; i < 30; i++)
@@ -99,9 +100,9 @@ namespace ThinKiosk.Init.UI.Dialogs
 
                     System.Threading.Thread.Sleep(500);
                 }
-            });
+            }).ConfigureAwait(false);
 
-            Close();
+            Invoke(new Action(Close));
         }
         
         private void SetDescription(string text)

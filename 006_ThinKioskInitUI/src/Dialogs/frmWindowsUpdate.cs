@@ -51,8 +51,8 @@ namespace ThinKiosk.Init.UI.Dialogs
             this._performAction = performAction;
             this.InitializeComponent();
 
-            // At startup the dialog is centred or placed from parentLocation. Otherwise it is
-            // top-most and placed from the screen's working area.
+            // At startup the dialog is centred or placed on the splash screen at parentLocation.
+            // Otherwise it is top-most and placed from the screen's working area.
             if (startup)
             {
                 if (parentLocation.IsEmpty)
@@ -62,7 +62,7 @@ namespace ThinKiosk.Init.UI.Dialogs
                 else
                 {
                     StartPosition = FormStartPosition.Manual;
-                    Location = new System.Drawing.Point(parentLocation.X + (Parent.Width - Width) / 2, parentLocation.Y + Parent.Height / 2);
+                    Location = new System.Drawing.Point(parentLocation.X + (frmSplashScreen.ActiveSplashScreen.Width - Width) / 2, parentLocation.Y + frmSplashScreen.ActiveSplashScreen.Height / 2);
                 }
             }
             else

@@ -1,10 +1,12 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using DevExpress.XtraSplashScreen;
 using Newtonsoft.Json;
+using PrileRex.Core.Logging;
 using PrileRex.Core.Products;
 using PrileRex.Management.Interface;
 using Shared.Comms;
@@ -77,7 +79,7 @@ namespace ThinKiosk.Tests.Init
             Assert.False(Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.Lockdown }).Success);
         }
 
-        // J006.3: the warning names the product through its macros, the title is the product name, the countdown accepts.
+        // J006.3: the warning names the product through its macros, the title is the designer's (remote control's own), the countdown accepts.
         [Fact]
         public void AdminRequestDialogNamesTheProductAndAcceptsWhenTheCountdownEnds()
         {
@@ -94,7 +96,7 @@ namespace ThinKiosk.Tests.Init
                 typeof(frmAdminRequest).GetField("timeout", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).SetValue(form, 0);
                 Assert.Equal(DialogResult.OK, form.ShowDialog());
                 Assert.True(form.TimedOut);
-                Assert.Equal(product, form.Text);
+                Assert.Equal(new System.ComponentModel.ComponentResourceManager(typeof(frmAdminRequest)).GetString("$this.Text"), form.Text);
                 Assert.Equal(Strings.AdminLogoff.Replace("%PRODUCT_NAME%", product), Get<Control>(form, "lblWarningMSG").Text);
             }
         }
@@ -247,6 +249,125 @@ namespace ThinKiosk.Tests.Init
             });
             request.Signal();
             Assert.True(request.Result);
+        }
+
+        /// <summary>Init's log lines (method: message) while the action runs.</summary>
+        static List<string> Logged(Action action)
+        {
+            var lines = new List<string>();
+            var logger = new Logger { LoggingSeverity = LoggingSeverity.Information };
+            logger.EnableTracing();
+            logger.EnableCallback((time, pid, tid, product, severity, category, method, message) => { lock (lines) lines.Add(method + ": " + message); });
+            var previous = Logger.CLogger;
+            Logger.CLogger = logger;
+            try { action(); }
+            finally { Logger.CLogger = previous; }
+            return lines;
+        }
+
+        // J006.5: the shell's relaunch shows the modal "Relaunching" panel; the service's "launched" closes it well before its 15 s.
+        [Fact]
+        public void RelaunchPanelShowsWhileTheShellRestartsAndClosesOnceItHasLaunched()
+        {
+            // As in Init, the splash's UI thread has come and gone before the shell relaunches.
+            SplashScreenManager.ShowForm(typeof(frmSplashScreen));
+            SplashScreenManager.CloseForm();
+            var launching = Task.Run(() => Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = true }));
+            var deadline = DateTime.Now.AddSeconds(10);
+            frmReLaunchWait panel = null;
+            while ((panel = Application.OpenForms.OfType<frmReLaunchWait>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
+                Thread.Sleep(100);
+            Assert.NotNull(panel);
+            Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
+            Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
+            Assert.True(launching.Wait(3000));
+            Assert.True(launching.Result.Success);
+            Assert.True(AppInit.ThinKioskUIRunning);
+            AppInit.ThinKioskUIProcessEnded.Reset();
+            AppInit.ThinKioskUIRunning = false;
+        }
+
+        // J026.3: remote control asks the user; declined, no offer is made; accepted, the invitation stops at Windows' msra (a host), reported as failed.
+        [Fact]
+        public void RemoteControlAsksTheUserAndAcceptedRunsUpToRemoteAssistance()
+        {
+            AppInit.DeviceSettings.ThinKiosk.DontRequireRemoteControlPermission = false;
+            foreach (var answer in new[] { false, true })
+            {
+                var user = Task.Run(() =>
+                {
+                    AppInit.AdminAction.EventStart.WaitOne();
+                    Assert.Equal(AdminAction.REMOTECONTROL, AppInit.AdminAction.ActionType);
+                    AppInit.AdminAction.Result = answer;
+                    AppInit.AdminAction.TimedOut = false;
+                    AppInit.AdminAction.EventComplete.Set();
+                });
+                var reply = Send(new IPCData { Command = IPCCommand.REQUESTRESCON });
+                user.Wait();
+                Assert.False(reply.b1);
+                Assert.Equal(answer, reply.b2); // b2: the ticket could not be made
+            }
+        }
+
+        // J026.4: after logon the Print Screen block and keyboard filter go on, stopping at user32's hook; closing turns them off and stops at user32's broadcast; keys are sent through user32.
+        [Fact]
+        public void PostLogonFilterAndKeySequenceRunUpToUser32()
+        {
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            var lines = Logged(() =>
+            {
+                Assert.False(Send(new IPCData { Command = IPCCommand.POSTLOGONRUNNING }).Success);
+                Assert.False(Send(new IPCData { Command = IPCCommand.POSTLOGONCLOSING }).Success);
+                Assert.Equal(0, Send(new IPCData { Command = IPCCommand.SEND_KEYSEQ, b1 = true }).i1); // filter off
+                Assert.False(Send(new IPCData { Command = IPCCommand.SEND_KEYSEQ, b2 = true, i1 = 0x2E1211, i2 = 1 }).b1);
+            });
+            Assert.Contains(lines, l => l.StartsWith("PipeCallback") && l.Contains("SetWindowsHookEx"));
+            Assert.Contains(lines, l => l.StartsWith("PipeCallback") && l.Contains("SendMessageTimeout"));
+        }
+
+        // J026.9: a service monitor report lists the services; with the Shutdown action the running shell is closed and Init waits for its end.
+        [Fact]
+        public void SepMonitorReportClosesTheShellOnceTheUserHasSeenIt()
+        {
+            var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            profile.EndPointSecurity.SEP.Enabled = true;
+            profile.EndPointSecurity.SEP.DisplayMessage = true;
+            profile.EndPointSecurity.SEP.MessageAction = (int)ContinueAction.Shutdown;
+            Globals.TKProfile = profile;
+            AppInit.ThinKioskUIRunning = true;
+            AppInit.ThinKioskUIProcessEnded.Reset();
+            using (var service = Service(r => null))
+            {
+                string listed = null;
+                Answer<frmNotificationsList>(list =>
+                {
+                    listed = (string)((DevExpress.XtraTreeList.TreeList)Get<Control>(list, "tlNotifications")).Nodes[0][0];
+                    ((DevExpress.XtraEditors.SimpleButton)Get<Control>(list, "sbClose")).PerformClick();
+                });
+                var report = Task.Run(() => Send(new IPCData { Command = IPCCommand.UPDATE_SEP_NOTIFY_ACTIONS, s1 = "{'spooler':'Stopped'}" }));
+                Assert.True(service.Received(IPCCommand.DOCLOSETHINKIOSK));
+                Assert.Equal("spooler", listed);
+                Assert.False(report.Wait(500));
+                Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING }); // the shell has ended
+                Assert.True(report.Wait(5000));
+                AppInit.ServiceComms.Close();
+            }
+            AppInit.ThinKioskUIProcessEnded.Reset();
+            AppInit.ThinKioskUIRunning = false;
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+        }
+
+        // J026.11: with no Explorer in the session the service is told and Explorer started from the Windows folder (a host, missing here); the service then hears the kiosk UI is starting.
+        [Fact]
+        public void ExplorerStartTellsTheServiceAndRunsUpToTheWindowsShell()
+        {
+            using (var service = Service(r => null))
+            {
+                Assert.False(Send(new IPCData { Command = IPCCommand.START_EXPLORER }).Success);
+                Assert.Equal(new[] { IPCCommand.TKInitExplorerRunning, IPCCommand.TKInitPersonalityStartingUI }, service.Requests.Select(r => r.Command).ToArray());
+                Assert.Equal((int)PersonalityStartingUI.kiosk, service.Requests[1].i1);
+                AppInit.ServiceComms.Close();
+            }
         }
     }
 }

@@ -1,19 +1,26 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
+using DevExpress.XtraSplashScreen;
+using DevExpress.XtraTreeList;
 using IdentityProvider;
+using Newtonsoft.Json;
 using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.Core.Products;
 using PrileRex.ExecutionProtection.SEP.Configuration;
 using Shared.Comms;
 using ThinKiosk.Common;
+using ThinKiosk.Common.WindowsUpdate.ClientResponse;
 using ThinKiosk.Configuration.AccessPolicies;
 using ThinKiosk.Configuration.Profile;
 using ThinKiosk.Init;
+using ThinKiosk.Init.UI.Dialogs;
 using ThinKiosk.Tests.MachineService;
+using ThinKiosk.Tests.SecureDesktop;
 using Xunit;
 
 namespace ThinKiosk.Tests.Init
@@ -98,6 +105,86 @@ namespace ThinKiosk.Tests.Init
             {
                 Globals.IsEnterprisePlusLicensed = false;
                 AppInit.ServiceComms.Close();
+            }
+        }
+
+        // J006.2: a restart the service says may wait is offered under the splash; left alone, the countdown's end defers it (DWUR to the service).
+        [Fact]
+        public void WindowsUpdateRestartOfferedAtStartupIsDeferredWhenItsCountdownEnds()
+        {
+            var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            profile.EndPointProtection.WindowsUpdate.Enabled = true;
+            Globals.TKProfile = profile;
+            Globals.IsEnterprisePlusLicensed = true; // a test may set the flags behind the licence check
+            var patches = new PatchingDataThinKiosk { DisplayRestartRequired = true, CanDeferRestart = true, PatchesAvailable = new List<WindowsPatch>(), PatchesMissing = new List<string>() };
+            var service = new LockHost(r => r.Command == IPCCommand.GetPatchingData ? new IPCData { Success = true, s1 = JsonConvert.SerializeObject(patches) } : null, "ThinKioskInitTest");
+            AppInit.ServiceComms = new ProcessComms(service.Id, null, PipeCallbackService.PipeCallback);
+            SplashScreenManager.ShowForm(typeof(frmSplashScreen));
+            try
+            {
+                var checks = Task.Run(() => StartupChecks.DoStartupChecks(false));
+                var deadline = DateTime.Now.AddSeconds(20);
+                frmWindowsUpdate offer = null;
+                while ((offer = Application.OpenForms.OfType<frmWindowsUpdate>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
+                    Thread.Sleep(100);
+                Assert.NotNull(offer);
+                offer.Invoke(new Action(() =>
+                {
+                    Assert.Equal("sbRestart sbDeferRestart", string.Join(" ", new[] { "sbRestart", "sbDeferRestart", "sbInstall", "sbDeferInstall" }.Where(b => offer.Controls.Find(b, false).Single().Visible)));
+                    typeof(frmWindowsUpdate).GetField("_countDown", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(offer, 59); // one tick before the end
+                }));
+                Assert.True(checks.Wait(20000));
+                Assert.Equal(ContinueAction.Continue, checks.Result);
+                Assert.True(service.Received(IPCCommand.WindowsUpdateDefer));
+                Assert.False(offer.RestartNeeded);
+            }
+            finally
+            {
+                SplashScreenManager.CloseForm();
+                Globals.IsEnterprisePlusLicensed = false;
+                AppInit.ServiceComms.Close();
+                service.Dispose();
+            }
+        }
+
+        // J006.4: the services the start-up check acted on are listed with their actions; the list closes itself as OK and the profile's action follows.
+        [Fact]
+        public void SepStartupNotificationsListTheServicesAndCloseThemselves()
+        {
+            var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            profile.EndPointSecurity.SEP.Enabled = true;
+            profile.EndPointSecurity.SEP.DisplayMessage = true;
+            profile.EndPointSecurity.SEP.MessageTitle = "Services";
+            profile.EndPointSecurity.SEP.MessageAction = (int)ContinueAction.Logout;
+            Globals.TKProfile = profile;
+            Globals.IsEnterprisePlusLicensed = true;
+            var service = new LockHost(r => r.Command == IPCCommand.SEP_STARTUP_CHECK ? new IPCData { Success = true, b1 = true } : null, "ThinKioskInitTest");
+            AppInit.ServiceComms = new ProcessComms(service.Id, null, PipeCallbackService.PipeCallback);
+            try
+            {
+                var check = Task.Run(() => SEPUserHandler.RequestStartupCheck());
+                Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK));
+                PipeCallbackService.PipeCallback(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = "{'spooler':'Stopped'}" }));
+                var deadline = DateTime.Now.AddSeconds(20);
+                frmNotificationsList list = null;
+                while ((list = Application.OpenForms.OfType<frmNotificationsList>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
+                    Thread.Sleep(100);
+                Assert.NotNull(list);
+                var shown = (string)list.Invoke(new Func<string>(() =>
+                {
+                    var node = ((TreeList)list.Controls.Find("tlNotifications", true).Single()).Nodes[0];
+                    return list.Text + ": " + node[0] + " " + node[1];
+                }));
+                Assert.Equal("Services: spooler Stopped", shown);
+                Assert.False(check.Wait(5000)); // the user has 10 s
+                Assert.True(check.Wait(15000));
+                Assert.Equal(ContinueAction.Logout, check.Result);
+            }
+            finally
+            {
+                Globals.IsEnterprisePlusLicensed = false;
+                AppInit.ServiceComms.Close();
+                service.Dispose();
             }
         }
     }
