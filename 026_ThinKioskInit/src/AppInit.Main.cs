@@ -78,7 +78,12 @@ namespace ThinKiosk.Init
                 IgnoreProfileLoadEvents = false;
                 SEPUserHandler.SetServiceMonitorState(true);
                 APUserHandler.SetRepeatScanState(true);
-                InitShutdownEvent.WaitOne();
+                // Under Mono a window closed on another thread (the relaunch panel, a notification or
+                // admin request) leaves the screen only once the display connection is flushed: the wait does so.
+                while (!InitShutdownEvent.WaitOne(250))
+                {
+                    Application.DoEvents();
+                }
                 APUserHandler.SetRepeatScanState(false);
                 SEPUserHandler.SetServiceMonitorState(false);
                 SEPUserHandler.RequestUndoOnClose();

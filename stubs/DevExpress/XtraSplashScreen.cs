@@ -68,6 +68,7 @@ namespace DevExpress.XtraSplashScreen
                 f.Shown += (s, e) => shown.Set();
                 form = f;
                 try { Application.Run(f); } catch (ObjectDisposedException) { }
+                Application.DoEvents(); // under Mono the closed window leaves the screen only once the display connection is flushed
                 shown.Set();
             }) { IsBackground = true, Name = "SplashScreen" };
             thread.SetApartmentState(System.Threading.ApartmentState.STA);
