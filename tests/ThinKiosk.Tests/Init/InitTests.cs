@@ -272,7 +272,7 @@ namespace ThinKiosk.Tests.Init
             // As in Init, the splash's UI thread has come and gone before the shell relaunches.
             SplashScreenManager.ShowForm(typeof(frmSplashScreen));
             SplashScreenManager.CloseForm();
-            var launching = Task.Run(() => Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = true }));
+            var launching = Task.Factory.StartNew(() => Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = true }), TaskCreationOptions.LongRunning);
             var deadline = DateTime.Now.AddSeconds(10);
             frmReLaunchWait panel = null;
             while ((panel = Application.OpenForms.OfType<frmReLaunchWait>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
@@ -344,7 +344,7 @@ namespace ThinKiosk.Tests.Init
                     listed = (string)((DevExpress.XtraTreeList.TreeList)Get<Control>(list, "tlNotifications")).Nodes[0][0];
                     ((DevExpress.XtraEditors.SimpleButton)Get<Control>(list, "sbClose")).PerformClick();
                 });
-                var report = Task.Run(() => Send(new IPCData { Command = IPCCommand.UPDATE_SEP_NOTIFY_ACTIONS, s1 = "{'spooler':'Stopped'}" }));
+                var report = Task.Factory.StartNew(() => Send(new IPCData { Command = IPCCommand.UPDATE_SEP_NOTIFY_ACTIONS, s1 = "{'spooler':'Stopped'}" }), TaskCreationOptions.LongRunning);
                 Assert.True(service.Received(IPCCommand.DOCLOSETHINKIOSK));
                 Assert.Equal("spooler", listed);
                 Assert.False(report.Wait(500));

@@ -122,7 +122,7 @@ namespace ThinKiosk.Tests.Init
             SplashScreenManager.ShowForm(typeof(frmSplashScreen));
             try
             {
-                var checks = Task.Run(() => StartupChecks.DoStartupChecks(false));
+                var checks = Task.Factory.StartNew(() => StartupChecks.DoStartupChecks(false), TaskCreationOptions.LongRunning);
                 var deadline = DateTime.Now.AddSeconds(20);
                 frmWindowsUpdate offer = null;
                 while ((offer = Application.OpenForms.OfType<frmWindowsUpdate>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
@@ -162,7 +162,7 @@ namespace ThinKiosk.Tests.Init
             AppInit.ServiceComms = new ProcessComms(service.Id, null, PipeCallbackService.PipeCallback);
             try
             {
-                var check = Task.Run(() => SEPUserHandler.RequestStartupCheck());
+                var check = Task.Factory.StartNew(() => SEPUserHandler.RequestStartupCheck(), TaskCreationOptions.LongRunning);
                 Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK));
                 PipeCallbackService.PipeCallback(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = "{'spooler':'Stopped'}" }));
                 var deadline = DateTime.Now.AddSeconds(20);
