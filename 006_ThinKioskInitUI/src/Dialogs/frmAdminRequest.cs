@@ -54,7 +54,7 @@ namespace ThinKiosk.Init.UI.Dialogs
                     break;
             }
 
-            // The texts name the product through its macros, as Init's other messages do.
+            // The texts name the product through its macros.
             this.ExpandMacros();
 
             pbcProgress.Properties.Maximum = timeout;
