@@ -37,11 +37,15 @@ namespace MachineService
         {
             SepCheck.StartMonitor(ReadProfile()?.EndPointSecurity.SEP);
             // The session's lock and unlock are Windows' events: "lock" or "unlock" typed here stands in for them.
+            // Any other command name typed (with b1/b2 for those flags) is sent to the kiosk processes as the
+            // service's own events would send it.
             new Thread(() =>
             {
                 for (var line = Console.ReadLine(); line != null; line = Console.ReadLine())
                     if (line.Trim() == "lock" || line.Trim() == "unlock")
                         Broadcast(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = line.Trim() == "lock" });
+                    else if (line.Trim().Split(' ') is var w && !char.IsDigit(w[0].FirstOrDefault()) && Enum.TryParse<IPCCommand>(w[0], out var command))
+                        Broadcast(new IPCData { Command = command, b1 = w.Contains("b1"), b2 = w.Contains("b2") });
             }) { IsBackground = true }.Start();
             Serve(args.Length > 0 ? args[0] : CommsChannel.ServicePipeName);
         }
