@@ -111,10 +111,17 @@ Namespace UserInit
             Dim ui As New Thread(
                 Sub()
                     Dim form As New StartupProgressForm()
+                    ' The worker reports to the form's thread: safeclose comes once its work is written.
+                    Dim poll As New System.Windows.Forms.Timer With {.Interval = 100}
+                    AddHandler poll.Tick, Sub()
+                                              If UserValue("userint") Is Nothing Then Return
+                                              poll.Stop()
+                                              form.safeclose()
+                                          End Sub
                     AddHandler form.Shown, Sub()
                                                form.Close()
                                                refused = Not form.IsDisposed AndAlso form.Visible
-                                               form.safeclose()
+                                               poll.Start()
                                            End Sub
                     Application.Run(form)
                 End Sub)
