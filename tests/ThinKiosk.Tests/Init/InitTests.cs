@@ -35,22 +35,36 @@ namespace ThinKiosk.Tests.Init
             return service;
         }
 
+        /// <summary>The first shown form of the type that another thread opens within the seconds given, or null.</summary>
+        internal static T Shown<T>(int seconds, Func<T, bool> where = null) where T : Form
+        {
+            var deadline = DateTime.Now.AddSeconds(seconds);
+            do
+            {
+                try
+                {
+                    var form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && (where == null || where(f)));
+                    if (form != null) return form;
+                }
+                catch (InvalidOperationException)
+                {
+                    // The list changed while the other thread opened or closed a form: look again.
+                }
+                Thread.Sleep(100);
+            } while (DateTime.Now < deadline);
+            return null;
+        }
+
         /// <summary>Closes the first open form of the type from a timer, by the steps given, within 20 s.</summary>
         static void Answer<T>(Action<T> steps) where T : Form
         {
-            var deadline = DateTime.Now.AddSeconds(20);
             new Thread(() =>
             {
-                while (DateTime.Now < deadline)
+                var form = Shown<T>(20, f => typeof(T) != typeof(Form) || f.GetType().Name == "MessageBoxForm");
+                if (form != null)
                 {
-                    var form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && (typeof(T) != typeof(Form) || f.GetType().Name == "MessageBoxForm"));
-                    if (form != null)
-                    {
-                        Thread.Sleep(200);
-                        form.Invoke(new Action(() => steps(form)));
-                        return;
-                    }
-                    Thread.Sleep(100);
+                    Thread.Sleep(200);
+                    form.Invoke(new Action(() => steps(form)));
                 }
             }) { IsBackground = true }.Start();
         }
@@ -175,8 +189,8 @@ namespace ThinKiosk.Tests.Init
                 Send(new IPCData { Command = IPCCommand.SCANSTARTING });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANUPDATE, s1 = "Rule A", i1 = (int)APState.Evaluated, s2 = "Allowed" });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Logout });
-                frmAccessPoliciesScan window = null;
-                Assert.True(SpinWait.SpinUntil(() => (window = Application.OpenForms.OfType<frmAccessPoliciesScan>().SingleOrDefault()) != null, 10000));
+                var window = Shown<frmAccessPoliciesScan>(10);
+                Assert.NotNull(window);
                 var row = (string)window.Invoke(new Func<string>(() => string.Join("|", window.Controls.OfType<ListView>().Single().Items[0].SubItems.Cast<ListViewItem.ListViewSubItem>().Select(i => i.Text))));
                 Assert.Equal("Rule A|Evaluated|Allowed", row);
                 window.Invoke(new Action(window.Close));
@@ -228,7 +242,7 @@ namespace ThinKiosk.Tests.Init
                 Thread.Sleep(300);
                 Assert.False((bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible)));
                 splash.Invoke(new Action(() => ((DevExpress.XtraEditors.SimpleButton)Get<Control>(splash, "sbWiFi")).PerformClick()));
-                var picker = Application.OpenForms.OfType<ThinKiosk.WiFi.frmWiFi>().Single();
+                var picker = Shown<ThinKiosk.WiFi.frmWiFi>(10);
                 picker.Invoke(new Action(picker.Close));
             }
             finally
@@ -274,10 +288,7 @@ namespace ThinKiosk.Tests.Init
             SplashScreenManager.ShowForm(typeof(frmSplashScreen));
             SplashScreenManager.CloseForm();
             var launching = Task.Factory.StartNew(() => Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = true }), TaskCreationOptions.LongRunning);
-            var deadline = DateTime.Now.AddSeconds(10);
-            frmReLaunchWait panel = null;
-            while ((panel = Application.OpenForms.OfType<frmReLaunchWait>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
-                Thread.Sleep(100);
+            var panel = Shown<frmReLaunchWait>(10);
             Assert.NotNull(panel);
             Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
             Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });

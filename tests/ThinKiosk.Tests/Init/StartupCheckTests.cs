@@ -123,10 +123,7 @@ namespace ThinKiosk.Tests.Init
             try
             {
                 var checks = Task.Factory.StartNew(() => StartupChecks.DoStartupChecks(false), TaskCreationOptions.LongRunning);
-                var deadline = DateTime.Now.AddSeconds(20);
-                frmWindowsUpdate offer = null;
-                while ((offer = Application.OpenForms.OfType<frmWindowsUpdate>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
-                    Thread.Sleep(100);
+                var offer = InitTests.Shown<frmWindowsUpdate>(20);
                 Assert.NotNull(offer);
                 offer.Invoke(new Action(() =>
                 {
@@ -165,10 +162,7 @@ namespace ThinKiosk.Tests.Init
                 var check = Task.Factory.StartNew(() => SEPUserHandler.RequestStartupCheck(), TaskCreationOptions.LongRunning);
                 Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK));
                 PipeCallbackService.PipeCallback(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = "{'spooler':'Stopped'}" }));
-                var deadline = DateTime.Now.AddSeconds(20);
-                frmNotificationsList list = null;
-                while ((list = Application.OpenForms.OfType<frmNotificationsList>().FirstOrDefault(f => f.Visible)) == null && DateTime.Now < deadline)
-                    Thread.Sleep(100);
+                var list = InitTests.Shown<frmNotificationsList>(20);
                 Assert.NotNull(list);
                 var shown = (string)list.Invoke(new Func<string>(() =>
                 {
