@@ -1,13 +1,13 @@
 #!/bin/bash
-# Restores, builds the whole solution into out/ and runs every test (non-zero exit on any failure).
+# Restores, builds the whole solution (Release, as users run it) into out/ and runs every test (non-zero exit on any failure).
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-dotnet build ThinKiosk.sln -nologo -v q -clp:NoSummary
+dotnet build ThinKiosk.sln -c Release -nologo -v q -clp:NoSummary
 # The two test projects run one after the other: WinForms tests share the display.
 # A test still running after 60 s is named in the log; a run past 20 minutes is stopped and fails.
 for project in tests/ThinKiosk.Tests/ThinKiosk.Tests.csproj tests/ThinKiosk.VB.Tests/ThinKiosk.VB.Tests.vbproj; do
-  test=(timeout 1200 dotnet test "$project" --no-build -nologo -v q --logger "console;verbosity=detailed" -- xUnit.LongRunningTestSeconds=60)
+  test=(timeout 1200 dotnet test "$project" -c Release --no-build -nologo -v q --logger "console;verbosity=detailed" -- xUnit.LongRunningTestSeconds=60)
   if [ -z "${DISPLAY:-}" ] && command -v xvfb-run >/dev/null; then
     xvfb-run -a "${test[@]}"
   else

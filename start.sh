@@ -9,7 +9,7 @@ case "$name" in
   ProfileEditor) exe="out/ThinKiosk.ProfileEditor.exe" ;;
   *) exe="out/$name.exe" ;;
 esac
-[ -f "$exe" ] || dotnet build ThinKiosk.sln -nologo -v q -clp:NoSummary >/dev/null
+[ -f "$exe" ] || dotnet build ThinKiosk.sln -c Release -nologo -v q -clp:NoSummary >/dev/null
 export MONO_IOMAP=all
 # Windows folders and session variables, under each name the programs read them through Environ (case-sensitive
 # on Linux); userinit.exe's stand-in is out/system32. A Windows account always has its folders: they are made here.
