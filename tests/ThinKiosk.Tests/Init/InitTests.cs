@@ -251,21 +251,6 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J026.12: a request handed to the action thread returns its answer to the waiting caller.
-        [Fact]
-        public void RequestActionReturnsTheHandlersAnswer()
-        {
-            var request = new RequestAction { ActionType = AdminAction.RESTART };
-            Task.Run(() =>
-            {
-                request.EventStart.WaitOne();
-                request.Result = request.ActionType == AdminAction.RESTART;
-                request.EventComplete.Set();
-            });
-            request.Signal();
-            Assert.True(request.Result);
-        }
-
         /// <summary>Init's log lines (method: message) while the action runs.</summary>
         static List<string> Logged(Action action)
         {

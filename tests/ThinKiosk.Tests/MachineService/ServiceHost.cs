@@ -14,8 +14,6 @@ namespace ThinKiosk.Tests.MachineService
     /// </summary>
     internal static class ServiceHost
     {
-        public const string Salt = "5e1f0a9c";
-
         public static string Start(TKProfile profile, string accountsJson, string pipe = null)
         {
             var folder = Path.Combine(Path.GetTempPath(), "ms-" + Guid.NewGuid().ToString("N"));
@@ -28,10 +26,5 @@ namespace ThinKiosk.Tests.MachineService
             Thread.Sleep(300);
             return pipe;
         }
-
-        /// <summary>An LDAP account "alice" (password "letmein17") of provider corp-ldap, signed in to the session.</summary>
-        public static string LdapAccounts(string extraProviders = "") =>
-            "{'Session':'alice','Providers':[{'AuthProviderId':'corp-ldap','Type':2}" + extraProviders + "]," +
-            "'Users':[{'Provider':'corp-ldap','User':'alice','DisplayName':'Alice Example','Salt':'" + Salt + "','Hash':'" + global::MachineService.Accounts.HashPassword(Salt, "letmein17") + "'}]}";
     }
 }

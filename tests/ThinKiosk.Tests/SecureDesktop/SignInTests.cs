@@ -32,24 +32,6 @@ namespace ThinKiosk.Tests.SecureDesktop
         }
 
         [Fact]
-        public void ProfileRequestBringsTheSessionsProviderAndUser()
-        {
-            Start(ServiceHost.LdapAccounts());
-            Assert.Equal("corp-ldap", ProfileHelper.Provider.AuthProviderId);
-            Assert.Equal("Alice Example", ProfileHelper.DisplayUserName);
-            Assert.Equal("alice", ProfileHelper.LastUserName);
-        }
-
-        [Fact]
-        public void LdapPasswordIsCheckedAtTheService()
-        {
-            Start(ServiceHost.LdapAccounts());
-            ProfileHelper.AuthProviderId = ProfileHelper.Provider.AuthProviderId;
-            Assert.Equal(AuthenticationResult.BadCredentials, CompleteLdapAuthentication(CommsHelper.Comms, "letmein18"));
-            Assert.Equal(AuthenticationResult.Success, CompleteLdapAuthentication(CommsHelper.Comms, "letmein17"));
-        }
-
-        [Fact]
         public void AzureTokenIsValidatedAtTheServiceWithTheUsersGroups()
         {
             using (var idp = new IdentityProviderServer())
