@@ -14,10 +14,10 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
-            // The theme is read from the profile, so the settings (and the logging flag) are
-            // loaded before the log is opened.
-            ThemeHelper.SetTheme();
+            // The log is opened first (logging is on by default), so the profile's settings reach
+            // it; a profile with bar logging off removes it again.
             DebugHelper.InitializeLogging();
+            ThemeHelper.SetTheme();
             DesktopManager.Select();
             DisplayWatcher.Initialize();
             // Runs until the host's close request ends the loop (ConfigurationHelper.OnHostRequest).

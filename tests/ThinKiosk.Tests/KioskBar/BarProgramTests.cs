@@ -88,13 +88,18 @@ namespace ThinKiosk.Tests.KioskBarCore
             Assert.Contains("EntryPointNotFoundException: EnumWindows", error);
         }
 
-        /// <summary>J007.12: with bar logging on, the bar writes its log in the user's AppData.</summary>
+        /// <summary>
+        /// J007.12: with bar logging on, the bar writes its log in the user's AppData, from the
+        /// profile it receives and the settings taken from it on.
+        /// </summary>
         [Fact]
         public void WithBarLoggingOnTheBarWritesItsLog()
         {
             RunBar(logging: true);
 
             var log = File.ReadAllText(LogFile);
+            Assert.Contains("Profile recieved for product: ThinKiosk", log);
+            Assert.Contains("ShowKioskBar = True", log);
             Assert.Contains("Starting desktop manager views", log);
             Assert.Contains("Checking for taskbar load", log);
         }

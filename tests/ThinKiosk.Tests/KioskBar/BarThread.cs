@@ -57,10 +57,10 @@ namespace ThinKiosk.Tests.KioskBarCore
             if (error != null) ExceptionDispatchInfo.Capture(error).Throw();
         }
 
-        /// <summary>Pumps the bar thread's messages until the condition holds or 10 s pass.</summary>
-        public static bool PumpUntil(Func<bool> condition)
+        /// <summary>Pumps the bar thread's messages until the condition holds or the seconds (10) pass.</summary>
+        public static bool PumpUntil(Func<bool> condition, int seconds = 10)
         {
-            var deadline = DateTime.UtcNow.AddSeconds(10);
+            var deadline = DateTime.UtcNow.AddSeconds(seconds);
             while (!condition() && DateTime.UtcNow < deadline)
             {
                 Application.DoEvents();

@@ -219,6 +219,74 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
+        /// <summary>
+        /// J007.8: a balloon nobody touches fades out after its 10 s on its own, and its owner is
+        /// told it timed out.
+        /// </summary>
+        [Fact]
+        public void ABalloonClosesByItselfAfterItsTenSecondsAndTellsItsOwner()
+        {
+            BarThread.Run(() =>
+            {
+                var tip = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Finished", Flags = NotifyIconInfoTipFlags.Info };
+                bool timedOut = false;
+                tip.TimeOut += (s, e) => timedOut = true;
+                var window = new BalloonTipWindow(tip, "backup.exe");
+                window.ShowBalloonTip();
+                Assert.True(BarThread.PumpUntil(() => window.Visible));
+
+                Assert.False(BarThread.PumpUntil(() => timedOut, 8));
+                Assert.True(BarThread.PumpUntil(() => timedOut && window.IsDisposed, 8));
+            });
+        }
+
+        /// <summary>
+        /// J007.7: the bar's tray shows the icons the tray list keeps as they are added, changed
+        /// and removed; a click goes to the icon's owner, and none when the profile blocks it.
+        /// </summary>
+        [Fact]
+        public void TheBarsTrayShowsTheKeptIconsAndPassesClicksToTheirOwnersUnlessBlocked()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("ShowSystemTray", true)))
+                {
+                    var icons = new NotificationInformationCollection();
+                    var bar = new KioskBarWindow(BarThread.Display(Screen1), icons);
+                    try
+                    {
+                        bar.Show();
+                        BarThread.PumpUntil(() => bar.Visible);
+                        var volume = new NotificationInformation(new IntPtr(0x801), 1) { Icon = SystemIcons.Application, ToolTip = "Volume" };
+                        volume.NotifyAdd();
+                        icons.Add(volume);
+                        var icon = Descendants(bar).OfType<PictureBox>().Single();
+                        Assert.NotNull(icon.Image);
+                        Assert.True(icon.Visible);
+
+                        var press = new MouseEventArgs(MouseButtons.Left, 1, 4, 4, 0);
+                        BarThread.AssertStopsAtUser32("PostMessage", Record.Exception(() => MouseDown(icon, press)));
+                        using (BarThread.Settings(("BlockTrayInteraction", true)))
+                        {
+                            Assert.Null(Record.Exception(() => MouseDown(icon, press)));
+                        }
+
+                        volume.StateMask = NotifyIconStateFlags.Hidden;
+                        volume.State = NotifyIconStateFlags.Hidden;
+                        volume.NotifyModify();
+                        Assert.False(icon.Visible);
+
+                        icons.Remove(volume);
+                        Assert.Empty(Descendants(bar).OfType<PictureBox>());
+                    }
+                    finally
+                    {
+                        bar.Dispose();
+                    }
+                }
+            });
+        }
+
         /// <summary>J007.9: clicking the bar's clock opens the calendar above it, unless blocked.</summary>
         [Fact]
         public void TheClockOpensTheCalendarUnlessTheProfileBlocksIt()
@@ -294,6 +362,9 @@ namespace ThinKiosk.Tests.KioskBarCore
 
         static System.Collections.Generic.IEnumerable<Control> Descendants(Control control) =>
             control.Controls.Cast<Control>().SelectMany(child => new[] { child }.Concat(Descendants(child)));
+
+        static void MouseDown(Control control, MouseEventArgs e) =>
+            typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { e });
 
         static void Click(Control control) =>
             typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });

@@ -1,5 +1,6 @@
 using System;
 using System.Windows.Forms;
+using ThinKiosk.KioskBar.Core.ComponentModel;
 
 namespace ThinKiosk.KioskBar.Core.Controls.Animation
 {
@@ -29,6 +30,13 @@ namespace ThinKiosk.KioskBar.Core.Controls.Animation
 
         public void Fade(FadeDirection direction, int duration, Action startAction, Action endAction)
         {
+            // A fade asked for on another thread (the balloon's auto-close timer) runs on the
+            // form's thread, whose loop ticks the timer.
+            if (this.form.InvokeRequired)
+            {
+                this.form.SafeInvoke(() => this.Fade(direction, duration, startAction, endAction));
+                return;
+            }
             this.timer.Stop();
             this.Direction = direction;
             this.endAction = endAction ?? (direction == FadeDirection.Out ? startAction : null);
