@@ -23,7 +23,7 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
         private readonly LabelControl clock = new LabelControl { Dock = DockStyle.Right, AutoSizeMode = LabelAutoSizeMode.None, Width = 120 };
         private readonly Timer clockTimer = new Timer { Interval = 1000 };
         private readonly FlowLayoutPanel tray = new FlowLayoutPanel { Dock = DockStyle.Right, AutoSize = true, WrapContents = false };
-        private readonly ToolTip trayToolTip = new ToolTip();
+        private readonly ToolTip trayToolTip = new ToolTip { ShowAlways = true };
         private readonly NotificationInformationCollection trayIcons;
 
         public KioskBarWindow(Display display)
