@@ -5,8 +5,11 @@ using System.Windows.Forms;
 
 using DevExpress.XtraSplashScreen;
 
+using Newtonsoft.Json;
+
 using PrileRex.Core.Logging;
 using PrileRex.Core.Products;
+using PrileRex.Management.DataObjects;
 
 using Shared.Comms;
 
@@ -43,15 +46,11 @@ namespace ThinKiosk.Init
                 WaitForMultipleProfileLoaded = true;
                 Logger.CLogger.Log("Waiting for the profile to be loaded", "Main");
                 WaitHandle.WaitAny(new WaitHandle[] { MultipleProfileLoaded, InitShutdownEvent });
-                profile = RequestProfile();
-            }
-            if (profile.Success && !string.IsNullOrEmpty(profile.s1))
-            {
-                ProductManager.SetProduct((ProductType)profile.i1);
-                Globals.TKProfile = TKProfile.Import(profile.s1, (ProductType)profile.i1);
+                RequestProfile();
             }
 
             new Thread(AdminActionHandler) { IsBackground = true, Name = "AdminAction" }.Start();
+            new Thread(() => { while (true) PerformUICloseActions(); }) { IsBackground = true, Name = "UICloseActions" }.Start();
 
             SplashScreenManager.ShowForm(typeof(frmSplashScreen));
             WaitForTheNetwork(NetworkInterface.GetIsNetworkAvailable);
@@ -93,11 +92,54 @@ namespace ThinKiosk.Init
             return whatNext == ContinueAction.Continue ? 0 : 1;
         }
 
-        private static IPCData RequestProfile()
+        /// <summary>
+        /// Asks the service for the profile. One it sends becomes Init's profile, and its device
+        /// settings (the management's, under the profile's ThinKiosk section) Init's DeviceSettings.
+        /// </summary>
+        internal static IPCData RequestProfile()
         {
             var profile = new IPCData { Command = IPCCommand.ProfileRequest };
             ServiceComms.ClientSend2WithResult(ref profile);
-            return profile ?? new IPCData();
+            profile = profile ?? new IPCData();
+            if (profile.Success && !string.IsNullOrEmpty(profile.s1))
+            {
+                ProductManager.SetProduct((ProductType)profile.i1);
+                Globals.TKProfile = TKProfile.Import(profile.s1, (ProductType)profile.i1);
+                DeviceSettings = JsonConvert.DeserializeObject<DeviceSettings>(profile.s1);
+            }
+            return profile;
+        }
+
+        /// <summary>
+        /// Waits for close actions that the service records (PERFORM_UICLOSE_ACTIONS) and for the
+        /// shell's end (THINKIOSKUI_LAUNCHING), then carries them out: the profile is asked for again
+        /// and the power action done. The package check is the service's: Init holds no package code.
+        /// </summary>
+        internal static void PerformUICloseActions()
+        {
+            PerformActionsOnUICloseEvent.WaitOne();
+            ThinKioskUIProcessEnded.WaitOne();
+            PerformActionsOnUICloseEvent.Reset();
+            Logger.CLogger.Log($"Shell ended: close actions (packages {CheckPackagesOnUIClose}, profile {CheckProfileOnUIClose}, power {PerformActionsOnUIClosePowerAction})", "PerformUICloseActions");
+            if (CheckProfileOnUIClose)
+            {
+                RequestProfile();
+            }
+            switch (PerformActionsOnUIClosePowerAction)
+            {
+                case PowerAction.Logoff:
+                    PowerActions.Logoff(true);
+                    break;
+                case PowerAction.Lock:
+                    PowerActions.Lock();
+                    break;
+                case PowerAction.Restart:
+                    PowerActions.Restart(true);
+                    break;
+                case PowerAction.Shutdown:
+                    PowerActions.Shutdown(true);
+                    break;
+            }
         }
 
         /// <summary>

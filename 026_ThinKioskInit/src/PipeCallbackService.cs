@@ -262,6 +262,7 @@ namespace ThinKiosk.Init
                         {
                             frmReLaunchWait.CloseMe();
                             AppInit.ThinKioskUIRunning = true;
+                            AppInit.ThinKioskUIProcessEnded.Reset();
                             break;
                         }
                     case IPCCommand.START_EXPLORER:

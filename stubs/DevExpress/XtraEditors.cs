@@ -189,6 +189,8 @@ namespace DevExpress.XtraEditors
         protected override RepositoryItem CreateRepositoryItem() => new RepositoryItemTextEdit();
         public new RepositoryItemTextEdit Properties => (RepositoryItemTextEdit)base.Properties;
         protected override Control CreateEditor() => new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D };
+        // A text box's size where the caller sets none, as WinForms'.
+        protected override Size DefaultSize => new Size(100, 20);
         protected TextBox Box => Editor as TextBox;
         public override string EditorTypeName => "TextEdit";
 
@@ -951,7 +953,8 @@ namespace DevExpress.XtraEditors
             var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical) | TextFormatFlags.NoPadding;
             var img = ImageOptions.GetImage();
             var extra = img != null ? img.Width + 4 : 0;
-            if (autoSizeMode == LabelAutoSizeMode.Vertical)
+            // Docked to the top or bottom edge, the label's height follows its text.
+            if (autoSizeMode == LabelAutoSizeMode.Vertical || Dock == DockStyle.Top || Dock == DockStyle.Bottom)
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, new Size(Math.Max(1, Width - Padding.Horizontal - extra), int.MaxValue), flags);
                 Height = Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical;
@@ -1049,6 +1052,8 @@ namespace DevExpress.XtraEditors
             ImageOptions.Changed = ShowImage;
         }
         public SimpleButtonImageOptions ImageOptions { get; } = new SimpleButtonImageOptions();
+        // A button's size where the caller sets none (e.g. docked to an edge), as WinForms'.
+        protected override Size DefaultSize => new Size(75, 23);
         public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
         public ImageLocation ImageLocation { get => ImageOptions.Location; set => ImageOptions.Location = value; }
         public object ImageList { get => ImageOptions.Images; set => ImageOptions.Images = value; }

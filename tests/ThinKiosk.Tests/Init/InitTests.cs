@@ -69,31 +69,46 @@ namespace ThinKiosk.Tests.Init
             }) { IsBackground = true }.Start();
         }
 
+        // J026.1: an admin logoff waits for the user's answer, and accepted ends at Windows' shutdown.exe (a host), as the lock screen's sign-out does;
+        // with the device settings of the profile the service sends, the command runs without asking.
         [Fact]
-        public void AdminActionWaitsForTheUsersAnswerUnlessSilent()
+        public void AdminLogoffWaitsForTheUsersAnswerUnlessTheProfileMakesItSilent()
         {
             AppInit.StartupCompleted = true;
-            AppInit.DeviceSettings.ThinKiosk.PerformClientCommandsSilently = false;
+            AppInit.DeviceSettings = new PrileRex.Management.DataObjects.DeviceSettings();
             foreach (var answer in new[] { false, true })
             {
                 var user = Task.Run(() =>
                 {
                     AppInit.AdminAction.EventStart.WaitOne();
-                    Assert.Equal(AdminAction.LOCK, AppInit.AdminAction.ActionType);
+                    Assert.Equal(AdminAction.LOGOFF, AppInit.AdminAction.ActionType);
                     AppInit.AdminAction.Result = answer;
                     AppInit.AdminAction.EventComplete.Set();
                 });
-                var reply = Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.LOCK });
+                IPCData reply = null;
+                var lines = Logged(() => reply = Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.LOGOFF }));
                 user.Wait();
                 Assert.Equal(answer, reply.b1);
+                Assert.Equal(answer, lines.Any(l => l.Contains("shutdown.exe /l /f")));
             }
+            Assert.Contains(Logged(() => Send(new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)PowerAction.Logoff })), l => l.Contains("shutdown.exe /l /f"));
 
-            AppInit.DeviceSettings.ThinKiosk.PerformClientCommandsSilently = true;
-            Assert.True(Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.LOCK }).b1);
-            Assert.False(Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.Lockdown }).Success);
+            var profile = Newtonsoft.Json.Linq.JObject.Parse(TKProfile.Export(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)));
+            profile["ThinKiosk"]["PerformClientCommandsSilently"] = true;
+            using (var service = Service(r => r.Command == IPCCommand.ProfileRequest ? new IPCData { Success = true, s1 = profile.ToString(), i1 = (int)ProductType.ThinKiosk } : null))
+            {
+                AppInit.RequestProfile();
+                var asked = Task.Run(() => AppInit.AdminAction.EventStart.WaitOne(3000) && AppInit.AdminAction.EventComplete.Set());
+                Assert.True(Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.LOCK }).b1);
+                Assert.False(asked.Result);
+                Assert.False(Send(new IPCData { Command = IPCCommand.ADMINACTION, i1 = (int)AdminAction.Lockdown }).Success);
+                AppInit.ServiceComms.Close();
+            }
+            AppInit.DeviceSettings = new PrileRex.Management.DataObjects.DeviceSettings();
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
         }
 
-        // J006.3: the warning names the product through its macros, the title is the designer's (remote control's own), the countdown accepts.
+        // J006.3: the warning names the product through its macros (a lock's is the designer's), the title is the designer's (remote control's own), the countdown accepts.
         [Fact]
         public void AdminRequestDialogNamesTheProductAndAcceptsWhenTheCountdownEnds()
         {
@@ -112,6 +127,13 @@ namespace ThinKiosk.Tests.Init
                 Assert.True(form.TimedOut);
                 Assert.Equal(new System.ComponentModel.ComponentResourceManager(typeof(frmAdminRequest)).GetString("$this.Text"), form.Text);
                 Assert.Equal(Strings.AdminLogoff.Replace("%PRODUCT_NAME%", product), Get<Control>(form, "lblWarningMSG").Text);
+            }
+            // A lock (or disconnect) keeps the designer's text, which names the product.
+            using (var form = new frmAdminRequest(AdminAction.LOCK))
+            {
+                form.Show();
+                Assert.Contains(" this " + product + ".", Get<Control>(form, "lblWarningMSG").Text);
+                form.Close();
             }
         }
 
@@ -137,24 +159,27 @@ namespace ThinKiosk.Tests.Init
             AppInit.MultipleProfileLoaded.Reset();
         }
 
-        // J026.5: the shell's launch is tracked, close actions are kept, the service's shutdown ends Init.
+        // J026.5: close actions recorded while the shell runs are carried out once it ends (the sign-out up to Windows' shutdown.exe),
+        // the shell's end is signalled afresh for its next launch, the service's shutdown ends Init.
         [Fact]
-        public void ServiceSignalsTrackTheShellKeepCloseActionsAndEndInit()
+        public void CloseActionsRunWhenTheShellEndsAndTheServiceShutdownEndsInit()
         {
-            Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING });
-            Assert.True(AppInit.ThinKioskUIProcessEnded.WaitOne(0));
             Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
             Assert.True(AppInit.ThinKioskUIRunning);
-
-            Send(new IPCData { Command = IPCCommand.PERFORM_UICLOSE_ACTIONS, b1 = true, b3 = true, i1 = (int)PowerAction.Restart });
-            Assert.True(AppInit.CheckPackagesOnUIClose);
-            Assert.Equal(PowerAction.Restart, AppInit.PerformActionsOnUIClosePowerAction);
-            Assert.True(AppInit.PerformActionsOnUICloseEvent.WaitOne(0));
+            Assert.False(AppInit.ThinKioskUIProcessEnded.WaitOne(0));
+            var closing = Task.Factory.StartNew(() => Logged(AppInit.PerformUICloseActions), TaskCreationOptions.LongRunning);
+            Send(new IPCData { Command = IPCCommand.PERFORM_UICLOSE_ACTIONS, b3 = true, i1 = (int)PowerAction.Logoff });
+            Assert.False(closing.Wait(1000));
+            Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING });
+            Assert.True(closing.Wait(5000));
+            Assert.Contains(closing.Result, l => l.Contains("shutdown.exe /l /f"));
+            Assert.False(AppInit.PerformActionsOnUICloseEvent.WaitOne(0));
+            Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
+            Assert.False(AppInit.ThinKioskUIProcessEnded.WaitOne(0));
 
             Send(new IPCData { Command = IPCCommand.SVC_SHUTDOWN });
             Assert.True(AppInit.InitShutdownEvent.WaitOne(0));
             AppInit.InitShutdownEvent.Reset();
-            AppInit.ThinKioskUIProcessEnded.Reset();
             AppInit.ThinKioskUIRunning = false;
         }
 
@@ -193,7 +218,13 @@ namespace ThinKiosk.Tests.Init
                 Assert.NotNull(window);
                 var row = (string)window.Invoke(new Func<string>(() => string.Join("|", window.Controls.OfType<ListView>().Single().Items[0].SubItems.Cast<ListViewItem.ListViewSubItem>().Select(i => i.Text))));
                 Assert.Equal("Rule A|Evaluated|Allowed", row);
-                window.Invoke(new Action(window.Close));
+                // The user closes it with its Close button, docked at the bottom with a button's height.
+                window.Invoke(new Action(() =>
+                {
+                    var close = window.Controls.OfType<DevExpress.XtraEditors.SimpleButton>().Single();
+                    Assert.True(close.Enabled && close.Height >= 23 && window.ClientRectangle.Contains(close.Bounds));
+                    close.PerformClick();
+                }));
                 Assert.True(checks.Wait(20000));
                 Assert.Equal(ContinueAction.Logout, checks.Result);
                 AppInit.ServiceComms.Close();
