@@ -1,8 +1,10 @@
 // Stand-in for the page loading of the kiosk's secure-browser library (ThinKiosk.Web), which is not in
-// the tree: the browser control requests the page it is sent to, follows redirects and submits a form
-// that submits itself when loaded (an identity provider's form_post answer), as a browser engine would.
-// Before each request it raises BeforeRequest with the URL and the posted fields, and the handler may
-// cancel it. Pages are not rendered and their scripts do not run.
+// the tree: the browser control requests the page it is sent to, keeping the cookies (the web session)
+// for all its pages, follows redirects and submits a form that submits itself when loaded (an identity
+// provider's form_post answer), as a browser engine would, and takes a page's window.open for a window
+// the page opens. Each redirect and form post goes through the library's filter and download check
+// first; then it raises BeforeRequest with the URL and the posted fields, and the handler may cancel it.
+// Pages are not rendered and their other scripts do not run.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -28,12 +30,15 @@ namespace ThinKiosk.Web.Controls
     {
         const int MaxRequests = 20;
 
+        /// <summary>The browser's cookies, which all its pages share.</summary>
+        static CookieContainer Session = new CookieContainer();
+
         public event EventHandler<BrowserRequestEventArgs> BeforeRequest;
 
         /// <summary>
         /// Requests the page (a POST of the fields when postData is given) on a worker thread, then
-        /// each redirect and each form that the page submits itself. The events come on the control's
-        /// thread once it has a window.
+        /// each redirect and each form that the page submits itself. A page that drops all the cookies
+        /// its site had set is a logoff. The events come on the control's thread once it has a window.
         /// </summary>
         public void Request(string url, IEnumerable<string> postData = null)
         {
@@ -45,22 +50,34 @@ namespace ThinKiosk.Web.Controls
         {
             try
             {
-                using (var http = new HttpClient(new HttpClientHandler { AllowAutoRedirect = false }))
+                var session = Session;
+                using (var http = new HttpClient(new HttpClientHandler { AllowAutoRedirect = false, CookieContainer = session }))
                 {
                     for (int i = 0; i < MaxRequests && url != null; i++)
                     {
                         var request = new BrowserRequestEventArgs { Url = url, PostData = postData ?? new List<string>() };
+                        var redirected = i > 0;
+                        var filtered = false;
                         OnControlThread(() =>
                         {
-                            _address.Text = request.Url;
+                            // Navigate checked and showed the first address.
+                            if (redirected && (filtered = Filtered(request.Url))) return;
+                            if (redirected) _address.Text = request.Url;
                             BeforeRequest?.Invoke(this, request);
                         });
-                        if (request.Cancel || IsDisposed)
+                        if (filtered || request.Cancel || IsDisposed)
                             return;
 
+                        var hadSession = session.GetCookies(new Uri(url)).Count > 0;
                         var response = postData == null
                             ? http.GetAsync(url).Result
                             : http.PostAsync(url, new StringContent(string.Join("&", postData), Encoding.UTF8, "application/x-www-form-urlencoded")).Result;
+                        if (hadSession && session.GetCookies(new Uri(url)).Count == 0)
+                        {
+                            OnControlThread(() => AfterLogoff(Configuration.ManualLogoffRedirect));
+                            if (Configuration.ManualLogoffRedirect)
+                                return;
+                        }
                         var location = response.Headers.Location;
                         if ((int)response.StatusCode >= 300 && (int)response.StatusCode < 400 && location != null)
                         {
@@ -69,7 +86,11 @@ namespace ThinKiosk.Web.Controls
                         }
                         else
                         {
-                            url = SelfSubmittingForm(response.Content.ReadAsStringAsync().Result, url, out postData);
+                            var html = response.Content.ReadAsStringAsync().Result;
+                            var window = Regex.Match(html, @"window\.open\(\s*[""']([^""']+)[""']");
+                            if (window.Success)
+                                OnControlThread(() => PageOpensWindow(new Uri(new Uri(url), window.Groups[1].Value).ToString()));
+                            url = SelfSubmittingForm(html, url, out postData);
                         }
                     }
                 }
@@ -89,7 +110,8 @@ namespace ThinKiosk.Web.Controls
                 return null;
 
             var action = Attribute(form.Groups[1].Value, "action");
-            var target = string.IsNullOrEmpty(action) ? pageUrl : Uri.TryCreate(action, UriKind.Absolute, out _) ? action : new Uri(new Uri(pageUrl), action).ToString();
+            // Resolved against the page: under Mono a root-relative action ("/x") also parses as an absolute file URI.
+            var target = string.IsNullOrEmpty(action) ? pageUrl : new Uri(new Uri(pageUrl), action).ToString();
             var values = Regex.Matches(form.Groups[2].Value, @"<input\b([^>]*)>", RegexOptions.IgnoreCase).Cast<Match>()
                               .Where(m => Attribute(m.Groups[1].Value, "name") != null)
                               .Select(m => Attribute(m.Groups[1].Value, "name") + "=" + Uri.EscapeDataString(Attribute(m.Groups[1].Value, "value") ?? "")).ToList();

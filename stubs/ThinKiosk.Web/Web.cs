@@ -1,17 +1,20 @@
 // The kiosk's secure-browser library (ThinKiosk.Web), which is not in the tree, with only the members the
 // kiosk shell calls. Its own logic is real: the browser configuration and URL filter rules from the profile,
-// the filter check of every navigation and download (UrlBlocked with its source), home, sites, popups, web
-// logoff and the address shown. The page renderer (a browser engine host) stays a stand-in that lays out no
+// the filter check of every navigation, redirect and download (UrlBlocked with its source), rule logging,
+// home, sites, popups and the popup blocker, web logoff with its redirect and session settings, and the
+// address shown. The page renderer (a browser engine host) stays a stand-in that lays out no
 // page: it shows the address, and the text of a page the shell sets (e.g. the blocked-URL page); it takes an
 // address whose file name has a download type (DownloadTypes) for a download.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.IO;
 using System.Linq;
 using System.Net;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using Microsoft.Win32;
+using PrileRex.Core.Logging;
 using ThinKiosk.Configuration.Profile;
 using ThinKiosk.Web.UrlFiltering;
 
@@ -33,6 +36,11 @@ namespace ThinKiosk.Web
         public bool EnableShortcutKeys { get; set; }
         public bool EnableContextMenu { get; set; }
         public bool EnableTabbedBrowsing { get; set; }
+        public bool DontRedirectLogoffToLogonPage { get; set; }
+        public bool ManualLogoffRedirect { get; set; }
+        public bool AlwaysRedirectHomePage { get; set; }
+        public bool ClearSessionAfterLogoff { get; set; }
+        public bool DontBlockPopups { get; set; }
 
         public BrowserConfiguration Clone()
         {
@@ -59,6 +67,11 @@ namespace ThinKiosk.Web
                 HideDownloadButton = b.HideDownloadButton,
                 BlockFileDownloads = b.BlockFileDownloads,
                 EnableTabbedBrowsing = licensed && b.EnableTabbedBrowsing,
+                DontRedirectLogoffToLogonPage = b.DontRedirectLogoffToLogonPage,
+                ManualLogoffRedirect = b.ManualLogoffRedirect,
+                AlwaysRedirectHomePage = b.AlwaysRedirectHomePage,
+                ClearSessionAfterLogoff = b.ClearSessionAfterLogoff,
+                DontBlockPopups = b.DontBlockPopups,
             };
         }
     }
@@ -131,12 +144,14 @@ namespace ThinKiosk.Web.UrlFiltering
 {
     /// <summary>
     /// The profile's URL filter: when it is on, the first enabled rule that matches an address decides,
-    /// else the default action; passive mode blocks nothing.
+    /// else the default action; passive mode blocks nothing. With rule logging on, each decision is
+    /// written to ThinKiosk.UrlFiltering.log in the user's PrileRex\ThinKiosk application data folder.
     /// </summary>
     public static class UrlFilterManager
     {
         static UrlFiltersConfig _filters = new UrlFiltersConfig();
         static List<(UrlFilterRule Rule, Regex Pattern)> _rules = new List<(UrlFilterRule, Regex)>();
+        static readonly ApplicationLog RuleLog = new ApplicationLog { Enabled = false };
 
         public static string BlockedUrlTitle { get; set; }
         public static string BlockedUrlMessage { get; set; }
@@ -149,14 +164,25 @@ namespace ThinKiosk.Web.UrlFiltering
             _filters = filters;
             BlockedUrlTitle = filters.BlockedUrlTitle;
             BlockedUrlMessage = filters.BlockedUrlMessage;
+            RuleLog.Enabled = filters.EnableRuleLogging;
+            if (RuleLog.Enabled && RuleLog.Logger == null)
+            {
+                var path = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "PrileRex", "ThinKiosk", "ThinKiosk.UrlFiltering.log");
+                Directory.CreateDirectory(Path.GetDirectoryName(path));
+                var logger = new Logger { LoggingSeverity = LoggingSeverity.Information };
+                logger.EnableFileTracing(path, true);
+                RuleLog.Logger = logger;
+            }
         }
 
         internal static bool IsBlocked(string url)
         {
-            if (!_filters.Enabled || _filters.PassiveMode) return false;
+            if (!_filters.Enabled) return false;
             Uri.TryCreate(url, UriKind.Absolute, out var uri);
             var match = _rules.FirstOrDefault(r => Matches(r.Rule, r.Pattern, uri, url));
-            return (match.Rule?.Action ?? _filters.DefaultAction) == UrlFilterAction.Block;
+            var action = match.Rule?.Action ?? _filters.DefaultAction;
+            RuleLog.Write($"{action} {url} by {(match.Rule != null ? "rule " + match.Rule.Name : "the default action")}{(_filters.PassiveMode ? " (passive mode)" : "")}", nameof(IsBlocked));
+            return action == UrlFilterAction.Block && !_filters.PassiveMode;
         }
 
         /// <summary>A domain matches its host and the hosts under it ("example.org" and "*.example.org" alike).</summary>
@@ -311,8 +337,32 @@ namespace ThinKiosk.Web.Controls
             if (title.Success) TitleChanged?.Invoke(this, new BrowserTitleChangedEventArgs { Title = WebUtility.HtmlDecode(title.Groups[1].Value) });
         }
 
-        /// <summary>The web interface's session ends with the page: the browser goes back to its home (logon) page.</summary>
-        public void WebInterfaceLogoff() => NavigateHome();
+        /// <summary>
+        /// The web interface's logoff (its own page script is the renderer's): the browser goes back to the
+        /// logon page, unless DontRedirectLogoffToLogonPage.
+        /// </summary>
+        public void WebInterfaceLogoff() => AfterLogoff(!Configuration.DontRedirectLogoffToLogonPage);
+
+        /// <summary>
+        /// After a logoff the web session (the browser's cookies) is cleared with ClearSessionAfterLogoff; a
+        /// redirect goes to the logon page: the site the browser is on (same scheme, host and port), else, and
+        /// always with AlwaysRedirectHomePage, the home page.
+        /// </summary>
+        void AfterLogoff(bool redirect)
+        {
+            if (Configuration.ClearSessionAfterLogoff) Session = new CookieContainer();
+            if (!redirect) return;
+            var site = Configuration.Sites.FirstOrDefault(s => !Configuration.AlwaysRedirectHomePage && Uri.TryCreate(s.Uri, UriKind.Absolute, out var a) && Uri.TryCreate(Url, UriKind.Absolute, out var b)
+                && Uri.Compare(a, b, UriComponents.SchemeAndServer, UriFormat.Unescaped, StringComparison.OrdinalIgnoreCase) == 0);
+            if (site != null) Navigate(site.Uri); else NavigateHome();
+        }
+
+        /// <summary>A window the page opens itself is blocked, unless DontBlockPopups: then it opens as a popup.</summary>
+        void PageOpensWindow(string url)
+        {
+            if (Configuration.DontBlockPopups)
+                BrowserPopUp?.Invoke(this, new BrowserPopUpEventArgs { Url = url, Browser = new UI.Browser.BrowserInfo { Engine = Configuration.BrowserEngine } });
+        }
 
         public object RegisterAsPopUp(string url)
         {

@@ -22,6 +22,7 @@ Namespace Shell
         Implements IDisposable
 
         Private ReadOnly _sent As New List(Of IPCData)
+        Private ReadOnly _site As New LocalSite() ' the sites' pages
         Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "apps" & Guid.NewGuid().ToString("N"))).FullName
 
         Public Sub New()
@@ -30,6 +31,7 @@ Namespace Shell
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            _site.Dispose()
             Globals.IsEnterpriseLicensed = False
             SyncLock DesktopHandler.relaunchAppList
                 DesktopHandler.relaunchAppList.Clear()
@@ -170,13 +172,13 @@ Namespace Shell
             Dim p = AppsProfile()
             p.SecureBrowser.Enabled = True
             p.Appearance.RibbonStatusBar.ShowOppositeTab = True
-            p.SecureBrowser.Sites.Add(New SecureBrowserSite With {.Guid = Guid.NewGuid(), .Name = "Intranet", .Uri = "https://www.example.org/start", .Shortcut = True, .OpenInSecureBrowser = True})
+            p.SecureBrowser.Sites.Add(New SecureBrowserSite With {.Guid = Guid.NewGuid(), .Name = "Intranet", .Uri = _site.Url("/start"), .Shortcut = True, .OpenInSecureBrowser = True})
             Using f = NewWindow(p)
                 Globals.IsEnterpriseLicensed = True ' a test begins behind the licence check
                 Tile(f.tgWebsite, "Intranet").PerformItemClick()
 
                 Assert.Same(f.tpBrowser, f.tcMain.SelectedTabPage)
-                Assert.Equal("https://www.example.org/start", f.webBrowserControl.Url)
+                Assert.Equal(_site.Url("/start"), f.webBrowserControl.Url)
             End Using
         End Sub
 
@@ -220,7 +222,7 @@ Namespace Shell
             Dim p = AppsProfile(New LocalApplication With {.Type = LocalApplicationType.Local, .Name = "Reader", .ApplicationPath = Program("reader.sh")})
             p.Applications.ShowQuickFind = True
             p.SecureBrowser.Enabled = True
-            p.SecureBrowser.Sites.Add(New SecureBrowserSite With {.Guid = Guid.NewGuid(), .Name = "Reading list", .Uri = "https://www.example.org/list"})
+            p.SecureBrowser.Sites.Add(New SecureBrowserSite With {.Guid = Guid.NewGuid(), .Name = "Reading list", .Uri = _site.Url("/list")})
             Using f = NewWindow(p)
                 Dim find = f.quickFindControl
                 Assert.Equal(QuickFindViewStates.Button, find.ViewState)
