@@ -503,6 +503,7 @@ Partial Class frmWindow
         '
         'bbiUnlock
         '
+        resources.ApplyResources(Me.bbiUnlock, "bbiUnlock")
         Me.bbiUnlock.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
         Me.bbiUnlock.Id = 95
         Me.bbiUnlock.ImageOptions.ImageIndex = CType(resources.GetObject("bbiUnlock.ImageOptions.ImageIndex"), Integer)
@@ -544,6 +545,7 @@ Partial Class frmWindow
         '
         'bsiLang
         '
+        resources.ApplyResources(Me.bsiLang, "bsiLang")
         Me.bsiLang.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
         Me.bsiLang.Id = 102
         Me.bsiLang.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.bbiLangEn), New DevExpress.XtraBars.LinkPersistInfo(Me.bbiLangDutch), New DevExpress.XtraBars.LinkPersistInfo(Me.bbiLangFrench), New DevExpress.XtraBars.LinkPersistInfo(Me.bbiLangDe), New DevExpress.XtraBars.LinkPersistInfo(Me.bbiLangIt), New DevExpress.XtraBars.LinkPersistInfo(Me.bbiLangEs)})
@@ -667,6 +669,7 @@ Partial Class frmWindow
         '
         'bbiwifistatus
         '
+        resources.ApplyResources(Me.bbiwifistatus, "bbiwifistatus")
         Me.bbiwifistatus.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
         Me.bbiwifistatus.Id = 115
         Me.bbiwifistatus.ImageOptions.ImageIndex = CType(resources.GetObject("bbiwifistatus.ImageOptions.ImageIndex"), Integer)
@@ -726,6 +729,7 @@ Partial Class frmWindow
         '
         'bbiConnection
         '
+        resources.ApplyResources(Me.bbiConnection, "bbiConnection")
         Me.bbiConnection.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
         Me.bbiConnection.Id = 2
         Me.bbiConnection.ImageOptions.ImageIndex = CType(resources.GetObject("bbiConnection.ImageOptions.ImageIndex"), Integer)
@@ -733,6 +737,7 @@ Partial Class frmWindow
         '
         'bbiMuteVolume
         '
+        resources.ApplyResources(Me.bbiMuteVolume, "bbiMuteVolume")
         Me.bbiMuteVolume.Id = 7
         Me.bbiMuteVolume.ImageOptions.ImageIndex = CType(resources.GetObject("bbiMuteVolume.ImageOptions.ImageIndex"), Integer)
         Me.bbiMuteVolume.Name = "bbiMuteVolume"
