@@ -88,6 +88,31 @@ Namespace Shell
             Assert.False(UnlockWith("wrong"))
         End Sub
 
+        ' The volume controls reach Core Audio through 003's AudioDevices. Without COM its enumerator
+        ' is missing, which is logged, and with no device the mute button and volume bars stay disabled.
+        <Fact>
+        Public Sub VolumeControlsReachCoreAudioAndStayDisabledWithoutIt()
+            Dim lines As New List(Of String)
+            Dim logger As New PrileRex.Core.Logging.Logger With {.LoggingSeverity = PrileRex.Core.Logging.LoggingSeverity.Warning}
+            logger.EnableTracing()
+            logger.EnableCallback(Sub(time, pid, tid, product, severity, category, method, message) lines.Add(method & ": " & message))
+            Dim previous = PrileRex.Core.Logging.Logger.CLogger
+            PrileRex.Core.Logging.Logger.CLogger = logger
+            Try
+                Using f = NewWindow()
+                    f.Show()
+                    f.tmrTicker.Stop()
+                    Assert.False(f.bbiMuteVolume.Enabled)
+                    Assert.False(f.beiVolume.Enabled)
+                    Assert.False(f.bbiStatusSound.Enabled)
+                End Using
+            Finally
+                PrileRex.Core.Logging.Logger.CLogger = previous
+                Misc.SetupLogging()
+            End Try
+            Assert.Contains(lines, Function(l) l.StartsWith("AudioDevices: ") AndAlso l.Contains("The Windows Core Audio device enumerator (MMDevice API) is not available"))
+        End Sub
+
     End Class
 
 End Namespace
