@@ -1069,7 +1069,6 @@ namespace DevExpress.XtraEditors
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
 
         public override string Text { get => base.Text; set { base.Text = value; button.Text = value; } }
-        protected override Size DefaultSize => new Size(75, 23); // a button made in code, with no size given, shows at a button's size
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = Text; }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
