@@ -57,7 +57,7 @@ namespace ThinKiosk.Connector
 
 		public static bool Horizon(LaunchData ld, string tempPath, string viewPath)
 		{
-			return Start(Path.Combine(viewPath ?? "", "vmware-view.exe"), ld.HorizonData);
+			return Start(Path.Combine(viewPath ?? "", "vmware-view.exe"), string.Join(" ", ld.HorizonData));
 		}
 	}
 }

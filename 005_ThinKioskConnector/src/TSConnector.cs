@@ -239,52 +239,10 @@ namespace ThinKiosk.Connector
 			}
 		}
 
-		private List<IResource> _loginResources;
-
-		public string AuthenticationFailedMessage { get; private set; }
-
-		/// <summary>
-		/// Signs in to the profile's enabled connectors (added when none are) by listing their resources;
-		/// false when every connector refused the credentials.
-		/// </summary>
-		public bool Login(string username, string password, string domain, string code)
-		{
-			SetCredentials(username, password, domain, code);
-			if (_connectors.Count == 0)
-			{
-				foreach (var connector in Globals.TKProfile.Applications.VDIConnectors.Connectors)
-				{
-					AddConnector(connector, false, System.IO.Path.GetTempPath());
-				}
-			}
-
-			_loginResources = GetResourcesAsync().GetAwaiter().GetResult();
-			AuthenticationFailedMessage = string.Join(Environment.NewLine, Exceptions.Where(e => e.Exception is AuthenticationException).Select(e => e.Exception.Message));
-			return !AuthenticationFailedAllConnectors;
-		}
-
-		/// <summary>
-		/// Signs in as the Windows session's user.
-		/// </summary>
-		public bool Login()
-		{
-			return Login(Environment.UserName, null, Environment.UserDomainName, null);
-		}
-
 		public bool PasswordExpiring()
 		{
 			int days = 0;
 			return PasswordExpiring(ref days);
-		}
-
-		/// <summary>
-		/// The resources the last Login listed; lists them again when they were handed out already.
-		/// </summary>
-		public List<IResource> GetResources()
-		{
-			var resources = _loginResources ?? GetResourcesAsync().GetAwaiter().GetResult();
-			_loginResources = null;
-			return resources;
 		}
 
 		public void SetCredentials(string username, string password, string domain, string code)

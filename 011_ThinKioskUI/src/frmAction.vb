@@ -52,11 +52,11 @@ Partial Class frmAction
     ''' <summary>Raised with the reason and code of the unlock the dialog ran.</summary>
     Public Event FinishedAction(reason As Integer, code As String)
 
-    ''' <summary>Runs a plain action on a worker thread while the dialog shows.</summary>
+    ''' <summary>Runs a plain action on a worker thread while the dialog shows; an action that sets Abort ends it with Abort.</summary>
     Public Overloads Function ShowDialogWithAction(action As Action, owner As IWin32Window, Optional cancelDelay As Integer = 0) As DialogResult
         Return ShowDialogWithAction(Function(ct) Task.Run(Function()
                                                               action()
-                                                              Return True
+                                                              Return DialogResult <> DialogResult.Abort
                                                           End Function), owner, cancelDelay)
     End Function
 End Class

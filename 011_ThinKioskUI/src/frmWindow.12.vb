@@ -6,7 +6,8 @@ Imports ThinKiosk.Configuration.Profile
 Partial Class frmWindow
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Private _connectordesktoplaunching As frmConnectorLaunch
+    ''' <summary>The progress dialog of the running logon (frmAction) or launch (frmConnectorLaunch): both show SetCaption and SetDescription.</summary>
+    Private _connectordesktoplaunching As Object
     Private _launchingResource As LaunchClosure
     Private _launchingUsingSiteCred As Variables.LogonAPIObject
     Private _launchingUsingSiteCredPrioritizeOverPC As String
@@ -159,8 +160,9 @@ Partial Class frmWindow
 
     ''' <summary>A launched session's window is up: the launch progress dialog closes.</summary>
     Private Sub ShowLauncher()
-        If _connectordesktoplaunching Is Nothing OrElse _connectordesktoplaunching.IsDisposed Then Exit Sub
-        _connectordesktoplaunching.Invoke(Sub() _connectordesktoplaunching.DialogResult = DialogResult.OK)
+        Dim progress As Form = _connectordesktoplaunching
+        If progress Is Nothing OrElse progress.IsDisposed Then Exit Sub
+        progress.Invoke(Sub() progress.DialogResult = DialogResult.OK)
     End Sub
 
 End Class

@@ -143,14 +143,19 @@ Partial Class frmWindow
                     frmAction = New frmAction
                     AsyncError = Nothing
                     frmAction.ShowCancel(False, False)
+                    _connectordesktoplaunching = frmAction
                     Dim retAction As DialogResult = frmAction.ShowDialogWithAction(Sub()
                                                                                        If logonObject IsNot Nothing Then
-                                                                                           If Not _thinkioskConector.Login(logonObject.username, logonObject.password, logonObject.domain, authCode) Then
-                                                                                               AsyncError = _thinkioskConector.AuthenticationFailedMessage
+                                                                                           _thinkioskConector.SetCredentials(logonObject.username, logonObject.password, logonObject.domain, authCode)
+                                                                                           If Not ConnectResources(Threading.CancellationToken.None).Result Then
+                                                                                               AsyncError = _connectorVerifyResult
+                                                                                               frmAction.DialogResult = DialogResult.Abort
+                                                                                               Exit Sub
                                                                                            End If
                                                                                        Else
-                                                                                           If Not _thinkioskConector.Login() Then
-                                                                                               AsyncError = _thinkioskConector.AuthenticationFailedMessage
+                                                                                           _thinkioskConector.SetCredentials(Environ("Username"), Nothing, Environ("UserDomain"), Nothing)
+                                                                                           If Not ConnectResources(Threading.CancellationToken.None).Result Then
+                                                                                               AsyncError = _connectorVerifyResult
                                                                                            Else
                                                                                                If _thinkioskConector.PasswordExpiring Then
                                                                                                    ' On the SSO path an expiring password ends the
@@ -167,7 +172,7 @@ Partial Class frmWindow
                                                                                        If _thinkioskConector.AuthenticationFailedAllConnectors Then
                                                                                            Exit Sub
                                                                                        End If
-                                                                                       AsyncResources = _thinkioskConector.GetResources
+                                                                                       AsyncResources = _resourcesList
                                                                                    End Sub, Me, 0)
 
                     If retAction = DialogResult.Cancel Then

@@ -309,7 +309,7 @@ Rechecklist:
     Private Function ConnectorVerifyCredentials(creds As LogonAPIObject) As Task(Of String)
         Return Task.Factory.StartNew(Function() As String
 
-                                         Return Nothing
+                                         Return ValidateLDAPLogon(creds)
 
                                      End Function)
 
@@ -480,7 +480,7 @@ Rechecklist:
         Dim launch As String = ""
         Dim icon = Resource.Icons.FindBestIconMatch(48)
         If icon IsNot Nothing Then fl.SetImage(icon.ImageData)
-        Dim dr = fl.ShowDialogWithAction(Function(ct)
+        Dim dr = fl.ShowDialogWithAction(Async Function(ct)
 
 
                                              Dim cancheck As Boolean = False
@@ -552,19 +552,19 @@ Rechecklist:
                                                          End If
 
                                                          stickytries = stickytries + 1
-                                                         launch = Resource.Launch()
+                                                         launch = If(Await _launchingResource.LaunchAsync(ct), "OK", _launchingResource.ErrorReason)
 
                                                          ' Only the exact string "OK" counts as success. Any
                                                          ' other result goes round again, and launch keeps
                                                          ' the last message for the error box.
                                                          If launch = "OK" Then
 
-                                                             Return Task.FromResult(True)
+                                                             Return True
                                                          End If
 
                                                      Else
 
-                                                         Return Task.FromResult(False)
+                                                         Return False
 
                                                      End If
 
@@ -572,15 +572,13 @@ Rechecklist:
 
 
 
-                                                 Return Task.FromResult(False)
+                                                 Return False
 
                                              Else
                                                  'Don't retry, just try once....
-                                                 Dim closure = _launchingResource
-                                                 Return closure.LaunchAsync(ct).ContinueWith(Function(t)
-                                                                                                 launch = closure.ErrorReason
-                                                                                                 Return t.Result
-                                                                                             End Function, TaskContinuationOptions.ExecuteSynchronously)
+                                                 Dim launched As Boolean = Await _launchingResource.LaunchAsync(ct)
+                                                 launch = _launchingResource.ErrorReason
+                                                 Return launched
                                              End If
 
                                          End Function, Me, 0)
@@ -688,11 +686,11 @@ Rechecklist:
             ' "-connectUSBOnStartup True".
             If Globals.TKProfile.Applications.VDIConnectors.USBStartOptions <> HorizonUSBOptions.NotSet Then
                 Dim b As Boolean = (Globals.TKProfile.Applications.VDIConnectors.USBStartOptions = HorizonUSBOptions.Enabled)
-                ld.HorizonData &= String.Format(" -connectUSBOnStartup {0}", b)
+                ld.HorizonData.Add(String.Format("-connectUSBOnStartup {0}", b))
             End If
             If Globals.TKProfile.Applications.VDIConnectors.USBInsertOptions <> HorizonUSBOptions.NotSet Then
                 Dim bi As Boolean = (Globals.TKProfile.Applications.VDIConnectors.USBInsertOptions = HorizonUSBOptions.Enabled)
-                ld.HorizonData &= String.Format(" -connectUSBOnInsert {0}", bi)
+                ld.HorizonData.Add(String.Format("-connectUSBOnInsert {0}", bi))
             End If
 
         Else

@@ -56,12 +56,6 @@ namespace PrileRex.Connector2
         /// <summary>The user has a session on it that can be reconnected.</summary>
         bool ReconnectAvailable { get; }
         PowerControlStates PowerControlStates { get; }
-
-        /// <summary>Starts the resource; returns "OK" or the broker's error text.</summary>
-        string Launch();
-
-        /// <summary>Powers the resource off; returns "OK" or the broker's error text.</summary>
-        string PowerOff();
     }
 
     /// <summary>What a broker returns to start a resource: a connection file for one of the clients.</summary>
@@ -73,7 +67,7 @@ namespace PrileRex.Connector2
         public int RetryWaitHint { get; set; }
         public string IcaData { get; set; }
         public List<string> RDPData { get; set; } = new List<string>();
-        public string HorizonData { get; set; }
+        public List<string> HorizonData { get; set; } = new List<string>();
     }
 
     /// <summary>What a broker asks of its host during sign-in.</summary>

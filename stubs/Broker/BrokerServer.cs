@@ -1,13 +1,18 @@
 // Stand-in for the VDI brokers that 015's connectors sign in to (servers that command other machines; not
 // rebuilt): one HttpListener on 127.0.0.1 serving, from its own small config (Broker.json: users with
-// passwords, desktops and apps on named VDI machines), the two broker kinds a profile connector's
-// ConnectionURI can point at:
+// passwords and access tokens, desktops and apps on named VDI machines), the broker kinds a profile connector
+// points at:
 //   RD Web feed  GET /RDWeb/Feed/webfeed.aspx (the user's resource collection), /RDWeb/Feed/{id}.rdp,
 //                behind the feed's own Basic authentication (401 with a challenge until the user's password comes);
 //   StoreFront   POST /Citrix/{store}/auth/v1/token (Basic credentials, answers a token and, when the user's
 //                password expires soon, its days), resources/v2, sessions/v1/available, launch/{id}.ica,
-//                poweroff/{id} (CitrixAuth token).
-// Icons: GET /icons/{id}.png. Machines are not real: power off marks the machine off and ends its sessions; the
+//                poweroff/{id} (CitrixAuth token);
+//   Horizon      POST /broker/xml (XML API): do-submit-authentication (windows-password screen; the session is a
+//                cookie), get-launch-items, do-logout;
+//   RDmi         GET /api/feeddiscovery/webfeeddiscovery.aspx (the user's workspace, one a domain), its feed
+//                /api/feeds/{tenant}/webfeed.aspx and /api/feeds/{tenant}/{id}.rdp, each with the user's access
+//                token (Bearer).
+// Icons: GET /icons/{id}.png, drawn one at a time (libgdiplus is not safe for two at once). Machines are not real: power off marks the machine off and ends its sessions; the
 // next launch starts it (answered "retry, starting"), the one after gives the connection file.
 using System;
 using System.Collections.Concurrent;
@@ -20,6 +25,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Security;
 using System.Text;
+using System.Xml.Linq;
 using Newtonsoft.Json;
 
 namespace Broker
@@ -31,6 +37,8 @@ namespace Broker
         public string Password;
         /// <summary>Days until the password expires, sent with the sign-in answer; none when not set.</summary>
         public int? PasswordExpiresInDays;
+        /// <summary>The access token a web sign-in gives this user, which the RDmi discovery and feeds take.</summary>
+        public string Token;
     }
 
     public class BrokerResource
@@ -57,9 +65,13 @@ namespace Broker
     public class BrokerServer : IDisposable
     {
         private const string Tswf = "http://schemas.microsoft.com/ts/2007/05/tswf";
+        private const string TswfDiscovery = "http://schemas.microsoft.com/ts/2014/03/tswfdiscovery";
+        private static readonly object IconLock = new object();
         private readonly HttpListener _listener = new HttpListener();
         private readonly BrokerConfig _config;
         private readonly ConcurrentDictionary<string, BrokerUser> _tokens = new ConcurrentDictionary<string, BrokerUser>();
+        // Horizon session cookie -> user
+        private readonly ConcurrentDictionary<string, BrokerUser> _horizonSessions = new ConcurrentDictionary<string, BrokerUser>();
         private readonly ConcurrentDictionary<string, string> _machineState = new ConcurrentDictionary<string, string>();
         // user name -> resource ids with a session
         private readonly ConcurrentDictionary<string, HashSet<string>> _sessions = new ConcurrentDictionary<string, HashSet<string>>(StringComparer.OrdinalIgnoreCase);
@@ -146,7 +158,131 @@ namespace Broker
                 StoreFront(ctx, "/" + parts[0] + "/" + parts[1], string.Join("/", parts.Skip(2)));
                 return;
             }
+            if (parts.Length == 2 && parts[0] == "broker" && parts[1] == "xml")
+            {
+                Horizon(ctx);
+                return;
+            }
+            if (parts.Length >= 3 && parts[0] == "api")
+            {
+                RDmi(ctx, parts);
+                return;
+            }
             Answer(ctx, 404, "text/plain", "not served here");
+        }
+
+        /// <summary>One Horizon XML API request: the first element under broker names the call.</summary>
+        private void Horizon(HttpListenerContext ctx)
+        {
+            string body;
+            using (var reader = new StreamReader(ctx.Request.InputStream, Encoding.UTF8))
+            {
+                body = reader.ReadToEnd();
+            }
+            var call = XDocument.Parse(body).Root?.Elements().FirstOrDefault();
+            var cookie = ctx.Request.Cookies["JSESSIONID"]?.Value;
+            BrokerUser signedIn = null;
+            if (cookie != null)
+            {
+                _horizonSessions.TryGetValue(cookie, out signedIn);
+            }
+            switch (call?.Name.LocalName)
+            {
+                case "do-submit-authentication":
+                    string Param(string name) => call.Descendants("param").FirstOrDefault(p => (string)p.Element("name") == name)?.Descendants("value").FirstOrDefault()?.Value;
+                    var user = FindUser(Param("username"), Param("domain"), Param("password"));
+                    if (user == null)
+                    {
+                        HorizonAnswer(ctx, "<submit-authentication><result>partial</result><error-code>AUTHENTICATION_FAILED</error-code>" +
+                            "<error-message>Unknown user name or bad password.</error-message></submit-authentication>");
+                        return;
+                    }
+                    var session = Guid.NewGuid().ToString("N");
+                    _horizonSessions[session] = user;
+                    ctx.Response.AppendCookie(new Cookie("JSESSIONID", session, "/broker"));
+                    HorizonAnswer(ctx, "<submit-authentication><result>ok</result></submit-authentication>");
+                    return;
+                case "get-launch-items":
+                    if (signedIn == null)
+                    {
+                        HorizonAnswer(ctx, "<launch-items><result>error</result><error-code>NOT_AUTHENTICATED</error-code></launch-items>");
+                        return;
+                    }
+                    var sb = new StringBuilder("<launch-items><result>ok</result><desktops>");
+                    foreach (var r in Visible(signedIn).Where(r => r.IsDesktop))
+                    {
+                        sb.Append("<desktop><id>").Append(SecurityElement.Escape(r.Id)).Append("</id><name>").Append(SecurityElement.Escape(r.Title))
+                          .Append("</name><state>").Append(MachineState(r) == "On" ? "available" : "unavailable").Append("</state></desktop>");
+                    }
+                    sb.Append("</desktops><applications>");
+                    foreach (var r in Visible(signedIn).Where(r => !r.IsDesktop))
+                    {
+                        sb.Append("<application><id>").Append(SecurityElement.Escape(r.Id)).Append("</id><name>").Append(SecurityElement.Escape(r.Title))
+                          .Append("</name><icons><icon><path>/icons/").Append(r.Id).Append(".png</path><width>48</width><height>48</height></icon></icons></application>");
+                    }
+                    HorizonAnswer(ctx, sb.Append("</applications></launch-items>").ToString());
+                    return;
+                case "do-logout":
+                    if (cookie != null)
+                    {
+                        _horizonSessions.TryRemove(cookie, out _);
+                    }
+                    HorizonAnswer(ctx, "<logout><result>ok</result></logout>");
+                    return;
+            }
+            Answer(ctx, 400, "text/plain", "unknown call");
+        }
+
+        private static void HorizonAnswer(HttpListenerContext ctx, string inner) =>
+            Answer(ctx, 200, "text/xml", "<?xml version=\"1.0\"?><broker version=\"10.0\">" + inner + "</broker>");
+
+        /// <summary>
+        /// RDmi: the discovery lists the workspace of the user's domain; its feed and .rdp files are the RD Web
+        /// feed's, the .rdp files naming the workspace. Every request needs the user's access token.
+        /// </summary>
+        private void RDmi(HttpListenerContext ctx, string[] parts)
+        {
+            var auth = ctx.Request.Headers["Authorization"];
+            var user = auth != null && auth.StartsWith("Bearer ", StringComparison.OrdinalIgnoreCase)
+                ? _config.Users.FirstOrDefault(u => !string.IsNullOrEmpty(u.Token) && u.Token == auth.Substring(7).Trim()) : null;
+            if (user == null)
+            {
+                ctx.Response.AddHeader("WWW-Authenticate", "Bearer");
+                Answer(ctx, 401, "text/plain", "no valid token");
+                return;
+            }
+            var tenant = Tenant(user.Domain);
+            if (parts[1] == "feeddiscovery")
+            {
+                Answer(ctx, 200, "application/xml", "<TenantFeedURLs UserIdType='UPN' xmlns='" + TswfDiscovery + "'><TenantFeedURL TenantId='" + tenant +
+                    "' TenantDefaultDomain='" + SecurityElement.Escape(user.Domain) + "' TenantDisplayName='" + SecurityElement.Escape(user.Domain) +
+                    "' WorkspaceName='" + SecurityElement.Escape(user.Domain) + "' ConsentStatus='Consented' FeedURL='" + BaseUrl + "/api/feeds/" + tenant +
+                    "/webfeed.aspx' /></TenantFeedURLs>");
+                return;
+            }
+            if (parts.Length != 4 || parts[1] != "feeds" || parts[2] != tenant)
+            {
+                Answer(ctx, 404, "text/plain", "no such feed");
+                return;
+            }
+            if (parts[3].EndsWith(".rdp", StringComparison.OrdinalIgnoreCase))
+            {
+                var resource = Visible(user).FirstOrDefault(r => r.Id + ".rdp" == parts[3]);
+                if (resource == null) { Answer(ctx, 404, "text/plain", "no such resource"); return; }
+                Session(user, resource);
+                Answer(ctx, 200, "application/x-rdp", Rdp(resource) + "workspace id:s:" + tenant + "\r\n");
+                return;
+            }
+            Answer(ctx, 200, "application/x-msts-radc+xml", Feed(user, "/api/feeds/" + tenant));
+        }
+
+        /// <summary>A domain's workspace id: the same Guid for the same domain.</summary>
+        private static string Tenant(string domain)
+        {
+            using (var md5 = System.Security.Cryptography.MD5.Create())
+            {
+                return new Guid(md5.ComputeHash(Encoding.UTF8.GetBytes((domain ?? "").ToUpperInvariant()))).ToString();
+            }
         }
 
         private void StoreFront(HttpListenerContext ctx, string store, string action)
@@ -276,7 +412,13 @@ namespace Broker
             {
                 return null;
             }
-            string name = pair.Substring(0, colon), password = pair.Substring(colon + 1), domain = null;
+            return FindUser(pair.Substring(0, colon), null, pair.Substring(colon + 1));
+        }
+
+        /// <summary>The configured user a name (user, DOMAIN\user or user@domain) and domain name, with the right password.</summary>
+        private BrokerUser FindUser(string name, string domain, string password)
+        {
+            name = name ?? "";
             if (name.Contains("\\"))
             {
                 domain = name.Substring(0, name.IndexOf('\\'));
@@ -337,6 +479,7 @@ namespace Broker
         /// <summary>A 48-pixel square in a colour of the resource's id, with its title's first letter.</summary>
         private static byte[] Icon(BrokerResource r)
         {
+            lock (IconLock)
             using (var bitmap = new Bitmap(48, 48))
             using (var g = Graphics.FromImage(bitmap))
             using (var ms = new MemoryStream())

@@ -16,6 +16,8 @@ namespace Broker
                 server.Logged += Console.WriteLine;
                 Console.WriteLine("RD Web feed: " + server.BaseUrl + "/RDWeb/Feed/webfeed.aspx");
                 Console.WriteLine("StoreFront:  " + server.BaseUrl + "/Citrix/Store");
+                Console.WriteLine("Horizon:     " + server.BaseUrl + "/broker/xml");
+                Console.WriteLine("RDmi:        " + server.BaseUrl + " (set PRILEREX_RDMI_URL to it)");
                 Console.WriteLine("users: " + string.Join(", ", config.Users.ConvertAll(u => u.Domain + "\\" + u.Name)));
                 Thread.Sleep(Timeout.Infinite);
             }

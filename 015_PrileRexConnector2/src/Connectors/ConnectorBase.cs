@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
 using System.IO;
 using System.Net;
 using System.Net.Http;
@@ -132,23 +131,6 @@ namespace PrileRex.Connector2
             }
         }
 
-        /// <summary>Starts the client for launch data: its connection file opens with the client registered for it.</summary>
-        protected internal virtual bool StartClient(LaunchData ld)
-        {
-            try
-            {
-                var file = Path.Combine(TempPath ?? Path.GetTempPath(), Guid.NewGuid() + (ld.IcaData != null ? ".ica" : ".rdp"));
-                Directory.CreateDirectory(Path.GetDirectoryName(file));
-                File.WriteAllText(file, ld.IcaData ?? string.Join("\r\n", ld.RDPData));
-                Process.Start(new ProcessStartInfo(file) { UseShellExecute = true });
-                return true;
-            }
-            catch (Exception)
-            {
-                return false;
-            }
-        }
-
         public Task<List<IResource>> GetResourcesAsync() => GetResourcesAsync(true);
 
         public abstract Task<List<IResource>> GetResourcesAsync(bool includeActiveSessions);
@@ -190,35 +172,5 @@ namespace PrileRex.Connector2
         public bool ReconnectAvailable { get; set; }
         public string LaunchUrl { get; set; }
         public string PowerOffUrl { get; set; }
-
-        public string Launch()
-        {
-            try
-            {
-                var ld = Connector.LaunchResourceAsync(this).GetAwaiter().GetResult();
-                if (ld.Result != LaunchResult.Success)
-                {
-                    return ld.ResultReason ?? ld.Result.ToString();
-                }
-                return ((ConnectorBase)Connector).StartClient(ld) ? "OK" : "The client could not be started";
-            }
-            catch (Exception e)
-            {
-                return e.Message;
-            }
-        }
-
-        public string PowerOff()
-        {
-            try
-            {
-                var result = Connector.PowerOffResourceAsync(this).GetAwaiter().GetResult();
-                return result.Success ? "OK" : result.ResultReason;
-            }
-            catch (Exception e)
-            {
-                return e.Message;
-            }
-        }
     }
 }

@@ -29,10 +29,6 @@ namespace PrileRex.Connector2
 
         private async Task SignInAsync()
         {
-            if (Credentials != null)
-            {
-                return;
-            }
             var login = RequestLogin(CallbackDataLoginTypes.ExplicitForms);
             var reply = XDocument.Parse(await BrokerAsync("<do-submit-authentication><screen><name>windows-password</name><params>" +
                 Param("username", login.Username) + Param("domain", login.Domain) + Param("password", login.Password) +
@@ -70,29 +66,14 @@ namespace PrileRex.Connector2
 
         public override Task<LaunchData> LaunchResourceAsync(IResource resource)
         {
-            var server = new Uri(BaseUrl).Host;
+            var server = new Uri(BaseUrl).Authority;
             var item = resource.ResourceType == ResourceType.Desktop ? "-desktopName" : "-applicationName";
             return Task.FromResult(new LaunchData
             {
                 Connector = this,
                 Result = LaunchResult.Success,
-                HorizonData = "-serverURL " + server + " " + item + " \"" + resource.Name + "\" -userName \"" + Credentials?.Username + "\" -domainName \"" + Credentials?.Domain + "\""
+                HorizonData = { "-serverURL " + server, item + " \"" + resource.Name + "\"", "-userName \"" + Credentials?.Username + "\"", "-domainName \"" + Credentials?.Domain + "\"" }
             });
-        }
-
-        /// <summary>Opens the item through the View client's vmware-view: link.</summary>
-        protected internal override bool StartClient(LaunchData ld)
-        {
-            try
-            {
-                var name = ld.HorizonData.Split('"')[1];
-                System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo("vmware-view://" + new Uri(BaseUrl).Host + "/" + Uri.EscapeDataString(name)) { UseShellExecute = true });
-                return true;
-            }
-            catch (Exception)
-            {
-                return false;
-            }
         }
 
         public override async Task LogoutAsync()

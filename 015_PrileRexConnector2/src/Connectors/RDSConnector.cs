@@ -20,11 +20,8 @@ namespace PrileRex.Connector2
 
         protected void SignIn()
         {
-            if (Credentials == null)
-            {
-                Credentials = RequestLogin(CallbackDataLoginTypes.ExplicitForms);
-                Http = NewClient(NetworkCredentials(Credentials));
-            }
+            Credentials = RequestLogin(CallbackDataLoginTypes.ExplicitForms);
+            Http = NewClient(NetworkCredentials(Credentials));
         }
 
         public override async Task<List<IResource>> GetResourcesAsync(bool includeActiveSessions)

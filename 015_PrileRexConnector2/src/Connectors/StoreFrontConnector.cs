@@ -49,6 +49,8 @@ namespace PrileRex.Connector2
 
         public override async Task<List<IResource>> GetResourcesAsync(bool includeActiveSessions)
         {
+            // a listing is a logon: it signs in with the credentials the host gives now
+            _token.ClearToken();
             await SignInAsync().ConfigureAwait(false);
             var resources = FromXml<Resources>(await SendAsync(HttpMethod.Post, _storeUrl + "/resources/v2", "").ConfigureAwait(false));
             var list = new List<IResource>();

@@ -12,16 +12,16 @@ namespace ThinKiosk.Tests.Connectors
 {
     public class TSConnectorTests
     {
-        /// <summary>The broker stand-in on 127.0.0.1: user ann (password pw, 3 days to expiry) sees a desktop and an app.</summary>
+        /// <summary>The broker stand-in on 127.0.0.1: user ann (password pw, 3 days to expiry) sees a desktop and an app, bob the desktop.</summary>
         private static BrokerServer Serve(out string url)
         {
             var server = new BrokerServer(new BrokerConfig
             {
-                Users = { new BrokerUser { Name = "ann", Password = "pw", PasswordExpiresInDays = 3 } },
+                Users = { new BrokerUser { Name = "ann", Password = "pw", PasswordExpiresInDays = 3 }, new BrokerUser { Name = "bob", Password = "pw2" } },
                 Resources =
                 {
                     new Broker.BrokerResource { Id = "calc", Title = "Calculator", Type = "Application", Machine = "ts1", Users = { "ann" } },
-                    new Broker.BrokerResource { Id = "desk", Title = "Desktop", Type = "Desktop", Machine = "vdi1", Users = { "ann" } }
+                    new Broker.BrokerResource { Id = "desk", Title = "Desktop", Type = "Desktop", Machine = "vdi1", Users = { "ann", "bob" } }
                 }
             });
             url = server.BaseUrl + "/";
@@ -59,7 +59,7 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
-        public async Task RefusedCredentialsFlagAnAuthenticationFailure()
+        public async Task RefusedCredentialsFlagAnAuthenticationFailureAndTheCorrectedOnesSignIn()
         {
             using (var broker = Serve(out var url))
             {
@@ -70,6 +70,10 @@ namespace ThinKiosk.Tests.Connectors
                 Assert.True(connector.AuthenticationFailedAllConnectors);
                 Assert.Equal(AuthFailedReason.BadCredentials, connector.AuthenticationFailedReason);
                 Assert.IsType<AuthenticationException>(Assert.Single(connector.Exceptions).Exception);
+
+                connector.SetCredentials("ann", "pw", "", null);
+                Assert.Equal(2, (await connector.GetResourcesAsync()).Count);
+                Assert.Empty(connector.Exceptions);
             }
         }
 
@@ -90,6 +94,11 @@ namespace ThinKiosk.Tests.Connectors
                 int days = 0;
                 Assert.True(connector.PasswordExpiring(ref days));
                 Assert.Equal(3, days);
+
+                // another user with no logoff between signs in as themselves
+                connector.SetCredentials("bob", "pw2", "", null);
+                Assert.Equal(new[] { "Desktop" }, (await connector.GetResourcesAsync()).Select(r => r.Name));
+                Assert.False(connector.PasswordExpiring(ref days));
             }
         }
 

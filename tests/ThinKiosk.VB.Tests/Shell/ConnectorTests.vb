@@ -12,7 +12,8 @@ Imports ThinKiosk.UI
 Namespace Shell
 
     ' The Apps tab's broker connectors (J011.18-J011.25, J011.55), against the broker stand-in on
-    ' 127.0.0.1: an RD Web feed and a StoreFront store. Each test begins behind the licence check.
+    ' 127.0.0.1: an RD Web feed, a StoreFront store, a Horizon connection server and the RDmi feed
+    ' discovery. Each test begins behind the licence check.
     <Collection("ShellWindow")>
     Public Class ConnectorTests
         Implements IDisposable
@@ -28,10 +29,11 @@ Namespace Shell
 
         Public Sub Dispose() Implements IDisposable.Dispose
             _broker.Dispose()
+            Environment.SetEnvironmentVariable("PRILEREX_RDMI_URL", Nothing)
             Globals.IsEnterpriseLicensed = False
         End Sub
 
-        Private Function NewWindow(Optional storeFront As Boolean = True, Optional rds As Boolean = True) As frmWindow
+        Private Function NewWindow(Optional storeFront As Boolean = True, Optional rds As Boolean = True, Optional horizon As Boolean = False, Optional rdmi As Boolean = False) As frmWindow
             Misc.SetupLogging()
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
             With Globals.TKProfile.Applications
@@ -45,7 +47,12 @@ Namespace Shell
                     .Primary = New ConnectorSettings With {.Name = "Feed", .ConnectionURI = _broker.BaseUrl & "/RDWeb/Feed/webfeed.aspx", .DisplayDesktops = True, .DisplayApplications = True}})
                 If storeFront Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.StoreFront, .Enabled = True,
                     .Primary = New ConnectorSettings With {.Name = "Store", .ConnectionURI = _broker.BaseUrl & "/Citrix/Store", .DisplayDesktops = True, .DisplayApplications = True}})
+                If horizon Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.Horizon, .Enabled = True,
+                    .Primary = New ConnectorSettings With {.Name = "View", .ConnectionURI = _broker.BaseUrl & "/broker/xml", .DisplayDesktops = True, .DisplayApplications = True}})
+                If rdmi Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.RDmi, .Enabled = True,
+                    .Primary = New ConnectorSettings With {.Name = "Workspace", .DisplayDesktops = True, .DisplayApplications = True}})
             End With
+            Environment.SetEnvironmentVariable("PRILEREX_RDMI_URL", _broker.BaseUrl) ' the discovery service's setting
             Globals.IsEnterpriseLicensed = False
             ThinKiosk.UI.Variables._osv = New PrileRex.Core.Utils.OSDetection()
             ThinKiosk.UI.Variables.ConnectionFileLocation = Path.Combine(_clients, "ConnectionFiles")
@@ -120,7 +127,7 @@ Namespace Shell
         Private Function WithFakeClients(run As Action) As String
             Directory.CreateDirectory(_clients)
             Dim log = Path.Combine(_clients, "log")
-            For Each name In {"mstsc.exe", "c:\windows\system32\mstsc.exe"}
+            For Each name In {"mstsc.exe", "c:\windows\system32\mstsc.exe", "vmware-view.exe"}
                 Dim file = Path.Combine(_clients, Path.GetFileName(name.Replace("\", "/")))
                 IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & log & vbLf & "cat ""$1"" >> " & log & vbLf)
                 Process.Start("chmod", "+x " & file).WaitForExit(5000)
@@ -136,25 +143,78 @@ Namespace Shell
             End Try
         End Function
 
-        ' J011.18: the user logs on; the broker's desktops and apps of both kinds become tiles, the
-        ' StoreFront answer's days to expiry are reported, the user is shown and the service told.
+        ' J011.18: the user logs on to an RD Web feed; its desktops and apps become tiles, the user is
+        ' shown and the service told.
         <Fact>
-        Public Sub LogonShowsTheBrokersResourcesAndThePasswordExpiry()
-            Using f = NewWindow()
-                Dim messages = LogOn(f)
+        Public Sub RdWebLogonListsTheFeedAsTiles()
+            Using f = NewWindow(storeFront:=False)
+                LogOn(f)
 
-                Assert.Equal({"Feed:Office Desktop", "Store:Office Desktop"}, Tiles(f.tgResources))
-                Assert.Equal({"Feed:Calculator", "Feed:Word", "Store:Calculator", "Store:Word"}, Tiles(f.tgRemoteApps))
-                Assert.Contains(messages, Function(m) m.Contains(" 5 "))
+                Assert.Equal({"Feed:Office Desktop"}, Tiles(f.tgResources))
+                Assert.Equal({"Feed:Calculator", "Feed:Word"}, Tiles(f.tgRemoteApps))
                 Assert.Equal("CORP\ann", f.BSISFUsername.Caption)
                 Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, f.bbireceiverlogoff.Visibility)
                 Assert.Contains(_sent, Function(d) d.Command = SetConnectorUserName AndAlso d.s1 = "CORP\ann")
             End Using
         End Sub
 
-        ' A wrong password is refused by both brokers: an error, no tiles, still logged off.
+        ' J011.18: a StoreFront logon lists the store's resources and reports the sign-in answer's
+        ' days to password expiry.
         <Fact>
-        Public Sub WrongPasswordIsRefusedAndNoTilesAreShown()
+        Public Sub StoreFrontLogonListsTheStoreAndReportsThePasswordExpiry()
+            Using f = NewWindow(rds:=False)
+                Dim messages = LogOn(f)
+
+                Assert.Equal({"Store:Office Desktop"}, Tiles(f.tgResources))
+                Assert.Equal({"Store:Calculator", "Store:Word"}, Tiles(f.tgRemoteApps))
+                Assert.Contains(messages, Function(m) m.Contains(" 5 "))
+            End Using
+        End Sub
+
+        ' J011.18, J011.19: a Horizon logon lists the connection server's launch items; a desktop
+        ' tile starts the View client (a Windows host, found where its installer registers it) with
+        ' the server, the desktop, the user and the profile's USB option.
+        <Fact>
+        Public Sub HorizonLogonListsTheLaunchItemsAndStartsTheViewClient()
+            Using f = NewWindow(storeFront:=False, rds:=False, horizon:=True)
+                Globals.TKProfile.Applications.VDIConnectors.USBStartOptions = HorizonUSBOptions.Enabled
+                LogOn(f)
+
+                Assert.Equal({"View:Office Desktop"}, Tiles(f.tgResources))
+                Assert.Equal({"View:Calculator", "View:Word"}, Tiles(f.tgRemoteApps))
+                Dim desktop = f.tgResources.Items.Cast(Of DevExpress.XtraEditors.TileItem).Single()
+                Try
+                    Using client = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\VMware, Inc.\VMware VDM\Client")
+                        client.SetValue("InstallPath", _clients)
+                    End Using
+                    Dim log = WithFakeClients(Sub() Drive(f, AddressOf desktop.PerformItemClick, Answer("", "", New List(Of String))))
+                    Assert.Contains("vmware-view.exe -serverURL " & New Uri(_broker.BaseUrl).Authority & " -desktopName Office Desktop -userName ann -domainName CORP -connectUSBOnStartup True", log)
+                Finally
+                    Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\VMware, Inc.\VMware VDM\Client", False)
+                End Try
+            End Using
+        End Sub
+
+        ' J011.18: an RDmi logon takes the access token the web sign-in hands over (ConnectorShowLogon
+        ' passes it to ConnectorDoLogon): the workspace the discovery names is listed and its publisher
+        ' kept for the remote-desktop client.
+        <Fact>
+        Public Sub RdmiLogonWithTheWebSignInsTokenListsTheWorkspace()
+            Using f = NewWindow(storeFront:=False, rds:=False, rdmi:=True)
+                Drive(f, Sub() f.ConnectorDoLogon(New ThinKiosk.UI.Variables.LogonAPIObject("ann", "Kiosk-1", Nothing), "ann-7Hq2xP"), Answer("", "", New List(Of String)))
+
+                Assert.Equal({"Workspace:Office Desktop"}, Tiles(f.tgResources))
+                Assert.Equal({"Workspace:Calculator", "Workspace:Word"}, Tiles(f.tgRemoteApps))
+                Using publishers = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ThinKiosk\RDmiPublishers")
+                    Assert.Contains(publishers.GetSubKeyNames(), Function(id) CStr(publishers.OpenSubKey(id).GetValue("Name")) = "CORP")
+                End Using
+            End Using
+        End Sub
+
+        ' A wrong password is refused by both brokers: an error, no tiles, still logged off; the
+        ' corrected one then logs on.
+        <Fact>
+        Public Sub WrongPasswordIsRefusedAndTheCorrectedOneIsTaken()
             Using f = NewWindow()
                 Dim messages = LogOn(f, "wrong")
 
@@ -162,6 +222,32 @@ Namespace Shell
                 Assert.Empty(f.tgRemoteApps.Items)
                 Assert.NotEmpty(messages)
                 Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Never, f.bbireceiverlogoff.Visibility)
+
+                LogOn(f)
+                Assert.Equal({"Feed:Office Desktop", "Store:Office Desktop"}, Tiles(f.tgResources))
+            End Using
+        End Sub
+
+        ' With connector logons checked at the directory (LDAP integration), a logon the directory
+        ' does not confirm (none answers here) is refused with its reason before any broker is asked.
+        <Fact>
+        Public Sub LogonTheDirectoryDoesNotConfirmIsRefusedBeforeTheBrokers()
+            Using f = NewWindow()
+                With Globals.TKProfile.Applications.LDAPIntegration
+                    .Enabled = True
+                    .ValidateConnectorLogins = True
+                    .Domains.Add("127.0.0.1")
+                    .Username = "binder"
+                    .Password = "bind-pw"
+                End With
+                Dim asked As New List(Of String)
+                AddHandler _broker.Logged, AddressOf asked.Add
+                Dim messages As New List(Of String)
+                Drive(f, AddressOf f.bbiReceiverLogin.PerformClick, Answer("ann@127.0.0.1", "Kiosk-1", messages))
+
+                Assert.Contains(messages, Function(m) m.StartsWith(ThinKiosk.Resources.Language.Strings.LDAPCredentialError & " "))
+                Assert.Empty(asked)
+                Assert.Empty(f.tgResources.Items)
             End Using
         End Sub
 
