@@ -50,7 +50,7 @@ Namespace Shell
                 If horizon Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.Horizon, .Enabled = True,
                     .Primary = New ConnectorSettings With {.Name = "View", .ConnectionURI = _broker.BaseUrl & "/broker/xml", .DisplayDesktops = True, .DisplayApplications = True}})
                 If rdmi Then .VDIConnectors.Connectors.Add(New ThinKiosk.Configuration.Profile.Connector With {.Type = ConnectorType.RDmi, .Enabled = True,
-                    .Primary = New ConnectorSettings With {.Name = "Workspace", .DisplayDesktops = True, .DisplayApplications = True}})
+                    .Primary = New ConnectorSettings With {.Name = "Workspace", .ConnectionURI = _broker.BaseUrl, .DisplayDesktops = True, .DisplayApplications = True}})
             End With
             Environment.SetEnvironmentVariable("PRILEREX_RDMI_URL", _broker.BaseUrl) ' the discovery service's setting
             Globals.IsEnterpriseLicensed = False
