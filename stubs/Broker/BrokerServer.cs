@@ -1,6 +1,6 @@
 // Stand-in for the VDI brokers that 015's connectors sign in to (servers that command other machines; not
 // rebuilt): one HttpListener on 127.0.0.1 serving, from its own small config (Broker.json: users with
-// passwords and access tokens, desktops and apps on named VDI machines), the broker kinds a profile connector
+// passwords and web sign-in accounts, desktops and apps on named VDI machines), the broker kinds a profile connector
 // points at:
 //   RD Web feed  GET /RDWeb/Feed/webfeed.aspx (the user's resource collection), /RDWeb/Feed/{id}.rdp,
 //                behind the feed's own Basic authentication (401 with a challenge until the user's password comes);
@@ -10,8 +10,8 @@
 //   Horizon      POST /broker/xml (XML API): do-submit-authentication (windows-password screen; the session is a
 //                cookie), get-launch-items, do-logout;
 //   RDmi         GET /api/feeddiscovery/webfeeddiscovery.aspx (the user's workspace, one a domain), its feed
-//                /api/feeds/{tenant}/webfeed.aspx and /api/feeds/{tenant}/{id}.rdp, each with the user's access
-//                token (Bearer).
+//                /api/feeds/{tenant}/webfeed.aspx and /api/feeds/{tenant}/{id}.rdp, each with the access token
+//                (Bearer) of the web sign-in the workspace trusts (PRILEREX_WVD_SIGNIN_URL), for the user's Upn.
 // Icons: GET /icons/{id}.png, drawn one at a time (libgdiplus is not safe for two at once). Machines are not real: power off marks the machine off and ends its sessions; the
 // next launch starts it (answered "retry, starting"), the one after gives the connection file.
 using System;
@@ -24,9 +24,11 @@ using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Security;
+using System.Security.Cryptography;
 using System.Text;
 using System.Xml.Linq;
 using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
 
 namespace Broker
 {
@@ -37,8 +39,8 @@ namespace Broker
         public string Password;
         /// <summary>Days until the password expires, sent with the sign-in answer; none when not set.</summary>
         public int? PasswordExpiresInDays;
-        /// <summary>The access token a web sign-in gives this user, which the RDmi discovery and feeds take.</summary>
-        public string Token;
+        /// <summary>The account this user signs in with on the web (the upn of the sign-in's token), which the RDmi discovery and feeds take.</summary>
+        public string Upn;
     }
 
     public class BrokerResource
@@ -66,6 +68,8 @@ namespace Broker
     {
         private const string Tswf = "http://schemas.microsoft.com/ts/2007/05/tswf";
         private const string TswfDiscovery = "http://schemas.microsoft.com/ts/2014/03/tswfdiscovery";
+        /// <summary>The WVD service: the audience of the tokens the RDmi feeds take.</summary>
+        private const string WvdResource = "https://mrs-prod.ame.gbl/mrs";
         private static readonly object IconLock = new object();
         private readonly HttpListener _listener = new HttpListener();
         private readonly BrokerConfig _config;
@@ -238,13 +242,12 @@ namespace Broker
 
         /// <summary>
         /// RDmi: the discovery lists the workspace of the user's domain; its feed and .rdp files are the RD Web
-        /// feed's, the .rdp files naming the workspace. Every request needs the user's access token.
+        /// feed's, the .rdp files naming the workspace. Every request needs a user's access token.
         /// </summary>
         private void RDmi(HttpListenerContext ctx, string[] parts)
         {
             var auth = ctx.Request.Headers["Authorization"];
-            var user = auth != null && auth.StartsWith("Bearer ", StringComparison.OrdinalIgnoreCase)
-                ? _config.Users.FirstOrDefault(u => !string.IsNullOrEmpty(u.Token) && u.Token == auth.Substring(7).Trim()) : null;
+            var user = auth != null && auth.StartsWith("Bearer ", StringComparison.OrdinalIgnoreCase) ? TokenUser(auth.Substring(7).Trim()) : null;
             if (user == null)
             {
                 ctx.Response.AddHeader("WWW-Authenticate", "Bearer");
@@ -274,6 +277,47 @@ namespace Broker
                 return;
             }
             Answer(ctx, 200, "application/x-msts-radc+xml", Feed(user, "/api/feeds/" + tenant));
+        }
+
+        /// <summary>
+        /// The user of an access token from the web sign-in the workspace trusts (PRILEREX_WVD_SIGNIN_URL, its OpenID
+        /// discovery address): signed (RS256) with a key the sign-in publishes (jwks_uri), issued by it, for the WVD
+        /// service and not expired, for a user's Upn; else null.
+        /// </summary>
+        private BrokerUser TokenUser(string token)
+        {
+            var signIn = Environment.GetEnvironmentVariable("PRILEREX_WVD_SIGNIN_URL");
+            var parts = token.Split('.');
+            if (string.IsNullOrEmpty(signIn) || parts.Length != 3)
+                return null;
+            try
+            {
+                using (var web = new WebClient())
+                using (var rsa = new RSACryptoServiceProvider())
+                {
+                    var discovery = JObject.Parse(web.DownloadString(signIn));
+                    var header = JObject.Parse(Encoding.UTF8.GetString(UnBase64Url(parts[0])));
+                    var key = JObject.Parse(web.DownloadString((string)discovery["jwks_uri"]))["keys"].FirstOrDefault(k => (string)k["kid"] == (string)header["kid"]);
+                    if (key == null || (string)header["alg"] != "RS256")
+                        return null;
+                    rsa.ImportParameters(new RSAParameters { Modulus = UnBase64Url((string)key["n"]), Exponent = UnBase64Url((string)key["e"]) });
+                    var claims = JObject.Parse(Encoding.UTF8.GetString(UnBase64Url(parts[1])));
+                    if (!rsa.VerifyData(Encoding.ASCII.GetBytes(parts[0] + "." + parts[1]), "SHA256", UnBase64Url(parts[2])) || (string)claims["iss"] != (string)discovery["issuer"] ||
+                        (string)claims["aud"] != WvdResource || (long)claims["exp"] < DateTimeOffset.UtcNow.ToUnixTimeSeconds())
+                        return null;
+                    return _config.Users.FirstOrDefault(u => u.Upn != null && string.Equals(u.Upn, (string)claims["upn"], StringComparison.OrdinalIgnoreCase));
+                }
+            }
+            catch (Exception)
+            {
+                return null; // the sign-in can't be reached, or the token or its key is malformed
+            }
+        }
+
+        private static byte[] UnBase64Url(string text)
+        {
+            text = text.Replace('-', '+').Replace('_', '/');
+            return Convert.FromBase64String(text.PadRight(text.Length + (4 - text.Length % 4) % 4, '='));
         }
 
         /// <summary>A domain's workspace id: the same Guid for the same domain.</summary>

@@ -17,7 +17,7 @@ namespace Broker
                 Console.WriteLine("RD Web feed: " + server.BaseUrl + "/RDWeb/Feed/webfeed.aspx");
                 Console.WriteLine("StoreFront:  " + server.BaseUrl + "/Citrix/Store");
                 Console.WriteLine("Horizon:     " + server.BaseUrl + "/broker/xml");
-                Console.WriteLine("RDmi:        " + server.BaseUrl + " (set PRILEREX_RDMI_URL to it)");
+                Console.WriteLine("RDmi:        " + server.BaseUrl + " (set PRILEREX_RDMI_URL to it), tokens of the sign-in PRILEREX_WVD_SIGNIN_URL: " + (Environment.GetEnvironmentVariable("PRILEREX_WVD_SIGNIN_URL") ?? "none set"));
                 Console.WriteLine("users: " + string.Join(", ", config.Users.ConvertAll(u => u.Domain + "\\" + u.Name)));
                 Thread.Sleep(Timeout.Infinite);
             }

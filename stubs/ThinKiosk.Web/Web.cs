@@ -203,15 +203,6 @@ namespace ThinKiosk.Web.UrlFiltering
     }
 }
 
-namespace ThinKiosk.Web.WVDLogin
-{
-    public static class WVDLogin
-    {
-        /// <summary>The web sign-in needs a browser engine: it reports no sign-in.</summary>
-        public static bool ShowWVDLogon(IWin32Window owner, TKProfile profile, ref string domain, ref string username, ref string authCode) => false;
-    }
-}
-
 namespace ThinKiosk.Web.UI.Browser
 {
     public class BrowserInfo

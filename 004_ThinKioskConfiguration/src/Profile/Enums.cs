@@ -62,11 +62,11 @@ namespace ThinKiosk.Configuration.Profile
 
     public enum ConnectorType
     {
-        StoreFront, RDS, Horizon, WindowsVirtualDesktop, WindowsVirtualDesktop2, Receiver, MCS,
+        StoreFront, RDS, Horizon, WindowsVirtualDesktop, WindowsVirtualDesktop2, MCS,
         XenApp = StoreFront, ConnectorCitrix = StoreFront,
         RemoteDesktop = RDS, ConnectorRds = RDS,
         VMware = Horizon, ConnectorVmWare = Horizon,
-        RDmi = WindowsVirtualDesktop, WVD = WindowsVirtualDesktop, ConnectorWvd = WindowsVirtualDesktop, Client = WindowsVirtualDesktop,
+        RDmi = WindowsVirtualDesktop, WVD = WindowsVirtualDesktop, ConnectorWvd = WindowsVirtualDesktop, Client = WindowsVirtualDesktop, Receiver = WindowsVirtualDesktop,
         WVDV2 = WindowsVirtualDesktop2, AVD = WindowsVirtualDesktop2, ConnectorWvd2 = WindowsVirtualDesktop2, ClientV2 = WindowsVirtualDesktop2
     }
 

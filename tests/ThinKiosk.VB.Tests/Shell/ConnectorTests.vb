@@ -30,6 +30,7 @@ Namespace Shell
         Public Sub Dispose() Implements IDisposable.Dispose
             _broker.Dispose()
             Environment.SetEnvironmentVariable("PRILEREX_RDMI_URL", Nothing)
+            Environment.SetEnvironmentVariable("PRILEREX_WVD_SIGNIN_URL", Nothing)
             Globals.IsEnterpriseLicensed = False
         End Sub
 
@@ -195,13 +196,14 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.18: an RDmi logon takes the access token the web sign-in hands over (ConnectorShowLogon
-        ' passes it to ConnectorDoLogon): the workspace the discovery names is listed and its publisher
-        ' kept for the remote-desktop client.
+        ' J011.18: an RDmi logon signs the user in on the web (at the identity provider the setting names,
+        ' which the workspace trusts): the workspace the discovery names for the token's user is listed and
+        ' its publisher kept for the remote-desktop client.
         <Fact>
-        Public Sub RdmiLogonWithTheWebSignInsTokenListsTheWorkspace()
-            Using f = NewWindow(storeFront:=False, rds:=False, rdmi:=True)
-                Drive(f, Sub() f.ConnectorDoLogon(New ThinKiosk.UI.Variables.LogonAPIObject("ann", "Kiosk-1", Nothing), "ann-7Hq2xP"), Answer("", "", New List(Of String)))
+        Public Sub RdmiLogonSignsInOnTheWebAndListsTheWorkspace()
+            Using idp As New IdentityProvider.IdentityProviderServer(), f = NewWindow(storeFront:=False, rds:=False, rdmi:=True)
+                Environment.SetEnvironmentVariable("PRILEREX_WVD_SIGNIN_URL", idp.AzureDiscoveryUrl(Guid.NewGuid().ToString()))
+                LogOn(f)
 
                 Assert.Equal({"Workspace:Office Desktop"}, Tiles(f.tgResources))
                 Assert.Equal({"Workspace:Calculator", "Workspace:Word"}, Tiles(f.tgRemoteApps))
