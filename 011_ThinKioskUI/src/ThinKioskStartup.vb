@@ -19,6 +19,7 @@ Friend Module ThinKioskStartup
     Public AcceptOtherInstances As Boolean = False
 
     Private _serviceClient As [Shared].Comms.CommsClient
+    Private _closeDownWhileStarting As Boolean
     Private ReadOnly _pipeEncoding As New UnicodeEncoding(False, False)
 
     Friend Function Start(args As String()) As frmWindow
@@ -26,6 +27,10 @@ Friend Module ThinKioskStartup
         ' The event engine exists before anything logs or the service calls: a -debug switch below
         ' sends every log line to it, and the window's Load makes the one its handlers join.
         Eventy = New ClientEventEngine()
+        ' The service is connected before the window's handlers join: a close-down it sends meanwhile is
+        ' carried out once the window has loaded.
+        _closeDownWhileStarting = False
+        AddHandler Eventy.CloseDown, Sub() _closeDownWhileStarting = True
         ProductManager.SetProduct(ProductType.ThinKiosk)
         _osv = New OSDetection()
         LoadProfile(Globals.LocalProfileFilename)
@@ -35,6 +40,7 @@ Friend Module ThinKioskStartup
         ' The window's first requests need the service up (a Windows service: under Mono the wait times out).
         Startup.WaitForService()
         _frmWindow = New frmWindow()
+        AddHandler _frmWindow.Load, Sub() If _closeDownWhileStarting Then _frmWindow.BeginInvoke(New Action(AddressOf Eventy.RaiseCloseDown))
         _frmWindow.ProcessCommandLine(args, True)
         Return _frmWindow
     End Function

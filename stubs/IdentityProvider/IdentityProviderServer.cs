@@ -4,16 +4,19 @@
 // RSA key pair made at start, users held in memory (Users). Every answer is computed from the request:
 //   /azure/{tenant}/v2.0/.well-known/openid-configuration, /azure/{tenant}/oauth2/v2.0/{authorize|token},
 //   /azure/{tenant}/discovery/v2.0/keys, /graph/v1.0/users/{oid}[/getMemberGroups]
-//   /okta/oauth2/{server}/.well-known/openid-configuration, /okta/oauth2[/{server}]/v1/{authorize|token|keys|revoke},
+//   /okta[/oauth2/{server}]/.well-known/openid-configuration, /okta[/oauth2[/{server}]]/v1/{authorize|token|keys|revoke},
 //   /okta/api/v1/users/{uid}[/groups]
 // authorize signs in the user named by login_hint (else the first user), as a browser sign-in would end,
 // and sends the code back (form_post or query); a login_hint it does not know gets the OAuth error answer;
-// token exchanges a code (PKCE checked) or client credentials for a signed JWT; revoke records the token's jti. Start: IdentityProvider.exe [port] [login=group,group ...].
+// token exchanges a code (PKCE checked) or client credentials (a client secret, or an Okta service app's assertion
+// signed with the key registered for it) for a signed JWT; revoke records the token's jti. Any other path is not found.
+// Start: IdentityProvider.exe [port] [login=group,group ...] [key:client-id=key.json ...].
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Linq;
 using System.Net;
+using System.Text.RegularExpressions;
 using System.Net.Sockets;
 using System.Security.Cryptography;
 using System.Text;
@@ -38,6 +41,13 @@ namespace IdentityProvider
         public readonly string Kid = Guid.NewGuid().ToString("N");
         public readonly List<StubUser> Users = new List<StubUser>();
         public readonly ConcurrentDictionary<string, bool> RevokedTokenIds = new ConcurrentDictionary<string, bool>();
+        /// <summary>The public keys registered for service apps, by client id: their client assertions are checked with them.</summary>
+        public readonly ConcurrentDictionary<string, RSAParameters> ClientKeys = new ConcurrentDictionary<string, RSAParameters>();
+
+        /// <summary>The paths this provider serves (see the list at the top).</summary>
+        private static readonly Regex OwnPaths = new Regex(@"^/(azure/[^/]+/(v2\.0/\.well-known/openid-configuration|oauth2/v2\.0/(authorize|token)|discovery/v2\.0/keys)" +
+            @"|okta(/oauth2/[^/]+)?/\.well-known/(openid-configuration|oauth-authorization-server)|okta(/oauth2(/[^/]+)?)?/v1/(authorize|token|keys|revoke)" +
+            @"|okta/api/v1/users/[^/]+(/groups)?|graph/v1\.0/users/[^/]+(/getMemberGroups)?)$");
 
         public IdentityProviderServer(int port = 0)
         {
@@ -66,19 +76,27 @@ namespace IdentityProvider
         {
             using (var server = new IdentityProviderServer(args.Length > 0 ? int.Parse(args[0]) : 0))
             {
-                // Further arguments add users, or groups to a user: login=group,group (each group gets an id, its name is the one given).
+                // Further arguments add users, or groups to a user: login=group,group (a group keeps one id, its name is the one given);
+                // key:client-id=key.json registers a service app's public key (Modulus and Exponent, base64, in the JSON file).
                 foreach (var arg in args.Skip(1))
                 {
+                    if (arg.StartsWith("key:") && arg.Contains("="))
+                    {
+                        var key = JsonDocument.Parse(System.IO.File.ReadAllText(arg.Substring(arg.IndexOf('=') + 1))).RootElement;
+                        server.ClientKeys[arg.Substring(4, arg.IndexOf('=') - 4)] = new RSAParameters { Modulus = key.GetProperty("Modulus").GetBytesFromBase64(), Exponent = key.GetProperty("Exponent").GetBytesFromBase64() };
+                        continue;
+                    }
                     var user = server.Users.FirstOrDefault(u => u.Login == arg.Split('=')[0]);
                     if (user == null)
                         server.Users.Add(user = new StubUser { Login = arg.Split('=')[0] });
                     foreach (var group in arg.Contains("=") ? arg.Substring(arg.IndexOf('=') + 1).Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries) : new string[0])
-                        user.Groups["00g" + Guid.NewGuid().ToString("N").Substring(0, 17)] = group;
+                        user.Groups[server.Users.SelectMany(u => u.Groups).Where(g => g.Value == group).Select(g => g.Key).FirstOrDefault() ?? "00g" + Guid.NewGuid().ToString("N").Substring(0, 17)] = group;
                 }
                 Console.WriteLine("Identity provider stand-in on " + server.BaseUrl);
                 Console.WriteLine("Azure discovery: " + server.AzureDiscoveryUrl("{tenant-guid}"));
                 Console.WriteLine("Okta discovery:  " + server.OktaDiscoveryUrl + "  (OktaDomain " + server.OktaDomain + ")");
                 Console.WriteLine("Graph: " + server.BaseUrl + "/graph (set PRILEREX_GRAPH_URL to it). Users: " + string.Join(", ", server.Users.Select(u => u.Login + " (" + string.Join(", ", u.Groups.Select(g => g.Value + " " + g.Key)) + ")")));
+                Console.WriteLine("Service app keys: " + (server.ClientKeys.IsEmpty ? "none" : string.Join(", ", server.ClientKeys.Keys)));
                 Console.WriteLine("Press Enter to stop (without a console it runs until it is ended).");
                 if (Console.ReadLine() == null)
                     System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
@@ -122,6 +140,11 @@ namespace IdentityProvider
         private void Handle(HttpListenerRequest request, HttpListenerResponse response)
         {
             var path = request.Url.AbsolutePath.TrimEnd('/');
+            if (!OwnPaths.IsMatch(path))
+            {
+                Send(response, 404, new { error = "not_found" });
+                return;
+            }
             var segments = path.Trim('/').Split('/');
             var form = request.HttpMethod == "POST" ? HttpUtility.ParseQueryString(new System.IO.StreamReader(request.InputStream).ReadToEnd()) : request.QueryString;
             string flavor = segments[0], action = segments.Last();
@@ -253,18 +276,26 @@ namespace IdentityProvider
             }
             else if (form["grant_type"] == "client_credentials")
             {
-                // The client authenticates with a secret, or with an assertion it signed (private_key_jwt, whose key is registered
-                // with the real service; the stand-in reads the assertion's subject and checks audience and expiry only).
+                // The client authenticates with a secret, or with an assertion it signed (private_key_jwt): signed with the key
+                // registered for the client it names, for this token endpoint, not expired.
                 string clientId = form["client_id"];
                 if (form["client_assertion"] != null)
                 {
-                    var assertion = JsonDocument.Parse(UnB64(form["client_assertion"].Split('.')[1])).RootElement;
-                    if (assertion.GetProperty("aud").GetString() != issuer + "/oauth2/v1/token" && assertion.GetProperty("aud").GetString() != issuer + "/v1/token" || assertion.GetProperty("exp").GetInt64() < now)
+                    var parts = form["client_assertion"].Split('.');
+                    var assertion = JsonDocument.Parse(UnB64(parts[1])).RootElement;
+                    clientId = assertion.GetProperty("sub").GetString();
+                    bool signed;
+                    using (var rsa = new RSACryptoServiceProvider())
                     {
-                        Send(response, 401, new { error = "invalid_client", error_description = "The client assertion's audience or expiry is wrong." });
+                        signed = ClientKeys.TryGetValue(clientId, out var key);
+                        if (signed) rsa.ImportParameters(key);
+                        signed = signed && parts.Length == 3 && rsa.VerifyData(Encoding.ASCII.GetBytes(parts[0] + "." + parts[1]), "SHA256", UnB64(parts[2]));
+                    }
+                    if (!signed || assertion.GetProperty("aud").GetString() != issuer + "/oauth2/v1/token" && assertion.GetProperty("aud").GetString() != issuer + "/v1/token" || assertion.GetProperty("exp").GetInt64() < now)
+                    {
+                        Send(response, 401, new { error = "invalid_client", error_description = "The client assertion is not signed with the client's registered key, or its audience or expiry is wrong." });
                         return;
                     }
-                    clientId = assertion.GetProperty("sub").GetString();
                 }
                 else if (string.IsNullOrEmpty(clientId) || string.IsNullOrEmpty(form["client_secret"]))
                 {

@@ -28,7 +28,8 @@ namespace MachineService
         {
             _config = config;
             _download = new Lazy<int>(() => Timed(http => http.GetByteArrayAsync(_config.Bandwidth.DownloadUrl).GetAwaiter().GetResult()));
-            _upload = new Lazy<int>(() => Timed(http => http.PostAsync(_config.Bandwidth.DownloadUrl, new ByteArrayContent(new byte[_config.Bandwidth.UploadSize * 1024])).GetAwaiter().GetResult()));
+            // The upload size is in MB, as the profile editor stores it; an upload the server refuses is not done.
+            _upload = new Lazy<int>(() => Timed(http => http.PostAsync(_config.Bandwidth.DownloadUrl, new ByteArrayContent(new byte[_config.Bandwidth.UploadSize * 1024 * 1024])).GetAwaiter().GetResult().EnsureSuccessStatusCode()));
         }
 
         public int DownloadSeconds => _download.Value;

@@ -1,9 +1,10 @@
 // Stand-in for the kiosk's machine service, a Windows service that is not part of the tree.
 // It listens on the pipe the kiosk processes connect to (CommsChannel.ServicePipeName) and answers
 // each IPCData command from the request, this machine, the account list beside it
-// (MachineService.Accounts.json, see Accounts.cs) and LocalProfile.json beside it. Power actions are
-// logged, not carried out; work that only Windows does (firewall, Windows Update, display scaling,
-// the Explorer shell) is answered as not done and logged.
+// (MachineService.Accounts.json, see Accounts.cs) and LocalProfile.json beside it (else the default
+// profile, as the shell runs on). Sign out and lock are sent to the session's processes, which carry
+// them out; restart and shut down are the machine's and are answered as not done, as is work that only
+// Windows does (firewall, Windows Update, display scaling, the Explorer shell); each is logged.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -27,6 +28,8 @@ namespace MachineService
     {
         static readonly UnicodeEncoding Encoding = new UnicodeEncoding(false, false);
         static readonly List<CommsChannel> Clients = new List<CommsChannel>();
+        /// <summary>The kiosk bar's channels: the bar asks for its profile with NotifyProfileRequest, the shell never does.</summary>
+        static readonly HashSet<CommsChannel> Bars = new HashSet<CommsChannel>();
         static readonly Dictionary<string, IPCData> Status = new Dictionary<string, IPCData>();
         static Timer _repeatScan;
 
@@ -35,17 +38,18 @@ namespace MachineService
 
         public static void Main(string[] args)
         {
-            SepCheck.StartMonitor(ReadProfile()?.EndPointSecurity.SEP);
+            SepCheck.StartMonitor(ReadProfile().EndPointSecurity.SEP);
             // The session's lock and unlock are Windows' events: "lock" or "unlock" typed here stands in for them.
-            // Any other command name typed (with b1/b2 for those flags) is sent to the kiosk processes as the
-            // service's own events would send it.
+            // Any other command name typed, with its fields, is sent to the kiosk processes as the service's own
+            // events would send it: a flag by its name (b1), any field as name=value (i1=3, s1=Some text).
             new Thread(() =>
             {
                 for (var line = Console.ReadLine(); line != null; line = Console.ReadLine())
                     if (line.Trim() == "lock" || line.Trim() == "unlock")
                         Broadcast(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = line.Trim() == "lock" });
                     else if (line.Trim().Split(' ') is var w && !char.IsDigit(w[0].FirstOrDefault()) && Enum.TryParse<IPCCommand>(w[0], out var command))
-                        Broadcast(new IPCData { Command = command, b1 = w.Contains("b1"), b2 = w.Contains("b2") });
+                        try { Broadcast(Typed(command, w.Skip(1))); }
+                        catch (Exception e) { Console.WriteLine(line + ": " + e.Message); }
             }) { IsBackground = true }.Start();
             Serve(args.Length > 0 ? args[0] : CommsChannel.ServicePipeName);
         }
@@ -59,27 +63,46 @@ namespace MachineService
                 var server = new NamedPipeServerStream(pipeName, PipeDirection.InOut, NamedPipeServerStream.MaxAllowedServerInstances, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
                 server.WaitForConnection();
                 CommsChannel channel = null;
-                channel = new CommsChannel(server, () => { lock (Clients) Clients.Remove(channel); }, data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
+                channel = new CommsChannel(server, () => { lock (Clients) { Clients.Remove(channel); Bars.Remove(channel); } }, data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
                 lock (Clients) Clients.Add(channel);
             }
         }
 
-        /// <summary>Answers one JSON IPCData request from the channel <paramref name="from"/> with the JSON of the reply.</summary>
+        /// <summary>
+        /// Answers one JSON IPCData request from the channel <paramref name="from"/> with the JSON of the reply;
+        /// an exception while answering is logged and answered Success=false.
+        /// </summary>
         public static string Answer(string json, CommsChannel from = null)
         {
             var request = JsonConvert.DeserializeObject<IPCData>(json);
+            try
+            {
+                return JsonConvert.SerializeObject(Reply(request, from));
+            }
+            catch (Exception e)
+            {
+                Log(request.Command + " failed: " + e.GetBaseException().Message);
+                return JsonConvert.SerializeObject(new IPCData { Command = request.Command, Success = false });
+            }
+        }
+
+        static IPCData Reply(IPCData request, CommsChannel from)
+        {
             var reply = new IPCData { Command = request.Command, Success = true };
+            // The shell's unlock sends the password the user typed (s1): no file keeps it.
+            if (request.Command == IPCCommand.ADMINACTION) request.s1 = null;
             Log($"{request.Command} i1={request.i1} i2={request.i2} s1={request.s1}");
             switch (request.Command)
             {
                 case IPCCommand.ProfileRequest:
                 case IPCCommand.NotifyProfileRequest:
                     var device = ReadDeviceProfile();
-                    reply.Success = device != null;
-                    reply.s1 = device?.ProfileData;
-                    reply.i1 = reply.i2 = (int)(device?.ProductType ?? 0);
+                    reply.s1 = device.ProfileData;
+                    reply.i1 = reply.i2 = (int)device.ProductType;
                     if (request.Command == IPCCommand.ProfileRequest)
                         Accounts.Read().FillSession(reply);
+                    else if (from != null)
+                        lock (Clients) Bars.Add(from);
                     break;
                 case IPCCommand.ValidateLogin:
                     Accounts.Read().ValidateLogin(request, reply);
@@ -91,7 +114,8 @@ namespace MachineService
                     // The shell's editor may have saved over the served file itself: then it is already replaced.
                     reply.Success = File.Exists(request.s1);
                     if (reply.Success && Path.GetFullPath(request.s1) != ProfileFile) File.Copy(request.s1, ProfileFile, true);
-                    Broadcast(new IPCData { Command = IPCCommand.PipeRaiseVisibilityRedraw });
+                    // The shell is restarted to load it, once it has this answer.
+                    if (reply.Success) ThreadPool.QueueUserWorkItem(_ => RestartShell(null));
                     break;
                 case IPCCommand.GetBrokerStatus:
                     reply.b1 = BrokerOnline(ReadProfile());
@@ -100,24 +124,25 @@ namespace MachineService
                     reply.b1 = IsUserExcluded();
                     break;
                 case IPCCommand.TKInitAPIsEnabled:
-                    var policies = ReadProfile()?.AccessPolicies;
-                    var names = policies != null ? new AccessPolicyGraph(policies, request.b1).RuleNames : new List<string>();
-                    reply.b1 = policies != null && policies.Enabled && names.Count > 0;
+                    var policies = ReadProfile().AccessPolicies;
+                    var names = new AccessPolicyGraph(policies, request.b1).RuleNames;
+                    reply.b1 = policies.Enabled && names.Count > 0;
                     reply.s1 = JsonConvert.SerializeObject(names);
                     break;
                 case IPCCommand.TKInitAPIPerformStartup:
-                    var startup = ReadProfile()?.AccessPolicies;
-                    reply.Success = startup != null && from != null;
+                    var startup = ReadProfile().AccessPolicies;
+                    var scan = new AccessPolicyGraph(startup, false);
+                    reply.Success = startup.Enabled && scan.RuleNames.Count > 0 && from != null;
                     if (reply.Success)
-                        new Thread(() => new AccessPolicyGraph(startup, false).Scan(new MachineAccessState(startup), data => SendTo(from, data))) { IsBackground = true }.Start();
+                        new Thread(() => scan.Scan(new MachineAccessState(startup), data => SendTo(from, data))) { IsBackground = true }.Start();
                     break;
                 case IPCCommand.TKInitAPISetRepeatScanState:
                     Keep(request);
                     SetRepeatScans(request.b1, from);
                     break;
                 case IPCCommand.SEP_STARTUP_CHECK:
-                    var sep = ReadProfile()?.EndPointSecurity.SEP;
-                    reply.b1 = sep != null && sep.Enabled;
+                    var sep = ReadProfile().EndPointSecurity.SEP;
+                    reply.b1 = sep.Enabled;
                     if (reply.b1 && from != null)
                         new Thread(() => SendTo(from, new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = JsonConvert.SerializeObject(SepCheck.StartupCheck(sep)) })) { IsBackground = true }.Start();
                     break;
@@ -130,38 +155,32 @@ namespace MachineService
                     break;
                 case IPCCommand.WindowsResizeRequest:
                     // The bar has taken its place: the shell fits itself to the new work area.
-                    reply.Success = PassOn(new IPCData { Command = IPCCommand.PipeRaiseVisibilityRedraw }, from).Count > 0;
+                    reply.Success = PassOn(new IPCData { Command = IPCCommand.PipeRaiseVisibilityRedraw }, c => c != from).Count > 0;
                     break;
                 case IPCCommand.Close:
                 case IPCCommand.DOCLOSETHINKIOSK:
-                    reply.Success = PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, from).Count > 0;
+                    reply.Success = CloseShell(from).Count > 0;
                     break;
                 case IPCCommand.RESTARTAPP:
-                    var shells = PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, from);
-                    reply.Success = shells.Count > 0;
-                    foreach (var shell in shells)
-                        Relaunch(() => { while (shell.IsConnected) Thread.Sleep(200); });
+                    reply.Success = RestartShell(from);
                     break;
                 case IPCCommand.CMD_DRELAUNCH:
-                    Relaunch(() => { try { Process.GetProcessById(request.i1).WaitForExit(); } catch { } });
+                    // The shell asks with its process id (i1) and then ends: started again once that process is gone.
+                    Relaunch(() => { while (Running(request.i1)) Thread.Sleep(500); });
                     break;
                 case IPCCommand.DisableAutoLogon:
                     using (var key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Microsoft\Windows NT\CurrentVersion\Winlogon"))
                         key.SetValue("AutoAdminLogon", "0");
                     break;
                 case IPCCommand.DOPOWERACTION:
-                    // Sign out and lock are the user session's: sent to its processes, the asking one too (Init carries
-                    // them out; it relays the secure desktop's requests). Restart and shut down are the machine's, which
-                    // this stand-in does not carry out.
-                    var power = (PowerAction)request.i1;
-                    lock (Clients) reply.Success = (power == PowerAction.Logoff || power == PowerAction.Lock) && Clients.Count > 0;
-                    if (reply.Success) Broadcast(request);
-                    if (!reply.Success) Log("Power action " + power + " not carried out");
+                    // Sent to the asking process too: Init carries it out, and relays the secure desktop's requests.
+                    reply.Success = Power((PowerAction)request.i1, null);
                     break;
                 case IPCCommand.ExecuteProfileChange:
-                    // Power actions are logged, not carried out; the task button state is kept.
-                    if (request.i1 == 2) Log("Power action " + (PowerAction)request.i2 + " requested (not carried out)");
+                    // Kept by its kind (i1): 1 the task button state, 2 the power action the shell closes with (i2),
+                    // which is sent to the session's other processes (the shell carries out its own as it ends).
                     Keep(request);
+                    if (request.i1 == 2) reply.Success = Power((PowerAction)request.i2, from);
                     break;
                 case IPCCommand.StatusCleanup:
                 case IPCCommand.EndConnectorSi2edSession:
@@ -172,7 +191,7 @@ namespace MachineService
                 case IPCCommand.SecurityCentreSettings when request.i1 == 21 && request.s1 != null:
                     // Init's report of the security centre's products: kept, and the shell is told to check them.
                     reply = Keep(request);
-                    ThreadPool.QueueUserWorkItem(_ => PassOn(new IPCData { Command = IPCCommand.SecurityCentreSettings, i1 = 21 }, from));
+                    ThreadPool.QueueUserWorkItem(_ => PassOn(new IPCData { Command = IPCCommand.SecurityCentreSettings, i1 = 21 }, c => c != from));
                     break;
                 case IPCCommand.ADMINACTION:
                 case IPCCommand.RunActionComplete:
@@ -215,31 +234,27 @@ namespace MachineService
                     Log(request.Command + ": not supported by the machine service");
                     break;
             }
-            return JsonConvert.SerializeObject(reply);
+            return reply;
         }
 
         static string ProfileFile => Path.Combine(Folder, "LocalProfile.json");
 
-        static DeviceProfile ReadDeviceProfile() => File.Exists(ProfileFile) ? JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(ProfileFile)) : null;
+        /// <summary>LocalProfile.json, else the default profile that the shell runs on when it has none.</summary>
+        static DeviceProfile ReadDeviceProfile() => File.Exists(ProfileFile) ? JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(ProfileFile))
+            : new DeviceProfile { ProductType = ProductType.ThinKiosk, ProfileData = TKProfile.Export(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)) };
 
         static TKProfile ReadProfile()
         {
             var device = ReadDeviceProfile();
-            return device == null ? null : TKProfile.Import(device.ProfileData, device.ProductType);
+            return TKProfile.Import(device.ProfileData, device.ProductType);
         }
 
-        /// <summary>
-        /// A status report is kept under its command (and kind, i1, for the Security Centre reports);
-        /// a report that carries nothing asks for the one kept, which comes back as the reply.
-        /// </summary>
+        /// <summary>A status report is kept under its command (and kind, i1, for the Security Centre reports and profile changes) and answered as taken.</summary>
         static IPCData Keep(IPCData request)
         {
-            var name = request.Command + (request.Command == IPCCommand.SecurityCentreSettings ? "." + request.i1 : "");
-            var empty = JsonConvert.SerializeObject(new IPCData { Command = request.Command, i1 = request.i1 });
+            var name = request.Command + (request.Command == IPCCommand.SecurityCentreSettings || request.Command == IPCCommand.ExecuteProfileChange ? "." + request.i1 : "");
             lock (Status)
             {
-                if (JsonConvert.SerializeObject(request) == empty)
-                    return Status.TryGetValue(name, out var kept) ? kept : new IPCData { Command = request.Command, Success = false };
                 request.Success = true;
                 Status[name] = request;
                 File.WriteAllText(Path.Combine(Folder, "MachineService.status.json"), JsonConvert.SerializeObject(Status, Formatting.Indented));
@@ -274,7 +289,6 @@ namespace MachineService
         static bool IsUserExcluded()
         {
             var device = ReadDeviceProfile();
-            if (device == null) return false;
             var license = new LicenseHandler(device.ProductType == ProductType.None ? ProductType.ThinKiosk : device.ProductType, null);
             if (!license.ValidateLicense(device.LicenseString ?? "") || !license.IsEnterpriseLicensed)
             {
@@ -293,8 +307,8 @@ namespace MachineService
         {
             _repeatScan?.Dispose();
             _repeatScan = null;
-            var policies = ReadProfile()?.AccessPolicies;
-            if (!enabled || init == null || policies == null || !policies.Enabled || !policies.RepeatInterval.Enabled || policies.RepeatInterval.Data <= 0)
+            var policies = ReadProfile().AccessPolicies;
+            if (!enabled || init == null || !policies.Enabled || !policies.RepeatInterval.Enabled || policies.RepeatInterval.Data <= 0)
                 return;
             var period = TimeSpan.FromMinutes(policies.RepeatInterval.Data);
             _repeatScan = new Timer(_ =>
@@ -321,14 +335,60 @@ namespace MachineService
             return answer != null && answer.Length > 0 && JsonConvert.DeserializeObject<IPCData>(Encoding.GetString(answer)).Success;
         }
 
-        /// <summary>Passes a command meant for another process to the others; returns the channels of those that took it.</summary>
-        static List<CommsChannel> PassOn(IPCData data, CommsChannel from)
+        /// <summary>Passes a command to the processes chosen; returns the channels of those that took it.</summary>
+        static List<CommsChannel> PassOn(IPCData data, Func<CommsChannel, bool> to)
         {
             CommsChannel[] clients;
-            lock (Clients) clients = Clients.Where(c => c != from).ToArray();
+            lock (Clients) clients = Clients.Where(to).ToArray();
             var took = clients.AsParallel().Where(c => SendTo(c, data)).ToList();
             Log($"{data.Command} passed on to {took.Count} of {clients.Length} process(es)");
             return took;
+        }
+
+        /// <summary>Sends the close-down to the shell, neither the asker nor the kiosk bar; returns the channels of the shells that took it.</summary>
+        static List<CommsChannel> CloseShell(CommsChannel except) => PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, c => c != except && !Bars.Contains(c));
+
+        /// <summary>Closes the shell and starts it once again when every shell that took the close-down has ended; false when none took it.</summary>
+        static bool RestartShell(CommsChannel except)
+        {
+            var shells = CloseShell(except);
+            if (shells.Count > 0)
+                Relaunch(() => { while (shells.Any(s => s.IsConnected)) Thread.Sleep(200); });
+            return shells.Count > 0;
+        }
+
+        /// <summary>Whether the process runs: listed afresh, as Mono keeps answering GetProcessById for a process it has looked up.</summary>
+        static bool Running(int processId) => Process.GetProcesses().Any(p => p.Id == processId);
+
+        /// <summary>
+        /// Sign out and lock are the user session's: sent to its processes but <paramref name="except"/>, done when one
+        /// took it. Restart and shut down are the machine's, which this stand-in does not carry out.
+        /// </summary>
+        static bool Power(PowerAction action, CommsChannel except)
+        {
+            if (action == PowerAction.Logoff || action == PowerAction.Lock)
+                return PassOn(new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)action }, c => c != except).Count > 0;
+            Log("Power action " + action + " not carried out: the machine's");
+            return false;
+        }
+
+        /// <summary>The fields typed after a command name: a flag by its name, any field as name=value; further words go on with a text.</summary>
+        static IPCData Typed(IPCCommand command, IEnumerable<string> words)
+        {
+            var data = new IPCData { Command = command };
+            System.Reflection.PropertyInfo text = null;
+            foreach (var word in words.Where(w => w.Length > 0))
+            {
+                var field = word.Split('=')[0] is var name && name != nameof(IPCData.Command) ? typeof(IPCData).GetProperty(name) : null;
+                if (field != null && (word.Contains("=") || field.PropertyType == typeof(bool)))
+                {
+                    field.SetValue(data, word.Contains("=") ? Convert.ChangeType(word.Substring(word.IndexOf('=') + 1), field.PropertyType) : true);
+                    text = field.PropertyType == typeof(string) ? field : null;
+                }
+                else if (text != null)
+                    text.SetValue(data, text.GetValue(data) + " " + word);
+            }
+            return data;
         }
 
         /// <summary>Starts the shell again once the wait for its end returns.</summary>

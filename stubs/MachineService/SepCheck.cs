@@ -2,7 +2,8 @@
 // The start-up check takes a snapshot of this machine's services, checks it with the SEP graph of the
 // served profile, acts on the results and answers Init with the notification map; while SEP is on,
 // the service monitor checks each change with the repeat graph and reports what the user must be told.
-// Mono lists no services, so here a snapshot is empty and the map has no entries.
+// 021 reads the services through Windows' service manager (advapi32), which is not on this machine:
+// here a snapshot holds no services and the map has no entries.
 using System;
 using System.Collections.Generic;
 using System.Threading;
@@ -20,8 +21,8 @@ namespace MachineService
         /// <summary>Progress of the running start-up check in percent; -1 when it failed.</summary>
         public static int Progress { get; private set; } = 100;
 
-        /// <summary>Whether monitor changes are reported to the user (SET_SEP_NOTIFY_ENABLED).</summary>
-        public static bool NotifyEnabled { get; set; } = true;
+        /// <summary>Whether monitor changes are reported to the user: off until Init turns them on (SET_SEP_NOTIFY_ENABLED).</summary>
+        public static bool NotifyEnabled { get; set; }
 
         /// <summary>Checks every service with the start-up graph and returns the notification map.</summary>
         public static Dictionary<string, string> StartupCheck(SEP sep)

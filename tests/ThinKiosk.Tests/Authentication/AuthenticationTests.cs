@@ -177,6 +177,7 @@ namespace ThinKiosk.Tests.Authentication
             using (var rsa = new RSACryptoServiceProvider(2048))
             {
                 var p = rsa.ExportParameters(true);
+                _idp.ClientKeys["0oaservice"] = rsa.ExportParameters(false); // the service app's key, registered with the provider
                 return new AuthProviderDetailsOktaServer
                 {
                     OktaDomain = _idp.OktaDomain, ClientId = "server-app", ClientSecretId = "secret", GroupAuthorisation = groups,

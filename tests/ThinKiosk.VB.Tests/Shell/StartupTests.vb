@@ -132,6 +132,28 @@ Namespace Shell
             End Try
         End Sub
 
+        ' The service is joined before the window loads: a close-down it sends meanwhile, answered as taken,
+        ' closes the window once it has loaded.
+        <Fact>
+        Public Sub CloseDownWhileStartingClosesTheWindowOnceLoaded()
+            Dim profileFile = Globals.LocalProfileFilename
+            Globals.LocalProfileFilename = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".json") ' none: the default profile
+            Try
+                Using f = ThinKioskStartup.Start({})
+                    Assert.True(FromService(New IPCData With {.Command = [Shared].Comms.IPCCommand.PipeRaiseCloseDown}).Success)
+                    f.Show()
+                    f.tmrTicker.Stop()
+                    Application.DoEvents()
+                    Assert.False(f.Visible)
+                    ThinKioskStartup.AfterClose()
+                End Using
+            Finally
+                ThinKiosk.UI.Variables.IHaveNoProfile = False
+                SplashScreenManager.CloseDefaultSplashScreen()
+                Globals.LocalProfileFilename = profileFile
+            End Try
+        End Sub
+
         ' The service's requests arrive on a pool thread, as the comms channel hands them on.
         Private Shared Function FromService(request As IPCData) As IPCData
             Return FromService(JsonConvert.SerializeObject(request))
