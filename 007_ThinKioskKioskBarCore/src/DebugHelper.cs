@@ -57,6 +57,7 @@ namespace ThinKiosk.KioskBar.Core
                     //Remove log if logging is not enabled
                     try
                     {
+                        PrileRex.Core.Logging.Logger.CLogger.DisableFileTracing();
                         if (System.IO.File.Exists(path))
                             System.IO.File.Delete(path);
                     }

@@ -87,15 +87,21 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
 
         private void OnTrayIconModify(object sender, NotificationInformationModifyEventArgs e) => this.SafeInvoke(() => UpdateTrayIcon(e.Notification));
 
+        /// <summary>An owner gives the focus back to its icon (NIM_SETFOCUS).</summary>
+        private void OnTrayIconSetFocus(object sender, NotificationInformationEventArgs e) =>
+            this.SafeInvoke(() => tray.Controls.OfType<PictureBox>().FirstOrDefault(item => item.Tag == (object)e.Notification)?.Focus());
+
         private void AddTrayIcon(NotificationInformation notification)
         {
-            var icon = new PictureBox { Tag = notification, Size = new Size(24, BarHeight), SizeMode = PictureBoxSizeMode.Zoom };
+            var icon = new TrayIcon { Tag = notification, Size = new Size(24, BarHeight), SizeMode = PictureBoxSizeMode.Zoom };
             icon.MouseDown += (s, e) => PassMouseToOwner(notification, e.Clicks > 1 ? NotificationInformation.MouseActivityMessage.MouseDblClick : NotificationInformation.MouseActivityMessage.MouseDown, e.Button);
             icon.MouseUp += (s, e) => PassMouseToOwner(notification, NotificationInformation.MouseActivityMessage.MouseUp, e.Button);
             icon.MouseEnter += (s, e) => PassHoverToOwner(notification, NotificationInformation.ToolTipActivityMessage.Show);
             icon.MouseLeave += (s, e) => PassHoverToOwner(notification, NotificationInformation.ToolTipActivityMessage.Hide);
+            icon.KeyDown += (s, e) => PassKeyToOwner(notification, e.KeyCode, icon.PointToScreen(Point.Empty));
             tray.Controls.Add(icon);
             notification.Modify += OnTrayIconModify;
+            notification.SetFocus += OnTrayIconSetFocus;
             UpdateTrayIcon(notification);
         }
 
@@ -112,6 +118,7 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
         private void RemoveTrayIcon(NotificationInformation notification)
         {
             notification.Modify -= OnTrayIconModify;
+            notification.SetFocus -= OnTrayIconSetFocus;
             foreach (var icon in tray.Controls.OfType<PictureBox>().Where(item => item.Tag == (object)notification).ToArray())
             {
                 icon.Dispose();
@@ -124,6 +131,15 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
             if (!ConfigurationHelper.BlockTrayInteraction)
             {
                 notification.SendMouseActivityMessage(message, buttons, Cursor.Position);
+            }
+        }
+
+        /// <summary>Keys of a focused icon go to its owner, unless the profile blocks tray interaction.</summary>
+        private static void PassKeyToOwner(NotificationInformation notification, Keys keys, Point location)
+        {
+            if (!ConfigurationHelper.BlockTrayInteraction)
+            {
+                notification.SendKeyboardActivityMessage(keys, location);
             }
         }
 
@@ -159,6 +175,7 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
                     foreach (Control icon in tray.Controls)
                     {
                         ((NotificationInformation)icon.Tag).Modify -= OnTrayIconModify;
+                        ((NotificationInformation)icon.Tag).SetFocus -= OnTrayIconSetFocus;
                     }
                 }
                 trayToolTip.Dispose();
@@ -170,6 +187,12 @@ namespace ThinKiosk.KioskBar.Core.AppFrame
                 }
             }
             base.Dispose(disposing);
+        }
+
+        /// <summary>A tray icon that takes the focus, so that keys reach it.</summary>
+        private sealed class TrayIcon : PictureBox
+        {
+            public TrayIcon() => SetStyle(ControlStyles.Selectable, true);
         }
     }
 }

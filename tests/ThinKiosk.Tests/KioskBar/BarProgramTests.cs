@@ -1,10 +1,14 @@
+extern alias KioskBarCore;
+
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.IO.Pipes;
 using System.Text;
+using KioskBarCore::ThinKiosk.KioskBar.Core;
 using Newtonsoft.Json;
+using PrileRex.Core.Logging;
 using PrileRex.Core.Products;
 using Shared.Comms;
 using ThinKiosk.Configuration.Profile;
@@ -102,6 +106,34 @@ namespace ThinKiosk.Tests.KioskBarCore
             Assert.Contains("ShowKioskBar = True", log);
             Assert.Contains("Starting desktop manager views", log);
             Assert.Contains("Checking for taskbar load", log);
+        }
+
+        /// <summary>
+        /// J007.12: the log that the program opens at its start is closed before a profile with
+        /// bar logging off removes it: neither the file nor an open handle to it is left.
+        /// </summary>
+        [Fact]
+        public void AProfileWithBarLoggingOffClosesTheLogBeforeRemovingIt()
+        {
+            var config = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME");
+            var logger = Logger.CLogger;
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", appData);
+            Logger.CLogger = new Logger();
+            try
+            {
+                DebugHelper.InitializeLogging();
+                Assert.True(File.Exists(LogFile));
+                DebugHelper.Enabled = false;
+            }
+            finally
+            {
+                Logger.CLogger = logger;
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config);
+            }
+
+            Assert.False(File.Exists(LogFile));
+            var files = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + Process.GetCurrentProcess().Id + "/fd") { UseShellExecute = false, RedirectStandardOutput = true });
+            Assert.DoesNotContain(LogFile, files.StandardOutput.ReadToEnd());
         }
     }
 }

@@ -241,6 +241,38 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
+        /// J007.8: hovering over a balloon that fades out by itself turns the fade back up to full
+        /// opacity, and the balloon stays open.
+        /// </summary>
+        [Fact]
+        public void HoveringOverABalloonThatFadesOutTurnsTheFadeBack()
+        {
+            BarThread.Run(() =>
+            {
+                var tip = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Finished", Flags = NotifyIconInfoTipFlags.Info };
+                bool timedOut = false;
+                tip.TimeOut += (s, e) => timedOut = true;
+                var window = new BalloonTipWindow(tip, "backup.exe");
+                try
+                {
+                    window.ShowBalloonTip();
+                    Assert.True(BarThread.PumpUntil(() => window.Visible && window.Opacity == 1));
+                    typeof(BalloonTipWindow).GetMethod("DoAutoClose", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(window, null);
+                    Assert.True(BarThread.PumpUntil(() => window.Opacity < 0.8));
+
+                    typeof(Control).GetMethod("OnMouseEnter", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(window, new object[] { EventArgs.Empty });
+                    Assert.True(window.Opacity < 1);
+                    Assert.True(BarThread.PumpUntil(() => window.Opacity == 1));
+                    Assert.False(BarThread.PumpUntil(() => timedOut || window.IsDisposed, 2));
+                }
+                finally
+                {
+                    window.Close();
+                }
+            });
+        }
+
+        /// <summary>
         /// J007.7: the bar's tray shows the icons the tray list keeps as they are added, changed
         /// and removed; a click goes to the icon's owner, and none when the profile blocks it.
         /// </summary>
@@ -278,6 +310,45 @@ namespace ThinKiosk.Tests.KioskBarCore
 
                         icons.Remove(volume);
                         Assert.Empty(Descendants(bar).OfType<PictureBox>());
+                    }
+                    finally
+                    {
+                        bar.Dispose();
+                    }
+                }
+            });
+        }
+
+        /// <summary>
+        /// J007.7: an owner gives the focus back to its tray icon, and the focused icon passes its
+        /// keys to the owner; none when the profile blocks tray interaction.
+        /// </summary>
+        [Fact]
+        public void AnOwnerFocusesItsTrayIconWhoseKeysGoToItUnlessBlocked()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("ShowSystemTray", true)))
+                {
+                    var icons = new NotificationInformationCollection();
+                    var bar = new KioskBarWindow(BarThread.Display(Screen1), icons);
+                    try
+                    {
+                        bar.Show();
+                        BarThread.PumpUntil(() => bar.Visible);
+                        var network = new NotificationInformation(new IntPtr(0x802), 1) { Icon = SystemIcons.Application, ToolTip = "Network" };
+                        icons.Add(network);
+                        var icon = Descendants(bar).OfType<PictureBox>().Single();
+
+                        network.NotifySetFocus();
+                        Assert.True(BarThread.PumpUntil(() => icon.Focused));
+
+                        var enter = new KeyEventArgs(Keys.Return);
+                        BarThread.AssertStopsAtUser32("PostMessage", Record.Exception(() => KeyDown(icon, enter)));
+                        using (BarThread.Settings(("BlockTrayInteraction", true)))
+                        {
+                            Assert.Null(Record.Exception(() => KeyDown(icon, enter)));
+                        }
                     }
                     finally
                     {
@@ -365,6 +436,9 @@ namespace ThinKiosk.Tests.KioskBarCore
 
         static void MouseDown(Control control, MouseEventArgs e) =>
             typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { e });
+
+        static void KeyDown(Control control, KeyEventArgs e) =>
+            typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { e });
 
         static void Click(Control control) =>
             typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });

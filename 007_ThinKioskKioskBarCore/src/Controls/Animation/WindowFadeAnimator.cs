@@ -63,16 +63,23 @@ namespace ThinKiosk.KioskBar.Core.Controls.Animation
         /// <summary>Stops the fade and shows the form fully.</summary>
         public void Stop() => Stop(true);
 
-        /// <summary>Stops the fade; with complete the form is shown fully, otherwise it is brought back to full opacity as it stands.</summary>
+        /// <summary>
+        /// Stops the fade's end action; with complete the fade stops too and the form is shown
+        /// fully, otherwise the fade runs on to its end (after Invert, back to full opacity).
+        /// </summary>
         public void Stop(bool complete)
         {
+            this.endAction = null;
+            if (!complete)
+            {
+                return;
+            }
             this.timer.Stop();
             if (!this.form.IsDisposed)
             {
                 this.form.Opacity = 1;
             }
             this.Direction = FadeDirection.None;
-            this.endAction = null;
         }
 
         private void OnTick(object sender, EventArgs e)
