@@ -245,6 +245,20 @@ namespace ThinKiosk.Connector
 			return PasswordExpiring(ref days);
 		}
 
+		/// <summary>
+		/// Begins a logon: the connectors of an earlier logon that had no logoff are logged off and
+		/// dropped, so that the profile's connectors are added once and list this user's resources.
+		/// </summary>
+		public void Logon(string username, string password, string domain, string code)
+		{
+			if (_connectors.Count > 0)
+			{
+				Logout();
+			}
+
+			SetCredentials(username, password, domain, code);
+		}
+
 		public void SetCredentials(string username, string password, string domain, string code)
 		{
 			Username = username;

@@ -146,14 +146,14 @@ Partial Class frmWindow
                     _connectordesktoplaunching = frmAction
                     Dim retAction As DialogResult = frmAction.ShowDialogWithAction(Sub()
                                                                                        If logonObject IsNot Nothing Then
-                                                                                           _thinkioskConector.SetCredentials(logonObject.username, logonObject.password, logonObject.domain, authCode)
+                                                                                           _thinkioskConector.Logon(logonObject.username, logonObject.password, logonObject.domain, authCode)
                                                                                            If Not ConnectResources(Threading.CancellationToken.None).Result Then
                                                                                                AsyncError = _connectorVerifyResult
                                                                                                frmAction.DialogResult = DialogResult.Abort
                                                                                                Exit Sub
                                                                                            End If
                                                                                        Else
-                                                                                           _thinkioskConector.SetCredentials(Environ("Username"), Nothing, Environ("UserDomain"), Nothing)
+                                                                                           _thinkioskConector.Logon(Environ("Username"), Nothing, Environ("UserDomain"), Nothing)
                                                                                            If Not ConnectResources(Threading.CancellationToken.None).Result Then
                                                                                                AsyncError = _connectorVerifyResult
                                                                                            Else
@@ -286,6 +286,8 @@ Partial Class frmWindow
             'filter resource list
             AsyncResources = FilterResources(AsyncResources)
 
+            ' A logon with no logoff before it replaces the earlier logon's tiles.
+            If _connectorLoggedOn Then ClearTileItems()
             ConnectorAddResourceTiles(AsyncResources)
             ' An SSO logon has no stored credentials, so only the username the connector reports
             ' is kept and the password stays Nothing. Otherwise the names the connector reports

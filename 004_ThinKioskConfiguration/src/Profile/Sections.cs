@@ -684,12 +684,12 @@ namespace ThinKiosk.Configuration.Profile
 
     public class ClientPathsConfig
     {
-        public string CitrixIcons { get; set; }
-        public string MicrosoftIcons { get; set; }
-        public string VMWareIcons { get; set; }
-        public string CitrixApplication { get; set; }
-        public string MicrosoftApplication { get; set; }
-        public string VMWareApplication { get; set; }
+        public string CitrixIcons { get; set; } = @"%programfiles(32)%\Citrix\ICA Client\cdviewer.exe";
+        public string MicrosoftIcons { get; set; } = @"c:\windows\system32\mstsc.exe";
+        public string VMWareIcons { get; set; } = @"C:\Program Files\VMware\VMware View\Client\bin\wswc.exe;%programfiles(32)%\VMware\VMware Horizon View Client\VMware-view.exe";
+        public string CitrixApplication { get; set; } = @"%programfiles(32)%\Citrix\ICA Client\";
+        public string MicrosoftApplication { get; set; } = @"c:\windows\system32\";
+        public string VMWareApplication { get; set; } = @"C:\Program Files\VMware\VMware View\Client\bin\;%programfiles(32)%\VMware\VMware Horizon View Client";
     }
 
     public class PrileRexVDAConfig

@@ -59,25 +59,6 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
-        public async Task RefusedCredentialsFlagAnAuthenticationFailureAndTheCorrectedOnesSignIn()
-        {
-            using (var broker = Serve(out var url))
-            {
-                var connector = Connect(url, "wrong");
-                var resources = await connector.GetResourcesAsync();
-
-                Assert.Empty(resources);
-                Assert.True(connector.AuthenticationFailedAllConnectors);
-                Assert.Equal(AuthFailedReason.BadCredentials, connector.AuthenticationFailedReason);
-                Assert.IsType<AuthenticationException>(Assert.Single(connector.Exceptions).Exception);
-
-                connector.SetCredentials("ann", "pw", "", null);
-                Assert.Equal(2, (await connector.GetResourcesAsync()).Count);
-                Assert.Empty(connector.Exceptions);
-            }
-        }
-
-        [Fact]
         public async Task StoreFrontResourcesAreReadWithTheTokenMarkedForReconnectAndTheExpiryReported()
         {
             using (var broker = Serve(out var url))

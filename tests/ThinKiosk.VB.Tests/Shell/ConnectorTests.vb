@@ -230,6 +230,20 @@ Namespace Shell
             End Using
         End Sub
 
+        ' A second logon with no logoff before it (as Subscribe and the retry after a password change
+        ' start one) lists only the new user's resources, once: the earlier user's tiles go.
+        <Fact>
+        Public Sub SecondLogonWithoutLogoffListsOnlyItsOwnUsersResourcesOnce()
+            Using f = NewWindow()
+                LogOn(f)
+                Drive(f, Sub() f.ConnectorDoLogon(New ThinKiosk.UI.Variables.LogonAPIObject("bob", "Kiosk-2", "CORP")), Answer("", "", New List(Of String)))
+
+                Assert.Equal({"Feed:Office Desktop", "Store:Office Desktop"}, Tiles(f.tgResources))
+                Assert.Equal({"Feed:Calculator", "Store:Calculator"}, Tiles(f.tgRemoteApps))
+                Assert.Equal("CORP\bob", f.BSISFUsername.Caption)
+            End Using
+        End Sub
+
         ' With connector logons checked at the directory (LDAP integration), a logon the directory
         ' does not confirm (none answers here) is refused with its reason before any broker is asked.
         <Fact>
