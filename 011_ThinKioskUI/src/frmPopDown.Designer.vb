@@ -85,6 +85,7 @@ Partial Class frmPopDown
         'bbiBattery
         '
         Me.bbiBattery.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        Me.bbiBattery.Caption = "Battery"
         Me.bbiBattery.Id = 14
         Me.bbiBattery.ImageOptions.ImageIndex = 8
         Me.bbiBattery.Name = "bbiBattery"
@@ -92,6 +93,7 @@ Partial Class frmPopDown
         'bbiConnection
         '
         Me.bbiConnection.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        Me.bbiConnection.Caption = "Connection"
         Me.bbiConnection.Id = 13
         Me.bbiConnection.ImageOptions.ImageIndex = 7
         Me.bbiConnection.Name = "bbiConnection"
@@ -99,6 +101,7 @@ Partial Class frmPopDown
         'bbiWiFi
         '
         Me.bbiWiFi.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        Me.bbiWiFi.Caption = "Wi-Fi"
         Me.bbiWiFi.Id = 12
         Me.bbiWiFi.ImageOptions.ImageIndex = 59
         Me.bbiWiFi.Name = "bbiWiFi"
@@ -106,6 +109,7 @@ Partial Class frmPopDown
         'bbiLock
         '
         Me.bbiLock.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        Me.bbiLock.Caption = "Unlock"
         Me.bbiLock.Id = 9
         Me.bbiLock.ImageOptions.ImageIndex = 15
         Me.bbiLock.Name = "bbiLock"

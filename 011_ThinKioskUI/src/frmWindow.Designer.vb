@@ -755,6 +755,7 @@ Partial Class frmWindow
         'bsiStatusSound
         '
         Me.bsiStatusSound.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        resources.ApplyResources(Me.bsiStatusSound, "bsiStatusSound")
         Me.bsiStatusSound.Id = 107
         Me.bsiStatusSound.ImageOptions.Image = My.Resources.Resources.speaker_icon16
         Me.bsiStatusSound.ImageOptions.ImageIndex = CType(resources.GetObject("bsiStatusSound.ImageOptions.ImageIndex"), Integer)
@@ -767,6 +768,7 @@ Partial Class frmWindow
         'bbiAudioDeviceStatus
         '
         Me.bbiAudioDeviceStatus.Edit = Me.repoComboAudioDevice
+        resources.ApplyResources(Me.bbiAudioDeviceStatus, "bbiAudioDeviceStatus")
         Me.bbiAudioDeviceStatus.Id = 8
         Me.bbiAudioDeviceStatus.ImageOptions.Image = My.Resources.Resources.Apps_Preferences_Desktop_C_icon32
         Me.bbiAudioDeviceStatus.Name = "bbiAudioDeviceStatus"
@@ -798,6 +800,7 @@ Partial Class frmWindow
         'bbiBluetooth
         '
         Me.bbiBluetooth.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        resources.ApplyResources(Me.bbiBluetooth, "bbiBluetooth")
         Me.bbiBluetooth.Id = 1
         Me.bbiBluetooth.ImageOptions.Image = My.Resources.Resources.Bluetooth_icon16px
         Me.bbiBluetooth.Name = "bbiBluetooth"
@@ -805,6 +808,7 @@ Partial Class frmWindow
         'bbiStatusDateTime
         '
         Me.bbiStatusDateTime.Alignment = DevExpress.XtraBars.BarItemLinkAlignment.Right
+        resources.ApplyResources(Me.bbiStatusDateTime, "bbiStatusDateTime")
         Me.bbiStatusDateTime.Id = 109
         Me.bbiStatusDateTime.ImageOptions.Image = My.Resources.Resources.Time_Date_icon_16x
         Me.bbiStatusDateTime.ImageOptions.ImageIndex = CType(resources.GetObject("bbiStatusDateTime.ImageOptions.ImageIndex"), Integer)
@@ -840,6 +844,7 @@ Partial Class frmWindow
         '
         'bbiAudioDeviceSettings
         '
+        resources.ApplyResources(Me.bbiAudioDeviceSettings, "bbiAudioDeviceSettings")
         Me.bbiAudioDeviceSettings.Id = 6
         Me.bbiAudioDeviceSettings.ImageOptions.Image = My.Resources.Resources.ButtonAudioSet
         Me.bbiAudioDeviceSettings.Name = "bbiAudioDeviceSettings"

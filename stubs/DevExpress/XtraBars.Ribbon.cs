@@ -86,7 +86,7 @@ namespace DevExpress.XtraBars.Ribbon
     public class RibbonControl : Control, ISupportInitialize
     {
         readonly ToolStrip headers = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top, RenderMode = ToolStripRenderMode.System };
-        readonly ToolStrip body = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top, RenderMode = ToolStripRenderMode.System, ImageScalingSize = new Size(32, 32) };
+        readonly ToolStrip body = new BarStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Top, RenderMode = ToolStripRenderMode.System, ImageScalingSize = new Size(32, 32) };
         RibbonPage selected;
         bool minimized;
         int init;
@@ -196,7 +196,7 @@ namespace DevExpress.XtraBars.Ribbon
     {
         public void BeginInit() { }
         public void EndInit() => Rebuild();
-        readonly ToolStrip strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Fill, RenderMode = ToolStripRenderMode.System };
+        readonly ToolStrip strip = new BarStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = DockStyle.Fill, RenderMode = ToolStripRenderMode.System };
         RibbonControl ribbon;
         public RibbonStatusBar()
         {

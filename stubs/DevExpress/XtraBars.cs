@@ -124,6 +124,17 @@ namespace DevExpress.XtraBars
             return null;
         }
 
+        /// <summary>Placeholder art (no pixel drawn) is no face: the item shows its caption beside it.</summary>
+        static bool Blank(Image img) => img is Bitmap b && Enumerable.Range(0, b.Width * b.Height).All(i => b.GetPixel(i % b.Width, i / b.Width).A == 0);
+
+        /// <summary>Opens a bar item's drop-down above the item where it does not fit below it on the screen.</summary>
+        internal static void OpenWhereItFits(ToolStripDropDownItem d) => d.DropDown.Opened += (s, e) =>
+        {
+            if (d.IsOnDropDown || d.Owner == null) return;
+            var item = d.Owner.RectangleToScreen(d.Bounds);
+            if (item.Bottom + d.DropDown.Height > Screen.FromControl(d.Owner).WorkingArea.Bottom) d.DropDown.Top = item.Top - d.DropDown.Height;
+        };
+
         internal virtual ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
             ToolStripItem t = inMenu ? (ToolStripItem)new ToolStripMenuItem() : new ToolStripButton();
@@ -140,7 +151,7 @@ namespace DevExpress.XtraBars
             var img = large ? BigImage(m) ?? SmallImage(m) : SmallImage(m);
             t.Image = img;
             var style = link.userStyle ?? PaintStyle;
-            t.DisplayStyle = img == null || inMenu ? ToolStripItemDisplayStyle.ImageAndText
+            t.DisplayStyle = img == null || inMenu || Blank(img) ? ToolStripItemDisplayStyle.ImageAndText
                 : style == BarItemPaintStyle.Caption ? ToolStripItemDisplayStyle.Text
                 : style == BarItemPaintStyle.CaptionGlyph || large || link.Caption != "" && (RibbonStyle & Ribbon.RibbonItemStyles.SmallWithText) != 0 ? ToolStripItemDisplayStyle.ImageAndText
                 : link.OwnerIsRibbon ? ToolStripItemDisplayStyle.ImageAndText : ToolStripItemDisplayStyle.Image;
@@ -181,6 +192,7 @@ namespace DevExpress.XtraBars
                 d.ButtonClick += (s, e) => { if (ActAsDropDown) d.ShowDropDown(); else PerformClick(link); };
                 d.DropDownOpening += (s, e) => DropDownControl.Fill(d.DropDownItems);
                 d.DropDownItems.Add(new ToolStripSeparator());
+                OpenWhereItFits(d);
                 return d;
             }
             var t = base.CreateView(link, inMenu);
@@ -259,6 +271,7 @@ namespace DevExpress.XtraBars
             d.DropDownOpening += (s, e) => { Popup?.Invoke(this, EventArgs.Empty); ItemLinks.Fill(d.DropDownItems); };
             d.DropDownClosed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);
             d.Click += (s, e) => base.PerformClick(link);
+            OpenWhereItFits(d);
             return d;
         }
     }
@@ -301,7 +314,17 @@ namespace DevExpress.XtraBars
                 EditValueChanged?.Invoke(this, EventArgs.Empty);
                 Edit?.RaiseEditValueChanged(editor, EventArgs.Empty);
             };
-            var host = new ToolStripControlHost(editor) { AutoSize = false, Size = editor.Size };
+            Control face = editor;
+            if (inMenu && Caption != "")
+            {
+                // in a menu: the caption, then the editor, in one row that sizes itself to both
+                face = new FlowLayoutPanel { AutoSize = true, WrapContents = false, Margin = Padding.Empty };
+                face.Controls.Add(new Label { Text = Caption, AutoSize = true, Anchor = AnchorStyles.Left, Font = SystemFonts.MenuFont });
+                editor.Margin = Padding.Empty;
+                face.Controls.Add(editor);
+            }
+            var host = new ToolStripControlHost(face);
+            if (face == editor) { host.AutoSize = false; host.Size = editor.Size; }
             return host;
         }
 
@@ -321,12 +344,14 @@ namespace DevExpress.XtraBars
             }
         }
 
+        internal static BaseEdit EditorOf(ToolStripItem t) => (t as ToolStripControlHost)?.Control is Control c ? c as BaseEdit ?? c.Controls.OfType<BaseEdit>().FirstOrDefault() : null;
+
         internal override void UpdateView(ToolStripItem t, BarItemLink link, bool inMenu, bool large)
         {
             t.Enabled = Enabled;
             t.ToolTipText = Hint;
             t.Alignment = Alignment == BarItemLinkAlignment.Right && !inMenu ? ToolStripItemAlignment.Right : ToolStripItemAlignment.Left;
-            if (t is ToolStripControlHost h && h.Control is BaseEdit e && !Equals(e.EditValue, editValue)) e.EditValue = editValue;
+            if (EditorOf(t) is BaseEdit e && !Equals(e.EditValue, editValue)) e.EditValue = editValue;
         }
     }
 
@@ -405,7 +430,7 @@ namespace DevExpress.XtraBars
     public class BarEditItemLink : BarItemLink
     {
         public BarEditItemLink(BarItem item, BarItemLinkCollection owner) : base(item, owner) { }
-        public BaseEdit ActiveEditor => views.OfType<ToolStripControlHost>().Select(h => h.Control).OfType<BaseEdit>().FirstOrDefault();
+        public BaseEdit ActiveEditor => views.Select(BarEditItem.EditorOf).FirstOrDefault(e => e != null);
     }
     public class BarSubItemLink : BarItemLink
     {
@@ -472,10 +497,10 @@ namespace DevExpress.XtraBars
         public LinkPersistInfo(BarItem item, bool beginGroup) { Item = item; BeginGroup = beginGroup; }
         public LinkPersistInfo(BarLinkUserDefines userDefines, BarItem item, BarItemPaintStyle paintStyle) { Item = item; UserDefine = userDefines; PaintStyle = paintStyle; }
         public LinkPersistInfo(BarLinkUserDefines userDefines, BarItem item, bool beginGroup, BarItemPaintStyle paintStyle) : this(userDefines, item, paintStyle) { BeginGroup = beginGroup; }
-        public LinkPersistInfo(BarLinkUserDefines userDefines, BarItem item, string caption, bool beginGroup, bool visible, bool mostRecentlyUsed, int width, Image glyph, BarItemPaintStyle paintStyle)
+        public LinkPersistInfo(BarLinkUserDefines userDefines, BarItem item, string caption, bool beginGroup, bool mostRecentlyUsed, bool visible, int width, Image glyph, BarItemPaintStyle paintStyle)
             : this(userDefines, item, paintStyle) { Caption = caption; BeginGroup = beginGroup; Visible = visible; }
-        public LinkPersistInfo(BarLinkUserDefines userDefines, BarItem item, string caption, bool beginGroup, bool visible, bool mostRecentlyUsed, int width, Image glyph, BarItemPaintStyle paintStyle, string keyTip, string dropDownKeyTip)
-            : this(userDefines, item, caption, beginGroup, visible, mostRecentlyUsed, width, glyph, paintStyle) { }
+        public LinkPersistInfo(BarLinkUserDefines userDefines, BarItem item, string caption, bool beginGroup, bool mostRecentlyUsed, bool visible, int width, Image glyph, BarItemPaintStyle paintStyle, string keyTip, string dropDownKeyTip)
+            : this(userDefines, item, caption, beginGroup, mostRecentlyUsed, visible, width, glyph, paintStyle) { }
         public BarItem Item { get; }
         public bool BeginGroup { get; }
         public bool Visible { get; } = true;
@@ -568,6 +593,17 @@ namespace DevExpress.XtraBars
         public new void Add(BarDockControl c) { base.Add(c); c.Manager = Owner; Owner.BuildBars(); }
     }
 
+    /// <summary>A tool strip whose right-aligned items stay clear of its overflow button (Mono lays both out from the right edge).</summary>
+    internal class BarStrip : ToolStrip
+    {
+        protected override void OnLayout(LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            var right = DefaultPadding.Right + (OverflowButton.Visible ? OverflowButton.Width : 0);
+            if (Padding.Right != right) Padding = new Padding(Padding.Left, Padding.Top, right, Padding.Bottom);
+        }
+    }
+
     /// <summary>Owns bars and items of a form: shows each bar in the matching dock control and raises ItemClick for every item.</summary>
     public class BarManager : Component, ISupportInitialize
     {
@@ -609,7 +645,7 @@ namespace DevExpress.XtraBars
             if (dock == null) return;
             if (bar.Strip == null)
             {
-                bar.Strip = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = System.Windows.Forms.DockStyle.Fill, Stretch = true, CanOverflow = true, RenderMode = ToolStripRenderMode.System, ImageScalingSize = new Size(16, 16) };
+                bar.Strip = new BarStrip { GripStyle = ToolStripGripStyle.Hidden, Dock = System.Windows.Forms.DockStyle.Fill, Stretch = true, CanOverflow = true, RenderMode = ToolStripRenderMode.System, ImageScalingSize = new Size(16, 16) };
                 bar.Strip.Visible = bar.Visible;
                 dock.Controls.Add(bar.Strip);
             }
