@@ -16,7 +16,8 @@ namespace ThinKiosk.EditorClient
             ProductManager.SetProduct(ProductType.ThinKiosk);
             Application.EnableVisualStyles();
             var file = args.Length > 0 ? Path.GetFullPath(args[0]) : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LocalProfile.json");
-            Application.Run(new frmMain(file));
+            // Shown as a dialog, as the shell's Admin page shows it: Close and Escape (DialogResult Cancel) end the editor.
+            new frmMain(file).ShowDialog();
         }
     }
 }

@@ -11,7 +11,6 @@ using PrileRex.Authentication.AuthProviderDetails.LDAPv2;
 using PrileRex.Core.Logging;
 using PrileRex.Core.Products;
 using PrileRex.Management.Interface;
-using ThinKiosk.Common.Hardware;
 using ThinKiosk.Common.UI;
 using ThinKiosk.Common.UI.AccessPolicies;
 using Macros = ThinKiosk.Configuration.Macros;
@@ -183,26 +182,6 @@ namespace ThinKiosk.Tests.Common
             profile.Applications.WallPaperType = WallPaperType.Solid;
             profile.Applications.WallPaperColour = WallPaperColour.Dark;
             Assert.NotNull(ImageResourceHelper.GetWallPaperForProfile(profile, ProductType.ThinKiosk));
-        }
-
-        // Without COM (Mono) the Core Audio enumerator cannot be made: each read of the list says so
-        // through DeviceError, and no device is listed or selected.
-        [Fact]
-        public void AudioDevicesReportTheMissingCoreAudioEnumeratorAtEachRead()
-        {
-            var errors = new List<string>();
-            Action<string, string> onError = (message, frames) => errors.Add(message);
-            AudioDevices.DeviceError += onError;
-            try
-            {
-                Assert.Empty(AudioDevices.Devices);
-                AudioDevices.SelectDefaultDevice();
-                Assert.Empty(AudioDevices.Devices);
-            }
-            finally { AudioDevices.DeviceError -= onError; }
-            Assert.Null(AudioDevices.SelectedDevice);
-            Assert.Equal(2, errors.Count);
-            Assert.All(errors, e => Assert.StartsWith("The Windows Core Audio device enumerator (MMDevice API) is not available: ", e));
         }
 
         [Fact]

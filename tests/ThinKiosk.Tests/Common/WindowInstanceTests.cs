@@ -1,4 +1,3 @@
-using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using ThinKiosk.Common.UI;
@@ -24,17 +23,10 @@ namespace ThinKiosk.Tests.Common
                 Assert.Equal("probe", form.Text);
                 int thread = (int)form.Invoke(new System.Func<int>(() => Thread.CurrentThread.ManagedThreadId));
                 Assert.NotEqual(Thread.CurrentThread.ManagedThreadId, thread);
-                // Under Mono a second thread's loop ends only through its context's main form; one
-                // left running on the shared display takes the X events later tests' windows wait for.
+                // Closing the form ends its thread's loop; one left running on the shared display takes the X
+                // events later tests' windows wait for.
                 var ended = instance.DisposedEvent;
-                instance.Invoke(() =>
-                {
-                    const BindingFlags any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static | BindingFlags.Instance;
-                    var mwf = typeof(Application).GetNestedType("MWFThread", any)?.GetProperty("Current", any).GetValue(null);
-                    var context = (ApplicationContext)mwf?.GetType().GetProperty("Context", any).GetValue(mwf);
-                    if (context != null) context.MainForm = form;
-                    Application.ExitThread();
-                });
+                instance.Invoke(() => form.Close());
                 Assert.True(ended.WaitOne(5000));
             }
         }
