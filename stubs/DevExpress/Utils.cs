@@ -67,6 +67,19 @@ namespace DevExpress.Utils
         public AppearanceOptions Options { get; } = new AppearanceOptions();
         public TextOptions TextOptions { get; } = new TextOptions();
 
+        /// <summary>The forms' font. The designers lay out for a font whose average character is 6x13 pixels; Mono's sans font
+        /// measures 7x14 at 8.25 pt, so its size steps down until it measures as theirs.</summary>
+        public static Font DefaultFont { get; set; } = FitDefaultFont();
+
+        static Font FitDefaultFont()
+        {
+            var size = 8.25f;
+            for (; size > 6; size -= 0.25f)
+                using (var c = new ContainerControl { AutoScaleMode = AutoScaleMode.Font, Font = new Font(Control.DefaultFont.FontFamily, size) })
+                    if (c.CurrentAutoScaleDimensions.Width <= 6 && c.CurrentAutoScaleDimensions.Height <= 13) break;
+            return new Font(Control.DefaultFont.FontFamily, size);
+        }
+
         public Font GetFont(Font baseFont)
         {
             var f = font ?? baseFont;

@@ -43,6 +43,19 @@ namespace DevExpress.XtraEditors
         }
         public virtual void BeginInit() { }
         public virtual void EndInit() { }
+
+        /// <summary>The font for text that must fit in room pixels: Mono's sans font runs wider than the designers' one, so where
+        /// the text overruns, its size steps down (to three quarters at most).</summary>
+        protected static Font FitFont(Font font, string text, int room, TextFormatFlags flags = TextFormatFlags.Default)
+        {
+            var f = font;
+            for (var size = font.Size - 0.25f; room > 0 && size >= font.Size * 0.75f && TextRenderer.MeasureText(text, f, Size.Empty, flags).Width > room; size -= 0.25f)
+            {
+                if (f != font) f.Dispose();
+                f = new Font(font.FontFamily, size, font.Style);
+            }
+            return f;
+        }
     }
 
     /// <summary>An editor: a BaseControl holding a plain WinForms editor, with EditValue kept in step with it.</summary>
@@ -347,7 +360,8 @@ namespace DevExpress.XtraEditors
         {
             var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
             c.SelectedIndexChanged += (s, e) => { if (Syncing || c.SelectedIndex < 0) return; if (Properties.ReadOnly) ShowValue(); else SetEditValue(Properties.Items[c.SelectedIndex], false); };
-            c.DropDown += (s, e) => ShowPopup();
+            // Mono raises DropDown again, before DroppedDown is true, when ShowPopup drops the list: the user's drop-down only opens the popup.
+            c.DropDown += (s, e) => { if (!IsPopupOpen) base.ShowPopup(); };
             c.DropDownClosed += (s, e) => ClosePopup();
             return c;
         }
@@ -682,6 +696,10 @@ namespace DevExpress.XtraEditors
             return b;
         }
         public CheckEdit() { base.EditValue = false; ShowValue(); }
+        // The caption is made smaller where it would run past the box (Mono's check box puts 19 pixels before its text).
+        protected override void ApplyAppearance() { base.ApplyAppearance(); if (Editor != null) Editor.Font = FitFont(Properties.Appearance.GetFont(Font), Properties.Caption ?? "", Width - 19); }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); ApplyAppearance(); }
+        protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); ApplyAppearance(); }
         protected override void EditorChanged() { }
 
         void Toggle()
@@ -945,11 +963,14 @@ namespace DevExpress.XtraEditors
         public bool AutoEllipsis { get; set; }
 
         protected string ShownText => AllowHtmlString ? Regex.Replace(Text ?? "", "<[^>]*>", "") : Text ?? "";
-        protected Font ShownFont => Appearance.GetFont(Font);
+        Font fitted;
+        protected Font ShownFont => fitted ?? Appearance.GetFont(Font);
 
         void Fit()
         {
             if (autoSizeMode == LabelAutoSizeMode.None || Parent == null) return;
+            fitted?.Dispose();
+            fitted = null;
             var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical) | TextFormatFlags.NoPadding;
             var img = ImageOptions.GetImage();
             var extra = img != null ? img.Width + 4 : 0;
@@ -962,13 +983,21 @@ namespace DevExpress.XtraEditors
             else if (Dock == DockStyle.None || Dock == DockStyle.Left || Dock == DockStyle.Right)
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
-                Size = new Size(s.Width + Padding.Horizontal + extra + 3, Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
+                var width = s.Width + Padding.Horizontal + extra + 3;
+                // A label held at the left ends where the next control in its row begins; its text is made smaller where it would run on.
+                var room = (Anchor & AnchorStyles.Left) == 0 ? width : Parent.Controls.Cast<Control>().Where(c => c != this && c.Left > Left && c.Left < Left + width && c.Top < Top + s.Height && c.Bottom > Top).Select(c => c.Left - Left).DefaultIfEmpty(width).Min();
+                var f = room < width ? FitFont(ShownFont, ShownText, room - (width - s.Width), flags & ~TextFormatFlags.WordBreak) : ShownFont;
+                if (f != ShownFont) fitted = f;
+                var size = new Size(Math.Min(width, room), Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
+                if (size != Size) Size = size; // the same size set again would move an anchored label
             }
         }
 
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Fit(); Invalidate(); }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Fit(); }
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); Fit(); }
+        // Shown, the label and the controls in its row are where the layout put them.
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Fit(); }
         protected override void OnResize(EventArgs e) { base.OnResize(e); if (autoSizeMode == LabelAutoSizeMode.Vertical) Fit(); Invalidate(); }
 
         protected override void OnPaint(PaintEventArgs e)
@@ -1214,7 +1243,7 @@ namespace DevExpress.XtraEditors
     /// <summary>A form with looks settings.</summary>
     public class XtraForm : Form
     {
-        public XtraForm() { IconOptions.Owner = this; }
+        public XtraForm() { IconOptions.Owner = this; Font = AppearanceObject.DefaultFont; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public FormIconOptions IconOptions { get; } = new FormIconOptions();
@@ -1222,10 +1251,18 @@ namespace DevExpress.XtraEditors
         public bool EnableAcrylicAccent { get; set; }
         public bool CloseBox { get => ControlBox; set => ControlBox = value; }
         protected override void OnLoad(EventArgs e) { Appearance.ApplyTo(this); base.OnLoad(e); }
+        // Mono's form clicks its AcceptButton on Enter only when that button keeps the focus, which a SimpleButton hands to its inner button.
+        protected override bool ProcessDialogKey(Keys keyData)
+        {
+            if (keyData != Keys.Enter || AcceptButton == null || ActiveControl is Button) return base.ProcessDialogKey(keyData);
+            AcceptButton.PerformClick();
+            return true;
+        }
     }
 
     public class XtraUserControl : UserControl
     {
+        public XtraUserControl() { Font = AppearanceObject.DefaultFont; }
         public UserLookAndFeel LookAndFeel { get; } = new UserLookAndFeel();
         public AppearanceObject Appearance { get; } = new AppearanceObject();
     }

@@ -238,14 +238,15 @@ namespace DevExpress.XtraTreeList
     {
         public bool ShowIndicator { get; set; } = true;
         public bool ShowRoot { get; set; } = true;
-        public bool ShowColumns { get; set; } = true;
+        public bool ShowColumns { get => showColumns; set { showColumns = value; Owner?.ViewChanged(); } }
+        bool showColumns = true, autoWidth = true;
         public bool ShowHorzLines { get; set; } = true;
         public bool ShowVertLines { get; set; } = true;
         public bool ShowButtons { get; set; } = true;
         public bool ShowCheckBoxes { get => checkBoxes; set { checkBoxes = value; Owner?.ViewChanged(); } }
         bool checkBoxes;
         internal TreeList Owner;
-        public bool AutoWidth { get; set; } = true;
+        public bool AutoWidth { get => autoWidth; set { autoWidth = value; Owner?.ViewChanged(); } }
         public DefaultBoolean ColumnHeaderAutoHeight { get; set; }
         public DefaultNodeCheckBoxStyle CheckBoxStyle { get; set; }
         public NodeCheckBoxStyle RootCheckBoxStyle { get; set; }
@@ -426,6 +427,7 @@ namespace DevExpress.XtraTreeList
             HideSelection = false;
             FullRowSelect = true;
             DrawMode = TreeViewDrawMode.OwnerDrawText;
+            headers.Tree = this;
         }
 
         public new TreeListNodes Nodes { get; }
@@ -653,9 +655,10 @@ namespace DevExpress.XtraTreeList
             if (cols.Count <= 1) { TextRenderer.DrawText(e.Graphics, e.Node.Text, Font, r, fore, TextFormatFlags.VerticalCenter | TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis); return; }
             int x = r.X;
             int indent = e.Bounds.X;
+            var widths = ColumnWidths(cols);
             for (int i = 0; i < cols.Count; i++)
             {
-                var w = i == 0 ? Math.Max(cols[0].Width - indent, 40) : cols[i].Width;
+                var w = i == 0 ? Math.Max(widths[0] - indent, 40) : widths[i];
                 if (i == cols.Count - 1) w = Math.Max(w, ClientSize.Width - x);
                 TextRenderer.DrawText(e.Graphics, n.GetDisplayText(cols[i]), Font, new Rectangle(x, r.Y, w, r.Height), fore, TextFormatFlags.VerticalCenter | TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis);
                 x += w;
@@ -668,7 +671,71 @@ namespace DevExpress.XtraTreeList
         {
             CheckBoxes = OptionsView.ShowCheckBoxes;
             if (update == 0) foreach (var n in AllNodes()) if (n.view != null) n.view.Text = NodeText(n);
+            PlaceHeaders();
             Invalidate();
+        }
+
+        // With AutoWidth the shown columns share the view's width in proportion to their widths.
+        int[] ColumnWidths(List<TreeListColumn> cols)
+        {
+            var total = cols.Sum(c => c.Width);
+            return cols.Select(c => OptionsView.AutoWidth && total > 0 ? c.Width * ClientSize.Width / total : c.Width).ToArray();
+        }
+
+        // ---- column headers ----
+        // A TreeView draws no headers: the tree list keeps a strip along its top edge out of its client area, and a
+        // header strip (a sibling control, just in front of it) is laid over that strip.
+
+        readonly ColumnHeaders headers = new ColumnHeaders();
+        int reserved;
+        int HeaderHeight => OptionsView.ShowColumns && ShownColumns.Any() ? Font.Height + 6 : 0;
+
+        protected override void WndProc(ref Message m)
+        {
+            base.WndProc(ref m);
+            if (m.Msg != 0x83) return; // WM_NCCALCSIZE: lParam starts with the client rectangle, its top at offset 4
+            reserved = HeaderHeight;
+            System.Runtime.InteropServices.Marshal.WriteInt32(m.LParam, 4, System.Runtime.InteropServices.Marshal.ReadInt32(m.LParam, 4) + reserved);
+        }
+
+        void PlaceHeaders()
+        {
+            if (Columns == null) return; // while the TreeView is made
+            if (IsHandleCreated && reserved != HeaderHeight) RecreateHandle();
+            var border = (Width - ClientSize.Width) / 2;
+            headers.Bounds = new Rectangle(Left + border, Top + border, ClientSize.Width, HeaderHeight);
+            headers.Visible = Visible && HeaderHeight > 0;
+            headers.Invalidate();
+        }
+
+        protected override void OnParentChanged(EventArgs e)
+        {
+            base.OnParentChanged(e);
+            headers.Parent = Parent;
+            Parent?.Controls.SetChildIndex(headers, Parent.Controls.GetChildIndex(this));
+            PlaceHeaders();
+        }
+        protected override void OnLocationChanged(EventArgs e) { base.OnLocationChanged(e); PlaceHeaders(); }
+        protected override void OnSizeChanged(EventArgs e) { base.OnSizeChanged(e); PlaceHeaders(); }
+        protected override void OnVisibleChanged(EventArgs e) { base.OnVisibleChanged(e); PlaceHeaders(); }
+
+        class ColumnHeaders : Control
+        {
+            internal TreeList Tree;
+            public ColumnHeaders() { SetStyle(ControlStyles.Selectable, false); }
+            protected override void OnPaint(PaintEventArgs e)
+            {
+                var cols = Tree.ShownColumns.ToList();
+                var widths = Tree.ColumnWidths(cols);
+                e.Graphics.Clear(SystemColors.Control);
+                for (int i = 0, x = 0; i < cols.Count; x += widths[i++])
+                {
+                    var r = new Rectangle(x, 0, i == cols.Count - 1 ? Math.Max(widths[i], Width - x) : widths[i], Height);
+                    ControlPaint.DrawBorder3D(e.Graphics, r, Border3DStyle.RaisedInner);
+                    r.Inflate(-4, 0);
+                    TextRenderer.DrawText(e.Graphics, cols[i].Caption, cols[i].AppearanceHeader.GetFont(Tree.Font), r, SystemColors.ControlText, TextFormatFlags.VerticalCenter | TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis);
+                }
+            }
         }
 
         /// <summary>Rebuilds the shown TreeNodes from the nodes (after a filter or a change of structure).</summary>
@@ -743,10 +810,11 @@ namespace DevExpress.XtraTreeList
                     : info.Location == TreeViewHitTestLocations.PlusMinus ? HitInfoType.Button
                     : info.Location == TreeViewHitTestLocations.Image ? HitInfoType.SelectImage : HitInfoType.Cell;
                 var cols = ShownColumns.ToList();
+                var widths = ColumnWidths(cols);
                 int x = t.Bounds.X;
                 for (int i = 0; i < cols.Count; i++)
                 {
-                    var w = i == 0 ? Math.Max(cols[0].Width - t.Bounds.X, 40) : cols[i].Width;
+                    var w = i == 0 ? Math.Max(widths[0] - t.Bounds.X, 40) : widths[i];
                     if (pt.X < x + w || i == cols.Count - 1) { hit.Column = cols[i]; break; }
                     x += w;
                 }

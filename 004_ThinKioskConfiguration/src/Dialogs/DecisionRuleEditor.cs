@@ -85,6 +85,9 @@ namespace ThinKiosk.Configuration.Dialogs
 		public DecisionRuleEditor(ProductType product, string title, IEditorBrowser<TConditionType> browser, Rule<TConditionType, TActionType> rule, Func<TActionType, TActionType, TActionType> combiner, Func<TActionType, TActionType, bool> comparitor)
 		{
 			InitializeComponent();
+			// Enter and Escape answer as OK and Cancel.
+			AcceptButton = sbOK;
+			CancelButton = sbCancel;
 
 			linkBrowser = browser;
 

@@ -133,6 +133,25 @@ namespace ThinKiosk.Tests.Editor
 
         static List<string> Answer(Action open, params Action<Form>[] steps) => Answer(open, DialogResult.Cancel, steps);
 
+        // Under Mono the drop-down's list raises DropDown again while it opens: it opens once, and the button picked in it is saved.
+        [Fact]
+        public void SessionSettingsMouseButtonDropDownOpensAndItsPickIsSaved()
+        {
+            var saved = Edit<SessionSettings>(Saveable(), page =>
+            {
+                Get<CheckEdit>(page, "ceMousePrimaryButton").Checked = true;
+                var combo = Get<ComboBoxEdit>(page, "cbeMousePrimaryButton");
+                var list = combo.Controls.OfType<ComboBox>().Single();
+                Assert.NotEqual(IntPtr.Zero, list.Handle);
+                list.DroppedDown = true; // the arrow's click
+                Assert.True(combo.IsPopupOpen);
+                list.SelectedIndex = 1;
+                list.DroppedDown = false;
+                Assert.False(combo.IsPopupOpen);
+            }).ComputerSettings.SessionSettings;
+            Assert.Equal((true, 1), (saved.MousePrimaryButton.Enabled, saved.MousePrimaryButton.Data));
+        }
+
         [Fact]
         public void SessionSettingsShowAndSaveVolumeScreensaverAndRehookWindows()
         {
