@@ -2,9 +2,10 @@
 // It listens on the pipe the kiosk processes connect to (CommsChannel.ServicePipeName) and answers
 // each IPCData command from the request, this machine, the account list beside it
 // (MachineService.Accounts.json, see Accounts.cs) and LocalProfile.json beside it (else the default
-// profile, as the shell runs on). Sign out and lock are sent to the session's processes, which carry
-// them out; restart and shut down are the machine's and are answered as not done, as is work that only
-// Windows does (firewall, Windows Update, display scaling, the Explorer shell); each is logged.
+// profile, as the shell runs on). Init is told when a shell starts and ends. Sign out and lock are sent
+// to Init, which carries them out; restart and shut down are the machine's and are answered as not done,
+// as is work that only Windows does (firewall, Windows Update, display scaling, the Explorer shell, the
+// service manager); each is logged.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -30,6 +31,10 @@ namespace MachineService
         static readonly List<CommsChannel> Clients = new List<CommsChannel>();
         /// <summary>The kiosk bar's channels: the bar asks for its profile with NotifyProfileRequest, the shell never does.</summary>
         static readonly HashSet<CommsChannel> Bars = new HashSet<CommsChannel>();
+        /// <summary>Init's channels: Init asks for its profile with ProfileRequest. A channel neither Init's nor the bar's is a shell's.</summary>
+        static readonly HashSet<CommsChannel> Inits = new HashSet<CommsChannel>();
+        /// <summary>Set while the service starts the shell again: Init hears of its end as a relaunch.</summary>
+        static bool _relaunching;
         static readonly Dictionary<string, IPCData> Status = new Dictionary<string, IPCData>();
         static Timer _repeatScan;
 
@@ -63,8 +68,10 @@ namespace MachineService
                 var server = new NamedPipeServerStream(pipeName, PipeDirection.InOut, NamedPipeServerStream.MaxAllowedServerInstances, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
                 server.WaitForConnection();
                 CommsChannel channel = null;
-                channel = new CommsChannel(server, () => { lock (Clients) { Clients.Remove(channel); Bars.Remove(channel); } }, data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
+                channel = new CommsChannel(server, () => Ended(channel), data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
                 lock (Clients) Clients.Add(channel);
+                _relaunching = false;
+                TellInit(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
             }
         }
 
@@ -101,8 +108,8 @@ namespace MachineService
                     reply.i1 = reply.i2 = (int)device.ProductType;
                     if (request.Command == IPCCommand.ProfileRequest)
                         Accounts.Read().FillSession(reply);
-                    else if (from != null)
-                        lock (Clients) Bars.Add(from);
+                    if (from != null)
+                        lock (Clients) (request.Command == IPCCommand.ProfileRequest ? Inits : Bars).Add(from);
                     break;
                 case IPCCommand.ValidateLogin:
                     Accounts.Read().ValidateLogin(request, reply);
@@ -173,14 +180,14 @@ namespace MachineService
                         key.SetValue("AutoAdminLogon", "0");
                     break;
                 case IPCCommand.DOPOWERACTION:
-                    // Sent to the asking process too: Init carries it out, and relays the secure desktop's requests.
-                    reply.Success = Power((PowerAction)request.i1, null);
+                    // Init carries it out, and relays the secure desktop's requests: sent to the asking Init too.
+                    reply.Success = Power((PowerAction)request.i1);
                     break;
                 case IPCCommand.ExecuteProfileChange:
                     // Kept by its kind (i1): 1 the task button state, 2 the power action the shell closes with (i2),
-                    // which is sent to the session's other processes (the shell carries out its own as it ends).
-                    Keep(request);
-                    if (request.i1 == 2) reply.Success = Power((PowerAction)request.i2, from);
+                    // which is sent to Init (the shell carries out its own as it ends); kept as refused when not done.
+                    if (request.i1 == 2) reply.Success = Power((PowerAction)request.i2);
+                    Keep(request, reply.Success);
                     break;
                 case IPCCommand.StatusCleanup:
                 case IPCCommand.EndConnectorSi2edSession:
@@ -201,7 +208,6 @@ namespace MachineService
                 case IPCCommand.SecurityCentreSettings:
                 case IPCCommand.TKInitExplorerRunning:
                 case IPCCommand.TKInitPersonalityStartingUI:
-                case IPCCommand.REQUEST_SEP_UNDO_ONCLOSE:
                     reply = Keep(request);
                     break;
                 case IPCCommand.Log:
@@ -226,8 +232,9 @@ namespace MachineService
                 case IPCCommand.ddrestart:
                 case IPCCommand.SetPrimaryDisplayScale:
                 case IPCCommand.TASK_EXPLORER:
+                case IPCCommand.REQUEST_SEP_UNDO_ONCLOSE:
                     reply.Success = false;
-                    Log(request.Command + ": Windows-only work (firewall, Windows Update, display driver, Explorer shell), not done on this machine");
+                    Log(request.Command + ": Windows-only work (firewall, Windows Update, display driver, Explorer shell, service manager), not done on this machine");
                     break;
                 default:
                     reply.Success = false;
@@ -249,13 +256,13 @@ namespace MachineService
             return TKProfile.Import(device.ProfileData, device.ProductType);
         }
 
-        /// <summary>A status report is kept under its command (and kind, i1, for the Security Centre reports and profile changes) and answered as taken.</summary>
-        static IPCData Keep(IPCData request)
+        /// <summary>A status report is kept under its command (and kind, i1, for the Security Centre reports and profile changes) and answered as taken, or as refused.</summary>
+        static IPCData Keep(IPCData request, bool success = true)
         {
             var name = request.Command + (request.Command == IPCCommand.SecurityCentreSettings || request.Command == IPCCommand.ExecuteProfileChange ? "." + request.i1 : "");
             lock (Status)
             {
-                request.Success = true;
+                request.Success = success;
                 Status[name] = request;
                 File.WriteAllText(Path.Combine(Folder, "MachineService.status.json"), JsonConvert.SerializeObject(Status, Formatting.Indented));
             }
@@ -283,13 +290,13 @@ namespace MachineService
 
         /// <summary>
         /// The session's user is excluded when one of the account's groups is among the profile's
-        /// excluded policy groups, or none is among its included ones; an Enterprise licence of the
-        /// served profile is needed, as for the shell's own group check.
+        /// excluded policy groups, or none is among its included ones; the served profile's licence must be
+        /// Enterprise, checked as the shell checks it (as ThinKiosk, whatever product the file names).
         /// </summary>
         static bool IsUserExcluded()
         {
             var device = ReadDeviceProfile();
-            var license = new LicenseHandler(device.ProductType == ProductType.None ? ProductType.ThinKiosk : device.ProductType, null);
+            var license = new LicenseHandler(ProductType.ThinKiosk, null);
             if (!license.ValidateLicense(device.LicenseString ?? "") || !license.IsEnterpriseLicensed)
             {
                 Log("Policy groups not applied: the profile is not Enterprise licensed");
@@ -351,23 +358,37 @@ namespace MachineService
         /// <summary>Closes the shell and starts it once again when every shell that took the close-down has ended; false when none took it.</summary>
         static bool RestartShell(CommsChannel except)
         {
+            _relaunching = true;
             var shells = CloseShell(except);
             if (shells.Count > 0)
                 Relaunch(() => { while (shells.Any(s => s.IsConnected)) Thread.Sleep(200); });
+            else
+                _relaunching = false;
             return shells.Count > 0;
         }
+
+        /// <summary>A channel has closed: when it was a shell's, Init is told of its end (b1 when the service starts it again).</summary>
+        static void Ended(CommsChannel channel)
+        {
+            bool shell;
+            lock (Clients) shell = Clients.Remove(channel) & !Bars.Remove(channel) & !Inits.Remove(channel);
+            if (shell) TellInit(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = _relaunching });
+        }
+
+        /// <summary>Tells Init, without waiting: it answers a relaunch's end only once its Relaunching panel has closed.</summary>
+        static void TellInit(IPCData data) => ThreadPool.QueueUserWorkItem(_ => PassOn(data, Inits.Contains));
 
         /// <summary>Whether the process runs: listed afresh, as Mono keeps answering GetProcessById for a process it has looked up.</summary>
         static bool Running(int processId) => Process.GetProcesses().Any(p => p.Id == processId);
 
         /// <summary>
-        /// Sign out and lock are the user session's: sent to its processes but <paramref name="except"/>, done when one
-        /// took it. Restart and shut down are the machine's, which this stand-in does not carry out.
+        /// Sign out and lock are the user session's: sent to Init, which carries them out, and answered with its
+        /// answer; not done without Init. Restart and shut down are the machine's, which this stand-in does not carry out.
         /// </summary>
-        static bool Power(PowerAction action, CommsChannel except)
+        static bool Power(PowerAction action)
         {
             if (action == PowerAction.Logoff || action == PowerAction.Lock)
-                return PassOn(new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)action }, c => c != except).Count > 0;
+                return PassOn(new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)action }, Inits.Contains).Count > 0;
             Log("Power action " + action + " not carried out: the machine's");
             return false;
         }
@@ -394,6 +415,7 @@ namespace MachineService
         /// <summary>Starts the shell again once the wait for its end returns.</summary>
         static void Relaunch(Action waitForEnd)
         {
+            _relaunching = true;
             new Thread(() =>
             {
                 waitForEnd();

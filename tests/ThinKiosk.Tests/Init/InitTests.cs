@@ -315,6 +315,110 @@ namespace ThinKiosk.Tests.Init
             AppInit.ThinKioskUIRunning = false;
         }
 
+        /// <summary>Init joined to the machine service stand-in serving the profile, known to it by its profile request.</summary>
+        static string InitWithTheService(TKProfile profile)
+        {
+            var pipe = ThinKiosk.Tests.MachineService.ServiceHost.Start(profile, "{}");
+            AppInit.ServiceComms = new ProcessComms(pipe, null, PipeCallbackService.PipeCallback);
+            AppInit.RequestProfile();
+            return pipe;
+        }
+
+        /// <summary>A shell on the service's pipe: it takes the close-down and then ends, as the shell does.</summary>
+        static CommsClient Shell(string pipe)
+        {
+            CommsClient shell = null;
+            shell = new CommsClient(pipe, null, data =>
+            {
+                if (JsonConvert.DeserializeObject<IPCData>(System.Text.Encoding.Unicode.GetString(data)).Command == IPCCommand.PipeRaiseCloseDown)
+                    Task.Delay(300).ContinueWith(_ => shell.Close());
+                return System.Text.Encoding.Unicode.GetBytes(JsonConvert.SerializeObject(new IPCData { Success = true }));
+            });
+            return shell;
+        }
+
+        static bool Eventually(Func<bool> condition, int seconds = 10)
+        {
+            for (var deadline = DateTime.Now.AddSeconds(seconds); DateTime.Now < deadline; Thread.Sleep(100))
+                if (condition()) return true;
+            return false;
+        }
+
+        // J026.7 with the service: a shell that connects is running for Init; a repeat scan's Close closes it, and Init goes on once the service tells of its end.
+        [Fact]
+        public void RepeatScanClosesTheShellThroughTheServiceAndInitGoesOnWhenItHasEnded()
+        {
+            var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+            profile.AccessPolicies.Enabled = true;
+            var rule = new PrileRex.Core.DecisionEngine.Configuration.Rule<APConditionType, ContinueAction> { Enabled = true, Name = "Repeat", Action = ContinueAction.Close, CustomData = "{\"IsRepeat\":true}" };
+            rule.Conditions.Add(new PrileRex.Core.DecisionEngine.Configuration.Condition<APConditionType> { Enabled = true, Type = APConditionType.DownloadSeconds, Operator = PrileRex.Core.DecisionEngine.Configuration.ConditionOperator.LessThan, Data = "1000" });
+            profile.AccessPolicies.Rules.Add(rule);
+            var pipe = InitWithTheService(profile);
+            Assert.True(APUserHandler.IsAccessPoliciesEnabled(true));
+            Shell(pipe);
+            Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
+            var lines = Logged(() =>
+            {
+                Send(new IPCData { Command = IPCCommand.INITREPEATSCAN, s1 = "[\"Repeat\"]" });
+                Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Close });
+                Eventually(() => AppInit.ThinKioskUIProcessEnded.WaitOne(0));
+                Thread.Sleep(500);
+            });
+            Assert.Contains(lines, l => l.EndsWith("Access policies - TK UI closed"));
+            AppInit.ServiceComms.Close();
+            APUserHandler.NotifyServiceScanComplete(ContinueAction.Continue);
+            AppInit.ThinKioskUIProcessEnded.Reset();
+            AppInit.ThinKioskUIRunning = false;
+            Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
+        }
+
+        // J026.5 with the service: a restart that the service carries out shows the Relaunching panel until the new shell connects.
+        [Fact]
+        public void RestartShowsTheRelaunchPanelUntilTheNewShellConnects()
+        {
+            SplashScreenManager.ShowForm(typeof(frmSplashScreen));
+            SplashScreenManager.CloseForm();
+            var pipe = InitWithTheService(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk));
+            Shell(pipe);
+            Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
+            Assert.True(AppInit.ServiceComms.ClientSend2(IPCCommand.RESTARTAPP)); // as Init asks on a profile change
+            var panel = Shown<frmReLaunchWait>(10);
+            Assert.NotNull(panel);
+            var shown = DateTime.Now;
+            var next = Shell(pipe);
+            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible) && DateTime.Now - shown < TimeSpan.FromSeconds(10));
+            next.Close();
+            AppInit.ServiceComms.Close();
+            AppInit.ThinKioskUIProcessEnded.Reset();
+            AppInit.ThinKioskUIRunning = false;
+        }
+
+        // J026 with the service and J010.5: the lock screen's Sign out that Init relays reaches Init's sign-out (Windows' shutdown.exe);
+        // on a host with no Init it is answered not done.
+        [Fact]
+        public void LockScreenSignOutIsCarriedOutByInitAndNotDoneWithoutIt()
+        {
+            InitWithTheService(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk));
+            var request = System.Text.Encoding.Unicode.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)PowerAction.Logoff }));
+            IPCData reply = null;
+            var lines = Logged(() => reply = JsonConvert.DeserializeObject<IPCData>(System.Text.Encoding.Unicode.GetString(AppInit.ServiceComms.RawSend(request))));
+            Assert.True(reply.Success);
+            Assert.Contains(lines, l => l.Contains("shutdown.exe /l /f"));
+            AppInit.ServiceComms.Close();
+            Thread.Sleep(1000); // the service sees Init's end
+
+            var id = "CacheSize=" + (uint)Guid.NewGuid().GetHashCode();
+            ThinKiosk.Tests.MachineService.ServiceHost.Start(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk), "{}", id);
+            typeof(ThinKiosk.SecureDesktop.AppFrame.CommandLineHelper).GetProperty("Id").SetValue(null, id);
+            try
+            {
+                Assert.True(ThinKiosk.SecureDesktop.AppFrame.CommsHelper.Initialise(out _, out _));
+                var signOut = new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)PowerAction.Logoff };
+                Assert.False(ThinKiosk.SecureDesktop.AppFrame.CommsHelper.SendCommandWithResult(ref signOut));
+            }
+            finally { ThinKiosk.SecureDesktop.AppFrame.CommsHelper.Dispose(); }
+        }
+
         // J026.3: remote control asks the user; declined, no offer is made; accepted, the invitation stops at Windows' msra (a host), reported as failed.
         [Fact]
         public void RemoteControlAsksTheUserAndAcceptedRunsUpToRemoteAssistance()

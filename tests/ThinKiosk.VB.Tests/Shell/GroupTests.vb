@@ -41,6 +41,31 @@ Namespace Shell
             End Try
         End Sub
 
+        ' The machine service applies the policy groups with the licence checked as the shell checks it: a profile
+        ' file that names another product (12, whose licence needs no key) does not pass it, so no group applies.
+        <Fact>
+        Public Sub ProfileFileProductTypePassesNoLicenceCheckForThePolicyGroups()
+            Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "ms-" & Guid.NewGuid().ToString("N"))
+            IO.Directory.CreateDirectory(folder)
+            Dim profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk)
+            profile.Administration.ExcludedPolicyGroups.Enabled = True
+            profile.Administration.ExcludedPolicyGroups.Data.Add("Kiosk Staff")
+            IO.File.WriteAllText(IO.Path.Combine(folder, "LocalProfile.json"), Newtonsoft.Json.JsonConvert.SerializeObject(New PrileRex.Management.Interface.DeviceProfile With {.ProductType = CType(12, ProductType), .ProfileData = TKProfile.Export(profile)}))
+            IO.File.WriteAllText(IO.Path.Combine(folder, "MachineService.Accounts.json"), "{'Session':'kiosk.user','Users':[{'User':'kiosk.user','Groups':['Kiosk Staff']}]}")
+            Global.MachineService.Program.Folder = folder
+            Dim pipe = "ms-test-" & Guid.NewGuid().ToString("N")
+            Dim server As New System.Threading.Thread(Sub() Global.MachineService.Program.Serve(pipe)) With {.IsBackground = True}
+            server.Start()
+            System.Threading.Thread.Sleep(300)
+            Dim client As New [Shared].Comms.CommsClient(pipe, Nothing, Nothing)
+            Try
+                ProcessComms.ServiceComms = New ProcessComms(AddressOf client.Send)
+                Assert.False(Startup.doinclusionexclusions(Nothing))
+            Finally
+                client.Close()
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
