@@ -274,10 +274,11 @@ namespace ThinKiosk.Tests.KioskBarCore
 
         /// <summary>
         /// J007.7: the bar's tray shows the icons the tray list keeps as they are added, changed
-        /// and removed; a click goes to the icon's owner, and none when the profile blocks it.
+        /// and removed; a click, and a key of the icon its owner focuses, go to the icon's owner,
+        /// and none when the profile blocks it.
         /// </summary>
         [Fact]
-        public void TheBarsTrayShowsTheKeptIconsAndPassesClicksToTheirOwnersUnlessBlocked()
+        public void TheBarsTrayShowsTheKeptIconsAndPassesClicksAndKeysToTheirOwnersUnlessBlocked()
         {
             BarThread.Run(() =>
             {
@@ -303,6 +304,16 @@ namespace ThinKiosk.Tests.KioskBarCore
                             Assert.Null(Record.Exception(() => MouseDown(icon, press)));
                         }
 
+                        // the owner gives the focus back to its icon, whose keys go to the owner
+                        volume.NotifySetFocus();
+                        Assert.True(BarThread.PumpUntil(() => icon.Focused));
+                        var enter = new KeyEventArgs(Keys.Return);
+                        BarThread.AssertStopsAtUser32("PostMessage", Record.Exception(() => KeyDown(icon, enter)));
+                        using (BarThread.Settings(("BlockTrayInteraction", true)))
+                        {
+                            Assert.Null(Record.Exception(() => KeyDown(icon, enter)));
+                        }
+
                         volume.StateMask = NotifyIconStateFlags.Hidden;
                         volume.State = NotifyIconStateFlags.Hidden;
                         volume.NotifyModify();
@@ -310,45 +321,6 @@ namespace ThinKiosk.Tests.KioskBarCore
 
                         icons.Remove(volume);
                         Assert.Empty(Descendants(bar).OfType<PictureBox>());
-                    }
-                    finally
-                    {
-                        bar.Dispose();
-                    }
-                }
-            });
-        }
-
-        /// <summary>
-        /// J007.7: an owner gives the focus back to its tray icon, and the focused icon passes its
-        /// keys to the owner; none when the profile blocks tray interaction.
-        /// </summary>
-        [Fact]
-        public void AnOwnerFocusesItsTrayIconWhoseKeysGoToItUnlessBlocked()
-        {
-            BarThread.Run(() =>
-            {
-                using (BarThread.Settings(("ShowSystemTray", true)))
-                {
-                    var icons = new NotificationInformationCollection();
-                    var bar = new KioskBarWindow(BarThread.Display(Screen1), icons);
-                    try
-                    {
-                        bar.Show();
-                        BarThread.PumpUntil(() => bar.Visible);
-                        var network = new NotificationInformation(new IntPtr(0x802), 1) { Icon = SystemIcons.Application, ToolTip = "Network" };
-                        icons.Add(network);
-                        var icon = Descendants(bar).OfType<PictureBox>().Single();
-
-                        network.NotifySetFocus();
-                        Assert.True(BarThread.PumpUntil(() => icon.Focused));
-
-                        var enter = new KeyEventArgs(Keys.Return);
-                        BarThread.AssertStopsAtUser32("PostMessage", Record.Exception(() => KeyDown(icon, enter)));
-                        using (BarThread.Settings(("BlockTrayInteraction", true)))
-                        {
-                            Assert.Null(Record.Exception(() => KeyDown(icon, enter)));
-                        }
                     }
                     finally
                     {
