@@ -69,7 +69,7 @@ namespace DevExpress.Utils
 
         /// <summary>The forms' font. The designers lay out for a font whose average character is 6x13 pixels; Mono's sans font
         /// measures 7x14 at 8.25 pt, so its size steps down until it measures as theirs.</summary>
-        public static Font DefaultFont { get; set; } = FitDefaultFont();
+        internal static Font DefaultFont { get; } = FitDefaultFont();
 
         static Font FitDefaultFont()
         {
