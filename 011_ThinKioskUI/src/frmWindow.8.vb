@@ -185,7 +185,8 @@ Partial Class frmWindow
                         lp = _connectorCredentials.password
                         ld = _connectorCredentials.domain
                         _connectorCredentials = Nothing
-                        _thinkioskConector.Logout()
+                        ' A failed logon has ended an earlier one's connectors: the shell logs that one off too.
+                        If _connectorLoggedOn Then ConnectorLogoff() Else _thinkioskConector.Logout()
                         If AsyncError IsNot Nothing Then
                             XtraMessageBox.Show(Strings.LDAPCredentialError & " " & AsyncError, Strings.ErrorEnumResources, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             ' A password change is offered only when LDAP integration is enabled,
@@ -278,7 +279,7 @@ Partial Class frmWindow
         ' clicked again only when explicit credentials were used. Zero resources with no errors
         ' goes to the Else branch and adds no tiles.
         If AsyncResources.Count = 0 And _thinkioskConector.Exceptions.Count > 0 Then
-            _thinkioskConector.Logout()
+            If _connectorLoggedOn Then ConnectorLogoff() Else _thinkioskConector.Logout()
             If _connectorCredentials IsNot Nothing And TKProfile.Applications.LoginOptions.ShowAfterFailedLogin Then
                 bbiReceiverLogin.PerformClick()
             End If

@@ -231,11 +231,24 @@ Namespace Shell
         End Sub
 
         ' A second logon with no logoff before it (as Subscribe and the retry after a password change
-        ' start one) lists only the new user's resources, once: the earlier user's tiles go.
+        ' start one) lists only the new user's resources, once: the earlier user's tiles go. One that
+        ' every broker refuses (an authentication failure of bad credentials) has ended the earlier
+        ' logon, so it leaves the shell as its logoff does: no tiles, no user, logged off.
         <Fact>
         Public Sub SecondLogonWithoutLogoffListsOnlyItsOwnUsersResourcesOnce()
             Using f = NewWindow()
                 LogOn(f)
+                Drive(f, Sub() f.ConnectorDoLogon(New ThinKiosk.UI.Variables.LogonAPIObject("bob", "wrong", "CORP")), Answer("", "", New List(Of String)))
+
+                Dim connector = CType(GetType(frmWindow).GetField("_thinkioskConector", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ThinKiosk.Connector.TSConnector)
+                Assert.True(connector.AuthenticationFailedAllConnectors)
+                Assert.Equal(PrileRex.Connector2.AuthFailedReason.BadCredentials, connector.AuthenticationFailedReason)
+                Assert.Equal({GetType(PrileRex.Connector2.AuthenticationException), GetType(PrileRex.Connector2.AuthenticationException)}, connector.Exceptions.Select(Function(e) e.Exception.GetType()))
+                Assert.Empty(f.tgResources.Items)
+                Assert.Empty(f.tgRemoteApps.Items)
+                Assert.Equal(ThinKiosk.UI.Variables.sfReceiverCaption, f.BSISFUsername.Caption)
+                Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, f.bbiReceiverLogin.Visibility)
+
                 Drive(f, Sub() f.ConnectorDoLogon(New ThinKiosk.UI.Variables.LogonAPIObject("bob", "Kiosk-2", "CORP")), Answer("", "", New List(Of String)))
 
                 Assert.Equal({"Feed:Office Desktop", "Store:Office Desktop"}, Tiles(f.tgResources))
@@ -245,10 +258,12 @@ Namespace Shell
         End Sub
 
         ' With connector logons checked at the directory (LDAP integration), a logon the directory
-        ' does not confirm (none answers here) is refused with its reason before any broker is asked.
+        ' does not confirm (none answers here) is refused with its reason before any broker is asked;
+        ' the earlier user's logon, which it ended, is logged off.
         <Fact>
         Public Sub LogonTheDirectoryDoesNotConfirmIsRefusedBeforeTheBrokers()
             Using f = NewWindow()
+                LogOn(f)
                 With Globals.TKProfile.Applications.LDAPIntegration
                     .Enabled = True
                     .ValidateConnectorLogins = True
