@@ -440,7 +440,7 @@ namespace ThinKiosk.Configuration.Dialogs
 
 		private void cbeConditionType_SelectedIndexChanged(object sender, EventArgs e)
 		{
-			cbeOperator.LoadFromEnum<ConditionOperator>(Product, cbeConditionType.ToEnum<TConditionType>().ToType());
+			cbeOperator.LoadFromEnum<ConditionOperator>(Product, new object[] { cbeConditionType.ToEnum<TConditionType>().ToType() });
 
 			if(linkBrowser != null)
 			{

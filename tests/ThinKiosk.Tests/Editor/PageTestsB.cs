@@ -10,6 +10,7 @@ using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
+using PrileRex.Core.ComponentModel;
 using PrileRex.Core.DataTypes;
 using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.ExecutionProtection.AEP.Configuration;
@@ -620,17 +621,22 @@ namespace ThinKiosk.Tests.Editor
             Click(dialog, "sbAdd");
         }
 
+        // A condition offers the operators that its value type allows, and the one picked is saved with it.
         [Fact]
-        public void RuleWithAParentRuleIsPreviewedAndSaved()
+        public void RuleWithAParentRuleIsPreviewedAndSavedWithThePickedOperator()
         {
             var profile = Saveable();
             profile.EndPointSecurity.AEP.Enabled = true;
             int previewBoxes = 0;
+            string[] offered = null;
             var saved = Edit<ApplicationExecutionPrevention>(profile, page => Answer(() => Press(page, "tsmiRulesAdd_Click"),
                 dialog =>
                 {
                     Get<TextEdit>(dialog, "teRuleName").Text = "Block games";
                     Get<ComboBoxEdit>(dialog, "cbeRuleAction").SetValue(AEPRuleAction.Block);
+                    Get<ComboBoxEdit>(dialog, "cbeConditionType").SetValue(AEPConditionType.ImageName);
+                    offered = Get<ComboBoxEdit>(dialog, "cbeOperator").Properties.Items.Cast<string>().ToArray();
+                    Get<ComboBoxEdit>(dialog, "cbeOperator").SetValue(ConditionOperator.IsNot);
                     AddCondition(dialog, AEPConditionType.ImageName, "solitaire.exe");
                     Click(dialog, "sbParentAdd");
                 },
@@ -641,7 +647,8 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal(2, previewBoxes); // the program's conditions and its parent's
             var rule = saved.Rules.Single();
             Assert.Equal(("Block games", AEPRuleAction.Block), (rule.Name, rule.Action));
-            Assert.Equal(new[] { (AEPConditionType.ImageName, "solitaire.exe") }, rule.Conditions.Select(c => (c.Type, c.Data)));
+            Assert.Equal(typeof(ConditionOperator).GetVisibleValues<ConditionOperator>(ValueTypes.String).GetDescriptions(), offered);
+            Assert.Equal(new[] { (AEPConditionType.ImageName, ConditionOperator.IsNot, "solitaire.exe") }, rule.Conditions.Select(c => (c.Type, c.Operator, c.Data)));
             var parentRule = JsonConvert.DeserializeObject<Rule<AEPConditionType, AEPRuleAction>>(rule.Extender.FirstOrDefault(RuleExtenderTypes.ParentRuleData));
             Assert.Equal(("Block games Parent Rule", "explorer.exe"), (parentRule.Name, parentRule.Conditions.Single().Data));
         }

@@ -254,6 +254,7 @@ Namespace Shell
                     Assert.Equal("Lobby", about.lcProfileName.Text)
                     Assert.Equal("7", about.lcProfileRevision.Text)
                     Assert.Contains(about.lv.Items.Cast(Of ListViewItem), Function(i) i.Text.EndsWith("ThinKiosk.exe") AndAlso i.SubItems(1).Text <> "")
+                    Assert.DoesNotContain(about.GroupControl4.Controls.Cast(Of Control), Function(c) c.Text.StartsWith("Label"))
                 End Using
             End Using
         End Sub
