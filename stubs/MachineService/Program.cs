@@ -31,8 +31,10 @@ namespace MachineService
         static readonly List<CommsChannel> Clients = new List<CommsChannel>();
         /// <summary>The kiosk bar's channels: the bar asks for its profile with NotifyProfileRequest, the shell never does.</summary>
         static readonly HashSet<CommsChannel> Bars = new HashSet<CommsChannel>();
-        /// <summary>Init's channels: Init asks for its profile with ProfileRequest. A channel neither Init's nor the bar's is a shell's.</summary>
+        /// <summary>Init's channels: Init asks for its profile with ProfileRequest.</summary>
         static readonly HashSet<CommsChannel> Inits = new HashSet<CommsChannel>();
+        /// <summary>The shells' channels: the shell asks for no profile, so a channel whose first request is another is a shell's.</summary>
+        static readonly HashSet<CommsChannel> Shells = new HashSet<CommsChannel>();
         /// <summary>Set while the service starts the shell again: Init hears of its end as a relaunch.</summary>
         static bool _relaunching;
         static readonly Dictionary<string, IPCData> Status = new Dictionary<string, IPCData>();
@@ -68,10 +70,11 @@ namespace MachineService
                 var server = new NamedPipeServerStream(pipeName, PipeDirection.InOut, NamedPipeServerStream.MaxAllowedServerInstances, PipeTransmissionMode.Byte, PipeOptions.Asynchronous);
                 server.WaitForConnection();
                 CommsChannel channel = null;
-                channel = new CommsChannel(server, () => Ended(channel), data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
-                lock (Clients) Clients.Add(channel);
-                _relaunching = false;
-                TellInit(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
+                lock (Clients)
+                {
+                    channel = new CommsChannel(server, () => Ended(channel), data => Encoding.GetBytes(Answer(Encoding.GetString(data), channel)));
+                    Clients.Add(channel);
+                }
             }
         }
 
@@ -99,6 +102,7 @@ namespace MachineService
             // The shell's unlock sends the password the user typed (s1): no file keeps it.
             if (request.Command == IPCCommand.ADMINACTION) request.s1 = null;
             Log($"{request.Command} i1={request.i1} i2={request.i2} s1={request.s1}");
+            if (from != null) Identify(request.Command, from);
             switch (request.Command)
             {
                 case IPCCommand.ProfileRequest:
@@ -108,8 +112,6 @@ namespace MachineService
                     reply.i1 = reply.i2 = (int)device.ProductType;
                     if (request.Command == IPCCommand.ProfileRequest)
                         Accounts.Read().FillSession(reply);
-                    if (from != null)
-                        lock (Clients) (request.Command == IPCCommand.ProfileRequest ? Inits : Bars).Add(from);
                     break;
                 case IPCCommand.ValidateLogin:
                     Accounts.Read().ValidateLogin(request, reply);
@@ -352,8 +354,11 @@ namespace MachineService
             return took;
         }
 
-        /// <summary>Sends the close-down to the shell, neither the asker nor the kiosk bar; returns the channels of the shells that took it.</summary>
-        static List<CommsChannel> CloseShell(CommsChannel except) => PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, c => c != except && !Bars.Contains(c));
+        /// <summary>
+        /// Sends the close-down to the shells, also one still starting (which has sent no request yet), neither to the asker,
+        /// Init nor the kiosk bar; returns the channels of the shells that took it.
+        /// </summary>
+        static List<CommsChannel> CloseShell(CommsChannel except) => PassOn(new IPCData { Command = IPCCommand.PipeRaiseCloseDown }, c => c != except && !Bars.Contains(c) && !Inits.Contains(c));
 
         /// <summary>Closes the shell and starts it once again when every shell that took the close-down has ended; false when none took it.</summary>
         static bool RestartShell(CommsChannel except)
@@ -371,12 +376,46 @@ namespace MachineService
         static void Ended(CommsChannel channel)
         {
             bool shell;
-            lock (Clients) shell = Clients.Remove(channel) & !Bars.Remove(channel) & !Inits.Remove(channel);
-            if (shell) TellInit(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = _relaunching });
+            lock (Clients) shell = Clients.Remove(channel) & !Bars.Remove(channel) & !Inits.Remove(channel) & Shells.Remove(channel);
+            if (shell) TellInit(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = _relaunching }, Inits.Contains);
         }
 
-        /// <summary>Tells Init, without waiting: it answers a relaunch's end only once its Relaunching panel has closed.</summary>
-        static void TellInit(IPCData data) => ThreadPool.QueueUserWorkItem(_ => PassOn(data, Inits.Contains));
+        /// <summary>
+        /// A channel's first request shows whose it is: Init asks for its profile with ProfileRequest, the kiosk bar with
+        /// NotifyProfileRequest, the shell asks for none. Init is told of a shell (THINKIOSKUI_LAUNCHED), and an Init that
+        /// joins while a shell runs is told of it.
+        /// </summary>
+        static void Identify(IPCCommand first, CommsChannel channel)
+        {
+            var kind = first == IPCCommand.ProfileRequest ? Inits : first == IPCCommand.NotifyProfileRequest ? Bars : Shells;
+            lock (Clients)
+            {
+                if (!Clients.Contains(channel) || Inits.Contains(channel) || Bars.Contains(channel) || Shells.Contains(channel)) return;
+                kind.Add(channel);
+                if (kind == Bars || kind == Inits && Shells.Count == 0) return;
+            }
+            if (kind == Shells) _relaunching = false;
+            TellInit(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED }, c => kind == Shells ? Inits.Contains(c) : c == channel);
+        }
+
+        /// <summary>
+        /// Tells the Init processes chosen, without holding the caller. Init answers a relaunch's end (b1) only once its
+        /// Relaunching panel has closed, which the next shell's THINKIOSKUI_LAUNCHED does: that answer is not waited for,
+        /// so that the announcement goes at once.
+        /// </summary>
+        static void TellInit(IPCData data, Func<CommsChannel, bool> to) => ThreadPool.QueueUserWorkItem(_ =>
+        {
+            if (!data.b1)
+            {
+                PassOn(data, to);
+                return;
+            }
+            CommsChannel[] inits;
+            lock (Clients) inits = Clients.Where(to).ToArray();
+            foreach (var init in inits)
+                init.Send(Encoding.GetBytes(JsonConvert.SerializeObject(data)), 1);
+            Log($"{data.Command} b1 sent to {inits.Length} Init process(es): the Relaunching panel shows until a shell is announced, and Init answers once it has closed");
+        });
 
         /// <summary>Whether the process runs: listed afresh, as Mono keeps answering GetProcessById for a process it has looked up.</summary>
         static bool Running(int processId) => Process.GetProcesses().Any(p => p.Id == processId);

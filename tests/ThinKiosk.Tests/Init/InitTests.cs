@@ -296,35 +296,19 @@ namespace ThinKiosk.Tests.Init
             return lines;
         }
 
-        // J006.5: the shell's relaunch shows the modal "Relaunching" panel; the service's "launched" closes it well before its 15 s.
-        [Fact]
-        public void RelaunchPanelShowsWhileTheShellRestartsAndClosesOnceItHasLaunched()
+        /// <summary>Init joined to the machine service stand-in on the pipe, known to it by its profile request.</summary>
+        static string InitWithTheService(string pipe)
         {
-            // As in Init, the splash's UI thread has come and gone before the shell relaunches.
-            SplashScreenManager.ShowForm(typeof(frmSplashScreen));
-            SplashScreenManager.CloseForm();
-            var launching = Task.Factory.StartNew(() => Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING, b1 = true }), TaskCreationOptions.LongRunning);
-            var panel = Shown<frmReLaunchWait>(10);
-            Assert.NotNull(panel);
-            Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
-            Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
-            Assert.True(launching.Wait(3000));
-            Assert.True(launching.Result.Success);
-            Assert.True(AppInit.ThinKioskUIRunning);
-            AppInit.ThinKioskUIProcessEnded.Reset();
-            AppInit.ThinKioskUIRunning = false;
-        }
-
-        /// <summary>Init joined to the machine service stand-in serving the profile, known to it by its profile request.</summary>
-        static string InitWithTheService(TKProfile profile)
-        {
-            var pipe = ThinKiosk.Tests.MachineService.ServiceHost.Start(profile, "{}");
             AppInit.ServiceComms = new ProcessComms(pipe, null, PipeCallbackService.PipeCallback);
             AppInit.RequestProfile();
             return pipe;
         }
 
-        /// <summary>A shell on the service's pipe: it takes the close-down and then ends, as the shell does.</summary>
+        static string InitWithTheService(TKProfile profile) => InitWithTheService(ThinKiosk.Tests.MachineService.ServiceHost.Start(profile, "{}"));
+
+        static void Request(CommsChannel channel, IPCCommand command) => channel.Send(System.Text.Encoding.Unicode.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 5000);
+
+        /// <summary>A shell on the service's pipe, known to it by its first request (the shell's first, the broker status): it takes the close-down and then ends, as the shell does.</summary>
         static CommsClient Shell(string pipe)
         {
             CommsClient shell = null;
@@ -334,6 +318,7 @@ namespace ThinKiosk.Tests.Init
                     Task.Delay(300).ContinueWith(_ => shell.Close());
                 return System.Text.Encoding.Unicode.GetBytes(JsonConvert.SerializeObject(new IPCData { Success = true }));
             });
+            Request(shell, IPCCommand.GetBrokerStatus);
             return shell;
         }
 
@@ -344,7 +329,7 @@ namespace ThinKiosk.Tests.Init
             return false;
         }
 
-        // J026.7 with the service: a shell that connects is running for Init; a repeat scan's Close closes it, and Init goes on once the service tells of its end.
+        // J026.7 with the service: a shell that runs when Init joins is running for Init; a repeat scan's Close closes it, and Init goes on once the service tells of its end.
         [Fact]
         public void RepeatScanClosesTheShellThroughTheServiceAndInitGoesOnWhenItHasEnded()
         {
@@ -353,9 +338,10 @@ namespace ThinKiosk.Tests.Init
             var rule = new PrileRex.Core.DecisionEngine.Configuration.Rule<APConditionType, ContinueAction> { Enabled = true, Name = "Repeat", Action = ContinueAction.Close, CustomData = "{\"IsRepeat\":true}" };
             rule.Conditions.Add(new PrileRex.Core.DecisionEngine.Configuration.Condition<APConditionType> { Enabled = true, Type = APConditionType.DownloadSeconds, Operator = PrileRex.Core.DecisionEngine.Configuration.ConditionOperator.LessThan, Data = "1000" });
             profile.AccessPolicies.Rules.Add(rule);
-            var pipe = InitWithTheService(profile);
-            Assert.True(APUserHandler.IsAccessPoliciesEnabled(true));
+            var pipe = ThinKiosk.Tests.MachineService.ServiceHost.Start(profile, "{}");
             Shell(pipe);
+            InitWithTheService(pipe);
+            Assert.True(APUserHandler.IsAccessPoliciesEnabled(true));
             Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
             var lines = Logged(() =>
             {
@@ -372,22 +358,29 @@ namespace ThinKiosk.Tests.Init
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
         }
 
-        // J026.5 with the service: a restart that the service carries out shows the Relaunching panel until the new shell connects.
+        // J026.5 and J006.5 with the service: the kiosk bar is no shell; a restart that the service carries out shows the modal
+        // "Relaunching" panel until the new shell connects, well before its 15 s.
         [Fact]
         public void RestartShowsTheRelaunchPanelUntilTheNewShellConnects()
         {
+            // As in Init, the splash's UI thread has come and gone before the shell relaunches.
             SplashScreenManager.ShowForm(typeof(frmSplashScreen));
             SplashScreenManager.CloseForm();
             var pipe = InitWithTheService(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk));
+            var bar = new CommsClient(pipe, null, null);
+            Request(bar, IPCCommand.NotifyProfileRequest);
+            Assert.False(Eventually(() => AppInit.ThinKioskUIRunning, 1));
             Shell(pipe);
             Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
             Assert.True(AppInit.ServiceComms.ClientSend2(IPCCommand.RESTARTAPP)); // as Init asks on a profile change
             var panel = Shown<frmReLaunchWait>(10);
             Assert.NotNull(panel);
-            var shown = DateTime.Now;
+            Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
             var next = Shell(pipe);
-            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible) && DateTime.Now - shown < TimeSpan.FromSeconds(10));
+            var connected = DateTime.Now;
+            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible) && DateTime.Now - connected < TimeSpan.FromSeconds(2));
             next.Close();
+            bar.Close();
             AppInit.ServiceComms.Close();
             AppInit.ThinKioskUIProcessEnded.Reset();
             AppInit.ThinKioskUIRunning = false;
@@ -407,8 +400,9 @@ namespace ThinKiosk.Tests.Init
             AppInit.ServiceComms.Close();
             Thread.Sleep(1000); // the service sees Init's end
 
+            // No Init, but a shell that takes whatever it is sent.
             var id = "CacheSize=" + (uint)Guid.NewGuid().GetHashCode();
-            ThinKiosk.Tests.MachineService.ServiceHost.Start(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk), "{}", id);
+            var shell = Shell(ThinKiosk.Tests.MachineService.ServiceHost.Start(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk), "{}", id));
             typeof(ThinKiosk.SecureDesktop.AppFrame.CommandLineHelper).GetProperty("Id").SetValue(null, id);
             try
             {
@@ -416,7 +410,11 @@ namespace ThinKiosk.Tests.Init
                 var signOut = new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)PowerAction.Logoff };
                 Assert.False(ThinKiosk.SecureDesktop.AppFrame.CommsHelper.SendCommandWithResult(ref signOut));
             }
-            finally { ThinKiosk.SecureDesktop.AppFrame.CommsHelper.Dispose(); }
+            finally
+            {
+                ThinKiosk.SecureDesktop.AppFrame.CommsHelper.Dispose();
+                shell.Close();
+            }
         }
 
         // J026.3: remote control asks the user; declined, no offer is made; accepted, the invitation stops at Windows' msra (a host), reported as failed.

@@ -124,16 +124,18 @@ namespace ThinKiosk.Tests.KioskBarCore
                 DebugHelper.InitializeLogging();
                 Assert.True(File.Exists(LogFile));
                 DebugHelper.Enabled = false;
+                Assert.False(File.Exists(LogFile));
+                var files = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + Process.GetCurrentProcess().Id + "/fd") { UseShellExecute = false, RedirectStandardOutput = true });
+                Assert.DoesNotContain(LogFile, files.StandardOutput.ReadToEnd());
             }
             finally
             {
+                // Logging on again, as the tests after this one find it; the log that this opens on the test's logger is closed.
+                DebugHelper.Enabled = true;
+                Logger.CLogger.DisableFileTracing();
                 Logger.CLogger = logger;
                 Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config);
             }
-
-            Assert.False(File.Exists(LogFile));
-            var files = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + Process.GetCurrentProcess().Id + "/fd") { UseShellExecute = false, RedirectStandardOutput = true });
-            Assert.DoesNotContain(LogFile, files.StandardOutput.ReadToEnd());
         }
     }
 }

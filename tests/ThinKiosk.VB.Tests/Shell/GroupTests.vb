@@ -52,17 +52,15 @@ Namespace Shell
             profile.Administration.ExcludedPolicyGroups.Data.Add("Kiosk Staff")
             IO.File.WriteAllText(IO.Path.Combine(folder, "LocalProfile.json"), Newtonsoft.Json.JsonConvert.SerializeObject(New PrileRex.Management.Interface.DeviceProfile With {.ProductType = CType(12, ProductType), .ProfileData = TKProfile.Export(profile)}))
             IO.File.WriteAllText(IO.Path.Combine(folder, "MachineService.Accounts.json"), "{'Session':'kiosk.user','Users':[{'User':'kiosk.user','Groups':['Kiosk Staff']}]}")
+            Dim served = Global.MachineService.Program.Folder
+            Dim comms = ProcessComms.ServiceComms
             Global.MachineService.Program.Folder = folder
-            Dim pipe = "ms-test-" & Guid.NewGuid().ToString("N")
-            Dim server As New System.Threading.Thread(Sub() Global.MachineService.Program.Serve(pipe)) With {.IsBackground = True}
-            server.Start()
-            System.Threading.Thread.Sleep(300)
-            Dim client As New [Shared].Comms.CommsClient(pipe, Nothing, Nothing)
             Try
-                ProcessComms.ServiceComms = New ProcessComms(AddressOf client.Send)
+                ProcessComms.ServiceComms = New ProcessComms(Function(data, timeout) System.Text.Encoding.Unicode.GetBytes(Global.MachineService.Program.Answer(System.Text.Encoding.Unicode.GetString(data))))
                 Assert.False(Startup.doinclusionexclusions(Nothing))
             Finally
-                client.Close()
+                Global.MachineService.Program.Folder = served
+                ProcessComms.ServiceComms = comms
             End Try
         End Sub
 
