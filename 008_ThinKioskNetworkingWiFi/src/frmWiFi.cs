@@ -13,7 +13,7 @@ namespace ThinKiosk.WiFi
     {
         readonly ListBox _adapters = new ListBox { Dock = DockStyle.Fill, IntegralHeight = false };
         readonly Button _disconnect = new Button { Text = "Disconnect", Dock = DockStyle.Bottom };
-        readonly LinkLabel _openConnections = new LinkLabel { Text = "Open network connections", Dock = DockStyle.Bottom, TextAlign = ContentAlignment.MiddleCenter };
+        readonly LinkLabel _openConnections = new LinkLabel { Text = "Open network connections", Dock = DockStyle.Bottom, TextAlign = ContentAlignment.MiddleLeft };
 
         /// <param name="closeOnDeactivate">The picker closes as soon as it loses focus (as a drop-down of the pull-down bar).</param>
         public frmWiFi(bool dontAllowChanges, int x, int y, bool wifiAvailable, bool hideOpenConnectionsLink, bool closeOnDeactivate)

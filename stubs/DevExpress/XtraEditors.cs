@@ -44,9 +44,41 @@ namespace DevExpress.XtraEditors
         public virtual void BeginInit() { }
         public virtual void EndInit() { }
 
+        // A control held at its parent's left ends at the parent's right edge (a page can be narrower than the designer's) as it is shown
+        // and as its parent is resized, and takes its own width again where the parent has room.
+        Control resizedParent;
+        int widthBeforeNarrowed = -1;
+        bool narrowing;
+        protected override void OnParentChanged(EventArgs e)
+        {
+            base.OnParentChanged(e);
+            if (resizedParent != null) resizedParent.Resize -= ParentResized;
+            resizedParent = Parent;
+            if (resizedParent != null) resizedParent.Resize += ParentResized;
+        }
+        void ParentResized(object sender, EventArgs e) { if (IsHandleCreated) FitToParent(); }
+        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); FitToParent(); }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if (!narrowing) widthBeforeNarrowed = -1; }
+        internal virtual void FitToParent()
+        {
+            var width = widthBeforeNarrowed >= 0 ? widthBeforeNarrowed : Width;
+            var room = Math.Max(1, ParentRoom(width));
+            narrowing = true;
+            try { Width = room; } finally { narrowing = false; }
+            widthBeforeNarrowed = room < width ? width : -1;
+        }
+
+        /// <summary>The room from the left of a control held at its parent's left to the parent's edge (where the parent does not scroll), at most width.</summary>
+        internal int ParentRoom(int width) =>
+            Parent == null || Dock != DockStyle.None || (Anchor & AnchorStyles.Left) == 0 || Parent is ScrollableControl s && s.AutoScroll ? width : Math.Min(width, Parent.ClientSize.Width - Left);
+
+        /// <summary>The room from the left of a control held at its parent's left to the next control in its row, at most width.</summary>
+        internal int RowRoom(int width, int height) =>
+            Parent == null || (Anchor & AnchorStyles.Left) == 0 ? width : Parent.Controls.Cast<Control>().Where(c => c != this && c.Left > Left && c.Left < Left + width && c.Top < Top + height && c.Bottom > Top).Select(c => c.Left - Left).DefaultIfEmpty(width).Min();
+
         /// <summary>The font for text that must fit in room pixels: Mono's sans font runs wider than the designers' one, so where
         /// the text overruns, its size steps down (to three quarters at most).</summary>
-        protected static Font FitFont(Font font, string text, int room, TextFormatFlags flags = TextFormatFlags.Default)
+        internal static Font FitFont(Font font, string text, int room, TextFormatFlags flags = TextFormatFlags.Default)
         {
             var f = font;
             for (var size = font.Size - 0.25f; room > 0 && size >= font.Size * 0.75f && TextRenderer.MeasureText(text, f, Size.Empty, flags).Width > room; size -= 0.25f)
@@ -696,8 +728,19 @@ namespace DevExpress.XtraEditors
             return b;
         }
         public CheckEdit() { base.EditValue = false; ShowValue(); }
-        // The caption is made smaller where it would run past the box (Mono's check box puts 19 pixels before its text).
-        protected override void ApplyAppearance() { base.ApplyAppearance(); if (Editor != null) Editor.Font = FitFont(Properties.Appearance.GetFont(Font), Properties.Caption ?? "", Width - 19); }
+        // The caption is made smaller where it would run past the box (Mono's check box puts 19 pixels before its text); the font it made before is disposed.
+        Font captionFont;
+        protected override void ApplyAppearance()
+        {
+            base.ApplyAppearance();
+            if (Editor == null) return;
+            var font = Properties.Appearance.GetFont(Font);
+            var fitted = FitFont(font, Properties.Caption ?? "", Width - 19);
+            if (fitted != font && font != Font && font != Properties.Appearance.Font) font.Dispose();
+            Editor.Font = fitted;
+            if (captionFont != fitted) captionFont?.Dispose();
+            captionFont = fitted != Font && fitted != Properties.Appearance.Font ? fitted : null;
+        }
         protected override void OnResize(EventArgs e) { base.OnResize(e); ApplyAppearance(); }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); ApplyAppearance(); }
         protected override void EditorChanged() { }
@@ -719,7 +762,7 @@ namespace DevExpress.XtraEditors
             else if (radio) { radio = false; SetEditor(CreateEditor()); }
             if (Editor != null) Editor.Text = Properties.Caption;
             ShowValue();
-            if (Properties.AutoWidth && Editor != null && IsHandleCreated) Width = TextRenderer.MeasureText(Properties.Caption, Font).Width + 24;
+            if (Properties.AutoWidth && Editor != null && IsHandleCreated) Width = RowRoom(TextRenderer.MeasureText(Properties.Caption, Font).Width + 24, Height);
         }
 
         protected override void ShowValueInEditor(object value)
@@ -786,7 +829,7 @@ namespace DevExpress.XtraEditors
             Table.SuspendLayout();
             Table.Controls.Clear();
             int n = Properties.Items.Count;
-            int cols = Properties.Columns > 0 ? Properties.Columns : (Width >= Height * 2 ? Math.Max(1, n) : 1);
+            int cols = Properties.Columns > 0 ? Math.Min(Properties.Columns, Math.Max(1, n)) : (Width >= Height * 2 ? Math.Max(1, n) : 1);
             int rows = Math.Max(1, (n + cols - 1) / cols);
             Table.ColumnStyles.Clear(); Table.RowStyles.Clear();
             Table.ColumnCount = cols; Table.RowCount = rows;
@@ -964,18 +1007,28 @@ namespace DevExpress.XtraEditors
 
         protected string ShownText => AllowHtmlString ? Regex.Replace(Text ?? "", "<[^>]*>", "") : Text ?? "";
         Font fitted;
-        protected Font ShownFont => fitted ?? Appearance.GetFont(Font);
+        protected Font ShownFont => fitted ?? Appearance.GetFont(base.Font);
+        /// <summary>The font the text is drawn with: the label's font with its Appearance, made smaller where the text is fitted.</summary>
+        public override Font Font { get => ShownFont; set => base.Font = value; }
 
         void Fit()
         {
-            if (autoSizeMode == LabelAutoSizeMode.None || Parent == null) return;
+            if (Parent == null) return;
             fitted?.Dispose();
             fitted = null;
-            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical) | TextFormatFlags.NoPadding;
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding;
             var img = ImageOptions.GetImage();
             var extra = img != null ? img.Width + 4 : 0;
+            // A fixed-size label whose text runs past its box (less the 3 pixels right-aligned text keeps free) is drawn smaller.
+            if (autoSizeMode == LabelAutoSizeMode.None)
+            {
+                var box = new Size(Math.Max(1, Width - Padding.Horizontal - extra - 3), int.MaxValue);
+                if (TextRenderer.MeasureText(ShownText, ShownFont, box, flags).Height <= Height - Padding.Vertical) return;
+                var f = FitFont(ShownFont, ShownText, box.Width, flags & ~TextFormatFlags.WordBreak);
+                if (f != ShownFont) fitted = f;
+            }
             // Docked to the top or bottom edge, the label's height follows its text.
-            if (autoSizeMode == LabelAutoSizeMode.Vertical || Dock == DockStyle.Top || Dock == DockStyle.Bottom)
+            else if (autoSizeMode == LabelAutoSizeMode.Vertical || Dock == DockStyle.Top || Dock == DockStyle.Bottom)
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, new Size(Math.Max(1, Width - Padding.Horizontal - extra), int.MaxValue), flags);
                 Height = Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical;
@@ -984,8 +1037,8 @@ namespace DevExpress.XtraEditors
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
                 var width = s.Width + Padding.Horizontal + extra + 3;
-                // A label held at the left ends where the next control in its row begins; its text is made smaller where it would run on.
-                var room = (Anchor & AnchorStyles.Left) == 0 ? width : Parent.Controls.Cast<Control>().Where(c => c != this && c.Left > Left && c.Left < Left + width && c.Top < Top + s.Height && c.Bottom > Top).Select(c => c.Left - Left).DefaultIfEmpty(width).Min();
+                // A label held at the left ends where the next control in its row begins or its parent ends; its text is made smaller where it would run on.
+                var room = RowRoom(ParentRoom(width), s.Height);
                 var f = room < width ? FitFont(ShownFont, ShownText, room - (width - s.Width), flags & ~TextFormatFlags.WordBreak) : ShownFont;
                 if (f != ShownFont) fitted = f;
                 var size = new Size(Math.Min(width, room), Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
@@ -996,9 +1049,9 @@ namespace DevExpress.XtraEditors
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Fit(); Invalidate(); }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Fit(); }
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); Fit(); }
-        // Shown, the label and the controls in its row are where the layout put them.
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); Fit(); }
-        protected override void OnResize(EventArgs e) { base.OnResize(e); if (autoSizeMode == LabelAutoSizeMode.Vertical) Fit(); Invalidate(); }
+        // Shown, and as its parent is resized, the label and the controls in its row are where the layout put them.
+        internal override void FitToParent() => Fit();
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if (autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) Fit(); Invalidate(); }
 
         protected override void OnPaint(PaintEventArgs e)
         {
@@ -1008,7 +1061,10 @@ namespace DevExpress.XtraEditors
             var img = ImageOptions.GetImage();
             if (img != null) { e.Graphics.DrawImage(img, r.X, r.Y + (r.Height - img.Height) / 2, img.Width, img.Height); r.X += img.Width + 4; r.Width -= img.Width + 4; }
             var fore = Enabled ? (Appearance.ForeColor.IsEmpty ? ForeColor : Appearance.ForeColor) : SystemColors.GrayText;
-            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None);
+            // Text starts at the label's left edge, in the width it was measured in (Mono's renderer would indent it 3 pixels);
+            // Mono draws right-aligned text up to 3 pixels past its box, so that box ends 3 pixels earlier.
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding;
+            if ((flags & TextFormatFlags.Right) != 0) r.Width -= 3;
             TextRenderer.DrawText(e.Graphics, ShownText, ShownFont, r, fore, flags);
             if (LineVisible) e.Graphics.DrawLine(SystemPens.ControlDark, 0, Height - 1, Width, Height - 1);
         }
@@ -1250,7 +1306,18 @@ namespace DevExpress.XtraEditors
         public FormBorderEffect FormBorderEffect { get; set; }
         public bool EnableAcrylicAccent { get; set; }
         public bool CloseBox { get => ControlBox; set => ControlBox = value; }
-        protected override void OnLoad(EventArgs e) { Appearance.ApplyTo(this); base.OnLoad(e); }
+        protected override void OnLoad(EventArgs e)
+        {
+            Appearance.ApplyTo(this);
+            // A dialog shown with no owner is centred on the active window (under Xvfb, with no window manager, the last one shown), as on Windows.
+            var active = ActiveForm ?? Application.OpenForms.Cast<Form>().LastOrDefault(f => f != this && f.Visible);
+            if (Modal && Owner == null && StartPosition == FormStartPosition.CenterParent && active != null && active != this)
+            {
+                StartPosition = FormStartPosition.Manual;
+                Location = new Point(active.Left + (active.Width - Width) / 2, active.Top + (active.Height - Height) / 2);
+            }
+            base.OnLoad(e);
+        }
         // Mono's form clicks its AcceptButton on Enter only when that button keeps the focus, which a SimpleButton hands to its inner button.
         protected override bool ProcessDialogKey(Keys keyData)
         {
