@@ -138,8 +138,17 @@ namespace DevExpress.XtraBars
         internal virtual ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
             ToolStripItem t = inMenu ? (ToolStripItem)new ToolStripMenuItem() : new ToolStripButton();
-            t.Click += (s, e) => PerformClick(link);
+            t.Click += (s, e) => { CloseMenus(t); PerformClick(link); };
             return t;
+        }
+
+        /// <summary>Closes the menus (or overflow) that a clicked item shows in before the item runs.</summary>
+        internal static void CloseMenus(ToolStripItem t)
+        {
+            var menu = t.GetCurrentParent() as ToolStripDropDown;
+            if (menu == null || !menu.Visible) return;
+            for (var d = menu; d != null; d = d.OwnerItem?.GetCurrentParent() as ToolStripDropDown) d.Close(ToolStripDropDownCloseReason.ItemClicked);
+            Application.DoEvents(); // the windows under the menus are drawn again before the item runs (a screenshot, a dialog)
         }
 
         internal virtual void UpdateView(ToolStripItem t, BarItemLink link, bool inMenu, bool large)
@@ -192,6 +201,7 @@ namespace DevExpress.XtraBars
                 d.ButtonClick += (s, e) => { if (ActAsDropDown) d.ShowDropDown(); else PerformClick(link); };
                 d.DropDownOpening += (s, e) => DropDownControl.Fill(d.DropDownItems);
                 d.DropDownItems.Add(new ToolStripSeparator());
+                d.Disposed += (s, e) => d.DropDown.Dispose();
                 OpenWhereItFits(d);
                 return d;
             }
@@ -241,7 +251,7 @@ namespace DevExpress.XtraBars
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
             var l = new ToolStripLabel();
-            l.Click += (s, e) => PerformClick(link);
+            l.Click += (s, e) => { CloseMenus(l); PerformClick(link); };
             return l;
         }
     }
@@ -271,6 +281,7 @@ namespace DevExpress.XtraBars
             d.DropDownOpening += (s, e) => { Popup?.Invoke(this, EventArgs.Empty); ItemLinks.Fill(d.DropDownItems); };
             d.DropDownClosed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);
             d.Click += (s, e) => base.PerformClick(link);
+            d.Disposed += (s, e) => d.DropDown.Dispose();
             OpenWhereItFits(d);
             return d;
         }
@@ -324,6 +335,8 @@ namespace DevExpress.XtraBars
                 face.Controls.Add(editor);
             }
             var host = new ToolStripControlHost(face);
+            // disposed with its strip or menu; from the finalizer Mono's host would dispose the editor and lay the strip out after the display has closed
+            GC.SuppressFinalize(host);
             if (face == editor) { host.AutoSize = false; host.Size = editor.Size; }
             return host;
         }
@@ -599,6 +612,10 @@ namespace DevExpress.XtraBars
         protected override void OnLayout(LayoutEventArgs e)
         {
             base.OnLayout(e);
+            // Mono sizes an item when its face changes, not when it joins this strip (whose image scaling the item then takes): size those laid out at another width again
+            var stale = Items.Cast<ToolStripItem>().Where(i => i.AutoSize && !(i is ToolStripControlHost) && i.Placement == ToolStripItemPlacement.Main && i.Width != i.GetPreferredSize(Size.Empty).Width).ToList();
+            foreach (var i in stale) i.Size = i.Size;
+            if (stale.Count > 0) base.OnLayout(e);
             var right = DefaultPadding.Right + (OverflowButton.Visible ? OverflowButton.Width : 0);
             if (Padding.Right != right) Padding = new Padding(Padding.Left, Padding.Top, right, Padding.Bottom);
         }
@@ -652,7 +669,7 @@ namespace DevExpress.XtraBars
             var count = bar.Strip.Items.Count;
             bar.ItemLinks.Fill(bar.Strip.Items, inMenu: false);
             foreach (var l in bar.ItemLinks.Skip(count > 0 ? bar.ItemLinks.Count : 0)) bar.RaiseLinkAdded(l);
-            if (bar.DockStyle == BarDockStyle.Top || bar.DockStyle == BarDockStyle.Bottom) dock.Height = Math.Max(dock.Height, bar.Strip.PreferredSize.Height);
+            if (bar.DockStyle == BarDockStyle.Top || bar.DockStyle == BarDockStyle.Bottom) dock.Height = Bars.Where(b => b.Strip?.Parent == dock).Max(b => b.Strip.PreferredSize.Height);
         }
     }
 

@@ -235,12 +235,14 @@ Namespace Shell
             Try
                 Using f = NewWindow()
                     Dim before = f.bbiLangFrench
+                    Dim shutdownPlace = f.bbiShutdown.Links(0).Bounds
                     f.bbiLangFrench.PerformClick()
                     f.tmrTicker.Stop() ' restarted by the rebuild
                     Assert.Equal("fr", Registry.CurrentUser.OpenSubKey("Software\ThinKiosk").GetValue("LastLanguage"))
                     Assert.Equal("fr", Thread.CurrentThread.CurrentUICulture.Name)
                     Assert.NotSame(before, f.bbiLangFrench)
                     Assert.Equal(f.bbiLangFrench.Caption, f.bsiLang.Hint)
+                    Assert.Equal(shutdownPlace, f.bbiShutdown.Links(0).Bounds) ' the rebuilt ribbon keeps each item's place
                 End Using
                 ' A later start with RetainLastLanguage takes it up again.
                 Thread.CurrentThread.CurrentUICulture = Globalization.CultureInfo.GetCultureInfo("en-US")
