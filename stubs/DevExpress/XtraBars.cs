@@ -127,12 +127,14 @@ namespace DevExpress.XtraBars
         /// <summary>Placeholder art (no pixel drawn) is no face: the item shows its caption beside it.</summary>
         static bool Blank(Image img) => img is Bitmap b && Enumerable.Range(0, b.Width * b.Height).All(i => b.GetPixel(i % b.Width, i / b.Width).A == 0);
 
-        /// <summary>Opens a bar item's drop-down above the item where it does not fit below it on the screen.</summary>
+        /// <summary>Opens a bar item's drop-down above the item where it does not fit below it on the screen, and left of its right edge.</summary>
         internal static void OpenWhereItFits(ToolStripDropDownItem d) => d.DropDown.Opened += (s, e) =>
         {
             if (d.IsOnDropDown || d.Owner == null) return;
             var item = d.Owner.RectangleToScreen(d.Bounds);
-            if (item.Bottom + d.DropDown.Height > Screen.FromControl(d.Owner).WorkingArea.Bottom) d.DropDown.Top = item.Top - d.DropDown.Height;
+            var area = Screen.FromControl(d.Owner).WorkingArea;
+            if (item.Bottom + d.DropDown.Height > area.Bottom) d.DropDown.Top = item.Top - d.DropDown.Height;
+            if (d.DropDown.Right > area.Right) d.DropDown.Left = area.Right - d.DropDown.Width;
         };
 
         internal virtual ToolStripItem CreateView(BarItemLink link, bool inMenu)
