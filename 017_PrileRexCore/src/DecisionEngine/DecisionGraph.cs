@@ -238,7 +238,7 @@ namespace PrileRex.Core.DecisionEngine
                                 // never reaches the compile step.
                                 if (this.NotifyRuleProcessingComplete(RuleCompletionEvent.Error, rule, source, e))
                                 {
-                                    results[rule.RuleType].Add(e.ExceptionResult);
+                                    lock (results) results[rule.RuleType].Add(e.ExceptionResult);
                                     this.ApplicationLog.Write("Rule validation result: action=" + PrileRex.Core.ComponentModel.EditorDescriptionAttributeExtender.GetDescription(this.ExceptionAction), "Validate");
                                 }
                             }
@@ -248,7 +248,7 @@ namespace PrileRex.Core.DecisionEngine
                                 // result it set on the context.
                                 if (eventToFire == RuleCompletionEvent.Matched || eventToFire == RuleCompletionEvent.MatchedExtender || e.HasResult)
                                 {
-                                    results[rule.RuleType].Add(e.Result);
+                                    lock (results) results[rule.RuleType].Add(e.Result);
                                     this.ApplicationLog.Write("Rule validation result: action=" + PrileRex.Core.ComponentModel.EditorDescriptionAttributeExtender.GetDescription(e.Result), "Validate");
                                 }
                             }

@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using Microsoft.Win32;
 using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.ExecutionProtection.AEP;
@@ -71,11 +72,17 @@ namespace ThinKiosk.Tests.ExecutionProtection
         }
 
         [Fact]
-        public void ProcessMatchingTwoRulesGetsTheUnionOfTheirFlags()
+        public void ProcessMatchingManyRulesGetsTheUnionOfTheirFlags()
         {
             Assert.Equal(PESRuleAction.CreateThread | PESRuleAction.VirtualMemoryRead, ValidateProcess(new ProcessProperties { IsServiceProcess = true },
                 Rule(PESRuleAction.CreateThread, PESConditionType.ImageName, ConditionOperator.EndsWith, "eptool.exe"),
                 Rule(PESRuleAction.VirtualMemoryRead, PESConditionType.IsServiceProcess, ConditionOperator.Is, "true")));
+
+            // the rules run on the thread pool: each validation keeps every matched rule's flag
+            var flags = Enumerable.Range(1, 8).Select(bit => (PESRuleAction)(1u << bit)).ToArray();
+            var rules = flags.Select(flag => Rule(flag, PESConditionType.ImageName, ConditionOperator.EndsWith, "eptool.exe")).ToArray();
+            for (int run = 0; run < 100; run++)
+                Assert.Equal(flags.Aggregate((all, flag) => all | flag), ValidateProcess(new ProcessProperties(), rules));
         }
 
         [Fact]

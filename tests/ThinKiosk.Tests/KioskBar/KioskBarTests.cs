@@ -184,8 +184,9 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.8: a blocked balloon times out straight away; a shown one first names its owner's
-        /// program; the balloon window signals when shown and when its close button is clicked.
+        /// J007.8: a blocked balloon's owner is sent its timeout straight away; a shown one first
+        /// names its owner's program; the balloon window signals when shown and when its close
+        /// button is clicked.
         /// </summary>
         [Fact]
         public void BalloonsTimeOutWhenBlockedAndTheBalloonWindowSignalsShowAndClose()
@@ -193,13 +194,11 @@ namespace ThinKiosk.Tests.KioskBarCore
             BarThread.Run(() =>
             {
                 var blocked = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Done" };
-                bool timedOut = false;
-                blocked.TimeOut += (s, e) => timedOut = true;
                 using (BarThread.Settings(("BlockBalloonTips", true)))
                 {
-                    Assert.True(BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x701), 1) { BalloonTip = blocked }));
+                    // the owner is sent the timeout through user32
+                    BarThread.AssertStopsAtUser32("PostMessage", Record.Exception(() => BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x701), 1) { BalloonTip = blocked })));
                 }
-                Assert.True(timedOut);
 
                 var tip = new NotificationBalloonTip { InfoTipTitle = "Update ready", InfoTip = "Restart to finish", Flags = NotifyIconInfoTipFlags.Info };
                 BarThread.AssertStopsAtUser32("GetWindowThreadProcessId", Record.Exception(() => BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x702), 2) { BalloonTip = tip })));

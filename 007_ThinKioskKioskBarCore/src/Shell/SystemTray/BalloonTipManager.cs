@@ -39,7 +39,7 @@ namespace ThinKiosk.KioskBar.Core.Shell.SystemTray
             if (ConfigurationHelper.BlockBalloonTips)
             {
                 // All balloon tips are blocked, send a timeout to the owner
-                notification.BalloonTip.SignalTimeOut();
+                notification.SendBalloonTipActivityMessage(BalloonTipActivityMessage.TimeOut, Point.Empty);
                 handled = true;
             }
             else if (position >= 0)
