@@ -1132,6 +1132,7 @@ namespace DevExpress.XtraEditors
             button.MouseLeave += (s, e) => OnMouseLeave(e);
             button.MouseHover += (s, e) => OnMouseHover(e);
             button.MouseMove += (s, e) => OnMouseMove(e);
+            button.Paint += (s, e) => { if (Html) DrawHtml(e.Graphics); };
             Controls.Add(button);
             Appearance.Changed += (s, e) => ApplyLooks();
             ImageOptions.Changed = ShowImage;
@@ -1148,13 +1149,53 @@ namespace DevExpress.XtraEditors
         public PaintStyles PaintStyle { get; set; }
         public DefaultBoolean ShowFocusRectangle { get; set; }
         public BorderStyles ButtonStyle { get; set; }
-        public DefaultBoolean AllowHtmlDraw { get; set; }
+        public DefaultBoolean AllowHtmlDraw { get => allowHtmlDraw; set { allowHtmlDraw = value; button.Text = ButtonText; button.Invalidate(); } }
+        DefaultBoolean allowHtmlDraw;
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
         public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
 
-        public override string Text { get => base.Text; set { base.Text = value; button.Text = value; } }
-        protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = Text; }
+        bool Html => allowHtmlDraw == DefaultBoolean.True;
+        // A caption drawn with HTML is painted over the button by DrawHtml, not by the button.
+        string ButtonText => Html ? "" : Text;
+        public override string Text { get => base.Text; set { base.Text = value; button.Text = ButtonText; } }
+        protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); button.Text = ButtonText; button.Invalidate(); }
+
+        static readonly Regex HtmlPart = new Regex("<(/?)([a-z]+)[^>]*>|[^<]+|<", RegexOptions.IgnoreCase);
+
+        // The markup the captions use: <b>...</b> is bold, <p/> and <br> start a new line; other tags are left out.
+        void DrawHtml(Graphics g)
+        {
+            var lines = new List<List<(string Text, bool Bold)>> { new List<(string, bool)>() };
+            var bold = false;
+            foreach (Match m in HtmlPart.Matches(Text ?? ""))
+            {
+                var tag = m.Groups[2].Value.ToLowerInvariant();
+                if (!m.Groups[2].Success) lines[lines.Count - 1].Add((m.Value, bold));
+                else if (tag == "b") bold = m.Groups[1].Value == "";
+                else if ((tag == "p" || tag == "br") && m.Groups[1].Value == "") lines.Add(new List<(string, bool)>());
+            }
+            var img = button.Image;
+            var area = Rectangle.Inflate(button.ClientRectangle, -4, -2);
+            if (img != null) { var indent = img.Width + 4 + ImageOptions.ImageToTextIndent; area.X += indent; area.Width -= indent; }
+            var flags = TextFormatFlags.NoPadding | TextFormatFlags.NoPrefix | TextFormatFlags.SingleLine | TextFormatFlags.EndEllipsis;
+            var fore = Enabled ? button.ForeColor : SystemColors.GrayText;
+            using (var boldFont = new Font(button.Font, button.Font.Style | FontStyle.Bold))
+            {
+                var h = boldFont.Height;
+                var y = area.Y + (area.Height - lines.Count * h) / 2;
+                foreach (var line in lines)
+                {
+                    var widths = line.Select(r => TextRenderer.MeasureText(g, r.Text, r.Bold ? boldFont : button.Font, Size.Empty, flags).Width).ToList();
+                    var align = Appearance.TextOptions.HAlignment;
+                    var x = align == HorzAlignment.Near ? area.X : align == HorzAlignment.Far ? area.Right - widths.Sum() : area.X + (area.Width - widths.Sum()) / 2;
+                    x = Math.Max(x, area.X);
+                    for (int i = 0; i < line.Count && x < area.Right; x += widths[i++])
+                        TextRenderer.DrawText(g, line[i].Text, line[i].Bold ? boldFont : button.Font, new Rectangle(x, y, area.Right - x, h), fore, flags | TextFormatFlags.VerticalCenter);
+                    y += h;
+                }
+            }
+        }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
 

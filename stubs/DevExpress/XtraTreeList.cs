@@ -228,7 +228,7 @@ namespace DevExpress.XtraTreeList
     public enum DrawFocusRectStyle { None, CellFocus, RowFocus, RowFullFocus, Selected }
     public enum ShowFilterPanelMode { Default, ShowAlways, Never }
     public enum NodeCheckBoxStyle { Default, Check, Radio }
-    public enum DefaultNodeCheckBoxStyle { Check, Radio }
+    public enum DefaultNodeCheckBoxStyle { Default, Check, Radio }
     public enum DragNodesMode { None, Single, Multiple }
     public enum DropNodesMode { Default, Standard, Advanced }
     public enum TreeListViewStyle { Default, TreeList, TreeView }
@@ -237,7 +237,8 @@ namespace DevExpress.XtraTreeList
     public class TreeListOptionsView
     {
         public bool ShowIndicator { get; set; } = true;
-        public bool ShowRoot { get; set; } = true;
+        public bool ShowRoot { get => showRoot; set { showRoot = value; Owner?.ViewChanged(); } }
+        bool showRoot = true;
         public bool ShowColumns { get => showColumns; set { showColumns = value; Owner?.ViewChanged(); } }
         bool showColumns = true, autoWidth = true;
         public bool ShowHorzLines { get; set; } = true;
@@ -248,8 +249,12 @@ namespace DevExpress.XtraTreeList
         internal TreeList Owner;
         public bool AutoWidth { get => autoWidth; set { autoWidth = value; Owner?.ViewChanged(); } }
         public DefaultBoolean ColumnHeaderAutoHeight { get; set; }
-        public DefaultNodeCheckBoxStyle CheckBoxStyle { get; set; }
-        public NodeCheckBoxStyle RootCheckBoxStyle { get; set; }
+        // A check box style of Check (every node's, or the top level's) shows check boxes, as ShowCheckBoxes does.
+        public DefaultNodeCheckBoxStyle CheckBoxStyle { get => checkBoxStyle; set { checkBoxStyle = value; Owner?.ViewChanged(); } }
+        public NodeCheckBoxStyle RootCheckBoxStyle { get => rootCheckBoxStyle; set { rootCheckBoxStyle = value; Owner?.ViewChanged(); } }
+        DefaultNodeCheckBoxStyle checkBoxStyle;
+        NodeCheckBoxStyle rootCheckBoxStyle;
+        internal bool CheckBoxesShown => checkBoxes || checkBoxStyle == DefaultNodeCheckBoxStyle.Check || rootCheckBoxStyle == NodeCheckBoxStyle.Check;
         public DrawFocusRectStyle FocusRectStyle { get; set; }
         public ShowFilterPanelMode ShowFilterPanelMode { get; set; }
     }
@@ -669,7 +674,8 @@ namespace DevExpress.XtraTreeList
 
         internal void ViewChanged()
         {
-            CheckBoxes = OptionsView.ShowCheckBoxes;
+            CheckBoxes = OptionsView.CheckBoxesShown;
+            ShowRootLines = OptionsView.ShowRoot;
             if (update == 0) foreach (var n in AllNodes()) if (n.view != null) n.view.Text = NodeText(n);
             PlaceHeaders();
             Invalidate();

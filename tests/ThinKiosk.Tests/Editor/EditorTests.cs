@@ -110,9 +110,13 @@ namespace ThinKiosk.Tests.Editor
                 editor.LoadProfile("Source", 1, "", TKProfile.Export(source));
                 var wizard = new ImportExportWizard((Dictionary<ProfileTabControl, string>)Call(editor, "GetExportDictionary"));
                 Call(wizard, "SelectExportPages", false);
-                var tree = Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
-                foreach (var node in tree.Nodes.Cast<DevExpress.XtraTreeList.Nodes.TreeListNode>())
-                    tree.SetNodeCheckState(node, node[0] is ThinKiosk.Configuration.ProfileTabs.Appearance || node[0] is LockScreen ? CheckState.Checked : CheckState.Unchecked);
+                // The pages are picked by their check boxes, as the user clicks them; each tick re-checks Next.
+                var boxes = (TreeView)Find<DevExpress.XtraTreeList.TreeList>(wizard, "tlObjects");
+                Assert.True(boxes.CheckBoxes);
+                Assert.False(Find<SimpleButton>(wizard, "ButtonNext").Enabled);
+                foreach (TreeNode box in boxes.Nodes)
+                    box.Checked = ((DevExpress.XtraTreeList.Nodes.TreeListNode)box.Tag)[0] is ThinKiosk.Configuration.ProfileTabs.Appearance || ((DevExpress.XtraTreeList.Nodes.TreeListNode)box.Tag)[0] is LockScreen;
+                Assert.True(Find<SimpleButton>(wizard, "ButtonNext").Enabled);
                 Call(wizard, "WriteExportPagesFile", file);
             });
             Assert.StartsWith("#", File.ReadAllText(file));
