@@ -175,8 +175,9 @@ Module DesktopHandler
     Public DesktopElapsedTime As Integer = 50
 
     ''' <summary>
-    ''' A process ID that can no longer be found counts as ended. Removal happens after the loop, so
-    ''' the end event fires on a later call, once the list is empty.
+    ''' A process ID that can no longer be found, or whose process has exited, counts as ended.
+    ''' Removal happens after the loop, so the end event fires on a later call, once the list is
+    ''' empty.
     ''' </summary>
     Sub scrubdesktopslist()
         Dim scrubbed As New List(Of DesktopObject)
@@ -197,7 +198,7 @@ Module DesktopHandler
                         remoteprocess = Nothing
                     End Try
 
-                    If remoteprocess Is Nothing Then
+                    If remoteprocess Is Nothing OrElse remoteprocess.HasExited Then
 
                         Misc.Writelog("Scrubbed process: " & dsk.DesktopID & " From desktop list", 3)
 

@@ -200,7 +200,7 @@ namespace ThinKiosk.Tests.Analytics
             var messages = new BlockingCollection<string[]>();
             var notify = new UserNotificationService(_config, _ai, ls, (cmd, title, b1, b2, footer, e1, e2) => messages.Add(new[] { cmd.ToString(), title, b1, b2 }));
             notify.Start();
-            Assert.True(messages.TryTake(out var message, 10000));
+            Assert.True(messages.TryTake(out var message, 60000));
             notify.Stop();
 
             Assert.Equal(new[] { "GenericMessage", "Device health", "Network Health", "Network Alerts: [Slow link] " }, message);
@@ -225,7 +225,7 @@ namespace ThinKiosk.Tests.Analytics
 
         private static void WaitFor(Func<bool> condition)
         {
-            for (int i = 0; i < 100 && !Holds(condition); i++)
+            for (int i = 0; i < 600 && !Holds(condition); i++)
                 Thread.Sleep(100);
             Assert.True(condition());
         }

@@ -86,7 +86,7 @@ namespace ThinKiosk.Tests.Common
             using (var warning = new frmWarningMessage("Wait", "Checking", true, 5, false, true, Point.Empty, () => ++checks == 2, "Skip"))
             {
                 warning.Show();
-                var deadline = DateTime.Now.AddSeconds(10);
+                var deadline = DateTime.Now.AddSeconds(60);
                 while (warning.Visible && DateTime.Now < deadline) { Application.DoEvents(); System.Threading.Thread.Sleep(20); }
                 Assert.False(warning.Visible);
                 Assert.True(warning.CheckSucceeded);

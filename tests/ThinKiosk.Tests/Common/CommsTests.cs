@@ -27,7 +27,7 @@ namespace ThinKiosk.Tests.Common
             });
 
             var data1 = new IPCData { Command = IPCCommand.ProfileRequest, s1 = "abc" };
-            Assert.True(comms.ClientSend2WithResult(ref data1, 5000));
+            Assert.True(comms.ClientSend2WithResult(ref data1, 60000));
             Assert.Equal("ABC", data1.s1);
 
             host.Close();

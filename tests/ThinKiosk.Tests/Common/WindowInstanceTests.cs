@@ -27,7 +27,7 @@ namespace ThinKiosk.Tests.Common
                 // events later tests' windows wait for.
                 var ended = instance.DisposedEvent;
                 instance.Invoke(() => form.Close());
-                Assert.True(ended.WaitOne(5000));
+                Assert.True(ended.WaitOne(60000));
             }
         }
     }

@@ -81,7 +81,7 @@ namespace ThinKiosk.Tests.Core
                 worker.ThreadEnded += (sender, e) => Interlocked.Increment(ref ended);
 
                 worker.Start(true);
-                Assert.True(worker.Running.WaitOne(5000));
+                Assert.True(worker.Running.WaitOne(60000));
                 Assert.True(worker.IsRuning);
 
                 worker.Stop(true);

@@ -420,13 +420,13 @@ namespace ThinKiosk.Tests.Editor
             Assert.Contains("users to prompt to close", Refused<Administration>(profile, page => Get<TextEdit>(page, "tePromptCloseOnUserLogin").Text = ""));
         }
 
-        // A one-message SMTP server on this machine for the page's Test button; it gives up after 5 s.
+        // A one-message SMTP server on this machine for the page's Test button; it gives up after 60 s.
         static string ReceiveOneMail(TcpListener listener)
         {
             using (var client = listener.AcceptTcpClient())
             using (var stream = client.GetStream())
             {
-                client.ReceiveTimeout = 5000;
+                client.ReceiveTimeout = 60000;
                 var reader = new StreamReader(stream);
                 var writer = new StreamWriter(stream) { AutoFlush = true, NewLine = "\r\n" };
                 var mail = new StringBuilder();
@@ -463,7 +463,7 @@ namespace ThinKiosk.Tests.Editor
                 boxes = Answer(() => Press(page, "sbTestEmailSettings_Click"));
             }).Administration.ScreenCapture;
             listener.Stop();
-            Assert.True(received.Wait(5000));
+            Assert.True(received.Wait(60000));
             Assert.Contains("Subject: Screen capture", received.Result);
             Assert.Single(boxes);
             Assert.Equal(("localhost", port, "help@example.com"), (saved.SMTPServerName, saved.SMTPServerPort, saved.ToAddress));

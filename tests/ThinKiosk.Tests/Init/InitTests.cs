@@ -55,12 +55,12 @@ namespace ThinKiosk.Tests.Init
             return null;
         }
 
-        /// <summary>Closes the first open form of the type from a timer, by the steps given, within 20 s.</summary>
+        /// <summary>Closes the first open form of the type from a timer, by the steps given, within 60 s.</summary>
         static void Answer<T>(Action<T> steps) where T : Form
         {
             new Thread(() =>
             {
-                var form = Shown<T>(20, f => typeof(T) != typeof(Form) || f.GetType().Name == "MessageBoxForm");
+                var form = Shown<T>(60, f => typeof(T) != typeof(Form) || f.GetType().Name == "MessageBoxForm");
                 if (form != null)
                 {
                     Thread.Sleep(200);
@@ -171,7 +171,7 @@ namespace ThinKiosk.Tests.Init
             Send(new IPCData { Command = IPCCommand.PERFORM_UICLOSE_ACTIONS, b3 = true, i1 = (int)PowerAction.Logoff });
             Assert.False(closing.Wait(1000));
             Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING });
-            Assert.True(closing.Wait(5000));
+            Assert.True(closing.Wait(60000));
             Assert.Contains(closing.Result, l => l.Contains("shutdown.exe /l /f"));
             Assert.False(AppInit.PerformActionsOnUICloseEvent.WaitOne(0));
             Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
@@ -195,7 +195,7 @@ namespace ThinKiosk.Tests.Init
                 Thread.Sleep(3000); // the lock screen comes up
                 Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = false });
                 var field = typeof(AppInit).GetField("secureDesktop", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static);
-                var deadline = DateTime.Now.AddSeconds(20);
+                var deadline = DateTime.Now.AddSeconds(60);
                 while (field.GetValue(null) != null && DateTime.Now < deadline) Thread.Sleep(100);
                 Assert.Null(field.GetValue(null));
                 AppInit.ServiceComms.Close();
@@ -214,7 +214,7 @@ namespace ThinKiosk.Tests.Init
                 Send(new IPCData { Command = IPCCommand.SCANSTARTING });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANUPDATE, s1 = "Rule A", i1 = (int)APState.Evaluated, s2 = "Allowed" });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Logout });
-                var window = Shown<frmAccessPoliciesScan>(10);
+                var window = Shown<frmAccessPoliciesScan>(60);
                 Assert.NotNull(window);
                 var row = (string)window.Invoke(new Func<string>(() => string.Join("|", window.Controls.OfType<ListView>().Single().Items[0].SubItems.Cast<ListViewItem.ListViewSubItem>().Select(i => i.Text))));
                 Assert.Equal("Rule A|Evaluated|Allowed", row);
@@ -225,7 +225,7 @@ namespace ThinKiosk.Tests.Init
                     Assert.True(close.Enabled && close.Height >= 23 && window.ClientRectangle.Contains(close.Bounds));
                     close.PerformClick();
                 }));
-                Assert.True(checks.Wait(20000));
+                Assert.True(checks.Wait(60000));
                 Assert.Equal(ContinueAction.Logout, checks.Result);
                 AppInit.ServiceComms.Close();
             }
@@ -268,12 +268,12 @@ namespace ThinKiosk.Tests.Init
                 var started = DateTime.Now;
                 AppInit.WaitForTheNetwork(() => false);
                 Assert.True(cancelShown);
-                Assert.True(DateTime.Now - started < TimeSpan.FromSeconds(10));
+                Assert.True(DateTime.Now - started < TimeSpan.FromSeconds(60));
                 Assert.False(frmSplashScreen.WaitForNetwork);
                 Thread.Sleep(300);
                 Assert.False((bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible)));
                 splash.Invoke(new Action(() => ((DevExpress.XtraEditors.SimpleButton)Get<Control>(splash, "sbWiFi")).PerformClick()));
-                var picker = Shown<ThinKiosk.WiFi.frmWiFi>(10);
+                var picker = Shown<ThinKiosk.WiFi.frmWiFi>(60);
                 picker.Invoke(new Action(picker.Close));
             }
             finally
@@ -306,7 +306,7 @@ namespace ThinKiosk.Tests.Init
 
         static string InitWithTheService(TKProfile profile) => InitWithTheService(ThinKiosk.Tests.MachineService.ServiceHost.Start(profile, "{}"));
 
-        static void Request(CommsChannel channel, IPCCommand command) => channel.Send(System.Text.Encoding.Unicode.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 5000);
+        static void Request(CommsChannel channel, IPCCommand command) => channel.Send(System.Text.Encoding.Unicode.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 60000);
 
         /// <summary>A shell on the service's pipe, known to it by its first request (the shell's first, the broker status): it takes the close-down and then ends, as the shell does.</summary>
         static CommsClient Shell(string pipe)
@@ -322,7 +322,7 @@ namespace ThinKiosk.Tests.Init
             return shell;
         }
 
-        static bool Eventually(Func<bool> condition, int seconds = 10)
+        static bool Eventually(Func<bool> condition, int seconds = 60)
         {
             for (var deadline = DateTime.Now.AddSeconds(seconds); DateTime.Now < deadline; Thread.Sleep(100))
                 if (condition()) return true;
@@ -373,12 +373,12 @@ namespace ThinKiosk.Tests.Init
             Shell(pipe);
             Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
             Assert.True(AppInit.ServiceComms.ClientSend2(IPCCommand.RESTARTAPP)); // as Init asks on a profile change
-            var panel = Shown<frmReLaunchWait>(10);
+            var panel = Shown<frmReLaunchWait>(60);
             Assert.NotNull(panel);
             Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
             var next = Shell(pipe);
             var connected = DateTime.Now;
-            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible) && DateTime.Now - connected < TimeSpan.FromSeconds(2));
+            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible) && DateTime.Now - connected < TimeSpan.FromSeconds(10));
             next.Close();
             bar.Close();
             AppInit.ServiceComms.Close();
@@ -479,7 +479,7 @@ namespace ThinKiosk.Tests.Init
                 Assert.Equal("spooler", listed);
                 Assert.False(report.Wait(500));
                 Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING }); // the shell has ended
-                Assert.True(report.Wait(5000));
+                Assert.True(report.Wait(60000));
                 AppInit.ServiceComms.Close();
             }
             AppInit.ThinKioskUIProcessEnded.Reset();

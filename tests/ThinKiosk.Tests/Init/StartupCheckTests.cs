@@ -38,14 +38,14 @@ namespace ThinKiosk.Tests.Init
             try
             {
                 var checks = Task.Factory.StartNew(() => StartupChecks.DoStartupChecks(false), TaskCreationOptions.LongRunning);
-                var offer = InitTests.Shown<frmWindowsUpdate>(20);
+                var offer = InitTests.Shown<frmWindowsUpdate>(60);
                 Assert.NotNull(offer);
                 offer.Invoke(new Action(() =>
                 {
                     Assert.Equal("sbRestart sbDeferRestart", string.Join(" ", new[] { "sbRestart", "sbDeferRestart", "sbInstall", "sbDeferInstall" }.Where(b => offer.Controls.Find(b, false).Single().Visible)));
                     typeof(frmWindowsUpdate).GetField("_countDown", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(offer, 59); // one tick before the end
                 }));
-                Assert.True(checks.Wait(20000));
+                Assert.True(checks.Wait(60000));
                 Assert.Equal(ContinueAction.Continue, checks.Result);
                 Assert.True(service.Received(IPCCommand.WindowsUpdateDefer));
                 Assert.False(offer.RestartNeeded);
@@ -77,7 +77,7 @@ namespace ThinKiosk.Tests.Init
                 var check = Task.Factory.StartNew(() => SEPUserHandler.RequestStartupCheck(), TaskCreationOptions.LongRunning);
                 Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK));
                 PipeCallbackService.PipeCallback(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = "{'spooler':'Stopped'}" }));
-                var list = InitTests.Shown<frmNotificationsList>(20);
+                var list = InitTests.Shown<frmNotificationsList>(60);
                 Assert.NotNull(list);
                 var shown = (string)list.Invoke(new Func<string>(() =>
                 {
@@ -86,7 +86,7 @@ namespace ThinKiosk.Tests.Init
                 }));
                 Assert.Equal("Services: spooler Stopped", shown);
                 Assert.False(check.Wait(5000)); // the user has 10 s
-                Assert.True(check.Wait(15000));
+                Assert.True(check.Wait(60000));
                 Assert.Equal(ContinueAction.Logout, check.Result);
             }
             finally

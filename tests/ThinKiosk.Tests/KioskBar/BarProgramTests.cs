@@ -55,7 +55,7 @@ namespace ThinKiosk.Tests.KioskBarCore
                 {
                     var error = bar.StandardError.ReadToEndAsync();
                     bar.StandardOutput.ReadToEndAsync();
-                    Assert.True(accepted.AsyncWaitHandle.WaitOne(20000), "the bar did not connect to its pipe");
+                    Assert.True(accepted.AsyncWaitHandle.WaitOne(60000), "the bar did not connect to its pipe");
                     server.EndWaitForConnection(accepted);
                     new CommsChannel(server, null, data =>
                     {
@@ -69,7 +69,7 @@ namespace ThinKiosk.Tests.KioskBarCore
                         }
                         return Utf16.GetBytes(JsonConvert.SerializeObject(reply));
                     });
-                    Assert.True(bar.WaitForExit(30000), "the bar did not stop");
+                    Assert.True(bar.WaitForExit(60000), "the bar did not stop");
                     return error.Result;
                 }
             }

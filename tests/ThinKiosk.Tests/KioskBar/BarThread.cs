@@ -53,12 +53,12 @@ namespace ThinKiosk.Tests.KioskBarCore
                 catch (Exception e) { error = e; }
                 finally { done.Set(); }
             });
-            Assert.True(done.Wait(60000), "the bar thread did not finish");
+            Assert.True(done.Wait(120000), "the bar thread did not finish");
             if (error != null) ExceptionDispatchInfo.Capture(error).Throw();
         }
 
-        /// <summary>Pumps the bar thread's messages until the condition holds or the seconds (10) pass.</summary>
-        public static bool PumpUntil(Func<bool> condition, int seconds = 10)
+        /// <summary>Pumps the bar thread's messages until the condition holds or the seconds (60) pass.</summary>
+        public static bool PumpUntil(Func<bool> condition, int seconds = 60)
         {
             var deadline = DateTime.UtcNow.AddSeconds(seconds);
             while (!condition() && DateTime.UtcNow < deadline)

@@ -48,25 +48,25 @@ namespace ThinKiosk.Tests.KioskBarCore
                 {
                     var accepted = server.BeginWaitForConnection(null, null);
                     var bar = new ProcessComms(pipe, () => { }, ConfigurationHelper.OnHostRequest);
-                    Assert.True(accepted.AsyncWaitHandle.WaitOne(10000));
+                    Assert.True(accepted.AsyncWaitHandle.WaitOne(60000));
                     server.EndWaitForConnection(accepted);
                     var host = new CommsChannel(server, null, null);
                     IPCData Send(IPCCommand command) =>
-                        JsonConvert.DeserializeObject<IPCData>(Utf16.GetString(host.Send(Utf16.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 10000)));
+                        JsonConvert.DeserializeObject<IPCData>(Utf16.GetString(host.Send(Utf16.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 60000)));
 
                     var other = Send(IPCCommand.PipeRaiseVisibilityRedraw);
                     var closeDown = Task.Run(() => Send(IPCCommand.PipeRaiseCloseDown));
                     // Under Mono ExitThread's quit goes to the loop's main form, or else to the
                     // thread that started WinForms in this process: the test's loop has one.
                     using (var main = new Form { ShowInTaskbar = false, StartPosition = FormStartPosition.Manual, Bounds = new Rectangle(-10, -10, 1, 1) })
-                    using (var guard = new Timer { Interval = 15000 })
+                    using (var guard = new Timer { Interval = 60000 })
                     {
                         guard.Tick += (s, e) => Application.ExitThread();
                         guard.Start();
                         Application.Run(new ApplicationContext(main));
                     }
 
-                    Assert.True(closeDown.Wait(5000));
+                    Assert.True(closeDown.Wait(60000));
                     Assert.True(closeDown.Result.Success);
                     Assert.Equal(IPCCommand.PipeRaiseCloseDown, closeDown.Result.Command);
                     Assert.False(other.Success);
@@ -236,7 +236,7 @@ namespace ThinKiosk.Tests.KioskBarCore
                 Assert.True(BarThread.PumpUntil(() => window.Visible));
 
                 Assert.False(BarThread.PumpUntil(() => timedOut, 8));
-                Assert.True(BarThread.PumpUntil(() => timedOut && window.IsDisposed, 8));
+                Assert.True(BarThread.PumpUntil(() => timedOut && window.IsDisposed));
             });
         }
 

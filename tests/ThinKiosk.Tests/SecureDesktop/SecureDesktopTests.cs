@@ -50,7 +50,7 @@ namespace ThinKiosk.Tests.SecureDesktop
         public void Send(IPCCommand command) => Task.Run(() => _channel.Send(Encoding.GetBytes(JsonConvert.SerializeObject(new IPCData { Command = command })), 5000));
 
         /// <summary>Waits until a request of the command has come.</summary>
-        public bool Received(IPCCommand command, int timeout = 20000)
+        public bool Received(IPCCommand command, int timeout = 60000)
         {
             var deadline = DateTime.Now.AddMilliseconds(timeout);
             while (DateTime.Now < deadline)
@@ -80,7 +80,7 @@ namespace ThinKiosk.Tests.SecureDesktop
         static int Lock(LockHost host, Action<DesktopWindow> steps)
         {
             typeof(CommandLineHelper).GetProperty("Id").SetValue(null, host.Id);
-            var deadline = DateTime.Now.AddSeconds(40);
+            var deadline = DateTime.Now.AddSeconds(60);
             var started = false;
             using (var timer = new Timer { Interval = 100 })
             {

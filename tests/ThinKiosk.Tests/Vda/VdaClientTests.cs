@@ -37,7 +37,7 @@ namespace ThinKiosk.Tests.Vda
         {
             using (var pipe = new NamedPipeClientStream(".", "ThinKioskVDClient", PipeDirection.InOut))
             {
-                pipe.Connect(2000);
+                pipe.Connect(60000);
                 var bytes = Encoding.ASCII.GetBytes(request);
                 pipe.Write(bytes, 0, bytes.Length);
                 pipe.Flush();

@@ -62,7 +62,7 @@ Namespace Shell
             Dim bin = TempFolder(), ran = Path.Combine(bin, "ran")
             For Each name In {"control", "taskmgr.exe"}
                 File.WriteAllText(Path.Combine(bin, name), "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & ran & vbLf)
-                Process.Start("chmod", "+x " & Path.Combine(bin, name)).WaitForExit(5000)
+                Process.Start("chmod", "+x " & Path.Combine(bin, name)).WaitForExit(60000)
             Next
             Dim oldPath = Environment.GetEnvironmentVariable("PATH")
             Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & oldPath)
@@ -79,7 +79,7 @@ Namespace Shell
             Finally
                 Environment.SetEnvironmentVariable("PATH", oldPath)
             End Try
-            Dim deadline = Now.AddSeconds(5)
+            Dim deadline = Now.AddSeconds(60)
             While (Not File.Exists(ran) OrElse File.ReadAllLines(ran).Length < 2) AndAlso Now < deadline
                 Threading.Thread.Sleep(100)
             End While

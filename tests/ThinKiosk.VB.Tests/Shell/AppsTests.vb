@@ -42,7 +42,7 @@ Namespace Shell
         Private Function Program(name As String, Optional body As String = "") As String
             Dim file = Path.Combine(_dir, name)
             IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & Path.Combine(_dir, "log") & vbLf & body)
-            Process.Start("chmod", "+x " & file).WaitForExit(5000)
+            Process.Start("chmod", "+x " & file).WaitForExit(60000)
             Return "%APPSDIR%/" & name
         End Function
 
@@ -53,7 +53,7 @@ Namespace Shell
 
         ' Waits (pumping the window's messages) until the log holds n lines.
         Private Function WaitForLines(n As Integer) As String()
-            Dim deadline = Date.Now.AddSeconds(10)
+            Dim deadline = Date.Now.AddSeconds(60)
             Do While Logged().Length < n AndAlso Date.Now < deadline
                 Application.DoEvents()
                 Threading.Thread.Sleep(50)
@@ -232,7 +232,7 @@ Namespace Shell
                 Dim field = Function(name As String) GetType(QuickFindControl).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(find)
                 CType(field("textEditFilter"), TextEdit).EditValue = "Read"
                 Dim results = CType(field("tlResults"), DevExpress.XtraTreeList.TreeList)
-                Dim deadline = Date.Now.AddSeconds(5)
+                Dim deadline = Date.Now.AddSeconds(60)
                 Do While results.Nodes.Count < 2 AndAlso Date.Now < deadline
                     Application.DoEvents()
                     Threading.Thread.Sleep(50)

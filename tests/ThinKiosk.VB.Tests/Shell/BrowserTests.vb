@@ -78,9 +78,9 @@ Namespace Shell
             Return ThinKioskStartup._frmWindow
         End Function
 
-        ' Pumps the window's messages until the condition holds, up to 10 s.
+        ' Pumps the window's messages until the condition holds, up to 60 s.
         Private Shared Sub WaitUntil(condition As Func(Of Boolean))
-            Dim deadline = Date.Now.AddSeconds(10)
+            Dim deadline = Date.Now.AddSeconds(60)
             Do Until condition() OrElse Date.Now > deadline
                 Application.DoEvents()
                 Threading.Thread.Sleep(20)

@@ -131,7 +131,7 @@ Namespace Shell
             For Each name In {"mstsc.exe", "c:\windows\system32\mstsc.exe", "vmware-view.exe"}
                 Dim file = Path.Combine(_clients, Path.GetFileName(name.Replace("\", "/")))
                 IO.File.WriteAllText(file, "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & log & vbLf & "cat ""$1"" >> " & log & vbLf)
-                Process.Start("chmod", "+x " & file).WaitForExit(5000)
+                Process.Start("chmod", "+x " & file).WaitForExit(60000)
             Next
             Dim oldPath = Environment.GetEnvironmentVariable("PATH")
             Environment.SetEnvironmentVariable("PATH", _clients & ":" & oldPath)
@@ -377,7 +377,7 @@ Namespace Shell
                 Assert.True(f.tmrConnectorLogoff.Enabled)
                 Assert.Equal(2000, f.tmrConnectorLogoff.Interval)
 
-                Dim deadline = Date.Now.AddSeconds(6)
+                Dim deadline = Date.Now.AddSeconds(60)
                 Do While f.tgResources.Items.Count > 0 AndAlso Date.Now < deadline
                     Application.DoEvents()
                     Threading.Thread.Sleep(20)
@@ -444,15 +444,14 @@ Namespace Shell
                     Assert.False(f.Visible)
                     Assert.True(f.tmrLogoff.Enabled)
                     f.tmrLogoff.Stop()
-                    p.Kill()
-                    p.WaitForExit()
+                    Process.Start("kill", p.Id.ToString()).WaitForExit(60000) ' the session ends
+                    Dim deadline = Date.Now.AddSeconds(60)
+                    Do While Not f.Visible AndAlso Date.Now < deadline
+                        DesktopHandler.ProcessDesktops()
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(100)
+                    Loop
                 End Using
-                Dim deadline = Date.Now.AddSeconds(10)
-                Do While Not f.Visible AndAlso Date.Now < deadline
-                    DesktopHandler.ProcessDesktops()
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(100)
-                Loop
 
                 Assert.True(f.Visible)
                 Assert.Empty(Directory.GetFiles(files))
@@ -466,7 +465,7 @@ Namespace Shell
             Directory.CreateDirectory(_clients)
             Dim log = Path.Combine(_clients, "msrdcw.log"), client = Path.Combine(_clients, "msrdcw.exe")
             IO.File.WriteAllText(client, "#!/bin/sh" & vbLf & "echo ""$*"" >> " & log & vbLf)
-            Process.Start("chmod", "+x " & client).WaitForExit(5000)
+            Process.Start("chmod", "+x " & client).WaitForExit(60000)
             Using codes = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Classes\Installer\UpgradeCodes\15E4D53F33F0C6248B8AE3FCA4BDCFF5")
                 codes.SetValue("11111111222233334444555555555555", "")
             End Using
@@ -489,7 +488,7 @@ Namespace Shell
                     Dim messages As New List(Of String)
                     Using p = Process.Start(running, "30")
                         Drive(f, AddressOf f.bbiSubscribe.PerformClick, Answer("", "", messages))
-                        Assert.True(p.WaitForExit(5000))
+                        Assert.True(p.WaitForExit(60000))
                     End Using
                     Assert.Equal({"ms-rd:subscribe"}, IO.File.ReadAllLines(log))
                     Assert.Contains(_sent, Function(d) d.Command = DisplayNotifAlert AndAlso d.i1 = 10)

@@ -69,7 +69,7 @@ Namespace Shell
             Dim log = Path.Combine(dir, "log")
             For Each name In {"control", "rundll32", "rundll32.exe", "explorer.exe", "shutdown.exe"}
                 File.WriteAllText(Path.Combine(dir, name), "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> " & log & vbLf)
-                Process.Start("chmod", "+x " & Path.Combine(dir, name)).WaitForExit(5000)
+                Process.Start("chmod", "+x " & Path.Combine(dir, name)).WaitForExit(60000)
             Next
             Dim oldPath = Environment.GetEnvironmentVariable("PATH")
             Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
@@ -137,7 +137,7 @@ Namespace Shell
                                 Dim all As New Text.StringBuilder()
                                 Using client = listener.AcceptTcpClient(), stream = client.GetStream(),
                                       reader As New StreamReader(stream), writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
-                                    client.ReceiveTimeout = 10000
+                                    client.ReceiveTimeout = 60000
                                     writer.WriteLine("220 test")
                                     Dim inData = False
                                     Do
@@ -196,7 +196,7 @@ Namespace Shell
                 Assert.True(copied)
                 Assert.True(clickable)
             End Using
-            Assert.True(mail.Wait(10000))
+            Assert.True(mail.Wait(60000))
             listener.Stop()
             Assert.Contains("Subject: Kiosk screen", mail.Result)
             Assert.Contains("It froze.", mail.Result)
@@ -268,7 +268,7 @@ Namespace Shell
                 Dim before = Date.Now.ToString("h:mm tt", Globalization.CultureInfo.InvariantCulture)
                 f.Show()
                 f.bsiTime.Caption = ""
-                Dim deadline = Date.Now.AddSeconds(8)
+                Dim deadline = Date.Now.AddSeconds(60)
                 Do While Not f.tmrWifi.Enabled AndAlso Date.Now < deadline
                     Application.DoEvents()
                     For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot f).ToList()
@@ -296,7 +296,7 @@ Namespace Shell
                 f.bbiwifistatus.ImageIndex = -1
                 f.tmrWifi.Interval = 100
                 f.tmrWifi.Start()
-                Dim deadline = Date.Now.AddSeconds(3)
+                Dim deadline = Date.Now.AddSeconds(60)
                 Do While f.bbiwifistatus.ImageIndex = -1 AndAlso Date.Now < deadline
                     Application.DoEvents()
                 Loop

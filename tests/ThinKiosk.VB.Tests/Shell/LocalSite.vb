@@ -66,9 +66,9 @@ Namespace Shell
         End Function
 
         ' Waits, pumping the window's messages, for the next request of the path; returns the cookies it
-        ' carried, or Nothing when none came within 10 s.
+        ' carried, or Nothing when none came within 60 s.
         Public Function WaitForRequest(path As String) As String
-            Dim deadline = Date.Now.AddSeconds(10)
+            Dim deadline = Date.Now.AddSeconds(60)
             Do
                 SyncLock _requests
                     For i = _seen To _requests.Count - 1

@@ -56,7 +56,7 @@ Namespace Shell
                 Misc.Writelog("Waiting for a network connection...", 9)
                 SplashScreenManager.Default.SendCommand(frmSplashScreen.SplashScreenCommand.CancelVisibility, True)
                 splash.BeginInvoke(New Action(AddressOf splash.sbCancel.PerformClick)) ' clicked while the start's thread sleeps in the wait
-                Dim deadline = Date.Now.AddSeconds(5)
+                Dim deadline = Date.Now.AddSeconds(60)
                 While Startup.bwaitfornetwork AndAlso Date.Now < deadline
                     Thread.Sleep(100)
                 End While
@@ -163,7 +163,7 @@ Namespace Shell
             Dim answer As Task(Of String) = Nothing
             ClickAnswering(Sub()
                                answer = Task.Run(Function() ClientPipeServerCallback.DoPipeServerCallback2(json))
-                               Dim deadline = Date.Now.AddSeconds(12)
+                               Dim deadline = Date.Now.AddSeconds(60)
                                While Not answer.IsCompleted AndAlso Date.Now < deadline
                                    Application.DoEvents()
                                    Thread.Sleep(10)

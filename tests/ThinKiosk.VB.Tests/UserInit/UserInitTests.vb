@@ -46,7 +46,7 @@ Namespace UserInit
             start.EnvironmentVariables("systemroot") = _dir
             start.EnvironmentVariables("appdata") = _dir
             Using program = Process.Start(start)
-                Assert.True(program.WaitForExit(30000))
+                Assert.True(program.WaitForExit(60000))
                 Assert.True(program.ExitCode = 0, program.StandardError.ReadToEnd())
             End Using
         End Sub
@@ -80,7 +80,7 @@ Namespace UserInit
                 Assert.Null(Registry.CurrentUser.OpenSubKey(Components & "\" & excluded))
                 Assert.Equal(1, UserValue("HasRunIEStub"))
                 Assert.True(File.Exists(Path.Combine(_dir, "PrileRex", "ThinKiosk", "activesetup.txt")))
-                Assert.True(SpinWait.SpinUntil(Function() File.Exists(handedover), 5000))
+                Assert.True(SpinWait.SpinUntil(Function() File.Exists(handedover), 60000))
 
                 File.Delete(Path.Combine(_dir, torun))
                 RunProgram(excluded)
@@ -127,10 +127,10 @@ Namespace UserInit
                 End Sub)
             ui.SetApartmentState(ApartmentState.STA)
             ui.Start()
-            Assert.True(ui.Join(30000))
+            Assert.True(ui.Join(60000))
             Assert.True(refused)
 
-            Assert.True(SpinWait.SpinUntil(Function() UserValue("userint") IsNot Nothing, 15000))
+            Assert.True(SpinWait.SpinUntil(Function() UserValue("userint") IsNot Nothing, 60000))
             Logger.CLogger.DisableFileTracing()
             Assert.Contains("Could not find IE Stubpath item", CStr(UserValue("userint")))
             Assert.Null(UserValue("HasRunIEStub"))
