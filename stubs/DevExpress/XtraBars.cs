@@ -148,9 +148,13 @@ namespace DevExpress.XtraBars
         internal static void CloseMenus(ToolStripItem t)
         {
             var menu = t.GetCurrentParent() as ToolStripDropDown;
-            if (menu == null || !menu.Visible) return;
-            for (var d = menu; d != null; d = d.OwnerItem?.GetCurrentParent() as ToolStripDropDown) d.Close(ToolStripDropDownCloseReason.ItemClicked);
-            Application.DoEvents(); // the windows under the menus are drawn again before the item runs (a screenshot, a dialog)
+            if (menu == null) return;
+            var shown = new List<Rectangle>();
+            for (var d = menu; d != null; d = d.OwnerItem?.GetCurrentParent() as ToolStripDropDown) { shown.Add(d.Bounds); if (d.Visible) d.Close(ToolStripDropDownCloseReason.ItemClicked); }
+            // the windows under the menus are drawn again before the item runs (a screenshot, a dialog): Mono has hidden a clicked
+            // item's menu already, but X asks them to draw only later
+            foreach (var f in Application.OpenForms.Cast<Form>().Where(f => f.Visible && shown.Any(f.Bounds.IntersectsWith)).ToList()) f.Refresh();
+            Application.DoEvents();
         }
 
         internal virtual void UpdateView(ToolStripItem t, BarItemLink link, bool inMenu, bool large)

@@ -518,12 +518,16 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemTimeEdit Properties => (RepositoryItemTimeEdit)base.Properties;
         protected override Control CreateEditor()
         {
-            var p = new DateTimePicker { Format = DateTimePickerFormat.Time, ShowUpDown = true };
+            var p = new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = MaskFormat, ShowUpDown = true };
             p.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(p.Value, false); };
             return p;
         }
         DateTimePicker Picker => Editor as DateTimePicker;
         protected override void EditorChanged() { }
+        // The value is shown and typed in the mask's format; a one-letter mask is the culture's standard pattern ("T", "t").
+        string MaskFormat => Properties.Mask.EditMask.Length > 1 ? Properties.Mask.EditMask
+            : System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetAllDateTimePatterns(Properties.Mask.EditMask == "" ? 'T' : Properties.Mask.EditMask[0])[0];
+        protected override void ApplyProperties() { if (Picker != null) Picker.CustomFormat = MaskFormat; }
         protected override void ShowValueInEditor(object value)
         {
             if (Picker != null && value is DateTime d && d >= Picker.MinDate && d <= Picker.MaxDate) Picker.Value = d;
@@ -534,7 +538,7 @@ namespace DevExpress.XtraEditors
             set => base.EditValue = value is string s ? (DateTime.TryParse(s, out var d) ? (object)d : null) : value is TimeSpan t ? DateTime.Today + t : value;
         }
         public DateTime Time { get => EditValue is DateTime d ? d : DateTime.MinValue; set => EditValue = value; }
-        public override string Text { get => EditValue is DateTime d ? d.ToString(Properties.DisplayFormat.FormatString != "" ? Properties.DisplayFormat.FormatString : "T") : ""; set => EditValue = value; }
+        public override string Text { get => EditValue is DateTime d ? d.ToString(Properties.DisplayFormat.FormatString != "" ? Properties.DisplayFormat.FormatString : MaskFormat) : ""; set => EditValue = value; }
     }
 
     public class BaseSpinEdit : ButtonEdit

@@ -200,17 +200,18 @@ namespace ThinKiosk.Tests.Editor
         }
 
         [Fact]
-        public void PowerOptionsShowTheShutdownTimeAndSaveTheMonitorTimeout()
+        public void PowerOptionsShowAndTakeTheShutdownTimeAndSaveTheMonitorTimeout()
         {
             var profile = Saveable();
             profile.ComputerSettings.PowerOptions.ShutdownAt = new ValueBool<long>(true, new TimeSpan(9, 30, 0).Ticks);
             var saved = Edit<PowerOptions>(profile, page =>
             {
-                Assert.Equal(new TimeSpan(9, 30, 0), page.tmrEditTime.Time.TimeOfDay);
+                Assert.Equal("09:30", page.tmrEditTime.Text); // shown in its mask's format, HH:mm
+                page.tmrEditTime.Text = "21:45";
                 page.ceTurnOffMonitor.Checked = true;
                 page.teMonitorTimeout.Text = "300";
             }).ComputerSettings.PowerOptions;
-            Assert.Equal(new TimeSpan(9, 30, 0).Ticks, saved.ShutdownAt.Data);
+            Assert.Equal(new TimeSpan(21, 45, 0).Ticks, saved.ShutdownAt.Data);
             Assert.Equal(300, saved.TurnMonitorOffAfter.Data);
             Assert.True(saved.TurnMonitorOffAfter.Enabled);
 
