@@ -63,6 +63,7 @@ namespace DevExpress.XtraEditors
         {
             var width = widthBeforeNarrowed >= 0 ? widthBeforeNarrowed : Width;
             var room = Math.Max(1, ParentRoom(width));
+            if (widthBeforeNarrowed < 0 && room >= Width) return; // nothing to narrow: a width set again would move the anchors
             narrowing = true;
             try { Width = room; } finally { narrowing = false; }
             widthBeforeNarrowed = room < width ? width : -1;
@@ -1006,8 +1007,22 @@ namespace DevExpress.XtraEditors
         public bool AutoEllipsis { get; set; }
 
         protected string ShownText => AllowHtmlString ? Regex.Replace(Text ?? "", "<[^>]*>", "") : Text ?? "";
-        Font fitted;
-        protected Font ShownFont => fitted ?? Appearance.GetFont(base.Font);
+        Font fitted, appearanceFont, appearanceFrom;
+        protected Font ShownFont => fitted ?? AppearanceFont;
+        // The label's font with its Appearance's size and style, made once for each change; the one it replaces is disposed.
+        Font AppearanceFont
+        {
+            get
+            {
+                var from = Appearance.Font ?? base.Font;
+                var size = from.Size + Appearance.FontSizeDelta;
+                var style = from.Style | Appearance.FontStyleDelta;
+                if (appearanceFont != null && (appearanceFrom != from || appearanceFont.Size != size || appearanceFont.Style != style)) { appearanceFont.Dispose(); appearanceFont = null; }
+                if (size == from.Size && style == from.Style) return from;
+                if (appearanceFont == null) { appearanceFrom = from; appearanceFont = Appearance.GetFont(base.Font); }
+                return appearanceFont;
+            }
+        }
         /// <summary>The font the text is drawn with: the label's font with its Appearance, made smaller where the text is fitted.</summary>
         public override Font Font { get => ShownFont; set => base.Font = value; }
 
@@ -1062,8 +1077,9 @@ namespace DevExpress.XtraEditors
             if (img != null) { e.Graphics.DrawImage(img, r.X, r.Y + (r.Height - img.Height) / 2, img.Width, img.Height); r.X += img.Width + 4; r.Width -= img.Width + 4; }
             var fore = Enabled ? (Appearance.ForeColor.IsEmpty ? ForeColor : Appearance.ForeColor) : SystemColors.GrayText;
             // Text starts at the label's left edge, in the width it was measured in (Mono's renderer would indent it 3 pixels);
-            // Mono draws right-aligned text up to 3 pixels past its box, so that box ends 3 pixels earlier.
-            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding;
+            // Mono draws right-aligned text up to 3 pixels past its box, so that box ends 3 pixels earlier; it draws the last line's
+            // descenders and a right-aligned last character past the box it would clip to, so only the label's edges clip the text.
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding | TextFormatFlags.NoClipping;
             if ((flags & TextFormatFlags.Right) != 0) r.Width -= 3;
             TextRenderer.DrawText(e.Graphics, ShownText, ShownFont, r, fore, flags);
             if (LineVisible) e.Graphics.DrawLine(SystemPens.ControlDark, 0, Height - 1, Width, Height - 1);

@@ -77,7 +77,10 @@ namespace DevExpress.XtraTab
             SelectedPageChanged?.Invoke(this, new TabPageChangedEventArgs(prev, page));
         }
 
-        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (previous == null) previous = SelectedTab as XtraTabPage; }
+        // Mono sizes the pages only once the control has a handle: until then they take its page area here, so a page
+        // first shown is laid out at its own size and not at a page's default one.
+        protected override void OnControlAdded(ControlEventArgs e) { base.OnControlAdded(e); if (previous == null) previous = SelectedTab as XtraTabPage; if (!IsHandleCreated) e.Control.Bounds = DisplayRectangle; }
+        protected override void OnResize(EventArgs e) { base.OnResize(e); if (!IsHandleCreated) foreach (Control page in Controls) page.Bounds = DisplayRectangle; }
         public void BeginInit() { }
         public void EndInit() { previous = SelectedTab as XtraTabPage; }
     }

@@ -5,6 +5,8 @@ using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using DevExpress.XtraEditors;
+using DevExpress.XtraTreeList;
+using DevExpress.XtraTreeList.Nodes;
 using Newtonsoft.Json;
 using PrileRex.Core.DecisionEngine.Configuration;
 using PrileRex.Core.Products;
@@ -80,6 +82,27 @@ namespace ThinKiosk.Tests.Editor
             var saved = JsonConvert.DeserializeObject<DeviceProfile>(File.ReadAllText(file));
             Assert.Equal("Kiosk A", saved.ProfileName);
             Assert.Equal("unlock-hash", TKProfile.Import(saved.ProfileData, ProductType.ThinKiosk).Administration.UnlockPassword);
+        }
+
+        // A page clicked first in the tree is laid out as it is when its container was shown before it.
+        [Fact]
+        public void PageOpenedFirstFromTheTreeIsLaidOutAsWhenOpenedAfterAnother()
+        {
+            string Layout(Control c) => string.Join(";", c.Controls.Cast<Control>().Select(k => k.Name + k.Bounds + "[" + Layout(k) + "]"));
+            TreeListNode Node(TreeListNodes nodes, string text) =>
+                nodes.Cast<TreeListNode>().Select(n => (string)n[0] == text ? n : Node(n.Nodes, text)).FirstOrDefault(n => n != null);
+            string Opened(params string[] pages)
+            {
+                using (var host = new frmMain(Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".json")))
+                {
+                    host.Show();
+                    var tree = Find<TreeList>(host, "tlNavigation");
+                    foreach (var page in pages) { tree.FocusedNode = Node(tree.Nodes, page); Application.DoEvents(); }
+                    return Layout((Control)tree.FocusedNode[1]);
+                }
+            }
+            Assert.Equal(Opened("Appearance", "KioskBar"), Opened("KioskBar"));
+            Assert.Equal(Opened("End Point Security", "Application Execution Prevention"), Opened("Application Execution Prevention"));
         }
 
         [Fact]
