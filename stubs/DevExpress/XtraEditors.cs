@@ -1301,7 +1301,8 @@ namespace DevExpress.XtraEditors
             var text = cap; text.X += 6; text.Width -= 12;
             var img = CaptionImageOptions.GetImage();
             if (img != null) { g.DrawImage(img, text.X, (CaptionHeight - img.Height) / 2, img.Width, img.Height); text.X += img.Width + 4; }
-            TextRenderer.DrawText(g, Text, AppearanceCaption.GetFont(Font), text, AppearanceCaption.ForeColor.IsEmpty ? (Enabled ? ForeColor : SystemColors.GrayText) : AppearanceCaption.ForeColor,
+            // a disabled group's caption is darker than GrayText, which would not show on the caption's grey
+            TextRenderer.DrawText(g, Text, AppearanceCaption.GetFont(Font), text, AppearanceCaption.ForeColor.IsEmpty ? (Enabled ? ForeColor : SystemColors.ControlDarkDark) : AppearanceCaption.ForeColor,
                 TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix | (AppearanceCaption.TextOptions.HAlignment == HorzAlignment.Center ? TextFormatFlags.HorizontalCenter : TextFormatFlags.Left));
         }
     }
