@@ -63,7 +63,6 @@ namespace DevExpress.XtraEditors
         {
             var width = widthBeforeNarrowed >= 0 ? widthBeforeNarrowed : Width;
             var room = Math.Max(1, ParentRoom(width));
-            if (widthBeforeNarrowed < 0 && room >= Width) return; // nothing to narrow: a width set again would move the anchors
             narrowing = true;
             try { Width = room; } finally { narrowing = false; }
             widthBeforeNarrowed = room < width ? width : -1;
@@ -482,11 +481,23 @@ namespace DevExpress.XtraEditors
         protected virtual DateTimePickerFormat PickerFormat => DateTimePickerFormat.Short;
         protected override Control CreateEditor()
         {
-            var p = new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " };
+            var p = DrawnDisabled(new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = " " });
             p.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(PickedValue(p.Value), false); ShowValue(); };
             return p;
         }
         protected DateTimePicker Picker => Editor as DateTimePicker;
+        // Mono's date picker draws no disabled state: a disabled one is drawn as the other disabled editors are, its text grey on grey.
+        internal static DateTimePicker DrawnDisabled(DateTimePicker p)
+        {
+            p.Paint += (s, e) =>
+            {
+                if (p.Enabled) return;
+                var r = new Rectangle(2, 2, p.Width - 4 - SystemInformation.VerticalScrollBarWidth, p.Height - 4);
+                e.Graphics.FillRectangle(SystemBrushes.Control, r);
+                e.Graphics.DrawString(p.Text, p.Font, SystemBrushes.GrayText, r, StringFormat.GenericTypographic);
+            };
+            return p;
+        }
         protected virtual object PickedValue(DateTime d) => d.Date;
         protected override void EditorChanged() { }
 
@@ -519,15 +530,14 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemTimeEdit Properties => (RepositoryItemTimeEdit)base.Properties;
         protected override Control CreateEditor()
         {
-            var p = new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = MaskFormat, ShowUpDown = true };
+            var p = DateEdit.DrawnDisabled(new DateTimePicker { Format = DateTimePickerFormat.Custom, CustomFormat = MaskFormat, ShowUpDown = true });
             p.ValueChanged += (s, e) => { if (!Syncing) SetEditValue(p.Value, false); };
             return p;
         }
         DateTimePicker Picker => Editor as DateTimePicker;
         protected override void EditorChanged() { }
-        // The value is shown and typed in the mask's format; a one-letter mask is the culture's standard pattern ("T", "t").
-        string MaskFormat => Properties.Mask.EditMask.Length > 1 ? Properties.Mask.EditMask
-            : System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetAllDateTimePatterns(Properties.Mask.EditMask == "" ? 'T' : Properties.Mask.EditMask[0])[0];
+        // The value is shown and typed in the mask's format.
+        string MaskFormat => Properties.Mask.EditMask;
         protected override void ApplyProperties() { if (Picker != null) Picker.CustomFormat = MaskFormat; }
         protected override void ShowValueInEditor(object value)
         {
