@@ -73,9 +73,9 @@ namespace DevExpress.XtraEditors
         internal int ParentRoom(int width) =>
             Parent == null || Dock != DockStyle.None || (Anchor & AnchorStyles.Left) == 0 || Parent is ScrollableControl s && s.AutoScroll ? width : Math.Min(width, Parent.ClientSize.Width - Left);
 
-        /// <summary>The room from the left of a control held at its parent's left to the next control in its row, at most width.</summary>
+        /// <summary>The room from the left of a control held at its parent's left to the next control in its row (a label with no text takes none), at most width.</summary>
         internal int RowRoom(int width, int height) =>
-            Parent == null || (Anchor & AnchorStyles.Left) == 0 ? width : Parent.Controls.Cast<Control>().Where(c => c != this && c.Left > Left && c.Left < Left + width && c.Top < Top + height && c.Bottom > Top).Select(c => c.Left - Left).DefaultIfEmpty(width).Min();
+            Parent == null || (Anchor & AnchorStyles.Left) == 0 ? width : Parent.Controls.Cast<Control>().Where(c => c != this && !(c is LabelControl l && l.Text == "") && c.Left > Left && c.Left < Left + width && c.Top < Top + height && c.Bottom > Top).Select(c => c.Left - Left).DefaultIfEmpty(width).Min();
 
         /// <summary>The font for text that must fit in room pixels: Mono's sans font runs wider than the designers' one, so where
         /// the text overruns, its size steps down (to three quarters at most).</summary>
@@ -216,14 +216,14 @@ namespace DevExpress.XtraEditors
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ApplyProperties(); ApplyAppearance(); }
         public override void EndInit() { ApplyProperties(); ApplyAppearance(); }
 
-        // A text box does not take its parent's colour: a colour set on the editor (a highlight) is passed on.
+        // A text box does not take its parent's colour: a colour set on the editor (a highlight) is passed on, and the editor's colour is the box's.
         bool backColorSet;
-        public override Color BackColor { get => base.BackColor; set { backColorSet = !value.IsEmpty && value != Color.Transparent; base.BackColor = value; } }
+        public override Color BackColor { get => Editor is TextBoxBase && !(this is ColorEdit) ? Editor.BackColor : base.BackColor; set { backColorSet = !value.IsEmpty && value != Color.Transparent; base.BackColor = value; } }
         protected override void OnBackColorChanged(EventArgs e)
         {
             base.OnBackColorChanged(e);
             if (!(Editor is TextBoxBase) || this is ColorEdit) return;
-            if (backColorSet) Editor.BackColor = BackColor;
+            if (backColorSet) Editor.BackColor = base.BackColor;
             else { Editor.ResetBackColor(); ApplyAppearance(); }
         }
     }
@@ -1055,7 +1055,7 @@ namespace DevExpress.XtraEditors
             else if (Dock == DockStyle.None || Dock == DockStyle.Left || Dock == DockStyle.Right)
             {
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
-                var width = s.Width + Padding.Horizontal + extra + 3;
+                var width = ShownText == "" && img == null ? 0 : s.Width + Padding.Horizontal + extra + 3; // a label with no text takes no room
                 // A label held at the left ends where the next control in its row begins or its parent ends; its text is made smaller where it would run on.
                 var room = RowRoom(ParentRoom(width), s.Height);
                 var f = room < width ? FitFont(ShownFont, ShownText, room - (width - s.Width), flags & ~TextFormatFlags.WordBreak) : ShownFont;

@@ -157,7 +157,7 @@ namespace DevExpress.XtraWaitForm
             var capH = ShowCaption ? TextRenderer.MeasureText(caption, capFont).Height : 0;
             var descH = ShowDescription && description != "" ? TextRenderer.MeasureText(description, descFont).Height : 0;
             var top = cy - (capH + descH) / 2;
-            if (ShowCaption) TextRenderer.DrawText(g, caption, capFont, new Rectangle(tx, top, Width - tx, capH), AppearanceCaption.ForeColor.IsEmpty ? fore : AppearanceCaption.ForeColor, TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis);
+            if (ShowCaption) TextRenderer.DrawText(g, caption, capFont, new Rectangle(tx, top, Width - tx, capH), AppearanceCaption.ForeColor.IsEmpty ? fore : AppearanceCaption.ForeColor, TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis | TextFormatFlags.NoClipping);
             if (descH > 0) TextRenderer.DrawText(g, description, descFont, new Rectangle(tx, top + capH, Width - tx, descH), AppearanceDescription.ForeColor.IsEmpty ? fore : AppearanceDescription.ForeColor, TextFormatFlags.NoPrefix | TextFormatFlags.EndEllipsis);
         }
     }

@@ -313,6 +313,20 @@ Namespace Shell
             End Using
         End Sub
 
+        ' J011.19: the launch dialog reads whole what it launches and what it waits for (the empty
+        ' resource-name label in their row takes no room).
+        <Fact>
+        Public Sub LaunchDialogShowsItsCaptionAndDescriptionWhole()
+            Using f = NewWindow(storeFront:=False), fl As New frmConnectorLaunch
+                fl.Show(f)
+                fl.SetCaption("Launching Office Desktop")
+                fl.SetDescription("Waiting for the desktop...")
+                For Each label In {fl.lblCaption, fl.lblDescription}
+                    Assert.True(label.Width >= TextRenderer.MeasureText(label.Text, label.Font, Drawing.Size.Empty, TextFormatFlags.NoPadding).Width, label.Text)
+                Next
+            End Using
+        End Sub
+
         ' J011.20: Restart on a StoreFront desktop powers its machine off, then launches it again;
         ' the broker answers "starting" once, the launch waits and tries again.
         <Fact>
