@@ -149,11 +149,10 @@ namespace DevExpress.XtraBars
         {
             var menu = t.GetCurrentParent() as ToolStripDropDown;
             if (menu == null) return;
-            var shown = new List<Rectangle>();
-            for (var d = menu; d != null; d = d.OwnerItem?.GetCurrentParent() as ToolStripDropDown) { shown.Add(d.Bounds); if (d.Visible) d.Close(ToolStripDropDownCloseReason.ItemClicked); }
-            // the windows under the menus are drawn again before the item runs (a screenshot, a dialog): Mono has hidden a clicked
-            // item's menu already, but X asks them to draw only later
-            foreach (var f in Application.OpenForms.Cast<Form>().Where(f => f.Visible && shown.Any(f.Bounds.IntersectsWith)).ToList()) f.Refresh();
+            for (var d = menu; d != null; d = d.OwnerItem?.GetCurrentParent() as ToolStripDropDown) if (d.Visible) d.Close(ToolStripDropDownCloseReason.ItemClicked);
+            // the shown windows are drawn again before the item runs (a screenshot, a dialog): Mono has hidden a clicked
+            // item's menu already, but X asks the windows under it to draw only later
+            foreach (var f in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList()) f.Refresh();
             Application.DoEvents();
         }
 
@@ -282,7 +281,7 @@ namespace DevExpress.XtraBars
 
         internal override ToolStripItem CreateView(BarItemLink link, bool inMenu)
         {
-            ToolStripDropDownItem d = inMenu ? (ToolStripDropDownItem)new ToolStripMenuItem() : new ToolStripDropDownButton();
+            ToolStripDropDownItem d = inMenu ? (ToolStripDropDownItem)new ToolStripMenuItem() : new ToolStripDropDownButton { AutoToolTip = false };
             d.DropDownItems.Add(new ToolStripSeparator());
             d.DropDownOpening += (s, e) => { Popup?.Invoke(this, EventArgs.Empty); ItemLinks.Fill(d.DropDownItems); };
             d.DropDownClosed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);

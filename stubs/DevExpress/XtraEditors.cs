@@ -1170,7 +1170,7 @@ namespace DevExpress.XtraEditors
         public DefaultBoolean ShowFocusRectangle { get; set; }
         public BorderStyles ButtonStyle { get; set; }
         public DefaultBoolean AllowHtmlDraw { get => allowHtmlDraw; set { allowHtmlDraw = value; button.Text = ButtonText; button.Invalidate(); } }
-        DefaultBoolean allowHtmlDraw;
+        DefaultBoolean allowHtmlDraw = DefaultBoolean.Default;
         public AppearanceObject AppearanceHovered { get; } = new AppearanceObject();
         public AppearanceObject AppearancePressed { get; } = new AppearanceObject();
         public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
@@ -1184,34 +1184,50 @@ namespace DevExpress.XtraEditors
         static readonly Regex HtmlPart = new Regex("<(/?)([a-z]+)[^>]*>|[^<]+|<", RegexOptions.IgnoreCase);
 
         // The markup the captions use: <b>...</b> is bold, <p/> and <br> start a new line; other tags are left out.
+        // With word wrap asked, a word that would pass the right edge starts a new line too.
         void DrawHtml(Graphics g)
         {
-            var lines = new List<List<(string Text, bool Bold)>> { new List<(string, bool)>() };
-            var bold = false;
-            foreach (Match m in HtmlPart.Matches(Text ?? ""))
-            {
-                var tag = m.Groups[2].Value.ToLowerInvariant();
-                if (!m.Groups[2].Success) lines[lines.Count - 1].Add((m.Value, bold));
-                else if (tag == "b") bold = m.Groups[1].Value == "";
-                else if ((tag == "p" || tag == "br") && m.Groups[1].Value == "") lines.Add(new List<(string, bool)>());
-            }
             var img = button.Image;
             var area = Rectangle.Inflate(button.ClientRectangle, -4, -2);
             if (img != null) { var indent = img.Width + 4 + ImageOptions.ImageToTextIndent; area.X += indent; area.Width -= indent; }
             var flags = TextFormatFlags.NoPadding | TextFormatFlags.NoPrefix | TextFormatFlags.SingleLine | TextFormatFlags.EndEllipsis;
             var fore = Enabled ? button.ForeColor : SystemColors.GrayText;
+            var wrap = Appearance.TextOptions.WordWrap == WordWrap.Wrap;
             using (var boldFont = new Font(button.Font, button.Font.Style | FontStyle.Bold))
             {
+                var lines = new List<List<(string Text, Font Font, int Width)>> { new List<(string, Font, int)>() };
+                var font = button.Font;
+                var x = 0;
+                int Measure(string text) => TextRenderer.MeasureText(g, text, font, Size.Empty, flags).Width;
+                foreach (Match m in HtmlPart.Matches(Text ?? ""))
+                {
+                    var tag = m.Groups[2].Value.ToLowerInvariant();
+                    if (!m.Groups[2].Success)
+                        foreach (Match word in Regex.Matches(m.Value, "\\s*\\S+|\\s+"))
+                        {
+                            var text = word.Value;
+                            if (wrap && x > 0 && x + Measure(text) > area.Width) { lines.Add(new List<(string, Font, int)>()); x = 0; text = text.TrimStart(); }
+                            lines[lines.Count - 1].Add((text, font, Measure(text)));
+                            x += Measure(text);
+                        }
+                    else if (tag == "b") font = m.Groups[1].Value == "" ? boldFont : button.Font;
+                    else if ((tag == "p" || tag == "br") && m.Groups[1].Value == "") { lines.Add(new List<(string, Font, int)>()); x = 0; }
+                }
                 var h = boldFont.Height;
+                // lines past the button's height are left out, and the last one shown ends in "..."
+                var fit = Math.Max(1, area.Height / h);
+                if (lines.Count > fit)
+                {
+                    lines.RemoveRange(fit, lines.Count - fit);
+                    var last = lines[fit - 1];
+                    if (last.Count > 0) last[last.Count - 1] = (last[last.Count - 1].Text + "\u2026", last[last.Count - 1].Font, 0);
+                }
                 var y = area.Y + (area.Height - lines.Count * h) / 2;
                 foreach (var line in lines)
                 {
-                    var widths = line.Select(r => TextRenderer.MeasureText(g, r.Text, r.Bold ? boldFont : button.Font, Size.Empty, flags).Width).ToList();
-                    var align = Appearance.TextOptions.HAlignment;
-                    var x = align == HorzAlignment.Near ? area.X : align == HorzAlignment.Far ? area.Right - widths.Sum() : area.X + (area.Width - widths.Sum()) / 2;
-                    x = Math.Max(x, area.X);
-                    for (int i = 0; i < line.Count && x < area.Right; x += widths[i++])
-                        TextRenderer.DrawText(g, line[i].Text, line[i].Bold ? boldFont : button.Font, new Rectangle(x, y, area.Right - x, h), fore, flags | TextFormatFlags.VerticalCenter);
+                    x = area.X;
+                    for (int i = 0; i < line.Count && x < area.Right; x += line[i++].Width)
+                        TextRenderer.DrawText(g, line[i].Text, line[i].Font, new Rectangle(x, y, area.Right - x, h), fore, flags | TextFormatFlags.VerticalCenter);
                     y += h;
                 }
             }

@@ -68,7 +68,8 @@ namespace ThinKiosk.Tests.Editor
                 Find<CheckEdit>(host, "ceUseEmergencyShell").Checked = true;
                 Find<CheckEdit>(host, "ceCustomTitle").Checked = true;
                 Find<TextEdit>(host, "teCustomTitle").Text = "Front desk";
-                Assert.True(host.SaveProfile());
+                // saved by the Save button's mnemonic, Alt+S
+                Assert.True((bool)typeof(Control).GetMethod("ProcessMnemonic", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(host, new object[] { 's' }));
                 Assert.True(host.ProfileSaved);
             }
 
