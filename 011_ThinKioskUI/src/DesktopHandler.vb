@@ -175,9 +175,8 @@ Module DesktopHandler
     Public DesktopElapsedTime As Integer = 50
 
     ''' <summary>
-    ''' A process ID that can no longer be found, or whose process has exited, counts as ended.
-    ''' Removal happens after the loop, so the end event fires on a later call, once the list is
-    ''' empty.
+    ''' A process ID that can no longer be found, or whose process has exited, counts as ended. Removal happens after the loop, so
+    ''' the end event fires on a later call, once the list is empty.
     ''' </summary>
     Sub scrubdesktopslist()
         Dim scrubbed As New List(Of DesktopObject)

@@ -192,9 +192,11 @@ namespace ThinKiosk.Tests.Init
             {
                 Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = true });
                 Assert.True(service.Received(IPCCommand.ProfileRequest, 60000));
-                Thread.Sleep(3000); // the lock screen comes up
-                Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = false });
                 var field = typeof(AppInit).GetField("secureDesktop", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static);
+                var lockScreen = (System.Diagnostics.Process)field.GetValue(null);
+                // The lock screen takes the close once it is up: hidden until it ends, closed by its host (exit code 3).
+                Assert.True(Eventually(() => { Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = false }); return lockScreen.WaitForExit(1000); }));
+                Assert.Equal(3, lockScreen.ExitCode);
                 var deadline = DateTime.Now.AddSeconds(60);
                 while (field.GetValue(null) != null && DateTime.Now < deadline) Thread.Sleep(100);
                 Assert.Null(field.GetValue(null));
@@ -261,8 +263,7 @@ namespace ThinKiosk.Tests.Init
                 var cancelShown = false;
                 new Thread(() =>
                 {
-                    Thread.Sleep(1500);
-                    cancelShown = (bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible));
+                    cancelShown = Eventually(() => (bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible)));
                     splash.Invoke(new Action(() => ((DevExpress.XtraEditors.SimpleButton)Get<Control>(splash, "sbCancel")).PerformClick()));
                 }) { IsBackground = true }.Start();
                 var started = DateTime.Now;
@@ -270,8 +271,7 @@ namespace ThinKiosk.Tests.Init
                 Assert.True(cancelShown);
                 Assert.True(DateTime.Now - started < TimeSpan.FromSeconds(60));
                 Assert.False(frmSplashScreen.WaitForNetwork);
-                Thread.Sleep(300);
-                Assert.False((bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible)));
+                Assert.True(Eventually(() => !(bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible))));
                 splash.Invoke(new Action(() => ((DevExpress.XtraEditors.SimpleButton)Get<Control>(splash, "sbWiFi")).PerformClick()));
                 var picker = Shown<ThinKiosk.WiFi.frmWiFi>(60);
                 picker.Invoke(new Action(picker.Close));

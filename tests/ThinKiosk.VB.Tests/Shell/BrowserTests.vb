@@ -79,7 +79,7 @@ Namespace Shell
         End Function
 
         ' Pumps the window's messages until the condition holds, up to 60 s.
-        Private Shared Sub WaitUntil(condition As Func(Of Boolean))
+        Friend Shared Sub WaitUntil(condition As Func(Of Boolean))
             Dim deadline = Date.Now.AddSeconds(60)
             Do Until condition() OrElse Date.Now > deadline
                 Application.DoEvents()

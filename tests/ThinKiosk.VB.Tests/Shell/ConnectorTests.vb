@@ -71,7 +71,7 @@ Namespace Shell
         End Function
 
         ' Runs a click while a timer answers the dialogs it opens (every open form but the main
-        ' one, the progress dialogs left to finish); after 20 s each is closed so the test fails
+        ' one, the progress dialogs left to finish); after 60 s each is closed so the test fails
         ' instead of hanging.
         Private Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
             Using t As New Timer With {.Interval = 200}
@@ -81,7 +81,7 @@ Namespace Shell
                                        For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main AndAlso Not TypeOf x Is AsyncDialog).ToList()
                                            answer(form)
                                        Next
-                                       If ticks > 100 Then
+                                       If ticks > 300 Then
                                            For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main).ToList()
                                                form.Close()
                                            Next
@@ -124,8 +124,9 @@ Namespace Shell
         End Function
 
         ' The host programs of the VDI clients: stand-ins of the same names on PATH write down how
-        ' they were started and the connection file they were given.
-        Private Function WithFakeClients(run As Action) As String
+        ' they were started and the connection file they were given; the log once it holds each
+        ' expected text (up to 60 s).
+        Private Function WithFakeClients(run As Action, ParamArray expected As String()) As String
             Directory.CreateDirectory(_clients)
             Dim log = Path.Combine(_clients, "log")
             For Each name In {"mstsc.exe", "c:\windows\system32\mstsc.exe", "vmware-view.exe"}
@@ -137,7 +138,7 @@ Namespace Shell
             Environment.SetEnvironmentVariable("PATH", _clients & ":" & oldPath)
             Try
                 run()
-                Threading.Thread.Sleep(500)
+                BrowserTests.WaitUntil(Function() IO.File.Exists(log) AndAlso expected.All(AddressOf IO.File.ReadAllText(log).Contains))
                 Return If(IO.File.Exists(log), IO.File.ReadAllText(log), "")
             Finally
                 Environment.SetEnvironmentVariable("PATH", oldPath)
@@ -188,8 +189,9 @@ Namespace Shell
                     Using client = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\VMware, Inc.\VMware VDM\Client")
                         client.SetValue("InstallPath", _clients)
                     End Using
-                    Dim log = WithFakeClients(Sub() Drive(f, AddressOf desktop.PerformItemClick, Answer("", "", New List(Of String))))
-                    Assert.Contains("vmware-view.exe -serverURL " & New Uri(_broker.BaseUrl).Authority & " -desktopName Office Desktop -userName ann -domainName CORP -connectUSBOnStartup True", log)
+                    Dim started = "vmware-view.exe -serverURL " & New Uri(_broker.BaseUrl).Authority & " -desktopName Office Desktop -userName ann -domainName CORP -connectUSBOnStartup True"
+                    Dim log = WithFakeClients(Sub() Drive(f, AddressOf desktop.PerformItemClick, Answer("", "", New List(Of String))), started)
+                    Assert.Contains(started, log)
                 Finally
                     Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\VMware, Inc.\VMware VDM\Client", False)
                 End Try
@@ -302,13 +304,12 @@ Namespace Shell
                 Globals.TKProfile.Applications.VDIConnectors.DisableRDPConnectionBar = True
                 LogOn(f)
                 Dim word = f.tgRemoteApps.Items.Cast(Of DevExpress.XtraEditors.TileItem).Single(Function(t) t.Name = "Word")
-                Dim log = WithFakeClients(Sub() Drive(f, AddressOf word.PerformItemClick, Answer("", "", New List(Of String))))
+                Dim lines = {"mstsc.exe", "full address:s:rdsh-01.corp.test", "remoteapplicationprogram:s:||word", "username:s:ann", "displayconnectionbar:i:0"}
+                Dim log = WithFakeClients(Sub() Drive(f, AddressOf word.PerformItemClick, Answer("", "", New List(Of String))), lines)
 
-                Assert.Contains("mstsc.exe", log)
-                Assert.Contains("full address:s:rdsh-01.corp.test", log)
-                Assert.Contains("remoteapplicationprogram:s:||word", log)
-                Assert.Contains("username:s:ann", log)
-                Assert.Contains("displayconnectionbar:i:0", log)
+                For Each line In lines
+                    Assert.Contains(line, log)
+                Next
                 Assert.Contains(_sent, Function(d) d.Command = WriteEventLog AndAlso d.i1 = 14 AndAlso d.s2 = "Word")
             End Using
         End Sub
@@ -439,8 +440,10 @@ Namespace Shell
                 DesktopHandler.desktops.Clear()
                 DesktopHandler.haslauncheddesktop = False
                 Using p = Process.Start(client, "30")
-                    Threading.Thread.Sleep(300)
-                    DesktopHandler.ProcessDesktops()
+                    BrowserTests.WaitUntil(Function()
+                                               DesktopHandler.ProcessDesktops()
+                                               Return Not f.Visible
+                                           End Function)
                     Assert.False(f.Visible)
                     Assert.True(f.tmrLogoff.Enabled)
                     f.tmrLogoff.Stop()

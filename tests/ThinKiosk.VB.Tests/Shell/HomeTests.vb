@@ -62,8 +62,8 @@ Namespace Shell
         End Sub
 
         ' The Windows applets are host programs: stand-ins of the same names on PATH write down how
-        ' they were started.
-        Private Shared Function WithFakeApplets(run As Action) As String
+        ' they were started; the log once it holds each expected line (up to 60 s).
+        Private Shared Function WithFakeApplets(run As Action, ParamArray expected As String()) As String
             Dim dir = Path.Combine(Path.GetTempPath(), "applets" & Guid.NewGuid().ToString("N"))
             Directory.CreateDirectory(dir)
             Dim log = Path.Combine(dir, "log")
@@ -75,7 +75,7 @@ Namespace Shell
             Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
             Try
                 run()
-                Threading.Thread.Sleep(500)
+                BrowserTests.WaitUntil(Function() File.Exists(log) AndAlso expected.All(AddressOf File.ReadAllText(log).Contains))
                 Return If(File.Exists(log), File.ReadAllText(log), "")
             Finally
                 Environment.SetEnvironmentVariable("PATH", oldPath)
@@ -85,6 +85,9 @@ Namespace Shell
         <Fact>
         Public Sub PreferenceButtonsStartTheirAppletsOrDialogs()
             Using f = NewWindow()
+                Dim lines = {"rundll32 shell32.dll,Control_RunDLL mmsys.cpl", "control timedate.cpl", "control desk.cpl",
+                             "rundll32.exe shell32.dll,Control_RunDLL input.dll", "control main.cpl",
+                             "explorer.exe shell:::{1FA9085F-25A2-489B-85D4-86326EEDCD87}", "control bthprops.cpl"}
                 Dim log = WithFakeApplets(Sub()
                                               f.bbiSound.PerformClick()
                                               f.bbiDateTime.PerformClick()
@@ -94,10 +97,8 @@ Namespace Shell
                                               f.bbiWifi.PerformClick()
                                               f.bbiBluetooth.PerformClick()
                                               f.bbiTouchKeyboard.PerformClick() ' no on-screen keyboard here: logged, nothing started
-                                          End Sub)
-                For Each line In {"rundll32 shell32.dll,Control_RunDLL mmsys.cpl", "control timedate.cpl", "control desk.cpl",
-                                  "rundll32.exe shell32.dll,Control_RunDLL input.dll", "control main.cpl",
-                                  "explorer.exe shell:::{1FA9085F-25A2-489B-85D4-86326EEDCD87}", "control bthprops.cpl"}
+                                          End Sub, lines)
+                For Each line In lines
                     Assert.Contains(line, log)
                 Next
                 f.bbiPrinters.PerformClick()
@@ -117,17 +118,19 @@ Namespace Shell
                 Assert.Empty(_sent.Where(Function(d) d.Command = ExecuteProfileChange))
                 Assert.True(f.Visible)
 
+                Dim started = {"rundll32.exe user32.dll,LockWorkStation", "shutdown.exe /r /f /t 0"}
                 Dim log = WithFakeApplets(Sub()
                                               f.bbiLock.PerformClick()
                                               Drive(f, AddressOf f.bbiRestart.PerformClick, Sub(form) If form.GetType().Name.Contains("MessageBox") Then form.DialogResult = DialogResult.Yes)
                                               ThinKioskStartup.AfterClose()
-                                          End Sub)
+                                          End Sub, started)
                 Dim sent = _sent.Single(Function(d) d.Command = ExecuteProfileChange)
                 Assert.Equal(CInt(ProfileChangeAction.RebootShutdown), sent.i1)
                 Assert.Equal(CInt(PowerAction.Restart), sent.i2)
                 Assert.True(f.IsDisposed)
-                Assert.Contains("rundll32.exe user32.dll,LockWorkStation", log)
-                Assert.Contains("shutdown.exe /r /f /t 0", log)
+                For Each line In started
+                    Assert.Contains(line, log)
+                Next
             End Using
         End Sub
 
