@@ -373,12 +373,15 @@ namespace ThinKiosk.Tests.Init
             Shell(pipe);
             Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
             Assert.True(AppInit.ServiceComms.ClientSend2(IPCCommand.RESTARTAPP)); // as Init asks on a profile change
-            var panel = Shown<frmReLaunchWait>(60);
+            // Its 15 s start as it is shown, when it says it waits.
+            var panel = Shown<frmReLaunchWait>(60, f => ((DevExpress.XtraWaitForm.ProgressPanel)f.Controls.Find("progressPanel1", true).Single()).Description == "Waiting for ThinKiosk to exit...");
+            var shown = DateTime.Now;
             Assert.NotNull(panel);
             Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
             var next = Shell(pipe);
-            var connected = DateTime.Now;
-            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible) && DateTime.Now - connected < TimeSpan.FromSeconds(10));
+            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible));
+            var open = DateTime.Now - shown;
+            Assert.True(open < TimeSpan.FromSeconds(12), $"the panel closed {open.TotalSeconds:0.0} s after its show, not clearly before its own 15 s");
             next.Close();
             bar.Close();
             AppInit.ServiceComms.Close();

@@ -1,7 +1,10 @@
 extern alias KioskBarCore;
 
 using System;
+using System.CodeDom.Compiler;
+using System.Diagnostics;
 using System.Drawing;
+using System.IO;
 using System.IO.Pipes;
 using System.Linq;
 using System.Reflection;
@@ -19,6 +22,7 @@ using KioskBarCore::ThinKiosk.KioskBar.Core.Controls;
 using KioskBarCore::ThinKiosk.KioskBar.Core.Shell.SystemTray;
 using KioskBarCore::ThinKiosk.KioskBar.Core.Shell.Windows;
 using KioskBarCore::ThinKiosk.KioskBar.Core.TrayModules;
+using Microsoft.CSharp;
 using Xunit;
 
 namespace ThinKiosk.Tests.KioskBarCore
@@ -193,12 +197,14 @@ namespace ThinKiosk.Tests.KioskBarCore
         {
             BarThread.Run(() =>
             {
-                var blocked = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Done" };
-                using (BarThread.Settings(("BlockBalloonTips", true)))
-                {
-                    // the owner is sent the timeout through user32
-                    BarThread.AssertStopsAtUser32("PostMessage", Record.Exception(() => BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x701), 1) { BalloonTip = blocked })));
-                }
+                // the owner is sent the timeout through user32, which stops it here: a process of its own
+                // shows what is posted, in Mono's trace of the call
+                var entry = Path.Combine(Path.GetTempPath(), "kioskbar-tests-blocked.exe");
+                new CSharpCodeProvider().CompileAssemblyFromSource(new CompilerParameters { GenerateExecutable = true, OutputAssembly = entry },
+                    "static class Entry { static void Main(string[] a) { try { System.Reflection.Assembly.LoadFrom(a[0]).GetType(a[1]).GetMethod(a[2]).Invoke(null, null); } catch { } } }");
+                var trace = new ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, $"--trace=M:ThinKiosk.KioskBar.Core.Internal.NativeMethods:PostMessage \"{entry}\" \"{new Uri(typeof(KioskBarTests).Assembly.CodeBase).LocalPath}\" {typeof(KioskBarTests).FullName} {nameof(AddBlockedBalloon)}") { UseShellExecute = false, RedirectStandardOutput = true };
+                var posted = Process.Start(trace).StandardOutput.ReadToEnd().Split('\n').Where(l => l.Contains(":PostMessage (")).ToList();
+                Assert.True(posted.Any(l => l.EndsWith("(intptr,uint,intptr,intptr)(0x701, 32769, 0x1, 0x404)")), "the blocked balloon's owner (window 0x701, its message 32769, icon 1) is not posted the TimeOut (0x404), but:\n" + string.Join("\n", posted));
 
                 var tip = new NotificationBalloonTip { InfoTipTitle = "Update ready", InfoTip = "Restart to finish", Flags = NotifyIconInfoTipFlags.Info };
                 BarThread.AssertStopsAtUser32("GetWindowThreadProcessId", Record.Exception(() => BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x702), 2) { BalloonTip = tip })));
@@ -218,6 +224,13 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
+        /// <summary>Queues a balloon while balloons are blocked (in the blocked-balloon test's own process).</summary>
+        public static void AddBlockedBalloon()
+        {
+            using (BarThread.Settings(("BlockBalloonTips", true)))
+                BalloonTipManager.Add(new NotificationInformation(new IntPtr(0x701), 1) { CallbackMessage = 0x8001, BalloonTip = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Done" } });
+        }
+
         /// <summary>
         /// J007.8: a balloon nobody touches fades out after its 10 s on its own, and its owner is
         /// told it timed out.
@@ -229,13 +242,17 @@ namespace ThinKiosk.Tests.KioskBarCore
             {
                 var tip = new NotificationBalloonTip { InfoTipTitle = "Backup", InfoTip = "Finished", Flags = NotifyIconInfoTipFlags.Info };
                 bool timedOut = false;
-                tip.TimeOut += (s, e) => timedOut = true;
+                DateTime shown = default, closed = default;
+                tip.Show += (s, e) => shown = DateTime.UtcNow;
+                tip.TimeOut += (s, e) => { timedOut = true; closed = DateTime.UtcNow; };
                 var window = new BalloonTipWindow(tip, "backup.exe");
                 window.ShowBalloonTip();
                 Assert.True(BarThread.PumpUntil(() => window.Visible));
 
                 Assert.False(BarThread.PumpUntil(() => timedOut, 8));
                 Assert.True(BarThread.PumpUntil(() => timedOut && window.IsDisposed));
+                // its 10 s and the 1 s fade, with room for a busy machine
+                Assert.True(closed - shown < TimeSpan.FromSeconds(20), $"the balloon timed out {(closed - shown).TotalSeconds:0.0} s after its show");
             });
         }
 
