@@ -693,7 +693,8 @@ namespace DevExpress.XtraEditors
             };
             popup = new ToolStripDropDown { Padding = Padding.Empty };
             popup.Items.Add(new ToolStripControlHost(list) { Padding = Padding.Empty, AutoSize = false, Size = list.Size });
-            popup.Closed += (s, e) => ClosePopup();
+            // disposed on its own thread once closed: from the finalizer Mono's host would dispose the list off it
+            popup.Closed += (s, e) => { ClosePopup(); ((Control)s).BeginInvoke(new Action(((Control)s).Dispose)); };
             popup.Show(this, new Point(0, Height));
         }
 
