@@ -368,11 +368,14 @@ namespace PrileRex.Core.Logging
                     {
                         // A loop rather than a single Dequeue, so the queue is trimmed back to its
                         // size limit whatever its count is.
-                        while (_backlogQueue.Count >= BacklogQueueSize)
+                        lock (_fsLock)
                         {
-                            _backlogQueue.Dequeue();
+                            while (_backlogQueue.Count >= BacklogQueueSize)
+                            {
+                                _backlogQueue.Dequeue();
+                            }
+                            _backlogQueue.Enqueue(logMessage);
                         }
-                        _backlogQueue.Enqueue(logMessage);
                     }
 
                     if (severity <= _tracingSeverity)

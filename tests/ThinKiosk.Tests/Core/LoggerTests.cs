@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using PrileRex.Core.Logging;
 using Xunit;
 
@@ -55,6 +56,34 @@ namespace ThinKiosk.Tests.Core
 
             string[] messages = ReadLines(logger).Skip(1).Select(l => l.Split(new[] { " ," }, StringSplitOptions.None)[7]).ToArray();
             Assert.Equal(new[] { "step one", "step two", "it broke", "gave up" }, messages);
+        }
+
+        [Fact]
+        public void BacklogFilledFromSeveralThreadsIsFlushedWhole()
+        {
+            // Rule workers log at once from several threads; the lines before the error must come
+            // out whole: the last 50, none empty, none twice.
+            var logger = new Logger();
+            logger.EnableFileTracing(file, false);
+            var start = new Barrier(8);
+            Thread[] threads = Enumerable.Range(0, 8).Select(t => new Thread(() =>
+            {
+                start.SignalAndWait();
+                for (int i = 0; i < 5000; i++)
+                {
+                    logger.Log($"t{t} line {i}");
+                }
+            })).ToArray();
+            Array.ForEach(threads, t => t.Start());
+            Array.ForEach(threads, t => t.Join());
+            logger.Log("gave up", LoggingSeverity.Error);
+
+            string[] lines = ReadLines(logger).Skip(1).ToArray();
+            Assert.Equal(51, lines.Length);
+            Assert.EndsWith("gave up", lines[50]);
+            string[] backlog = lines.Take(50).ToArray();
+            Assert.All(backlog, l => Assert.Matches(@"^t\d line \d+$", l.Split(new[] { " ," }, StringSplitOptions.None)[7]));
+            Assert.Equal(50, backlog.Distinct().Count());
         }
 
         [Fact]
