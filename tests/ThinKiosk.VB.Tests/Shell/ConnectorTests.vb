@@ -175,7 +175,8 @@ Namespace Shell
 
         ' J011.18, J011.19: a Horizon logon lists the connection server's launch items; a desktop
         ' tile starts the View client (a Windows host, found where its installer registers it) with
-        ' the server, the desktop, the user and the profile's USB option.
+        ' the server, the desktop, the user and the profile's USB option. Its launch dialog reads whole
+        ' what it launches and what it waits for (the empty resource-name label in their row takes no room).
         <Fact>
         Public Sub HorizonLogonListsTheLaunchItemsAndStartsTheViewClient()
             Using f = NewWindow(storeFront:=False, rds:=False, horizon:=True)
@@ -190,8 +191,24 @@ Namespace Shell
                         client.SetValue("InstallPath", _clients)
                     End Using
                     Dim started = "vmware-view.exe -serverURL " & New Uri(_broker.BaseUrl).Authority & " -desktopName Office Desktop -userName ann -domainName CORP -connectUSBOnStartup True"
-                    Dim log = WithFakeClients(Sub() Drive(f, AddressOf desktop.PerformItemClick, Answer("", "", New List(Of String))), started)
+                    ' The launch dialog's labels, read while the launch fills them: their texts, and those too narrow for their text.
+                    Dim shown As New List(Of String), cut As New List(Of String), log As String
+                    Using reader As New Timer With {.Interval = 100}
+                        AddHandler reader.Tick, Sub()
+                                                    For Each fl In Application.OpenForms.OfType(Of frmConnectorLaunch)()
+                                                        For Each label In {fl.lblCaption, fl.lblDescription}
+                                                            shown.Add(label.Text)
+                                                            If label.Width < TextRenderer.MeasureText(label.Text, label.Font, Drawing.Size.Empty, TextFormatFlags.NoPadding).Width Then cut.Add(label.Text & " in " & label.Width & " px")
+                                                        Next
+                                                    Next
+                                                End Sub
+                        reader.Start()
+                        log = WithFakeClients(Sub() Drive(f, AddressOf desktop.PerformItemClick, Answer("", "", New List(Of String))), started)
+                    End Using
                     Assert.Contains(started, log)
+                    Assert.Contains("Launching Office Desktop", shown)
+                    Assert.Contains("Waiting for the desktop...", shown)
+                    Assert.True(cut.Count = 0, "labels cut off: " & String.Join(", ", cut.Distinct()))
                 Finally
                     Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\VMware, Inc.\VMware VDM\Client", False)
                 End Try
@@ -311,20 +328,6 @@ Namespace Shell
                     Assert.Contains(line, log)
                 Next
                 Assert.Contains(_sent, Function(d) d.Command = WriteEventLog AndAlso d.i1 = 14 AndAlso d.s2 = "Word")
-            End Using
-        End Sub
-
-        ' J011.19: the launch dialog reads whole what it launches and what it waits for (the empty
-        ' resource-name label in their row takes no room).
-        <Fact>
-        Public Sub LaunchDialogShowsItsCaptionAndDescriptionWhole()
-            Using f = NewWindow(storeFront:=False), fl As New frmConnectorLaunch
-                fl.Show(f)
-                fl.SetCaption("Launching Office Desktop")
-                fl.SetDescription("Waiting for the desktop...")
-                For Each label In {fl.lblCaption, fl.lblDescription}
-                    Assert.True(label.Width >= TextRenderer.MeasureText(label.Text, label.Font, Drawing.Size.Empty, TextFormatFlags.NoPadding).Width, label.Text)
-                Next
             End Using
         End Sub
 
@@ -454,24 +457,28 @@ Namespace Shell
                 DesktopHandler.desktops.Clear()
                 DesktopHandler.haslauncheddesktop = False
                 Using p = Process.Start(client, "30")
-                    BrowserTests.WaitUntil(Function()
-                                               DesktopHandler.ProcessDesktops()
-                                               Return Not f.Visible
-                                           End Function)
-                    Assert.False(f.Visible)
-                    Assert.True(f.tmrLogoff.Enabled)
-                    f.tmrLogoff.Stop()
-                    Process.Start("kill", p.Id.ToString()).WaitForExit(60000) ' the session ends
-                    Dim deadline = Date.Now.AddSeconds(60)
-                    Do While Not f.Visible AndAlso Date.Now < deadline
-                        DesktopHandler.ProcessDesktops()
-                        Application.DoEvents()
-                        Threading.Thread.Sleep(100)
-                    Loop
+                    Try
+                        BrowserTests.WaitUntil(Function()
+                                                   DesktopHandler.ProcessDesktops()
+                                                   Return Not f.Visible
+                                               End Function)
+                        Assert.False(f.Visible, "the shell hides while the client runs")
+                        Assert.True(f.tmrLogoff.Enabled, "the connector logoff starts with the client")
+                        f.tmrLogoff.Stop()
+                        Process.Start("kill", p.Id.ToString()).WaitForExit(60000) ' the session ends
+                        Dim deadline = Date.Now.AddSeconds(60)
+                        Do While Not f.Visible AndAlso Date.Now < deadline
+                            DesktopHandler.ProcessDesktops()
+                            Application.DoEvents()
+                            Threading.Thread.Sleep(100)
+                        Loop
+                    Finally
+                        If Not p.HasExited Then Process.Start("kill", p.Id.ToString()).WaitForExit(60000) ' a failed test leaves no client to hide other shells
+                    End Try
                 End Using
 
-                Assert.True(f.Visible)
-                Assert.Empty(Directory.GetFiles(files))
+                Assert.True(f.Visible, "the shell shows again when the last client ends")
+                Assert.True(Directory.GetFiles(files).Length = 0, "connection files left after the last client ended: " & String.Join(", ", Directory.GetFiles(files)))
             End Using
         End Sub
 

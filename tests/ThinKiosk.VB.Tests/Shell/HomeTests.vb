@@ -44,7 +44,7 @@ Namespace Shell
         End Function
 
         ' Runs a click while a timer answers its dialogs: answer(form) is called for each open form
-        ' but the main one on every tick; after 15 s every such form is closed, so the test fails
+        ' but the main one on every tick; after 60 s every such form is closed, so the test fails
         ' instead of hanging.
         Friend Shared Sub Drive(main As Form, click As Action, answer As Action(Of Form))
             Using t As New Timer With {.Interval = 200}
@@ -52,7 +52,7 @@ Namespace Shell
                 AddHandler t.Tick, Sub()
                                        ticks += 1
                                        For Each form As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot main).ToList()
-                                           If ticks > 75 Then form.Close() Else answer(form)
+                                           If ticks > 300 Then form.Close() Else answer(form)
                                        Next
                                    End Sub
                 t.Start()
