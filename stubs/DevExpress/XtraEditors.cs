@@ -390,7 +390,7 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemComboBox Properties => (RepositoryItemComboBox)base.Properties;
         protected override Control CreateEditor()
         {
-            var c = new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false };
+            var c = DateEdit.DrawnDisabled(new ComboBox { DropDownStyle = ComboBoxStyle.DropDown, IntegralHeight = false });
             c.SelectedIndexChanged += (s, e) => { if (Syncing || c.SelectedIndex < 0) return; if (Properties.ReadOnly) ShowValue(); else SetEditValue(Properties.Items[c.SelectedIndex], false); };
             // Mono raises DropDown again, before DroppedDown is true, when ShowPopup drops the list: the user's drop-down only opens the popup.
             c.DropDown += (s, e) => { if (!IsPopupOpen) base.ShowPopup(); };
@@ -486,8 +486,8 @@ namespace DevExpress.XtraEditors
             return p;
         }
         protected DateTimePicker Picker => Editor as DateTimePicker;
-        // Mono's date picker draws no disabled state: a disabled one is drawn as the other disabled editors are, its text grey on grey.
-        internal static DateTimePicker DrawnDisabled(DateTimePicker p)
+        // Mono's date picker draws no disabled state, and its drop-down list a disabled one white with pale text: a disabled one is drawn as the other disabled editors are, its text grey on grey.
+        internal static T DrawnDisabled<T>(T p) where T : Control
         {
             p.Paint += (s, e) =>
             {

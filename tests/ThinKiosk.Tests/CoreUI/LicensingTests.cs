@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using PrileRex.Core.Products;
@@ -53,6 +54,41 @@ namespace ThinKiosk.Tests.CoreUI
             Assert.False(applyEnabled);
             Assert.False(licensing.NewLicenseApplied);
             Assert.Null(licensing.LicenseKey);
+        }
+
+        [Fact]
+        public void TheLicenceDialogsDisabledEditionAndTypeAreDrawnGreyAndReadable()
+        {
+            var licensing = new Licensing(ProductType.ThinKiosk);
+            int steps = 0;
+            // The left half of each editor's inside, as drawn on the screen.
+            var drawn = new[] { "teCompany", "cbeEdition", "cbeType" }.ToDictionary(n => n, n => new Color[0]);
+            var timer = CloseMessageBoxes(dialog =>
+            {
+                if (steps++ != 5) return;
+                foreach (var name in drawn.Keys.ToList())
+                {
+                    var editor = dialog.Controls.Find(name, true)[0];
+                    using (var shot = new Bitmap(editor.Width / 2, editor.Height - 6))
+                    {
+                        using (var g = Graphics.FromImage(shot)) g.CopyFromScreen(editor.PointToScreen(new Point(3, 3)), Point.Empty, shot.Size);
+                        drawn[name] = Enumerable.Range(0, shot.Width * shot.Height).Select(i => shot.GetPixel(i % shot.Width, i / shot.Width)).ToArray();
+                    }
+                }
+                dialog.Close();
+            }, () => 0);
+
+            licensing.Show();
+            timer.Dispose();
+
+            // The disabled Company Name's back: the other disabled editors' grey.
+            var grey = drawn["teCompany"].GroupBy(c => c.ToArgb()).OrderByDescending(c => c.Count()).First().Key;
+            Assert.Equal(SystemColors.Control.ToArgb(), grey);
+            foreach (var combo in new[] { drawn["cbeEdition"], drawn["cbeType"] })
+            {
+                Assert.Equal(grey, combo.GroupBy(c => c.ToArgb()).OrderByDescending(c => c.Count()).First().Key);
+                Assert.Contains(combo, c => c.GetBrightness() <= SystemColors.GrayText.GetBrightness());
+            }
         }
 
         [Fact]
