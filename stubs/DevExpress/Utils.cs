@@ -94,11 +94,16 @@ namespace DevExpress.Utils
 
         public void Reset() { backColor = foreColor = Color.Empty; font = null; Changed?.Invoke(this, EventArgs.Empty); }
 
-        /// <summary>Applies the colours and font that are set to a plain WinForms control.</summary>
+        Color appliedBack, appliedFore;
+
+        /// <summary>Applies the colours and font that are set to a plain WinForms control; a colour reset since it was applied
+        /// gives the control back its own, unless the control has been given another one meanwhile.</summary>
         internal void ApplyTo(Control c)
         {
-            if (!backColor.IsEmpty) try { c.BackColor = backColor; } catch (ArgumentException) { } // a control without transparency keeps its colour
-            if (!foreColor.IsEmpty) c.ForeColor = foreColor;
+            if (!backColor.IsEmpty) try { c.BackColor = appliedBack = backColor; } catch (ArgumentException) { } // a control without transparency keeps its colour
+            else if (!appliedBack.IsEmpty && c.BackColor == appliedBack) c.ResetBackColor();
+            if (!foreColor.IsEmpty) c.ForeColor = appliedFore = foreColor;
+            else if (!appliedFore.IsEmpty && c.ForeColor == appliedFore) c.ResetForeColor();
             if (font != null || FontSizeDelta != 0 || FontStyleDelta != FontStyle.Regular) c.Font = GetFont(c.Font);
         }
     }

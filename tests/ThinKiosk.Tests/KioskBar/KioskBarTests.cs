@@ -169,6 +169,45 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
+        /// <summary>
+        /// J007.6: a window's flash makes its task button alternate between the flash colours and
+        /// its normal face; the click that selects the window stops the flash and gives the button
+        /// its normal face back.
+        /// </summary>
+        [Fact]
+        public void AFlashingWindowsTaskButtonAlternatesWithItsNormalFaceUntilClicked()
+        {
+            BarThread.Run(() =>
+            {
+                var bar = new KioskBarWindow(BarThread.Display(Screen1));
+                try
+                {
+                    bar.Show();
+                    BarThread.PumpUntil(() => bar.Visible);
+                    var window = BarThread.Window(0x611, "Inbox - Mail", "/usr/bin/mail.exe");
+                    BarThread.AssertStopsAtUser32("GetForegroundWindow", Record.Exception(() => ActiveWindowManager.TasksContainer.Add(window)));
+                    var button = Descendants(bar).OfType<SimpleButton>().Single(b => b.Text == "Inbox - Mail");
+                    var face = button.Controls.OfType<Button>().Single();
+                    var normal = (face.BackColor, face.ForeColor);
+                    bool Flashing() => face.BackColor == Color.LightSalmon && face.ForeColor == Color.White;
+                    bool Normal() => (face.BackColor, face.ForeColor) == normal;
+
+                    window.NotifyFlashNotification();
+                    Assert.True(BarThread.PumpUntil(Flashing, 5), "no on phase");
+                    Assert.True(BarThread.PumpUntil(Normal, 5), "no off phase with the normal face");
+                    Assert.True(BarThread.PumpUntil(Flashing, 5), "no second on phase");
+
+                    BarThread.AssertStopsAtUser32("IsWindow", Record.Exception(() => button.PerformClick()));
+                    Assert.True(Normal(), "the flash colours stay after the click");
+                }
+                finally
+                {
+                    bar.Dispose();
+                }
+                ActiveWindowManager.TasksContainer.Clear();
+            });
+        }
+
         /// <summary>J007.7: a tray instance's start takes over the notification area.</summary>
         [Fact]
         public void ATrayInstancesStartTakesOverTheNotificationArea()
