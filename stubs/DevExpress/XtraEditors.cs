@@ -223,7 +223,8 @@ namespace DevExpress.XtraEditors
             base.OnBackColorChanged(e);
             if (!(Editor is TextBoxBase) || this is ColorEdit) return;
             if (backColorSet) Editor.BackColor = base.BackColor;
-            else { Editor.ResetBackColor(); ApplyAppearance(); }
+            // Mono's read-only box that is reset has no colour and asks this editor, which asks it back: it is reset editable, and takes its read-only colour again.
+            else { var box = (TextBoxBase)Editor; var readOnly = box.ReadOnly; box.ReadOnly = false; box.ResetBackColor(); box.ReadOnly = readOnly; ApplyAppearance(); }
         }
     }
 

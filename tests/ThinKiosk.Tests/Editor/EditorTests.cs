@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -227,12 +228,23 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal("5", saved.ComputerSettings.RegistrySettings[0].ValueData);
         }
 
+        // J004.5: a search typed into the editor's box with the ThinKiosk page open highlights its matches there.
         [Fact]
-        public void SearchHighlightsOnlyPagesWithTheTerm()
+        public void SearchTypedWithThePageOpenHighlightsItsMatches()
         {
-            var page = new ThinKioskPage();
-            Assert.True(page.Filter("shell monitoring"));
-            Assert.False(page.Filter("no such setting anywhere"));
+            using (var host = new frmMain(Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".json")))
+            {
+                host.Show();
+                var tree = Find<TreeList>(host, "tlNavigation");
+                tree.FocusedNode = tree.Nodes.Cast<TreeListNode>().Single(n => (string)n[0] == "ThinKiosk");
+                Application.DoEvents();
+                var search = Find<SearchControl>(host, "searchControl1");
+                search.Text = "password";
+                for (var end = DateTime.Now.AddSeconds(5); tree.FindFilterText == "" && DateTime.Now < end;) Application.DoEvents(); // its find delay
+                Assert.Equal(Color.Gold, Find<Label>(host, "Label4").BackColor);
+                Assert.Equal(Color.Transparent, Find<Label>(host, "Label3").BackColor);
+                Assert.Equal(SystemColors.Control, Find<TextEdit>(host, "teDeviceLoginPassword").BackColor);
+            }
         }
 
         [Fact]

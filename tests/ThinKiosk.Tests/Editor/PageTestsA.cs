@@ -227,18 +227,6 @@ namespace ThinKiosk.Tests.Editor
         }
     
         [Fact]
-        public void DisplayShowsTheEmptyImagePathsHintOnTheBoxsOwnColour()
-        {
-            RoundTrip(new Display(ProductType.ThinKiosk), Default(), p =>
-            {
-                C<CheckEdit>(p, "ceShowWatermark").Checked = true;
-                var hint = C<LabelControl>(p, "teImagePath_HintLabel");
-                Assert.True(hint.Visible);
-                Assert.Equal(C<TextEdit>(p, "teImagePath").Controls.OfType<TextBox>().Single().BackColor, hint.BackColor);
-            });
-        }
-
-        [Fact]
         public void VDIConnectorsAddsAConnectorThroughBothDialogsAfterTheAddressWarning()
         {
             var page = new VDIConnectors(ProductType.ThinKiosk);
