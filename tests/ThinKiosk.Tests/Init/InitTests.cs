@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Runtime.InteropServices;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
@@ -190,16 +191,24 @@ namespace ThinKiosk.Tests.Init
             var profile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
             using (var service = Service(r => r.Command == IPCCommand.ProfileRequest ? LockHost.Profile(profile, LockHost.LdapV2, "kiosk.user") : null))
             {
+                var before = ScreenWindows();
                 Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = true });
-                Assert.True(service.Received(IPCCommand.ProfileRequest, 60000));
+                Assert.True(service.Received(IPCCommand.ProfileRequest, 60000), "the lock screen asked no profile through Init within 60 s");
                 var field = typeof(AppInit).GetField("secureDesktop", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static);
                 var lockScreen = (System.Diagnostics.Process)field.GetValue(null);
-                // The lock screen takes the close once it is up: hidden until it ends, closed by its host (exit code 3).
-                Assert.True(Eventually(() => { Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = false }); return lockScreen.WaitForExit(1000); }));
+                // The lock screen takes the close once it is up, its window over the whole screen: one close ends it, closed by its host (exit code 3).
+                try
+                {
+                    Assert.True(Eventually(() => ScreenWindows().Except(before).Any()), "the lock screen's window did not come up over the screen within 60 s");
+                    Send(new IPCData { Command = IPCCommand.SHOW_SECURE_DESKTOP, b1 = false });
+                    Assert.True(lockScreen.WaitForExit(60000), "the lock screen did not end within 60 s of its one close");
+                }
+                finally
+                {
+                    if (!lockScreen.HasExited) lockScreen.Kill();
+                }
                 Assert.Equal(3, lockScreen.ExitCode);
-                var deadline = DateTime.Now.AddSeconds(60);
-                while (field.GetValue(null) != null && DateTime.Now < deadline) Thread.Sleep(100);
-                Assert.Null(field.GetValue(null));
+                Assert.True(Eventually(() => field.GetValue(null) == null), "Init still held the lock screen 60 s after its end");
                 AppInit.ServiceComms.Close();
             }
         }
@@ -268,10 +277,10 @@ namespace ThinKiosk.Tests.Init
                 }) { IsBackground = true }.Start();
                 var started = DateTime.Now;
                 AppInit.WaitForTheNetwork(() => false);
-                Assert.True(cancelShown);
-                Assert.True(DateTime.Now - started < TimeSpan.FromSeconds(60));
+                Assert.True(cancelShown, "the splash showed no Cancel within 60 s while Init waited for the network");
+                Assert.True(DateTime.Now - started < TimeSpan.FromSeconds(60), "Cancel did not end Init's network wait within 60 s");
                 Assert.False(frmSplashScreen.WaitForNetwork);
-                Assert.True(Eventually(() => !(bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible))));
+                Assert.True(Eventually(() => !(bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible))), "the splash still showed Cancel 60 s after the network wait ended");
                 splash.Invoke(new Action(() => ((DevExpress.XtraEditors.SimpleButton)Get<Control>(splash, "sbWiFi")).PerformClick()));
                 var picker = Shown<ThinKiosk.WiFi.frmWiFi>(60);
                 picker.Invoke(new Action(picker.Close));
@@ -283,7 +292,10 @@ namespace ThinKiosk.Tests.Init
         }
 
         /// <summary>Init's log lines (method: message) while the action runs.</summary>
-        static List<string> Logged(Action action)
+        static List<string> Logged(Action action) => Logged(_ => action());
+
+        /// <summary>Init's log lines (method: message) while the action runs, which sees them come (locked as they are added).</summary>
+        static List<string> Logged(Action<List<string>> action)
         {
             var lines = new List<string>();
             var logger = new Logger { LoggingSeverity = LoggingSeverity.Information };
@@ -291,7 +303,7 @@ namespace ThinKiosk.Tests.Init
             logger.EnableCallback((time, pid, tid, product, severity, category, method, message) => { lock (lines) lines.Add(method + ": " + message); });
             var previous = Logger.CLogger;
             Logger.CLogger = logger;
-            try { action(); }
+            try { action(lines); }
             finally { Logger.CLogger = previous; }
             return lines;
         }
@@ -322,6 +334,49 @@ namespace ThinKiosk.Tests.Init
             return shell;
         }
 
+        [DllImport("libX11")] static extern IntPtr XOpenDisplay(string name);
+        [DllImport("libX11")] static extern int XCloseDisplay(IntPtr display);
+        [DllImport("libX11")] static extern IntPtr XDefaultRootWindow(IntPtr display);
+        [DllImport("libX11")] static extern int XQueryTree(IntPtr display, IntPtr window, out IntPtr root, out IntPtr parent, out IntPtr children, out int count);
+        [DllImport("libX11")] static extern int XGetWindowAttributes(IntPtr display, IntPtr window, out XWindowAttributes attributes);
+        [DllImport("libX11")] static extern int XFree(IntPtr data);
+
+        [StructLayout(LayoutKind.Sequential)]
+        struct XWindowAttributes
+        {
+            public int x, y, width, height, border_width, depth;
+            public IntPtr visual, root;
+            public int @class, bit_gravity, win_gravity, backing_store;
+            public IntPtr backing_planes, backing_pixel;
+            public int save_under;
+            public IntPtr colormap;
+            public int map_installed, map_state;
+            public IntPtr all_event_masks, your_event_mask, do_not_propagate_mask;
+            public int override_redirect;
+            public IntPtr screen;
+        }
+
+        /// <summary>The windows shown over the whole screen, as the X server lists them (another process's too, such as the lock screen's).</summary>
+        static List<IntPtr> ScreenWindows()
+        {
+            // WinForms' X error handler (set up with the screen) reports a window that went meanwhile, which is then skipped.
+            var screen = Screen.PrimaryScreen.Bounds;
+            var display = XOpenDisplay(null);
+            try
+            {
+                XQueryTree(display, XDefaultRootWindow(display), out _, out _, out var children, out var count);
+                var shown = new List<IntPtr>();
+                for (var i = 0; i < count; i++)
+                {
+                    var window = Marshal.ReadIntPtr(children, i * IntPtr.Size);
+                    if (XGetWindowAttributes(display, window, out var a) != 0 && a.map_state == 2 /* IsViewable */ && a.width == screen.Width && a.height == screen.Height) shown.Add(window);
+                }
+                if (children != IntPtr.Zero) XFree(children);
+                return shown;
+            }
+            finally { XCloseDisplay(display); }
+        }
+
         static bool Eventually(Func<bool> condition, int seconds = 60)
         {
             for (var deadline = DateTime.Now.AddSeconds(seconds); DateTime.Now < deadline; Thread.Sleep(100))
@@ -343,14 +398,14 @@ namespace ThinKiosk.Tests.Init
             InitWithTheService(pipe);
             Assert.True(APUserHandler.IsAccessPoliciesEnabled(true));
             Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
-            var lines = Logged(() =>
+            var closed = false;
+            Logged(lines =>
             {
                 Send(new IPCData { Command = IPCCommand.INITREPEATSCAN, s1 = "[\"Repeat\"]" });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Close });
-                Eventually(() => AppInit.ThinKioskUIProcessEnded.WaitOne(0));
-                Thread.Sleep(500);
+                closed = Eventually(() => { lock (lines) return lines.Any(l => l.EndsWith("Access policies - TK UI closed")); });
             });
-            Assert.Contains(lines, l => l.EndsWith("Access policies - TK UI closed"));
+            Assert.True(closed, "Init did not go on (\"Access policies - TK UI closed\") within 60 s of the repeat scan's Close");
             AppInit.ServiceComms.Close();
             APUserHandler.NotifyServiceScanComplete(ContinueAction.Continue);
             AppInit.ThinKioskUIProcessEnded.Reset();
@@ -401,7 +456,8 @@ namespace ThinKiosk.Tests.Init
             Assert.True(reply.Success);
             Assert.Contains(lines, l => l.Contains("shutdown.exe /l /f"));
             AppInit.ServiceComms.Close();
-            Thread.Sleep(1000); // the service sees Init's end
+            var inits = (HashSet<CommsChannel>)typeof(global::MachineService.Program).GetField("Inits", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).GetValue(null);
+            Assert.True(Eventually(() => inits.Count == 0), "the service still counted Init as joined 60 s after Init closed its pipe");
 
             // No Init, but a shell that takes whatever it is sent.
             var id = "CacheSize=" + (uint)Guid.NewGuid().GetHashCode();
