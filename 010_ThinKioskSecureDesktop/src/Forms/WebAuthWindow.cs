@@ -21,7 +21,7 @@ namespace ThinKiosk.SecureDesktop.Forms;
 internal sealed class WebAuthWindow : XtraForm, IAuthUIProvider, IAuthUIProcess
 {
     private readonly IWin32Window owner;
-    private readonly WebLayoutPage browser = new WebLayoutPage(new BrowserConfiguration());
+    private readonly WebLayoutPage browser = new WebLayoutPage(new BrowserConfiguration { ReadOnlyAddressBar = true });
     private string startUrl;
     private Action<WebAuthCallbackArgs> callback;
     private string[] valueNames = new string[0];

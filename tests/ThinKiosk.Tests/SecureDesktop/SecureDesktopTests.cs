@@ -185,7 +185,8 @@ namespace ThinKiosk.Tests.SecureDesktop
             }
         }
 
-        // J010.5: Azure or Okta: the provider's sign-in runs in the web sign-in window; only the session's user unlocks.
+        // J010.5: Azure or Okta: the provider's sign-in runs in the web sign-in window, whose address line takes no
+        // typing (only the provider's pages are offered); only the session's user unlocks.
         [Fact]
         public void WebSignInUnlocksForTheSessionsUserOnly()
         {
@@ -196,12 +197,23 @@ namespace ThinKiosk.Tests.SecureDesktop
                 {
                     var json = JsonConvert.SerializeObject(provider);
                     string message = null;
+                    bool? readOnlyAddress = null;
                     using (var host = new LockHost(r => r.Command == IPCCommand.ProfileRequest ? LockHost.Profile(profile, json, user) : null))
                     {
                         var exit = Lock(host, window =>
                         {
                             Assert.False(Find<TextEdit>(window, "tePassword").Visible);
-                            Button(window, "Sign in").PerformClick();
+                            using (var signIn = new Timer { Interval = 1 })
+                            {
+                                signIn.Tick += (s, e) =>
+                                {
+                                    var address = Application.OpenForms.OfType<WebAuthWindow>().SelectMany(All).OfType<TextBox>().FirstOrDefault(t => !t.Multiline);
+                                    if (address != null && readOnlyAddress == null)
+                                        readOnlyAddress = address.ReadOnly;
+                                };
+                                signIn.Start();
+                                Button(window, "Sign in").PerformClick();
+                            }
                             if (!window.IsDisposed)
                             {
                                 message = Message(window);
@@ -210,6 +222,7 @@ namespace ThinKiosk.Tests.SecureDesktop
                         });
                         Assert.Equal(user == "kiosk.user@example.test" ? 0 : 3, exit);
                         Assert.Equal(user == "kiosk.user@example.test" ? "" : "Failed", message ?? "");
+                        Assert.Equal(true, readOnlyAddress);
                     }
                 }
             }
