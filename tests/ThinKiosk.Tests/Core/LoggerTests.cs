@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
 using System.Threading;
 using PrileRex.Core.Logging;
 using Xunit;
@@ -62,28 +63,30 @@ namespace ThinKiosk.Tests.Core
         public void BacklogFilledFromSeveralThreadsIsFlushedWhole()
         {
             // Rule workers log at once from several threads; the lines before the error must come
-            // out whole: the last 50, none empty, none twice.
-            var logger = new Logger();
-            logger.EnableFileTracing(file, false);
-            var start = new Barrier(8);
-            Thread[] threads = Enumerable.Range(0, 8).Select(t => new Thread(() =>
+            // out whole: the last 50, none empty, none twice. A race shows in some rounds only, so
+            // the fill-then-error round runs ten times, each on a logger of its own.
+            for (int round = 1; round <= 10; round++)
             {
-                start.SignalAndWait();
-                for (int i = 0; i < 5000; i++)
+                var logger = new Logger();
+                logger.EnableFileTracing(file, false);
+                var start = new Barrier(8);
+                Thread[] threads = Enumerable.Range(0, 8).Select(t => new Thread(() =>
                 {
-                    logger.Log($"t{t} line {i}");
-                }
-            })).ToArray();
-            Array.ForEach(threads, t => t.Start());
-            Array.ForEach(threads, t => t.Join());
-            logger.Log("gave up", LoggingSeverity.Error);
+                    start.SignalAndWait();
+                    for (int i = 0; i < 5000; i++)
+                    {
+                        logger.Log($"t{t} line {i}");
+                    }
+                })).ToArray();
+                Array.ForEach(threads, t => t.Start());
+                Array.ForEach(threads, t => t.Join());
+                logger.Log("gave up", LoggingSeverity.Error);
 
-            string[] lines = ReadLines(logger).Skip(1).ToArray();
-            Assert.Equal(51, lines.Length);
-            Assert.EndsWith("gave up", lines[50]);
-            string[] backlog = lines.Take(50).ToArray();
-            Assert.All(backlog, l => Assert.Matches(@"^t\d line \d+$", l.Split(new[] { " ," }, StringSplitOptions.None)[7]));
-            Assert.Equal(50, backlog.Distinct().Count());
+                string[] lines = ReadLines(logger).Skip(1).ToArray();
+                int whole = lines.Take(50).Where(l => Regex.IsMatch(l, @" ,t\d line \d+$")).Distinct().Count();
+                Assert.True(lines.Length == 51 && lines[50].EndsWith("gave up") && whole == 50,
+                    $"Round {round}: the error and the 50 lines before it, each whole and once, were to be flushed; the file held {lines.Length} lines, {whole} of the first 50 whole and different, the last \"{lines.LastOrDefault()}\"");
+            }
         }
 
         [Fact]
