@@ -779,19 +779,23 @@ namespace DevExpress.XtraTreeList
         // ---- find filter ----
 
         readonly HashSet<TreeListNode> filterVisible = new HashSet<TreeListNode>();
+        string filteredText = ""; // the find text the nodes were last filtered with
 
         public string FindFilterText { get => findFilterText; set { findFilterText = value ?? ""; StructureChanged(); } }
         public void ApplyFindFilter(string filter) => FindFilterText = filter;
 
-        /// <summary>A node is shown when its text holds the find text (or CustomRowFilter says so); the parents of a shown node are shown too.</summary>
+        /// <summary>A node is shown when its text holds the find text (or CustomRowFilter says so); the parents of a shown node are shown too.
+        /// CustomRowFilter is raised while finding, and once more as the find text is cleared.</summary>
         void ApplyFilter()
         {
             filterVisible.Clear();
             var all = AllNodes().ToList();
+            var cleared = findFilterText == "" && filteredText != "";
+            filteredText = findFilterText;
             foreach (var n in all)
             {
                 bool visible = findFilterText == "" || ShownColumns.DefaultIfEmpty(null).Any(c => (c == null ? n.GetDisplayText(0) : n.GetDisplayText(c)).IndexOf(findFilterText, StringComparison.OrdinalIgnoreCase) >= 0);
-                if (findFilterText != "")
+                if (findFilterText != "" || cleared)
                 {
                     var e = new CustomRowFilterEventArgs(n, visible);
                     CustomRowFilter?.Invoke(this, e);

@@ -228,7 +228,7 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal("5", saved.ComputerSettings.RegistrySettings[0].ValueData);
         }
 
-        // J004.5: a search typed into the editor's box with the ThinKiosk page open highlights its matches there.
+        // J004.5: a search typed into the editor's box with the ThinKiosk page open highlights its matches there; clearing the box takes them away.
         [Fact]
         public void SearchTypedWithThePageOpenHighlightsItsMatches()
         {
@@ -244,6 +244,9 @@ namespace ThinKiosk.Tests.Editor
                 Assert.Equal(Color.Gold, Find<Label>(host, "Label4").BackColor);
                 Assert.Equal(Color.Transparent, Find<Label>(host, "Label3").BackColor);
                 Assert.Equal(SystemColors.Control, Find<TextEdit>(host, "teDeviceLoginPassword").BackColor);
+                search.Text = "";
+                for (var end = DateTime.Now.AddSeconds(5); tree.FindFilterText != "" && DateTime.Now < end;) Application.DoEvents();
+                Assert.Equal(Color.Transparent, Find<Label>(host, "Label4").BackColor);
             }
         }
 
