@@ -44,6 +44,25 @@ namespace DevExpress.XtraEditors
         public virtual void BeginInit() { }
         public virtual void EndInit() { }
 
+        // A control draws its own face, not a transparent colour that it, its parent or its Appearance gives (Mono draws a transparent
+        // button with black edges, a disabled caption darker): the WinForms controls it is built on take the first opaque colour
+        // from it up, and their own colour again once it is opaque. A text editor's colour is its box's (BaseEdit).
+        Color face;
+        protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); HandOnFace(); }
+        protected override void OnParentBackColorChanged(EventArgs e) { base.OnParentBackColorChanged(e); HandOnFace(); }
+        protected void HandOnFace()
+        {
+            if (Controls.OfType<TextBoxBase>().Any()) return;
+            var given = face;
+            face = SystemColors.Control;
+            for (Control p = this; p != null; p = p.Parent) if (p.BackColor.A == 255) { face = p.BackColor; break; }
+            foreach (Control c in Controls)
+            {
+                if (c.BackColor == given && given != face) c.ResetBackColor();
+                if (c.BackColor.A == 0) c.BackColor = face;
+            }
+        }
+
         // A control held at its parent's left ends at the parent's right edge (a page can be narrower than the designer's) as it is shown
         // and as its parent is resized, and takes its own width again where the parent has room.
         Control resizedParent;
@@ -209,7 +228,7 @@ namespace DevExpress.XtraEditors
 
         protected virtual void ApplyAppearance()
         {
-            if (Editor != null && properties != null) properties.Appearance.ApplyTo(Editor);
+            if (Editor != null && properties != null) { properties.Appearance.ApplyTo(Editor); HandOnFace(); }
         }
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ApplyProperties(); ApplyAppearance(); }
@@ -1250,6 +1269,7 @@ namespace DevExpress.XtraEditors
         void ApplyLooks()
         {
             Appearance.ApplyTo(button);
+            HandOnFace();
             var h = Appearance.TextOptions.HAlignment;
             button.TextAlign = h == HorzAlignment.Near ? ContentAlignment.MiddleLeft : h == HorzAlignment.Far ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter;
             button.AutoEllipsis = Appearance.TextOptions.Trimming == Trimming.EllipsisCharacter || Appearance.TextOptions.Trimming == Trimming.EllipsisWord;
