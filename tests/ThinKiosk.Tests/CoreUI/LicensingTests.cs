@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Linq;
+using System.Runtime.ExceptionServices;
 using System.Windows.Forms;
 using PrileRex.Core.Products;
 using PrileRex.Core.Security;
@@ -60,26 +61,38 @@ namespace ThinKiosk.Tests.CoreUI
         public void TheLicenceDialogsDisabledEditionAndTypeAreDrawnGreyAndReadable()
         {
             var licensing = new Licensing(ProductType.ThinKiosk);
-            int steps = 0;
-            // The left half of each editor's inside, as drawn on the screen.
+            var closed = false;
+            ExceptionDispatchInfo fault = null;
+            var deadline = DateTime.Now.AddSeconds(60);
+            // The left half of each editor's inside, as drawn on the screen: all black until the dialog is drawn there.
             var drawn = new[] { "teCompany", "cbeEdition", "cbeType" }.ToDictionary(n => n, n => new Color[0]);
+            Func<bool> shown = () => drawn.Values.All(p => p.Any(c => c.ToArgb() != Color.Black.ToArgb()));
             var timer = CloseMessageBoxes(dialog =>
             {
-                if (steps++ != 5) return;
-                foreach (var name in drawn.Keys.ToList())
+                if (closed) return;
+                try
                 {
-                    var editor = dialog.Controls.Find(name, true)[0];
-                    using (var shot = new Bitmap(editor.Width / 2, editor.Height - 6))
+                    foreach (var name in drawn.Keys.ToList())
                     {
-                        using (var g = Graphics.FromImage(shot)) g.CopyFromScreen(editor.PointToScreen(new Point(3, 3)), Point.Empty, shot.Size);
-                        drawn[name] = Enumerable.Range(0, shot.Width * shot.Height).Select(i => shot.GetPixel(i % shot.Width, i / shot.Width)).ToArray();
+                        var editor = dialog.Controls.Find(name, true)[0];
+                        using (var shot = new Bitmap(editor.Width / 2, editor.Height - 6))
+                        {
+                            using (var g = Graphics.FromImage(shot)) g.CopyFromScreen(editor.PointToScreen(new Point(3, 3)), Point.Empty, shot.Size);
+                            drawn[name] = Enumerable.Range(0, shot.Width * shot.Height).Select(i => shot.GetPixel(i % shot.Width, i / shot.Width)).ToArray();
+                        }
                     }
                 }
-                dialog.Close();
+                catch (Exception e) { fault = ExceptionDispatchInfo.Capture(e); }
+                // Read again on the next tick until the copies show the dialog, for up to a minute; closed then, or on a fault.
+                closed = fault != null || shown() || DateTime.Now > deadline;
+                if (closed) dialog.Close();
             }, () => 0);
 
             licensing.Show();
             timer.Dispose();
+
+            fault?.Throw();
+            Assert.True(shown(), "the licence dialog's Company Name, Edition and Type were not drawn on the screen within 60 s");
 
             // The disabled Company Name's back: the other disabled editors' grey.
             var grey = drawn["teCompany"].GroupBy(c => c.ToArgb()).OrderByDescending(c => c.Count()).First().Key;
