@@ -283,6 +283,7 @@ namespace ThinKiosk.Tests.Init
                 Assert.True(Eventually(() => !(bool)splash.Invoke(new Func<bool>(() => Get<Control>(splash, "sbCancel").Visible))), "the splash still showed Cancel 60 s after the network wait ended");
                 splash.Invoke(new Action(() => ((DevExpress.XtraEditors.SimpleButton)Get<Control>(splash, "sbWiFi")).PerformClick()));
                 var picker = Shown<ThinKiosk.WiFi.frmWiFi>(60);
+                Assert.True(picker != null, "the splash's Wi-Fi button opened no network picker within 60 s");
                 picker.Invoke(new Action(picker.Close));
             }
             finally
@@ -397,7 +398,7 @@ namespace ThinKiosk.Tests.Init
             Shell(pipe);
             InitWithTheService(pipe);
             Assert.True(APUserHandler.IsAccessPoliciesEnabled(true));
-            Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
+            Assert.True(Eventually(() => AppInit.ThinKioskUIRunning), "Init did not count the shell already on the service as running within 60 s of joining");
             var closed = false;
             Logged(lines =>
             {
@@ -424,9 +425,9 @@ namespace ThinKiosk.Tests.Init
             var pipe = InitWithTheService(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk));
             var bar = new CommsClient(pipe, null, null);
             Request(bar, IPCCommand.NotifyProfileRequest);
-            Assert.False(Eventually(() => AppInit.ThinKioskUIRunning, 1));
+            Assert.False(Eventually(() => AppInit.ThinKioskUIRunning, 1), "Init counted the kiosk bar's profile request as a running shell");
             Shell(pipe);
-            Assert.True(Eventually(() => AppInit.ThinKioskUIRunning));
+            Assert.True(Eventually(() => AppInit.ThinKioskUIRunning), "Init did not count the shell that joined the service as running within 60 s");
             Assert.True(AppInit.ServiceComms.ClientSend2(IPCCommand.RESTARTAPP)); // as Init asks on a profile change
             // Its 15 s start as it is shown, when it says it waits.
             var panel = Shown<frmReLaunchWait>(60, f => ((DevExpress.XtraWaitForm.ProgressPanel)f.Controls.Find("progressPanel1", true).Single()).Description == "Waiting for ThinKiosk to exit...");
@@ -434,7 +435,7 @@ namespace ThinKiosk.Tests.Init
             Assert.NotNull(panel);
             Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
             var next = Shell(pipe);
-            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible));
+            Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible), "the Relaunching panel was still shown 60 s after the new shell connected");
             var open = DateTime.Now - shown;
             Assert.True(open < TimeSpan.FromSeconds(12), $"the panel closed {open.TotalSeconds:0.0} s after its show, not clearly before its own 15 s");
             next.Close();
