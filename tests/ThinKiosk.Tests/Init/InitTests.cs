@@ -172,7 +172,7 @@ namespace ThinKiosk.Tests.Init
             Send(new IPCData { Command = IPCCommand.PERFORM_UICLOSE_ACTIONS, b3 = true, i1 = (int)PowerAction.Logoff });
             Assert.False(closing.Wait(1000));
             Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING });
-            Assert.True(closing.Wait(60000));
+            Assert.True(closing.Wait(60000), "the recorded close actions were not carried out within 60 s of the shell's end");
             Assert.Contains(closing.Result, l => l.Contains("shutdown.exe /l /f"));
             Assert.False(AppInit.PerformActionsOnUICloseEvent.WaitOne(0));
             Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHED });
@@ -226,7 +226,7 @@ namespace ThinKiosk.Tests.Init
                 Send(new IPCData { Command = IPCCommand.SERVICESCANUPDATE, s1 = "Rule A", i1 = (int)APState.Evaluated, s2 = "Allowed" });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Logout });
                 var window = Shown<frmAccessPoliciesScan>(60);
-                Assert.NotNull(window);
+                Assert.True(window != null, "the access-policy scan window was not shown within 60 s of the scan's start");
                 var row = (string)window.Invoke(new Func<string>(() => string.Join("|", window.Controls.OfType<ListView>().Single().Items[0].SubItems.Cast<ListViewItem.ListViewSubItem>().Select(i => i.Text))));
                 Assert.Equal("Rule A|Evaluated|Allowed", row);
                 // The user closes it with its Close button, docked at the bottom with a button's height.
@@ -236,7 +236,7 @@ namespace ThinKiosk.Tests.Init
                     Assert.True(close.Enabled && close.Height >= 23 && window.ClientRectangle.Contains(close.Bounds));
                     close.PerformClick();
                 }));
-                Assert.True(checks.Wait(60000));
+                Assert.True(checks.Wait(60000), "the start-up checks did not go on within 60 s of the scan window's close");
                 Assert.Equal(ContinueAction.Logout, checks.Result);
                 AppInit.ServiceComms.Close();
             }
@@ -432,7 +432,7 @@ namespace ThinKiosk.Tests.Init
             // Its 15 s start as it is shown, when it says it waits.
             var panel = Shown<frmReLaunchWait>(60, f => ((DevExpress.XtraWaitForm.ProgressPanel)f.Controls.Find("progressPanel1", true).Single()).Description == "Waiting for ThinKiosk to exit...");
             var shown = DateTime.Now;
-            Assert.NotNull(panel);
+            Assert.True(panel != null, "the Relaunching panel was not shown waiting for the shell's exit within 60 s of RESTARTAPP");
             Assert.Equal("Relaunching ThinKiosk", (string)panel.Invoke(new Func<string>(() => ((DevExpress.XtraWaitForm.ProgressPanel)Get<Control>(panel, "progressPanel1")).Caption)));
             var next = Shell(pipe);
             Assert.True(Eventually(() => panel.IsDisposed || !panel.Visible), "the Relaunching panel was still shown 60 s after the new shell connected");
