@@ -57,11 +57,6 @@ namespace ThinKiosk.Configuration.Controls
             this.CreateMenuItems(menuControl);
         }
 
-        ~ClipboardMenuHelper()
-        {
-            this.Dispose();
-        }
-
         /// <summary>
         /// Does its work only while hostMenu is set, so later calls do nothing.
         /// </summary>

@@ -51,14 +51,6 @@ namespace ThinKiosk.Configuration.Controls.Preview
         }
 
         /// <summary>
-        ///     Finalizes current instance.
-        /// </summary>
-        ~PreviewElementCell()
-        {
-            Dispose();
-        }
-
-        /// <summary>
         ///     Disposes of current object.
         /// </summary>
         public void Dispose()
