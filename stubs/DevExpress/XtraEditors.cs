@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using DevExpress.LookAndFeel;
@@ -1041,7 +1042,10 @@ namespace DevExpress.XtraEditors
         public virtual bool UseMnemonic { get; set; } = true;
         public bool AutoEllipsis { get; set; }
 
-        protected string ShownText => AllowHtmlString ? Regex.Replace(Text ?? "", "<[^>]*>", "") : Text ?? "";
+        // An HTML string's <br> breaks the line; its other tags are not shown.
+        protected string ShownText => AllowHtmlString ? Regex.Replace(Regex.Replace(Text ?? "", "<br\\s*/?>", "\n", RegexOptions.IgnoreCase), "<[^>]*>", "") : Text ?? "";
+        // A label sized by its box, or whose text holds a line break, shows more than one line.
+        bool MultiLine => autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None || ShownText.Contains("\n");
         Font fitted, appearanceFont, appearanceFrom;
         protected Font ShownFont => fitted ?? AppearanceFont;
         // The label's font with its Appearance's size and style, made once for each change; the one it replaces is disposed.
@@ -1066,7 +1070,7 @@ namespace DevExpress.XtraEditors
             if (Parent == null) return;
             fitted?.Dispose();
             fitted = null;
-            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding;
+            var flags = Appearance.TextOptions.Flags(MultiLine) | TextFormatFlags.NoPadding;
             var img = ImageOptions.GetImage();
             var extra = img != null ? img.Width + 4 : 0;
             // A fixed-size label whose text runs past its box (less the 3 pixels right-aligned text keeps free) is drawn smaller.
@@ -1088,13 +1092,16 @@ namespace DevExpress.XtraEditors
                 var s = TextRenderer.MeasureText(ShownText == "" ? " " : ShownText, ShownFont, Size.Empty, flags & ~TextFormatFlags.WordBreak);
                 var width = ShownText == "" && img == null ? 0 : s.Width + Padding.Horizontal + extra + 3; // a label with no text takes no room
                 // A label held at the left ends where the next control in its row begins or its parent ends; its text is made smaller where it would run on.
-                var room = RowRoom(ParentRoom(width), s.Height);
+                // One whose parent places it (a parent with a layout of its own) is as wide as its text: the parent makes room for it.
+                var room = PlacedByParent ? width : RowRoom(ParentRoom(width), s.Height);
                 var f = room < width ? FitFont(ShownFont, ShownText, room - (width - s.Width), flags & ~TextFormatFlags.WordBreak) : ShownFont;
                 if (f != ShownFont) fitted = f;
                 var size = new Size(Math.Min(width, room), Math.Max(s.Height, img?.Height ?? 0) + Padding.Vertical);
                 if (size != Size) Size = size; // the same size set again would move an anchored label
             }
         }
+
+        bool PlacedByParent => Parent?.GetType().GetMethod("OnLayout", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(LayoutEventArgs) }, null).DeclaringType.Assembly is Assembly a && a != typeof(Control).Assembly;
 
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Fit(); Invalidate(); }
         protected override void OnFontChanged(EventArgs e) { base.OnFontChanged(e); Fit(); }
@@ -1114,7 +1121,7 @@ namespace DevExpress.XtraEditors
             // Text starts at the label's left edge, in the width it was measured in (Mono's renderer would indent it 3 pixels);
             // Mono draws right-aligned text up to 3 pixels past its box, so that box ends 3 pixels earlier; it draws the last line's
             // descenders and a right-aligned last character past the box it would clip to, so only the label's edges clip the text.
-            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding | TextFormatFlags.NoClipping;
+            var flags = Appearance.TextOptions.Flags(MultiLine) | TextFormatFlags.NoPadding | TextFormatFlags.NoClipping;
             if ((flags & TextFormatFlags.Right) != 0) r.Width -= 3;
             TextRenderer.DrawText(e.Graphics, ShownText, ShownFont, r, fore, flags);
             if (LineVisible) e.Graphics.DrawLine(SystemPens.ControlDark, 0, Height - 1, Width, Height - 1);

@@ -89,6 +89,8 @@ namespace ThinKiosk.Configuration.Controls.Preview
         {
             base.OnTextChanged(e);
             label.Text = Text;
+            // The link grows to hold its text, so a title header is as wide and tall as its title.
+            Size = new Size(Math.Max(Width, label.Width), Math.Max(Height, label.Height));
             PerformLayout();
         }
 
