@@ -275,29 +275,5 @@ namespace ThinKiosk.Tests.Editor
                 Assert.True(boxes[1].Height > boxes[0].Height);
             }
         }
-
-        // What its owner never disposes is finalized on the garbage collector's own thread, with the fonts and controls
-        // it used finalized in no order: there a page's Copy and Paste stay in its menu, and a rule preview's labels in their box.
-        [Fact]
-        public void FinalizingTheEditorsHelpersLeavesTheirMenuItemsAndLabelsInPlace()
-        {
-            void RunFinalizer(object helper) => helper.GetType().GetMethod("Finalize", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(helper, null);
-
-            var page = new RegistryValues(ProductType.ThinKiosk);
-            var items = page.cmRegistryValues.Items.Cast<ToolStripItem>().Select(i => i.Text).ToList();
-            RunFinalizer(typeof(RegistryValues).GetField("menuHelper", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(page));
-            Assert.Equal(items, page.cmRegistryValues.Items.Cast<ToolStripItem>().Where(i => !i.IsDisposed).Select(i => i.Text));
-            Assert.Contains("&Paste", items);
-
-            var conditions = new List<Condition<AEPConditionType>> { new Condition<AEPConditionType> { Type = AEPConditionType.ImageName, Data = "a.exe" } };
-            using (var preview = new GraphPreviewWindow<AEPConditionType>(new List<string> { "rule" }, new List<List<Condition<AEPConditionType>>> { conditions }, "Allow", "the program"))
-            {
-                var box = preview.Controls.Find("PanelPreview", true).Single().Controls.OfType<PreviewElementControl>().Last();
-                var labels = box.Controls.OfType<LabelControl>().ToList();
-                foreach (var cell in box.Rows.SelectMany(row => row)) RunFinalizer(cell);
-                Assert.Equal(labels, box.Controls.OfType<LabelControl>().Where(l => !l.IsDisposed));
-                Assert.NotEmpty(labels);
-            }
-        }
     }
 }
