@@ -66,7 +66,18 @@ namespace ThinKiosk.Tests.CoreUI
             var deadline = DateTime.Now.AddSeconds(60);
             // The left half of each editor's inside, as drawn on the screen: all black until the dialog is drawn there.
             var drawn = new[] { "teCompany", "cbeEdition", "cbeType" }.ToDictionary(n => n, n => new Color[0]);
-            Func<bool> shown = () => drawn.Values.All(p => p.Any(c => c.ToArgb() != Color.Black.ToArgb()));
+            // What an editor's copy shows against what is asserted, or null: the disabled grey the most (the Company Name's back,
+            // as the other disabled editors'), and in the Edition and Type text at least as dark as grey text.
+            Func<Color, string> rgb = c => $"RGB({c.R}, {c.G}, {c.B})";
+            Func<string, string> wrong = name =>
+            {
+                var commonest = drawn[name].GroupBy(c => c.ToArgb()).OrderByDescending(c => c.Count()).Select(c => c.First()).FirstOrDefault();
+                if (commonest.ToArgb() != SystemColors.Control.ToArgb())
+                    return $"the licence dialog's {name} showed {rgb(commonest)} the most for 60 s, not the disabled grey {rgb(SystemColors.Control)}";
+                if (name != "teCompany" && !drawn[name].Any(c => c.GetBrightness() <= SystemColors.GrayText.GetBrightness()))
+                    return $"the licence dialog's {name} showed no text for 60 s: its darkest colour {rgb(drawn[name].OrderBy(c => c.GetBrightness()).First())} is paler than grey text {rgb(SystemColors.GrayText)}";
+                return null;
+            };
             var timer = CloseMessageBoxes(dialog =>
             {
                 if (closed) return;
@@ -83,8 +94,8 @@ namespace ThinKiosk.Tests.CoreUI
                     }
                 }
                 catch (Exception e) { fault = ExceptionDispatchInfo.Capture(e); }
-                // Read again on the next tick until the copies show the dialog, for up to a minute; closed then, or on a fault.
-                closed = fault != null || shown() || DateTime.Now > deadline;
+                // Read again on the next tick until every copy shows what is asserted, for up to a minute; closed then, or on a fault.
+                closed = fault != null || drawn.Keys.All(n => wrong(n) == null) || DateTime.Now > deadline;
                 if (closed) dialog.Close();
             }, () => 0);
 
@@ -92,15 +103,10 @@ namespace ThinKiosk.Tests.CoreUI
             timer.Dispose();
 
             fault?.Throw();
-            Assert.True(shown(), "the licence dialog's Company Name, Edition and Type were not drawn on the screen within 60 s");
-
-            // The disabled Company Name's back: the other disabled editors' grey.
-            var grey = drawn["teCompany"].GroupBy(c => c.ToArgb()).OrderByDescending(c => c.Count()).First().Key;
-            Assert.Equal(SystemColors.Control.ToArgb(), grey);
-            foreach (var combo in new[] { drawn["cbeEdition"], drawn["cbeType"] })
+            foreach (var name in drawn.Keys)
             {
-                Assert.Equal(grey, combo.GroupBy(c => c.ToArgb()).OrderByDescending(c => c.Count()).First().Key);
-                Assert.Contains(combo, c => c.GetBrightness() <= SystemColors.GrayText.GetBrightness());
+                var message = wrong(name);
+                Assert.True(message == null, message);
             }
         }
 
