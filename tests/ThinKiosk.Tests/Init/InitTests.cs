@@ -221,7 +221,7 @@ namespace ThinKiosk.Tests.Init
             using (var service = Service(r => r.Command == IPCCommand.TKInitAPIsEnabled ? new IPCData { Success = true, b1 = true, s1 = "[\"Rule A\"]" } : null))
             {
                 var checks = Task.Run(() => StartupChecks.DoStartupChecks(false));
-                Assert.True(service.Received(IPCCommand.TKInitAPIPerformStartup));
+                Assert.True(service.Received(IPCCommand.TKInitAPIPerformStartup), "the start-up checks did not ask the service to run the access-policy scan (TKInitAPIPerformStartup) within 60 s");
                 Send(new IPCData { Command = IPCCommand.SCANSTARTING });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANUPDATE, s1 = "Rule A", i1 = (int)APState.Evaluated, s2 = "Allowed" });
                 Send(new IPCData { Command = IPCCommand.SERVICESCANCOMPLETE, i1 = (int)ContinueAction.Logout });
@@ -535,11 +535,11 @@ namespace ThinKiosk.Tests.Init
                     ((DevExpress.XtraEditors.SimpleButton)Get<Control>(list, "sbClose")).PerformClick();
                 });
                 var report = Task.Factory.StartNew(() => Send(new IPCData { Command = IPCCommand.UPDATE_SEP_NOTIFY_ACTIONS, s1 = "{'spooler':'Stopped'}" }), TaskCreationOptions.LongRunning);
-                Assert.True(service.Received(IPCCommand.DOCLOSETHINKIOSK));
+                Assert.True(service.Received(IPCCommand.DOCLOSETHINKIOSK), "Init did not tell the service to close the shell (DOCLOSETHINKIOSK) within 60 s of the service monitor report");
                 Assert.Equal("spooler", listed);
                 Assert.False(report.Wait(500));
                 Send(new IPCData { Command = IPCCommand.THINKIOSKUI_LAUNCHING }); // the shell has ended
-                Assert.True(report.Wait(60000));
+                Assert.True(report.Wait(60000), "Init still waited on the service monitor report 60 s after the shell's end");
                 AppInit.ServiceComms.Close();
             }
             AppInit.ThinKioskUIProcessEnded.Reset();

@@ -45,9 +45,9 @@ namespace ThinKiosk.Tests.Init
                     Assert.Equal("sbRestart sbDeferRestart", string.Join(" ", new[] { "sbRestart", "sbDeferRestart", "sbInstall", "sbDeferInstall" }.Where(b => offer.Controls.Find(b, false).Single().Visible)));
                     typeof(frmWindowsUpdate).GetField("_countDown", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(offer, 59); // one tick before the end
                 }));
-                Assert.True(checks.Wait(60000));
+                Assert.True(checks.Wait(60000), "the start-up checks did not go on within 60 s of the restart offer's last countdown tick");
                 Assert.Equal(ContinueAction.Continue, checks.Result);
-                Assert.True(service.Received(IPCCommand.WindowsUpdateDefer));
+                Assert.True(service.Received(IPCCommand.WindowsUpdateDefer), "the service was not told to defer the restart (WindowsUpdateDefer) when the offer's countdown ended");
                 Assert.False(offer.RestartNeeded);
             }
             finally
@@ -75,7 +75,7 @@ namespace ThinKiosk.Tests.Init
             try
             {
                 var check = Task.Factory.StartNew(() => SEPUserHandler.RequestStartupCheck(), TaskCreationOptions.LongRunning);
-                Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK));
+                Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK), "Init did not ask the service for the start-up service check (SEP_STARTUP_CHECK) within 60 s");
                 PipeCallbackService.PipeCallback(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = "{'spooler':'Stopped'}" }));
                 var list = InitTests.Shown<frmNotificationsList>(60);
                 Assert.NotNull(list);
@@ -86,7 +86,7 @@ namespace ThinKiosk.Tests.Init
                 }));
                 Assert.Equal("Services: spooler Stopped", shown);
                 Assert.False(check.Wait(5000)); // the user has 10 s
-                Assert.True(check.Wait(60000));
+                Assert.True(check.Wait(60000), "the start-up service check did not end within 65 s of its list's showing: the list, left alone, did not close itself as OK");
                 Assert.Equal(ContinueAction.Logout, check.Result);
             }
             finally

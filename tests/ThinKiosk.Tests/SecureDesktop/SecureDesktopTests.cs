@@ -222,7 +222,7 @@ namespace ThinKiosk.Tests.SecureDesktop
                         });
                         Assert.Equal(user == "kiosk.user@example.test" ? 0 : 3, exit);
                         Assert.Equal(user == "kiosk.user@example.test" ? "" : "Failed", message ?? "");
-                        Assert.Equal(true, readOnlyAddress);
+                        Assert.True(readOnlyAddress == true, readOnlyAddress == null ? $"the web sign-in window for {user} showed no address line" : $"the web sign-in window's address line took typing for {user}");
                     }
                 }
             }
