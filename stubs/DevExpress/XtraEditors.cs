@@ -46,18 +46,27 @@ namespace DevExpress.XtraEditors
 
         // A control draws its own face, not a transparent colour that it, its parent or its Appearance gives (Mono draws a transparent
         // button with black edges, a disabled caption darker): the WinForms controls it is built on take the first opaque colour
-        // from it up, and their own colour again once it is opaque. A text editor's colour is its box's (BaseEdit).
+        // from it up, again whenever it or any container above changes colour (a container with a colour of its own passes no change
+        // of its parent on), and their own colour again once it is opaque. A text box keeps its own colour (BaseEdit); a button draws its own face (SimpleButton).
         Color face;
+        readonly List<Control> above = new List<Control>();
         protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); HandOnFace(); }
-        protected override void OnParentBackColorChanged(EventArgs e) { base.OnParentBackColorChanged(e); HandOnFace(); }
-        protected void HandOnFace()
+        void WatchAbove()
         {
-            if (Controls.OfType<TextBoxBase>().Any()) return;
+            foreach (var c in above) { c.BackColorChanged -= AboveColourChanged; c.ParentChanged -= AboveMoved; }
+            above.Clear();
+            for (var p = Parent; p != null; p = p.Parent) { above.Add(p); p.BackColorChanged += AboveColourChanged; p.ParentChanged += AboveMoved; }
+        }
+        void AboveColourChanged(object sender, EventArgs e) => HandOnFace();
+        void AboveMoved(object sender, EventArgs e) { WatchAbove(); HandOnFace(); }
+        protected virtual void HandOnFace()
+        {
             var given = face;
             face = SystemColors.Control;
             for (Control p = this; p != null; p = p.Parent) if (p.BackColor.A == 255) { face = p.BackColor; break; }
             foreach (Control c in Controls)
             {
+                if (c is TextBoxBase) continue;
                 if (c.BackColor == given && given != face) c.ResetBackColor();
                 if (c.BackColor.A == 0) c.BackColor = face;
             }
@@ -74,6 +83,7 @@ namespace DevExpress.XtraEditors
             if (resizedParent != null) resizedParent.Resize -= ParentResized;
             resizedParent = Parent;
             if (resizedParent != null) resizedParent.Resize += ParentResized;
+            AboveMoved(this, e);
         }
         void ParentResized(object sender, EventArgs e) { if (IsHandleCreated) FitToParent(); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); FitToParent(); }
@@ -346,7 +356,8 @@ namespace DevExpress.XtraEditors
             foreach (var eb in Properties.Buttons)
             {
                 if (!eb.Visible) continue;
-                var b = new Button { Text = ButtonText(eb), Width = eb.Width > 0 ? eb.Width : 20, Height = 20, Margin = Padding.Empty, Enabled = eb.Enabled, Tag = eb, FlatStyle = FlatStyle.System, Image = eb.ImageOptions.GetImage() };
+                // an editor's button draws its own grey face, as SimpleButton, wherever the editor stands
+                var b = new Button { Text = ButtonText(eb), Width = eb.Width > 0 ? eb.Width : 20, Height = 20, Margin = Padding.Empty, Enabled = eb.Enabled, Tag = eb, FlatStyle = FlatStyle.System, Image = eb.ImageOptions.GetImage(), BackColor = SystemColors.Control };
                 if (b.Image != null) b.Text = "";
                 b.Click += (s, e) => PerformClick((EditorButton)((Control)s).Tag);
                 ButtonPanel.Controls.Add(b);
@@ -1265,6 +1276,12 @@ namespace DevExpress.XtraEditors
         }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); button.Focus(); }
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
+
+        // A button draws its own face: grey wherever it stands (Mono draws a button of its parent's colour with black edges),
+        // unless it or its Appearance is given a colour.
+        bool colourGiven;
+        public override Color BackColor { get => base.BackColor; set { colourGiven = value.A == 255; base.BackColor = value; } }
+        protected override void HandOnFace() { if (Appearance.BackColor.A < 255) button.BackColor = colourGiven ? BackColor : SystemColors.Control; }
 
         void ApplyLooks()
         {
