@@ -1055,8 +1055,6 @@ namespace DevExpress.XtraEditors
 
         // An HTML string's <br> breaks the line; its other tags are not shown.
         protected string ShownText => AllowHtmlString ? Regex.Replace(Regex.Replace(Text ?? "", "<br\\s*/?>", "\n", RegexOptions.IgnoreCase), "<[^>]*>", "") : Text ?? "";
-        // A label sized by its box, or whose text holds a line break, shows more than one line.
-        bool MultiLine => autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None || ShownText.Contains("\n");
         Font fitted, appearanceFont, appearanceFrom;
         protected Font ShownFont => fitted ?? AppearanceFont;
         // The label's font with its Appearance's size and style, made once for each change; the one it replaces is disposed.
@@ -1081,7 +1079,7 @@ namespace DevExpress.XtraEditors
             if (Parent == null) return;
             fitted?.Dispose();
             fitted = null;
-            var flags = Appearance.TextOptions.Flags(MultiLine) | TextFormatFlags.NoPadding;
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding;
             var img = ImageOptions.GetImage();
             var extra = img != null ? img.Width + 4 : 0;
             // A fixed-size label whose text runs past its box (less the 3 pixels right-aligned text keeps free) is drawn smaller.
@@ -1132,7 +1130,7 @@ namespace DevExpress.XtraEditors
             // Text starts at the label's left edge, in the width it was measured in (Mono's renderer would indent it 3 pixels);
             // Mono draws right-aligned text up to 3 pixels past its box, so that box ends 3 pixels earlier; it draws the last line's
             // descenders and a right-aligned last character past the box it would clip to, so only the label's edges clip the text.
-            var flags = Appearance.TextOptions.Flags(MultiLine) | TextFormatFlags.NoPadding | TextFormatFlags.NoClipping;
+            var flags = Appearance.TextOptions.Flags(autoSizeMode == LabelAutoSizeMode.Vertical || autoSizeMode == LabelAutoSizeMode.None) | TextFormatFlags.NoPadding | TextFormatFlags.NoClipping;
             if ((flags & TextFormatFlags.Right) != 0) r.Width -= 3;
             TextRenderer.DrawText(e.Graphics, ShownText, ShownFont, r, fore, flags);
             if (LineVisible) e.Graphics.DrawLine(SystemPens.ControlDark, 0, Height - 1, Width, Height - 1);
@@ -1285,10 +1283,8 @@ namespace DevExpress.XtraEditors
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); ShowImage(); ApplyLooks(); }
 
         // A button draws its own face: grey wherever it stands (Mono draws a button of its parent's colour with black edges),
-        // unless it or its Appearance is given a colour.
-        bool colourGiven;
-        public override Color BackColor { get => base.BackColor; set { colourGiven = value.A == 255; base.BackColor = value; } }
-        protected override void HandOnFace() { if (Appearance.BackColor.A < 255) button.BackColor = colourGiven ? BackColor : SystemColors.Control; }
+        // unless its Appearance is given a colour.
+        protected override void HandOnFace() { if (Appearance.BackColor.A < 255) button.BackColor = SystemColors.Control; }
 
         void ApplyLooks()
         {
