@@ -39,7 +39,7 @@ namespace ThinKiosk.Tests.Init
             {
                 var checks = Task.Factory.StartNew(() => StartupChecks.DoStartupChecks(false), TaskCreationOptions.LongRunning);
                 var offer = InitTests.Shown<frmWindowsUpdate>(60);
-                Assert.NotNull(offer);
+                Assert.True(offer != null, "the Windows Update restart offer (frmWindowsUpdate) was not shown within 60 s of the start-up checks' start");
                 offer.Invoke(new Action(() =>
                 {
                     Assert.Equal("sbRestart sbDeferRestart", string.Join(" ", new[] { "sbRestart", "sbDeferRestart", "sbInstall", "sbDeferInstall" }.Where(b => offer.Controls.Find(b, false).Single().Visible)));
@@ -78,7 +78,7 @@ namespace ThinKiosk.Tests.Init
                 Assert.True(service.Received(IPCCommand.SEP_STARTUP_CHECK), "Init did not ask the service for the start-up service check (SEP_STARTUP_CHECK) within 60 s");
                 PipeCallbackService.PipeCallback(JsonConvert.SerializeObject(new IPCData { Command = IPCCommand.ON_SEP_STARTUP_CHECK_COMPLETE, s1 = "{'spooler':'Stopped'}" }));
                 var list = InitTests.Shown<frmNotificationsList>(60);
-                Assert.NotNull(list);
+                Assert.True(list != null, "the list of the services the check acted on (frmNotificationsList) was not shown within 60 s of the service's check result (ON_SEP_STARTUP_CHECK_COMPLETE)");
                 var shown = (string)list.Invoke(new Func<string>(() =>
                 {
                     var node = ((TreeList)list.Controls.Find("tlNotifications", true).Single()).Nodes[0];
@@ -86,7 +86,7 @@ namespace ThinKiosk.Tests.Init
                 }));
                 Assert.Equal("Services: spooler Stopped", shown);
                 Assert.False(check.Wait(5000)); // the user has 10 s
-                Assert.True(check.Wait(60000), "the start-up service check did not end within 65 s of its list's showing: the list, left alone, did not close itself as OK");
+                Assert.True(check.Wait(60000), "the start-up service check did not end within 65 s of its list's showing");
                 Assert.Equal(ContinueAction.Logout, check.Result);
             }
             finally

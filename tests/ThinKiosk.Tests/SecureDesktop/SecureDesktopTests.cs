@@ -82,6 +82,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             typeof(CommandLineHelper).GetProperty("Id").SetValue(null, host.Id);
             var deadline = DateTime.Now.AddSeconds(60);
             var started = false;
+            var readerEnded = new System.Threading.ManualResetEventSlim();
             using (var timer = new Timer { Interval = 100 })
             {
                 timer.Tick += (s, e) =>
@@ -91,12 +92,17 @@ namespace ThinKiosk.Tests.SecureDesktop
                     if (DateTime.Now > deadline) { window.Close(); return; }
                     if (started) return;
                     started = true;
+                    // The pipe's reader, as it ends, calls CommsHelper's ServerClosed, which clears CommsHelper: have it say when it has.
+                    var channel = typeof(ProcessComms).GetField("_commsClient", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(CommsHelper.Comms);
+                    var closed = typeof(CommsChannel).GetField("_closed", BindingFlags.NonPublic | BindingFlags.Instance);
+                    var serverClosed = (Action)closed.GetValue(channel);
+                    closed.SetValue(channel, (Action)(() => { serverClosed(); readerEnded.Set(); }));
                     steps(window);
                 };
                 timer.Start();
                 var exit = Program.Run();
-                // The closed pipe's reader ends a moment later and clears CommsHelper: let it, before the next run.
-                System.Threading.Thread.Sleep(300);
+                // The closed pipe's reader ends a moment later and clears CommsHelper: wait for it, before the next run.
+                Assert.True(!started || readerEnded.Wait(60000), "the lock screen's pipe reader had not ended (CommsHelper not cleared by it) within 60 s of the run's end");
                 return exit;
             }
         }
@@ -203,17 +209,21 @@ namespace ThinKiosk.Tests.SecureDesktop
                         var exit = Lock(host, window =>
                         {
                             Assert.False(Find<TextEdit>(window, "tePassword").Visible);
-                            using (var signIn = new Timer { Interval = 1 })
+                            // The read is queued on this thread before the click and again until the sign-in window is shown; the window's
+                            // first request is queued on this thread after it is shown, so the read comes first, before the sign-in can end.
+                            var signingIn = true;
+                            Action read = null;
+                            read = () =>
                             {
-                                signIn.Tick += (s, e) =>
-                                {
-                                    var address = Application.OpenForms.OfType<WebAuthWindow>().SelectMany(All).OfType<TextBox>().FirstOrDefault(t => !t.Multiline);
-                                    if (address != null && readOnlyAddress == null)
-                                        readOnlyAddress = address.ReadOnly;
-                                };
-                                signIn.Start();
-                                Button(window, "Sign in").PerformClick();
-                            }
+                                var address = Application.OpenForms.OfType<WebAuthWindow>().Where(w => w.Visible).SelectMany(All).OfType<TextBox>().FirstOrDefault(t => !t.Multiline);
+                                if (address != null)
+                                    readOnlyAddress = address.ReadOnly;
+                                else if (signingIn && window.IsHandleCreated)
+                                    window.BeginInvoke(read);
+                            };
+                            window.BeginInvoke(read);
+                            Button(window, "Sign in").PerformClick();
+                            signingIn = false;
                             if (!window.IsDisposed)
                             {
                                 message = Message(window);
@@ -222,7 +232,7 @@ namespace ThinKiosk.Tests.SecureDesktop
                         });
                         Assert.Equal(user == "kiosk.user@example.test" ? 0 : 3, exit);
                         Assert.Equal(user == "kiosk.user@example.test" ? "" : "Failed", message ?? "");
-                        Assert.True(readOnlyAddress == true, readOnlyAddress == null ? $"the web sign-in window for {user} showed no address line" : $"the web sign-in window's address line took typing for {user}");
+                        Assert.True(readOnlyAddress == true, readOnlyAddress == null ? $"the {provider.Type} web sign-in window for {user} showed no address line" : $"the {provider.Type} web sign-in window's address line took typing for {user}");
                     }
                 }
             }
