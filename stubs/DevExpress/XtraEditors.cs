@@ -98,9 +98,9 @@ namespace DevExpress.XtraEditors
             widthBeforeNarrowed = room < width ? width : -1;
         }
 
-        /// <summary>The room from the left of a control held at its parent's left to the parent's edge (where the parent does not scroll), at most width.</summary>
+        /// <summary>The room from the left of a control held at its parent's left to the parent's edge (where the parent does not scroll and is no bar, whose editor keeps its item's width), at most width.</summary>
         internal int ParentRoom(int width) =>
-            Parent == null || Dock != DockStyle.None || (Anchor & AnchorStyles.Left) == 0 || Parent is ScrollableControl s && s.AutoScroll ? width : Math.Min(width, Parent.ClientSize.Width - Left);
+            Parent == null || Parent is ToolStrip || Dock != DockStyle.None || (Anchor & AnchorStyles.Left) == 0 || Parent is ScrollableControl s && s.AutoScroll ? width : Math.Min(width, Parent.ClientSize.Width - Left);
 
         /// <summary>The room from the left of a control held at its parent's left to the next control in its row (a label with no text takes none), at most width.</summary>
         internal int RowRoom(int width, int height) =>
