@@ -8,8 +8,9 @@
 //   /okta/api/v1/users/{uid}[/groups]
 // authorize signs in the user named by login_hint (else the first user), as a browser sign-in would end,
 // and sends the code back (form_post or query); a login_hint it does not know gets the OAuth error answer;
-// token exchanges a code (PKCE checked) or client credentials (a client secret, or an Okta service app's assertion
-// signed with the key registered for it) for a signed JWT; revoke records the token's jti. Any other path is not found.
+// token exchanges a code (PKCE checked, else any client secret that is not empty: it holds no app registrations) or
+// client credentials (any client secret that is not empty, or an Okta service app's assertion signed with the key
+// registered for it) for a signed JWT; revoke records the token's jti. Any other path is not found.
 // Start: IdentityProvider.exe [port] [login=group,group ...] [key:client-id=key.json ...].
 using System;
 using System.Collections.Concurrent;
