@@ -464,9 +464,11 @@ namespace ThinKiosk.Tests.Init
             var id = "CacheSize=" + (uint)Guid.NewGuid().GetHashCode();
             var shell = Shell(ThinKiosk.Tests.MachineService.ServiceHost.Start(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk), "{}", id));
             typeof(ThinKiosk.SecureDesktop.AppFrame.CommandLineHelper).GetProperty("Id").SetValue(null, id);
+            ThinKiosk.Tests.SecureDesktop.CommsReader reader = null;
             try
             {
                 Assert.True(ThinKiosk.SecureDesktop.AppFrame.CommsHelper.Initialise(out _, out _));
+                reader = new ThinKiosk.Tests.SecureDesktop.CommsReader("after the lock screen's start");
                 var signOut = new IPCData { Command = IPCCommand.DOPOWERACTION, i1 = (int)PowerAction.Logoff };
                 Assert.False(ThinKiosk.SecureDesktop.AppFrame.CommsHelper.SendCommandWithResult(ref signOut));
             }
@@ -474,6 +476,7 @@ namespace ThinKiosk.Tests.Init
             {
                 ThinKiosk.SecureDesktop.AppFrame.CommsHelper.Dispose();
                 shell.Close();
+                reader?.WaitEnded("the lock screen's connection");
             }
         }
 

@@ -74,6 +74,29 @@ namespace ThinKiosk.Tests.SecureDesktop
         public const string LdapV2 = "{'Type':6,'AuthProviderId':'ldap-1'}";
     }
 
+    /// <summary>
+    /// The pipe reader of the connection that CommsHelper (010) holds: when the connection ends, its reader ends a moment later
+    /// and clears CommsHelper (ServerClosed), so a test that ends the connection waits for that before the next one sets CommsHelper.
+    /// </summary>
+    internal sealed class CommsReader
+    {
+        readonly System.Threading.ManualResetEventSlim _ended = new System.Threading.ManualResetEventSlim();
+
+        /// <summary>Has the reader of CommsHelper's connection say when it has ended.</summary>
+        public CommsReader(string when)
+        {
+            Assert.True(CommsHelper.Comms != null, $"CommsHelper held no connection {when}: an earlier connection's pipe reader may have cleared it");
+            var channel = typeof(ProcessComms).GetField("_commsClient", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(CommsHelper.Comms);
+            var closed = typeof(CommsChannel).GetField("_closed", BindingFlags.NonPublic | BindingFlags.Instance);
+            var serverClosed = (Action)closed.GetValue(channel);
+            closed.SetValue(channel, (Action)(() => { serverClosed(); _ended.Set(); }));
+        }
+
+        /// <summary>Waits for the reader to end once the connection has ended.</summary>
+        public void WaitEnded(string connection) =>
+            Assert.True(_ended.Wait(60000), $"the pipe reader of {connection} had not ended (CommsHelper not cleared by it) within 60 s of the connection's end");
+    }
+
     public class SecureDesktopTests
     {
         /// <summary>Runs the program on this thread against the host; the steps act on the lock screen once it is up.</summary>
@@ -82,7 +105,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             typeof(CommandLineHelper).GetProperty("Id").SetValue(null, host.Id);
             var deadline = DateTime.Now.AddSeconds(60);
             var started = false;
-            var readerEnded = new System.Threading.ManualResetEventSlim();
+            CommsReader reader = null;
             using (var timer = new Timer { Interval = 100 })
             {
                 timer.Tick += (s, e) =>
@@ -92,17 +115,12 @@ namespace ThinKiosk.Tests.SecureDesktop
                     if (DateTime.Now > deadline) { window.Close(); return; }
                     if (started) return;
                     started = true;
-                    // The pipe's reader, as it ends, calls CommsHelper's ServerClosed, which clears CommsHelper: have it say when it has.
-                    var channel = typeof(ProcessComms).GetField("_commsClient", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(CommsHelper.Comms);
-                    var closed = typeof(CommsChannel).GetField("_closed", BindingFlags.NonPublic | BindingFlags.Instance);
-                    var serverClosed = (Action)closed.GetValue(channel);
-                    closed.SetValue(channel, (Action)(() => { serverClosed(); readerEnded.Set(); }));
+                    reader = new CommsReader("when the lock screen was up");
                     steps(window);
                 };
                 timer.Start();
                 var exit = Program.Run();
-                // The closed pipe's reader ends a moment later and clears CommsHelper: wait for it, before the next run.
-                Assert.True(!started || readerEnded.Wait(60000), "the lock screen's pipe reader had not ended (CommsHelper not cleared by it) within 60 s of the run's end");
+                reader?.WaitEnded("the lock screen's run");
                 return exit;
             }
         }

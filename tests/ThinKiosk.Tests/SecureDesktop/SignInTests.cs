@@ -16,15 +16,22 @@ namespace ThinKiosk.Tests.SecureDesktop
     /// <summary>The secure desktop's start and sign-in (010) against the machine service it is given.</summary>
     public class SignInTests : IDisposable
     {
-        public void Dispose() => CommsHelper.Dispose();
+        private CommsReader _reader;
+
+        public void Dispose()
+        {
+            CommsHelper.Dispose();
+            _reader?.WaitEnded("the sign-in's connection");
+        }
 
         /// <summary>Opens the secure desktop's pipe to a service with these accounts and loads what it answers, as Program.Main does.</summary>
-        private static string[] Start(string accounts)
+        private string[] Start(string accounts)
         {
             var id = "CacheSize=" + (uint)Guid.NewGuid().GetHashCode();
             ServiceHost.Start(TKProfile.CreateDefaultProfile(ProductType.ThinKiosk), accounts, id);
             typeof(CommandLineHelper).GetProperty(nameof(CommandLineHelper.Id)).SetValue(null, id);
             Assert.True(CommsHelper.Initialise(out var data, out var product));
+            _reader = new CommsReader("after the sign-in's start");
             Assert.Equal(ProductType.ThinKiosk, product);
             Assert.True(ProfileHelper.LoadProfile(data[0]));
             ProfileHelper.LoadProvider(new[] { data[1], null, data[2], data[3] });
