@@ -547,13 +547,30 @@ namespace ThinKiosk.Tests.Init
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
         }
 
+        /// <summary>
+        /// The reply to the request, sent again for 60 s while the callback logged that it failed only because a process that Process.GetProcesses()
+        /// listed had ended before the code read it (Mono reads a process when asked, .NET Framework answers from the list).
+        /// </summary>
+        static IPCData SendPastExitedProcesses(IPCData data, string what)
+        {
+            var exited = new System.Text.RegularExpressions.Regex(@"^PipeCallback: ""?Exception in Service Pipe Callback: System\.InvalidOperationException: Cannot process request because the process \(\d+\) has exited\.");
+            var deadline = DateTime.Now.AddSeconds(60);
+            for (;;)
+            {
+                IPCData reply = null;
+                var line = Logged(() => reply = Send(data)).FirstOrDefault(exited.IsMatch);
+                if (line == null) return reply;
+                Assert.True(DateTime.Now < deadline, what + " within 60 s: each try met a listed process that had exited, the last: " + line.Split('\n')[0]);
+            }
+        }
+
         // J026.11: with no Explorer in the session the service is told and Explorer started from the Windows folder (a host, missing here); the service then hears the kiosk UI is starting.
         [Fact]
         public void ExplorerStartTellsTheServiceAndRunsUpToTheWindowsShell()
         {
             using (var service = Service(r => null))
             {
-                Assert.False(Send(new IPCData { Command = IPCCommand.START_EXPLORER }).Success);
+                Assert.False(SendPastExitedProcesses(new IPCData { Command = IPCCommand.START_EXPLORER }, "Init did not get through the process list to start Explorer").Success);
                 Assert.Equal(new[] { IPCCommand.TKInitExplorerRunning, IPCCommand.TKInitPersonalityStartingUI }, service.Requests.Select(r => r.Command).ToArray());
                 Assert.Equal((int)PersonalityStartingUI.kiosk, service.Requests[1].i1);
                 AppInit.ServiceComms.Close();

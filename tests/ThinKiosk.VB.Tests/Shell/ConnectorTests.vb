@@ -499,6 +499,22 @@ Namespace Shell
             Return log
         End Function
 
+        ' Runs the step again, for 60 s, while it fails only because a process that
+        ' Process.GetProcesses() listed had ended before the code read it (Mono reads a process when
+        ' asked, .NET Framework answers from the list).
+        Private Shared Sub PastExitedProcesses([step] As Action, what As String)
+            Dim deadline = Date.Now.AddSeconds(60)
+            Do
+                Try
+                    [step]()
+                    Return
+                Catch ex As InvalidOperationException When ex.GetType() Is GetType(InvalidOperationException) AndAlso
+                        Text.RegularExpressions.Regex.IsMatch(ex.Message, "^Cannot process request because the process \(\d+\) has exited\.$")
+                    Assert.True(Date.Now < deadline, what & " within 60 s: each try met a listed process that had exited, the last: " & ex.Message)
+                End Try
+            Loop
+        End Sub
+
         ' J011.24: Subscribe ends the running client, subscribes through it and logs on again with
         ' the Windows session (which the broker refuses: no password); Unsubscribe resets the client,
         ' offers Subscribe and lists the resources again.
@@ -511,7 +527,7 @@ Namespace Shell
                     IO.File.Copy("/bin/sleep", running)
                     Dim messages As New List(Of String)
                     Using p = Process.Start(running, "30")
-                        Drive(f, AddressOf f.bbiSubscribe.PerformClick, Answer("", "", messages))
+                        Drive(f, Sub() PastExitedProcesses(AddressOf f.bbiSubscribe.PerformClick, "Subscribe did not get through the process list to end the running client"), Answer("", "", messages))
                         Assert.True(p.WaitForExit(60000))
                     End Using
                     Assert.Equal({"ms-rd:subscribe"}, IO.File.ReadAllLines(log))
@@ -519,7 +535,7 @@ Namespace Shell
                     Assert.NotEmpty(messages)
 
                     LogOn(f)
-                    Drive(f, AddressOf f.bbiUnsubscribe.PerformClick, Answer("", "", New List(Of String)))
+                    Drive(f, Sub() PastExitedProcesses(AddressOf f.bbiUnsubscribe.PerformClick, "Unsubscribe did not get through the process list to end the running client"), Answer("", "", New List(Of String)))
                     Assert.Equal({"ms-rd:subscribe", "/reset /f"}, IO.File.ReadAllLines(log))
                     Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Never, f.bbiUnsubscribe.Visibility)
                     Assert.Equal(DevExpress.XtraBars.BarItemVisibility.Always, f.bbiSubscribe.Visibility)
