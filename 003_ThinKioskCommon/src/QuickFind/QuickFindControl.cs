@@ -233,7 +233,7 @@ namespace ThinKiosk.Common.QuickFind
             cancellationSource = cancellationToken;
             foreach (var searchableObject in SearchableObjects)
             {
-                if (cancellationSource.IsCancellationRequested == false)
+                if (cancellationToken.IsCancellationRequested == false)
                 {
                     // The callback tests the token source passed into this call, not the field.
                     // Once ClearResults cancels a round, any result a source still reports for
@@ -256,15 +256,15 @@ namespace ThinKiosk.Common.QuickFind
                             Application.DoEvents();
                         }
                     };
-                    searchableObject.BeginSearch(commonSearchIndex, filter, callback, cancellationSource.Token);
+                    searchableObject.BeginSearch(commonSearchIndex, filter, callback, cancellationToken.Token);
                 }
 
-                if (cancellationSource.IsCancellationRequested == true)
+                if (cancellationToken.IsCancellationRequested == true)
                 {
                     break;
                 }
             }
-            if (cancellationSource.IsCancellationRequested == false)
+            if (cancellationToken.IsCancellationRequested == false)
             {
                 SelectItem(0);
             }
