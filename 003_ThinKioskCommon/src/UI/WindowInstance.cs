@@ -14,25 +14,35 @@ namespace ThinKiosk.Common.UI
         {
             // Lets the constructor wait until Window has been set on the other thread.
             ManualResetEvent createdEvent = new ManualResetEvent(false);
-            new Action(() =>
+            Exception creationError = null;
+            Thread uiThread = new Thread(() =>
             {
                 Application.EnableVisualStyles();
                 Application.SetCompatibleTextRenderingDefault(false);
-                InternalContext context = new InternalContext();
-                if (args == null || args.Length == 0)
+                context = new InternalContext();
+                try
                 {
-                    this.Window = (TUnknownType)Activator.CreateInstance(typeof(TUnknownType));
-                }
-                else
-                {
+                    if (args == null || args.Length == 0)
+                    {
+                        this.Window = (TUnknownType)Activator.CreateInstance(typeof(TUnknownType));
+                    }
+                    else
+                    {
 
-                    // With constructor arguments, the form type must have a matching constructor
-                    // or creation throws on the background thread.
-                    this.Window = (TUnknownType)Activator.CreateInstance(typeof(TUnknownType), args);
+                        // With constructor arguments, the form type must have a matching constructor
+                        // or creation throws on the background thread.
+                        this.Window = (TUnknownType)Activator.CreateInstance(typeof(TUnknownType), args);
+                    }
+                    // Reading Handle creates the window on this thread, so Invoke from other threads
+                    // works before the form is shown.
+                    IntPtr handle = this.Window.Handle;
                 }
-                // Reading Handle creates the window on this thread, so Invoke from other threads
-                // works before the form is shown.
-                IntPtr handle = this.Window.Handle;
+                catch (Exception ex)
+                {
+                    creationError = ex;
+                    createdEvent.Set();
+                    return;
+                }
                 this.Window.FormClosed += (object sender, FormClosedEventArgs eventArgs) =>
                 {
                     // Clearing Window makes IsDisposed true once the user closes the form; the
@@ -48,10 +58,21 @@ namespace ThinKiosk.Common.UI
                 createdEvent.Set();
                 Application.Run(context);
                 // Signalled when the message loop ends, after the form is closed.
-                DisposedEvent.Set();
-            }).BeginInvoke(null, null);
+                try
+                {
+                    DisposedEvent?.Set();
+                }
+                catch (ObjectDisposedException) { }
+            });
+            uiThread.SetApartmentState(ApartmentState.STA);
+            uiThread.IsBackground = true;
+            uiThread.Start();
             createdEvent.WaitOne();
+            if (creationError != null)
+                throw creationError;
         }
+
+        private InternalContext context;
 
         public ManualResetEvent DisposedEvent { get; private set; } = new ManualResetEvent(false);
 
@@ -66,7 +87,14 @@ namespace ThinKiosk.Common.UI
             {
                 try
                 {
-                    this.Window.Dispose();
+                    TUnknownType window = this.Window;
+                    // As on FormClosed, the form made the loop's main form ends the loop when it
+                    // goes (under Mono ExitThread would end the first UI thread's loop instead).
+                    this.Invoke(() =>
+                    {
+                        context.MainForm = window;
+                        window.Dispose();
+                    });
                     DisposedEvent.Set();
                     DisposedEvent.Dispose();
                 }

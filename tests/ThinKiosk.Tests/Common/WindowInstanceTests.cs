@@ -30,5 +30,22 @@ namespace ThinKiosk.Tests.Common
                 Assert.True(ended.WaitOne(60000));
             }
         }
+
+        [Fact]
+        public void DisposeOfAnOpenFormEndsItsThread()
+        {
+            var instance = new WindowInstance<Probe>("probe");
+            var thread = (Thread)instance.Window.Invoke(new System.Func<Thread>(() => Thread.CurrentThread));
+            instance.Dispose();
+            Assert.True(thread.Join(60000), "the form's thread still ran 60 s after Dispose");
+        }
+
+        [Fact]
+        public void FormThatCannotBeCreatedFailsTheConstructor()
+        {
+            // Probe has no constructor without arguments.
+            var creation = System.Threading.Tasks.Task.Run(() => new WindowInstance<Probe>());
+            Assert.Throws<System.AggregateException>(() => creation.Wait(60000));
+        }
     }
 }
