@@ -66,6 +66,7 @@ namespace ThinKiosk.Configuration.Controls
                 // started in this same list.
                 dragTarget = (ListViewItem)e.Item;
                 control.DoDragDrop(e.Item, DragDropEffects.Move);
+                dragTarget = null;
             }
         }
 
