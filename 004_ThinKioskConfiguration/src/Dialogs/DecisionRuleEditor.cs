@@ -871,7 +871,7 @@ namespace ThinKiosk.Configuration.Dialogs
 
 			sbAdd.Enabled = userInputIsOk;
 			sbRemove.Enabled = (tlRuleConditions.Selection != null && tlRuleConditions.Selection.Count > 0);
-			sbPreview.Enabled = tlRuleConditions.Nodes.Count > 0;
+			sbPreview.Enabled = linkBrowser != null && tlRuleConditions.Nodes.Count > 0;
 			// OK needs a rule name, at least one condition and, for flags, one checked action, and
 			// derived classes can veto through ValidateCustomData.
 			sbOK.Enabled = ValidateCustomData() && !string.IsNullOrEmpty(teRuleName.Text) && tlRuleConditions.Nodes.Count > 0 && checkedFlags;
