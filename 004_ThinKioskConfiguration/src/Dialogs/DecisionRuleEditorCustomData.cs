@@ -128,7 +128,7 @@ namespace ThinKiosk.Configuration.Dialogs
                         }
                     }
                 }
-                else
+                else if (!customData.ContainsKey(string.Empty))
                 {
                     result = customData.Keys.ToArray()[0];
                     return true;
