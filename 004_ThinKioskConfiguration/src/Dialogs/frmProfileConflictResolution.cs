@@ -195,7 +195,7 @@ namespace ThinKiosk.Configuration.Dialogs {
                             if (fixed_ && innerFixed) {
                                 fixed_ = false;
                             }
-                            if (innerAction.Type == ValidationActionType.Required) {
+                            if (innerAction.Type == ValidationActionType.Required && innerFixed) {
                                 error = true;
                             }
                             if (innerFixed) {
@@ -235,8 +235,8 @@ namespace ThinKiosk.Configuration.Dialogs {
                 // won't rows that were not fixed. This prevent from removing rows from the grid constantly.
                 node.Visible = !fixed_ | initialVisibility;
 
-                // A group row counts here when any child still conflicts and any child, resolved
-                // or not, is Required. Optional conflicts never block saving.
+                // A group row counts here when a Required child still conflicts. Optional
+                // conflicts never block saving.
                 if (!fixed_ && error) {
                     unresolvedErrors++;
                 }
