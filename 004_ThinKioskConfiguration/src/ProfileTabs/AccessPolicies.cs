@@ -200,6 +200,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
                     XtraMessageBox.Show($"Invalid access policy check repeat duration - must be a number from {MinRepeatIntervalValue} to {MaxRepeatIntervalValue}", Category, MessageBoxButtons.OK, MessageBoxIcon.Hand);
                     teRepeatInterval.SelectAll();
                     teRepeatInterval.Focus();
+                    e.Cancel = true;
                 }
             }
         }

@@ -442,7 +442,13 @@ namespace ThinKiosk.Tests.Editor
                     Click(f, "sbOK");
                 });
                 C<CheckEdit>(page, "ceRepeatInterval").Checked = true;
-                C<TextEdit>(page, "teRepeatInterval").Text = "30";
+                var repeat = C<TextEdit>(page, "teRepeatInterval");
+                repeat.Text = "2000";
+                // an interval out of range is refused when the field is validated (as focus leaves it)
+                var valid = true;
+                Assert.Contains("repeat duration", Assert.Single(Dialogs(() => valid = page.ValidateChildren())));
+                Assert.False(valid);
+                repeat.Text = "30";
             });
             var data = Newtonsoft.Json.JsonConvert.DeserializeObject<ThinKiosk.Configuration.AccessPolicies.APAdditionalData>((string)saved.AccessPolicies.Rules.Single().CustomData);
             Assert.Equal((true, true, "Connect from the office"), (data.IsStartup, data.IsRepeat, data.UserMessage));
