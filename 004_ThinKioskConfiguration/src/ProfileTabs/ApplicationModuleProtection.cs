@@ -156,14 +156,14 @@ namespace ThinKiosk.Configuration.ProfileTabs
 		#region Specific
 		protected override void LoadCustomData(TKProfile profile)
 		{
-			// The checkbox caption says "block", but a checked box is stored as Allow;
+			// The checkbox caption says "block", so a checked box is stored as Block;
 			// SaveCustomData applies the same mapping in reverse, so change both together.
-			CustomCheckBox.Checked = profile.EndPointSecurity.AMP.DefaultAction == AMPRuleAction.Allow;
+			CustomCheckBox.Checked = profile.EndPointSecurity.AMP.DefaultAction == AMPRuleAction.Block;
 			ceLogoutOnProcessBlock.Checked = profile.EndPointSecurity.AMP.LogoutOnBlock;
 		}
 		protected override void SaveCustomData(TKProfile profile)
 		{
-			profile.EndPointSecurity.AMP.DefaultAction = CustomCheckBox.Checked ? AMPRuleAction.Allow : AMPRuleAction.Block;
+			profile.EndPointSecurity.AMP.DefaultAction = CustomCheckBox.Checked ? AMPRuleAction.Block : AMPRuleAction.Allow;
 			profile.EndPointSecurity.AMP.LogoutOnBlock = ceLogoutOnProcessBlock.Checked;
 		}
 		#endregion

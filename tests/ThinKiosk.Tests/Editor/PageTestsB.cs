@@ -671,9 +671,16 @@ namespace ThinKiosk.Tests.Editor
             var saved = Edit<ApplicationExecutionPreventionOffline>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
             Assert.True(saved.AEPOffline.Enabled);
             Assert.Equal("Offline", saved.AEPOffline.Rules.Single().Name);
-            saved = Edit<ApplicationModuleProtection>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
+            saved = Edit<ApplicationModuleProtection>(profile, page =>
+            {
+                Enable(page);
+                // the box reads "Block the process if a module does not match any of the rules": the profile allows
+                Assert.False(Get<CheckEdit>(page, "CustomCheckBox").Checked);
+                Get<CheckEdit>(page, "CustomCheckBox").Checked = true;
+            }, ProductType.SecureRemoteWorker).EndPointSecurity;
             Assert.True(saved.AMP.Enabled);
             Assert.Equal("Module", saved.AMP.Rules.Single().Name);
+            Assert.Equal(AMPRuleAction.Block, saved.AMP.DefaultAction);
             saved = Edit<DriverExecutionProtection>(profile, Enable, ProductType.SecureRemoteWorker).EndPointSecurity;
             Assert.True(saved.DEP.Enabled);
             Assert.Equal(DEPRuleAction.Block, saved.DEP.Rules.Single().Action);
