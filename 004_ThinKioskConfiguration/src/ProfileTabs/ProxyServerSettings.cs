@@ -33,9 +33,9 @@ namespace ThinKiosk.Configuration.ProfileTabs
             this.ceUseScript.Checked = tkProfile.ComputerSettings.ProxyServerSettings.UseScript.Enabled;
             this.teScriptAddress.Text = tkProfile.ComputerSettings.ProxyServerSettings.UseScript.Data;
 
-            // Set after ceApplyProxySettings, whose handler always disables the proxy address,
-            // port, exclusions and advanced group. When this value changes, its own handler
-            // enables them again to match the profile.
+            // Set after ceApplyProxySettings, whose handler disables the proxy address,
+            // port, exclusions and advanced group unless the proxy is enabled. When this value
+            // changes, its own handler sets them again to match the profile.
             this.ceEnableProxyServer.Checked = tkProfile.ComputerSettings.ProxyServerSettings.ProxyEnable;
             this.ceUseSameProxy.Checked = tkProfile.ComputerSettings.ProxyServerSettings.UseSameProxy;
             // ExcludeAddress must be non-null, because LINQ ToArray throws on a null source.
@@ -215,14 +215,13 @@ namespace ThinKiosk.Configuration.ProfileTabs
             this.gcAutoConfig.Enabled = this.ceApplyProxySettings.Checked;
             this.gcProxyServer.Enabled = this.ceApplyProxySettings.Checked;
             this.ceEnableProxyServer.Enabled = this.ceApplyProxySettings.Checked;
-            // These five are disabled for either state. Only ceEnableProxyServer_CheckedChanged
-            // turns them back on, so after checking this box they stay off until that checkbox
-            // changes.
-            this.gcAdvancedSettings.Enabled = false;
-            this.teProxyAddress.Enabled = false;
-            this.tePort.Enabled = false;
-            this.meExcludeAddress.Enabled = false;
-            this.ceOverrideProxy.Enabled = false;
+            // These five follow ceEnableProxyServer while this box is checked, and are off
+            // otherwise.
+            this.gcAdvancedSettings.Enabled = this.ceApplyProxySettings.Checked && this.ceEnableProxyServer.Checked;
+            this.teProxyAddress.Enabled = this.ceApplyProxySettings.Checked && this.ceEnableProxyServer.Checked;
+            this.tePort.Enabled = this.ceApplyProxySettings.Checked && this.ceEnableProxyServer.Checked;
+            this.meExcludeAddress.Enabled = this.ceApplyProxySettings.Checked && this.ceEnableProxyServer.Checked;
+            this.ceOverrideProxy.Enabled = this.ceApplyProxySettings.Checked && this.ceEnableProxyServer.Checked;
             this.gcInternetSettings.Enabled = this.ceApplyProxySettings.Checked;
         }
 
