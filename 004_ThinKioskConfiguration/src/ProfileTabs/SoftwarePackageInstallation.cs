@@ -47,9 +47,9 @@ namespace ThinKiosk.Configuration.ProfileTabs
                 ceSPIDontInstallOnProfileRefresh.Enabled = false;
             }
 
-            // Only WriteFilter loads the secure-app values. Other product types keep the designer
+            // ReadOnly skips loading the secure-app values and keeps the designer
             // defaults (600, label, mount point), yet SaveProfile still writes them.
-            if (_productType == ProductType.WriteFilter)
+            if (_productType != ProductType.ReadOnly)
             {
                 ceSPEnableSecureApps.Checked = tkProfile.SoftwarePackageInstallation.SecureApps.Enabled;
 

@@ -497,6 +497,8 @@ namespace ThinKiosk.Tests.Editor
             var profile = Saveable();
             profile.SoftwarePackageInstallation.InstallOnUILaunch = true;
             profile.SoftwarePackageInstallation.CanDefer = new ValueBool<int>(true, 5);
+            var apps = profile.SoftwarePackageInstallation.SecureApps;
+            (apps.Enabled, apps.VolumeSize, apps.VolumeLabel) = (true, 8, "Apps");
             var saved = Edit<SoftwarePackageInstallation>(profile, page =>
             {
                 Assert.True(Get<CheckEdit>(page, "ceSPIDontInstallOnProfileRefresh").Checked);
@@ -505,6 +507,7 @@ namespace ThinKiosk.Tests.Editor
             }).SoftwarePackageInstallation;
             Assert.Equal(7, saved.CanDefer.Data);
             Assert.True(saved.InstallOnUILaunch && saved.DontInstallOnProfileRefresh);
+            Assert.Equal((true, 8, "Apps"), (saved.SecureApps.Enabled, saved.SecureApps.VolumeSize, saved.SecureApps.VolumeLabel));
 
             Assert.Contains("deferred", Refused<SoftwarePackageInstallation>(profile, page => Get<TextEdit>(page, "teSPIDeferInstallation").Text = "0"));
         }
