@@ -176,9 +176,11 @@ namespace ThinKiosk.Configuration.ProfileTabs
                     Text = "Url filtering and blocking by default are enabled but has no rules specified",
                     Validator = (TKProfile profile) =>
                     {
-                        // This triggers whenever filtering is on with no rules, whatever the
-                        // default action or passive mode.
+                        // This triggers when filtering is on, not passive, blocks by default and
+                        // has no rules.
                         return profile.SecureBrowser.UrlFilters.Enabled &&
+                               !profile.SecureBrowser.UrlFilters.PassiveMode &&
+                               profile.SecureBrowser.UrlFilters.DefaultAction == UrlFilterAction.Block &&
                                profile.SecureBrowser.UrlFilters.Rules.Count == 0;
                     },
                     Action = (TKProfile profile) =>

@@ -395,7 +395,8 @@ namespace ThinKiosk.Tests.Editor
         [Fact]
         public void UrlFilteringAddsARuleThroughItsDialogWhichRefusesAnEmptyFilterAndEditsTheBlockedMessage()
         {
-            var saved = RoundTrip(new UrlFiltering(ProductType.ThinKiosk), Default(), page =>
+            var filtering = new UrlFiltering(ProductType.ThinKiosk);
+            var saved = RoundTrip(filtering, Default(), page =>
             {
                 C<CheckEdit>(page, "ceEnabled").Checked = true;
                 var messages = Dialogs(() => Menu(page, "tsmiRulesAdd"), f =>
@@ -417,6 +418,11 @@ namespace ThinKiosk.Tests.Editor
             var rule = saved.SecureBrowser.UrlFilters.Rules.Single();
             Assert.Equal(("Ads", "ads.example", UrlFilterAction.Block), (rule.Name, rule.Filter, rule.Action));
             Assert.True(saved.SecureBrowser.UrlFilters.Enabled);
+
+            // Passive mode blocks nothing, so blocking by default with no rules yet is no conflict.
+            saved.SecureBrowser.UrlFilters.Rules.Clear();
+            (saved.SecureBrowser.UrlFilters.PassiveMode, saved.SecureBrowser.UrlFilters.DefaultAction) = (true, UrlFilterAction.Block);
+            Assert.False(filtering.GetProfileValidators().Single().Validator(saved));
         }
 
         [Fact]
