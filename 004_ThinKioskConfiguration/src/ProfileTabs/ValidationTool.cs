@@ -114,11 +114,11 @@ namespace ThinKiosk.Configuration.ProfileTabs
                     throw new Exception(
                         "Please provide a management server URI to enable pre-install validation tool results upload functionality.");
                 settings.ManagementServerDetails.Uri = teValManagementUri.Text;
-                // Password text is the mask whenever a value was loaded or set, so this check sees
-                // the mask rather than Tag.
+                // Password text is the mask whenever a value was loaded or set, so this check reads
+                // Tag rather than the mask.
                 if (ceConnectConfiguredSite.Checked)
                     if (string.IsNullOrEmpty(teValMgmtSiteUsername.Text) ||
-                        string.IsNullOrEmpty(teValMgmtSitePassword.Text))
+                        string.IsNullOrEmpty((string)teValMgmtSitePassword.Tag))
                         throw new Exception(
                             "Please provide a management site username and password to enable pre-install validation tool results upload functionality.");
 

@@ -599,6 +599,11 @@ namespace ThinKiosk.Tests.Editor
             Assert.True(PrileRex.Core.Security.Squiggles.CompareHashWithSalt(saved.ManagementServerDetails.Password, "site-pass"));
 
             Assert.Contains("management server URI", Refused<ValidationTool>(profile, page => Get<TextEdit>(page, "teValManagementUri").Text = "", ProductType.SecureRemoteWorker));
+            Assert.Contains("username and password", Refused<ValidationTool>(profile, page =>
+            {
+                Get<CheckEdit>(page, "ceConnectConfiguredSite").Checked = true; // no password was ever set
+                Get<TextEdit>(page, "teValMgmtSiteUsername").Text = "uploader";
+            }, ProductType.SecureRemoteWorker));
         }
 
         [Fact]
