@@ -1343,13 +1343,28 @@ namespace ThinKiosk.Configuration.ProfileTabs
                 tkProfile.EndPointProtection.WindowsUpdate.ContinueAfterNotificationMessage = ContinueAction.AllowThinKioskRestricted;
             }
 
-            tkProfile.EndPointProtection.WindowsUpdate.UpdatesOlderThan                 = new ValueBool<int> (ceUpdatesOlderThan.Checked, Convert.ToInt32(teUpdatesOlderThan.Text));
-            tkProfile.EndPointProtection.WindowsUpdate.DefinitionUpdatesOlderThan       = new ValueBool<int> (ceDefinitionUpdatesOlderThan.Checked, Convert.ToInt32(teDefinitionUpdatesOlderThan.Text));
+            tkProfile.EndPointProtection.WindowsUpdate.UpdatesOlderThan                 = new ValueBool<int> (ceUpdatesOlderThan.Checked, ParseOlderThanDays(ceUpdatesOlderThan, teUpdatesOlderThan, tkProfile.EndPointProtection.WindowsUpdate.UpdatesOlderThan.Data, "updates"));
+            tkProfile.EndPointProtection.WindowsUpdate.DefinitionUpdatesOlderThan       = new ValueBool<int> (ceDefinitionUpdatesOlderThan.Checked, ParseOlderThanDays(ceDefinitionUpdatesOlderThan, teDefinitionUpdatesOlderThan, tkProfile.EndPointProtection.WindowsUpdate.DefinitionUpdatesOlderThan.Data, "definition updates"));
 
             tkProfile.EndPointProtection.WindowsUpdate.IgnoreUpdates                    = new ValueBool<List<String>>(ceIgnoreUpdates.Checked,_wuIgnorePatchList);
             tkProfile.EndPointProtection.WindowsUpdate.IncludeUpdates                   = new ValueBool<List<String>>(ceIncludeUpdates.Checked,_wuIncludePatchList);
 
             tkProfile.EndPointProtection.WindowsUpdate.Ignore3rdPartyDrivers            = ceIgnore3rdPartyDrivers.Checked;
+        }
+
+        /// <summary>
+        /// Reads an "older than" day count. Unreadable text is an error only when the option is
+        /// checked and enabled; otherwise the current stored value is kept.
+        /// </summary>
+        private static int ParseOlderThanDays(DevExpress.XtraEditors.CheckEdit ce, DevExpress.XtraEditors.TextEdit te, int current, string name)
+        {
+            int days;
+            if (int.TryParse(te.Text, out days)) { return days; }
+            if (ce.Checked && ce.Enabled)
+            {
+                throw new Exception("The number of days for " + name + " older than must be a whole number");
+            }
+            return current;
         }
         #endregion
         #region Events
@@ -1429,6 +1444,8 @@ namespace ThinKiosk.Configuration.ProfileTabs
                 ceWPNeverPerformedAllowThinKioskRestricted.Enabled = false;
             }
 
+            ceWPActionAuto_CheckedChanged(sender, e);
+            ceWPActionPrompt_CheckedChanged(sender, e);
         }
 
         /// <summary>

@@ -348,6 +348,8 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal("Updates ready", saved.UserNotificationMessage.Default.Title);
 
             Assert.Contains("cannot be blank", Refused<WindowsPatchManagement>(profile, page => Get<TextEdit>(page, "teWULocation").Text = ""));
+            // A cleared "older than" box whose option is off does not stop the save.
+            Assert.False(Edit<WindowsPatchManagement>(profile, page => page.teUpdatesOlderThan.Text = "").EndPointProtection.WindowsUpdate.UpdatesOlderThan.Enabled);
         }
 
         [Fact]
