@@ -169,7 +169,7 @@ namespace ThinKiosk.Connector
 					if (!url.StartsWith("http://", StringComparison.OrdinalIgnoreCase) &&
 					    !url.StartsWith("https://", StringComparison.OrdinalIgnoreCase))
 					{
-						url = "http://" + url;
+						url = "https://" + url;
 					}
 
 					string store = settings.StoreName;

@@ -84,6 +84,22 @@ namespace ThinKiosk.Tests.Connectors
         }
 
         [Fact]
+        public async Task StoreFrontAddressWithoutSchemeSendsNoPasswordOverPlainHttp()
+        {
+            using (var broker = Serve(out var url))
+            {
+                var asked = new System.Collections.Concurrent.ConcurrentQueue<string>();
+                broker.Logged += asked.Enqueue;
+                var connector = Connect(url.Substring("http://".Length), "pw", ConnectorType.StoreFront);
+
+                await connector.GetResourcesAsync();
+
+                Assert.Empty(asked);
+                Assert.NotEmpty(connector.Exceptions);
+            }
+        }
+
+        [Fact]
         public void WindowsCredentialRefusesSecretsOver512Bytes()
         {
             Assert.Throws<ArgumentOutOfRangeException>(() => WindowsCredential.AddWindowsCredential(CredentialType.Generic, "host", "ann", new byte[513]));
