@@ -157,6 +157,8 @@ namespace ThinKiosk.Init.UI.Dialogs
                 }
             }
 
+            tmrCountdown.Stop();
+
             // This must come before Close, or FormClosing cancels the close.
             _canClose = true;
             Close();

@@ -59,6 +59,23 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
+        // J006.2: an answer ends the countdown, so an install the user chose is not deferred when the minute is up.
+        [Fact]
+        public void InstallChosenBeforeTheCountdownEndsIsNotDeferredLater()
+        {
+            var events = new List<string>();
+            using (var offer = new frmWindowsUpdate(true, false, true, false, System.Drawing.Point.Empty))
+            {
+                offer.IWU += () => events.Add("install");
+                offer.DWUI += () => events.Add("defer");
+                offer.Show();
+                typeof(frmWindowsUpdate).GetField("_countDown", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(offer, 59); // one tick before the end
+                ((DevExpress.XtraEditors.SimpleButton)offer.Controls.Find("sbInstall", false).Single()).PerformClick();
+                for (var end = DateTime.Now.AddSeconds(3); DateTime.Now < end; Thread.Sleep(20)) Application.DoEvents();
+            }
+            Assert.Equal(new[] { "install" }, events);
+        }
+
         // J006.4: the services the start-up check acted on are listed with their actions; the list closes itself as OK and the profile's action follows.
         [Fact]
         public void SepStartupNotificationsListTheServicesAndCloseThemselves()
