@@ -274,8 +274,8 @@ namespace ThinKiosk.KioskBar.Core.Controls
                 {
                     // Fires once, ten seconds after it is created, because the period is
                     // Timeout.Infinite. The callback runs on a thread-pool thread, not the UI
-                    // thread, so DoAutoClose starts off the UI thread.
-                    this.autoCloseTimer = new System.Threading.Timer((Object state) => this.DoAutoClose(), null, DefaultAutoCloseDuration, System.Threading.Timeout.Infinite);
+                    // thread, so DoAutoClose is marshalled onto the UI thread through SafeInvoke.
+                    this.autoCloseTimer = new System.Threading.Timer((Object state) => this.SafeInvoke(this.DoAutoClose), null, DefaultAutoCloseDuration, System.Threading.Timeout.Infinite);
                 }
             }
         }
@@ -309,8 +309,8 @@ namespace ThinKiosk.KioskBar.Core.Controls
                     this.activeBalloonTip.SignalUserClick();
                     break;
             }
-            // This can be reached from the timer's thread-pool callback or from the balloon tip's
-            // Removed event, so Close goes through SafeInvoke instead of being called directly.
+            // This can be reached from the balloon tip's Removed event on any thread, so Close
+            // goes through SafeInvoke instead of being called directly.
             this.SafeInvoke(this.Close);
         }
 

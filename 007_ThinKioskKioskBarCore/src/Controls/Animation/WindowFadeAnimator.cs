@@ -30,8 +30,8 @@ namespace ThinKiosk.KioskBar.Core.Controls.Animation
 
         public void Fade(FadeDirection direction, int duration, Action startAction, Action endAction)
         {
-            // A fade asked for on another thread (the balloon's auto-close timer) runs on the
-            // form's thread, whose loop ticks the timer.
+            // A fade asked for on another thread runs on the form's thread, whose loop ticks the
+            // timer.
             if (this.form.InvokeRequired)
             {
                 this.form.SafeInvoke(() => this.Fade(direction, duration, startAction, endAction));
