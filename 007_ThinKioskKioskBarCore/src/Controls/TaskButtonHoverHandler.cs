@@ -207,6 +207,7 @@ namespace ThinKiosk.KioskBar.Core.Controls
 
         private void OnMouseEnter(object sender, EventArgs e)
         {
+            if (isWaitingForDelay) RaiseLeaveEvent();
             if (ActiveHandler != null && ActiveHandler != this)
             {
                 ActiveHandler.Leave();

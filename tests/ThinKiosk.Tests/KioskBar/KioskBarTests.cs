@@ -170,6 +170,44 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
+        /// J007.6: with previews on, a task button the pointer rests on opens its preview after
+        /// the hover delay; one the pointer leaves before the delay ends opens none.
+        /// </summary>
+        [Fact]
+        public void ATaskButtonsPreviewOpensAfterTheHoverDelayUnlessThePointerLeavesFirst()
+        {
+            BarThread.Run(() =>
+            {
+                using (BarThread.Settings(("PreviewOnHover", true), ("HoverDelay", KioskBarHoverTime.NoDelay)))
+                {
+                    var bar = new KioskBarWindow(BarThread.Display(Screen1));
+                    try
+                    {
+                        bar.Show();
+                        BarThread.PumpUntil(() => bar.Visible);
+                        BarThread.AssertStopsAtUser32("GetForegroundWindow", Record.Exception(() => ActiveWindowManager.TasksContainer.Add(BarThread.Window(0x621, "Budget - Sheets", "/usr/bin/sheets.exe"))));
+                        var button = Descendants(bar).OfType<SimpleButton>().Single(b => b.Text == "Budget - Sheets");
+                        bool Previewing() => Application.OpenForms.OfType<TaskPreviewWindow>().Any();
+
+                        Mouse(button, "OnMouseHover");
+                        Mouse(button, "OnMouseLeave");
+                        Assert.False(BarThread.PumpUntil(Previewing, 2), "the preview opened after the pointer had left");
+
+                        Mouse(button, "OnMouseEnter");
+                        Mouse(button, "OnMouseHover");
+                        Assert.True(BarThread.PumpUntil(Previewing, 10), "no preview after the hover delay");
+                    }
+                    finally
+                    {
+                        TaskPreviewWindow.HidePreview();
+                        bar.Dispose();
+                    }
+                }
+                ActiveWindowManager.TasksContainer.Clear();
+            });
+        }
+
+        /// <summary>
         /// J007.6: a window's flash makes its task button alternate between the flash colours and
         /// its normal face; the click that selects the window stops the flash and gives the button
         /// its normal face back.
@@ -463,6 +501,9 @@ namespace ThinKiosk.Tests.KioskBarCore
 
         static void MouseDown(Control control, MouseEventArgs e) =>
             typeof(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { e });
+
+        static void Mouse(Control control, string handler) =>
+            typeof(Control).GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance, null, new[] { typeof(EventArgs) }, null).Invoke(control, new object[] { EventArgs.Empty });
 
         static void KeyDown(Control control, KeyEventArgs e) =>
             typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { e });
