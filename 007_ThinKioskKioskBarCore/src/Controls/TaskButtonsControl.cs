@@ -601,7 +601,7 @@ namespace ThinKiosk.KioskBar.Core.Controls
 				if (preview)
 				{
 					string desc = group.Description;
-					foreach (TaskButtonItem item in group.Items)
+					foreach (TaskButtonItem item in overflow)
 					{
 						BarButtonItem bb = new BarButtonItem(this.BarManagerMenu, item.Window.Text);
 						if (string.IsNullOrWhiteSpace(desc))
