@@ -38,6 +38,8 @@ namespace ThinKiosk.KioskBar.Core.Controls
 
         private Dictionary<TaskButtonItem, ItemState> itemsDictionary = new Dictionary<TaskButtonItem, ItemState>();
 
+        private readonly object itemsLock = new object();
+
         private bool isRunning = false;
 
         public void Dispose()
@@ -55,17 +57,20 @@ namespace ThinKiosk.KioskBar.Core.Controls
         public void Add(TaskButtonItem item)
         {
             // Adding an item that is already flashing restarts it with a new duration.
-            if (itemsDictionary.ContainsKey(item))
+            lock (itemsLock)
             {
-                itemsDictionary.Remove(item);
+                if (itemsDictionary.ContainsKey(item))
+                {
+                    itemsDictionary.Remove(item);
+                }
+                ItemState state = new ItemState()
+                {
+                    State = FlashState.Off,
+                    NextEvent = DateTime.MinValue,
+                    LastEvent = DateTime.Now + Duration
+                };
+                itemsDictionary.Add(item, state);
             }
-            ItemState state = new ItemState()
-            {
-                State = FlashState.Off,
-                NextEvent = DateTime.MinValue,
-                LastEvent = DateTime.Now + Duration
-            };
-            itemsDictionary.Add(item, state);
             // Only one worker loop runs at a time; later adds are picked up by the running loop.
             if (!isRunning)
             {
@@ -77,9 +82,13 @@ namespace ThinKiosk.KioskBar.Core.Controls
 
         public void Remove(TaskButtonItem item)
         {
-            if (itemsDictionary.ContainsKey(item))
+            bool removed;
+            lock (itemsLock)
             {
-                itemsDictionary.Remove(item);
+                removed = itemsDictionary.Remove(item);
+            }
+            if (removed)
+            {
                 StateChanged?.Invoke(item, FlashState.None);
             }
             // StateControl gets None whenever the list is empty after a remove, even if nothing
@@ -100,12 +109,20 @@ namespace ThinKiosk.KioskBar.Core.Controls
             }
         }
 
+        private KeyValuePair<TaskButtonItem, ItemState>[] GetItems(FlashState[] flashStates)
+        {
+            lock (itemsLock)
+            {
+                return itemsDictionary.Where(item => flashStates.Contains(item.Value.State)).ToArray();
+            }
+        }
+
         private void FlashProcessHandler()
         {
             // Only On and Off items are processed; items in Wait have finished and stay put until
             // removed.
             FlashState[] flashStates = new FlashState[] { FlashState.On, FlashState.Off };
-            var items = itemsDictionary.Where(item => flashStates.Contains(item.Value.State)).ToArray();
+            var items = GetItems(flashStates);
             FlashState controlState = FlashState.On;
             // StateControl has its own on and off cycle, separate from each item's cycle.
             DateTime controlEvent = DateTime.Now + IntervalOn;
@@ -169,14 +186,14 @@ namespace ThinKiosk.KioskBar.Core.Controls
                         }
                     }
                 }
-                items = itemsDictionary.Where(item => flashStates.Contains(item.Value.State)).ToArray();
+                items = GetItems(flashStates);
                 if (isRunning && items != null && items.Length > 0)
                 {
                     // Provide timer resolution required
                     System.Threading.Thread.Sleep(FLASH_TIMER_RESOLUTION);
                     // The list is read again after the sleep so items added or finished during it
                     // are seen.
-                    items = itemsDictionary.Where(item => flashStates.Contains(item.Value.State)).ToArray();
+                    items = GetItems(flashStates);
                 }
             }
             // The loop ends when no item is flashing or after Cancel; StateControl then gets Wait.
