@@ -122,7 +122,7 @@ namespace ThinKiosk.KioskBar.Core.Internal
                 hWnd = hWnd
             };
             // auto hide feature is turned on.
-            return NativeMethods.SHAppBarMessage((uint)NativeMethods.AppBarMessages.GetState, ref taskbar) == (uint)NativeMethods.AppBarFlags.AutoHide;
+            return (NativeMethods.SHAppBarMessage((uint)NativeMethods.AppBarMessages.GetState, ref taskbar) & (uint)NativeMethods.AppBarFlags.AutoHide) != 0;
         }
 
         /// <summary>
