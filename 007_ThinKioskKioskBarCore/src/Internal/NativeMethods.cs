@@ -344,6 +344,7 @@ namespace ThinKiosk.KioskBar.Core.Internal
         [DllImport("user32.dll")] public static extern bool IsIconic(IntPtr hWnd);
         [DllImport("user32.dll")] public static extern bool ShowWindow(IntPtr hWnd, ShowWindowCommands nCmdShow);
         [DllImport("user32.dll")] public static extern bool DestroyWindow(IntPtr hWnd);
+        [DllImport("user32.dll")] public static extern bool DestroyIcon(IntPtr hIcon);
         [DllImport("user32.dll")] public static extern bool GetWindowRect(IntPtr hWnd, out RECT lpRect);
         [DllImport("user32.dll")] public static extern int GetWindowLong(IntPtr hWnd, GetWindowFlags nIndex);
         [DllImport("user32.dll", CharSet = CharSet.Unicode)] public static extern int GetWindowText(IntPtr hWnd, StringBuilder lpString, int nMaxCount);

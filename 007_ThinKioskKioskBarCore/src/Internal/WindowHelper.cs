@@ -99,6 +99,7 @@ namespace ThinKiosk.KioskBar.Core.Internal
         {
             Bitmap icon = null;
             IntPtr pIcon = IntPtr.Zero;
+            bool ownsIcon = false;
 
             try
             {
@@ -114,6 +115,7 @@ namespace ThinKiosk.KioskBar.Core.Internal
                             // windows.
                             Image logoImage = Image.FromFile(logo);
                             pIcon = ((Bitmap)logoImage).GetHicon();
+                            ownsIcon = true;
                         }
                     }
                 }
@@ -151,6 +153,13 @@ namespace ThinKiosk.KioskBar.Core.Internal
             catch
             {
                 icon = null;
+            }
+            finally
+            {
+                if (ownsIcon && pIcon != IntPtr.Zero)
+                {
+                    NativeMethods.DestroyIcon(pIcon);
+                }
             }
             
             // Fallback order: window icon, then the icon associated with the executable file, then
