@@ -80,9 +80,16 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
 			WindowHelper.ForEachWindow((hWnd) =>
 			{
 				WindowHandle handle;
-				if (WindowHandle.TryGetWindow(hWnd, out handle))
+				try
 				{
-					windowHandles.Add(handle);
+					if (WindowHandle.TryGetWindow(hWnd, out handle))
+					{
+						windowHandles.Add(handle);
+					}
+				}
+				catch (NullReferenceException)
+				{
+					// An AppX frame whose content window cannot be found is skipped.
 				}
 			});
 			return windowHandles;
