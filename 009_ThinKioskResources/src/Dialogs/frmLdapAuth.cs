@@ -108,7 +108,7 @@ namespace ThinKiosk.Resources.Dialogs
             // Runs after success as well as failure.
             txtpassword.Text = "";
             txtpassword.Focus();
-            sbOk.Enabled = true;
+            this.ValidateForm();
         }
 
         private void txtuser_EditValueChanged(object sender, EventArgs e)

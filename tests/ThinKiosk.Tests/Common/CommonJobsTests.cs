@@ -115,6 +115,8 @@ namespace ThinKiosk.Tests.Common
                 Field<TextEdit>(dialog, "txtpassword").Text = "wrong";
                 Assert.Equal(new[] { Macros.ExpandMacros("%PRODUCT_NAME%") }, ClosingMessageBoxes(() => Click(dialog, "sbOk_Click")));
                 Assert.Equal(DialogResult.None, dialog.DialogResult);
+                // The cleared password leaves OK disabled until a new one is typed.
+                Assert.False(Field<SimpleButton>(dialog, "sbOk").Enabled);
                 Field<TextEdit>(dialog, "txtpassword").Text = "right";
                 Click(dialog, "sbOk_Click");
                 Assert.Equal("dc2.corp|Branch|bob", seen);
