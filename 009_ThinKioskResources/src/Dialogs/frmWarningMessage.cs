@@ -106,11 +106,19 @@ namespace ThinKiosk.Resources.Dialogs
                 }
                 else
                 {
-                    StartPosition = FormStartPosition.Manual;
-                    Point loc = new Point();
-                    loc.X = parentLocation.X + (Parent.Width - Width) / 2;
-                    loc.Y = parentLocation.Y + Parent.Height / 2;
-                    Location = loc;
+                    Control parent = Parent ?? Form.ActiveForm;
+                    if (parent == null)
+                    {
+                        StartPosition = FormStartPosition.CenterParent;
+                    }
+                    else
+                    {
+                        StartPosition = FormStartPosition.Manual;
+                        Point loc = new Point();
+                        loc.X = parentLocation.X + (parent.Width - Width) / 2;
+                        loc.Y = parentLocation.Y + parent.Height / 2;
+                        Location = loc;
+                    }
                 }
             }
 
