@@ -157,7 +157,7 @@ namespace PrileRex.Authentication.Authenticators
             StringBuilder builder = new StringBuilder(uri + "?");
 
             foreach (var param in values)
-                builder.Append(param.Key + "=" + param.Value[0] + "&");
+                builder.Append(param.Key + "=" + UrlEncoder.Default.Encode(param.Value[0]) + "&");
 
             return builder.ToString().Remove(builder.ToString().Length - 1, 1);
         }
