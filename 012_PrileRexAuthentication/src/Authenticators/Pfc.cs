@@ -129,7 +129,9 @@ namespace PrileRex.Authentication.Authenticators
             {
                 if (args.Url.Contains("code="))
                 {
-                    args.NamedValues["AuthCode"] = args.Url.Substring(args.Url.IndexOf("code=")+5);
+                    string code = args.Url.Substring(args.Url.IndexOf("code=")+5);
+                    int ampIndex = code.IndexOf('&');
+                    args.NamedValues["AuthCode"] = ampIndex >= 0 ? code.Substring(0, ampIndex) : code;
                     valid = true;
 
                     args.Result = valid ? WebAuthResult.Close : WebAuthResult.Cancel;
