@@ -1,4 +1,6 @@
+using System;
 using System.Collections.Generic;
+using System.Text.Json;
 using System.Text.Json.Serialization;
 using PrileRex.Authentication.Common;
 
@@ -20,10 +22,11 @@ namespace PrileRex.Authentication.AuthProviderDetails.OAuthServerSide
         [JsonPropertyName("kty")]
         public string KeyType { get; set; }
         /// <summary>
-        /// byte[] is serialised by System.Text.Json as standard base64, not the base64url that JWK
+        /// byte[] is serialised here as unpadded base64url, as JWK
         /// fields normally use.
         /// </summary>
         [JsonPropertyName("e")]
+        [JsonConverter(typeof(Base64UrlConverter))]
         public byte[] Exponent{ get; set; }
         [JsonPropertyName("use")]
         public string Use { get; set; }
@@ -32,7 +35,24 @@ namespace PrileRex.Authentication.AuthProviderDetails.OAuthServerSide
         [JsonPropertyName("alg")]
         public string Algorithm { get; set; }
         [JsonPropertyName("n")]
+        [JsonConverter(typeof(Base64UrlConverter))]
         public byte[] Modulus { get; set; }
+
+        private sealed class Base64UrlConverter : JsonConverter<byte[]>
+        {
+            public override byte[] Read(ref Utf8JsonReader reader, Type typeToConvert, JsonSerializerOptions options)
+            {
+                string s = reader.GetString();
+                if (s == null) return null;
+                s = s.Replace('-', '+').Replace('_', '/');
+                return Convert.FromBase64String(s.PadRight(s.Length + (4 - s.Length % 4) % 4, '='));
+            }
+
+            public override void Write(Utf8JsonWriter writer, byte[] value, JsonSerializerOptions options)
+            {
+                writer.WriteStringValue(Convert.ToBase64String(value).TrimEnd('=').Replace('+', '-').Replace('/', '_'));
+            }
+        }
     }
 
     /// <summary>
