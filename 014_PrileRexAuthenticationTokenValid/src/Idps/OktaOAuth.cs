@@ -282,10 +282,12 @@ namespace PrileRex.Authentication.TokenValidation.Idps
 						clientId = payload.Cid;
 						issuer = payload.Iss;
 						httpClient.DefaultRequestHeaders.Add("Accept", "application/json");
-						httpClient.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("Basic", Convert.ToBase64String(Encoding.ASCII.GetBytes($"{_authProviderDetailsOkta.ServerProperties.ClientId}:{_authProviderDetailsOkta.ServerProperties.ClientSecretId}")));
+						var request = new HttpRequestMessage(HttpMethod.Post, $"{issuer}/v1/revoke");
+						request.Headers.Authorization = new AuthenticationHeaderValue("Basic", Convert.ToBase64String(Encoding.ASCII.GetBytes($"{_authProviderDetailsOkta.ServerProperties.ClientId}:{_authProviderDetailsOkta.ServerProperties.ClientSecretId}")));
 						var content = new StringContent($"token={token}&token_type_hint=access_token");
 						content.Headers.ContentType = MediaTypeHeaderValue.Parse("application/x-www-form-urlencoded");
-						var result = await httpClient.PostAsync($"{issuer}/v1/revoke", content);
+						request.Content = content;
+						var result = await httpClient.SendAsync(request);
 						if (!result.IsSuccessStatusCode)
 						{
 							sb.AppendLine($"Unable to revoke Okta MgmtServer Token");

@@ -143,6 +143,7 @@ namespace ThinKiosk.Tests.Authentication
             Assert.True(result.ValidationResult, result.Description);
             Assert.Equal(_idp.Users[0].Groups.Keys, idp.GetUserGroups());
             Assert.Equal(1, _idp.RevokedTokenIds.Count);   // the server's own access token
+            Assert.Null(_http.DefaultRequestHeaders.Authorization);   // its client secret went with that revocation only
 
             profile.Details.Okta.ServerProperties.GroupAuthorisation = new List<string> { "Admins" };
             Assert.Equal(ValidationErrorType.AccountIsNotInGroup, idp.ValidateTokenAsync(Auth.SignIn(profile).info.AccessToken, true, _http).Result.ErrorType);
