@@ -151,7 +151,7 @@ namespace PrileRex.Core.ComponentModel
                 {
                     // Any other value counts as Integer if its invariant text parses as a long;
                     // for example 3.0 fails and 42 passes.
-                    return long.TryParse(Convert.ToString(value), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out long value2);
+                    return long.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out long value2);
                 }
                 catch { }
             }
