@@ -50,9 +50,11 @@ namespace PrileRex.Core.ComponentModel
 
                             // An undefined enum value or name falls through to the general
                             // conversions below instead of failing here.
-                            if (type.IsEnumDefined(enumValue))
+                            object enumResult = Enum.Parse(type, enumValue);
+
+                            if (type.IsEnumDefined(enumResult))
                             {
-                                return Enum.Parse(type, enumValue);
+                                return enumResult;
                             }
                         }
                     }
