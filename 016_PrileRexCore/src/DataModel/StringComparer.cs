@@ -93,9 +93,9 @@ namespace PrileRex.Core.DataModel
                         if (!string.IsNullOrWhiteSpace(simple_filters[i]))
                         {
                             int index = -1;
-                            // Always true here, because SeekPosition only takes values from
-                            // lengths and found indexes.
-                            if (SeekPosition >= 0)
+                            // SeekPosition is never negative, because it only takes values from
+                            // lengths and found indexes, but it may pass the end of the text.
+                            if (SeekPosition >= 0 && SeekPosition <= text.Length)
                             {
                                 index = text.IndexOf(simple_filters[i], SeekPosition, comparison);
                             }

@@ -76,6 +76,7 @@ namespace ThinKiosk.Tests.Core
         [InlineData("abb", "ab*b", true)]
         [InlineData("abc", "a*bc*c", false)]    // pieces may not overlap
         [InlineData("abcc", "a*bc*c", true)]
+        [InlineData("ab", "abcd*x*y", false)]   // a first piece longer than the text
         public void WildcardCompare(string text, string filter, bool expected)
         {
             Assert.Equal(expected, PrileRex.Core.DataModel.StringComparer.Compare(text, filter));
