@@ -29,11 +29,11 @@ namespace PrileRex.Core.Products
                 return false;
             }
 
-            // All returns true without checking Capabilities, so any valid product reports every
-            // capability for this mask.
+            // All is still checked against Capabilities, so it is true only if the product has
+            // every capability.
             if (mask == ProductCapabilities.All)
             {
-                return true;
+                return (Capabilities & mask) == mask;
             }
 
             // Every bit of the mask must be present; for example a mask of SecureRemoteWorker plus
@@ -57,7 +57,7 @@ namespace PrileRex.Core.Products
 
             if (mask == ProductCapabilities.All)
             {
-                return true;
+                return (GetProductCapabilities(product) & mask) == mask;
             }
 
             // Looks up the capabilities of the given product instead of the current one, so it
@@ -82,7 +82,7 @@ namespace PrileRex.Core.Products
 
                 case ProductType.ThinKiosk:
                 // ThinKiosk and any unlisted product get no capabilities, so IsEnabled is false
-                // for them unless the mask is All.
+                // for them for any mask.
                 default:
                     return ProductCapabilities.None;
             }
