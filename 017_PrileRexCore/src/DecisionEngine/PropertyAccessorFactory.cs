@@ -18,13 +18,16 @@ namespace PrileRex.Core.DecisionEngine
 
         public static PropertyAccessor<TSourceType, TActionType> Get(TConditionType type, ApplicationLog log)
         {
-            // Check-then-add on a plain Dictionary with no lock.
-            if (!propertyAccessorsDictionary.ContainsKey(type))
+            // Check-then-add on a plain Dictionary guarded by a lock.
+            lock (propertyAccessorsDictionary)
             {
-                propertyAccessorsDictionary.Add(type, CreateAccessor(type, log));
-            }
+                if (!propertyAccessorsDictionary.ContainsKey(type))
+                {
+                    propertyAccessorsDictionary.Add(type, CreateAccessor(type, log));
+                }
 
-            return propertyAccessorsDictionary[type];
+                return propertyAccessorsDictionary[type];
+            }
         }
 
         private static PropertyAccessor<TSourceType, TActionType> CreateAccessor(TConditionType type, ApplicationLog log)
