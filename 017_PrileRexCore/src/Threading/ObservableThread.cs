@@ -201,6 +201,9 @@ namespace PrileRex.Core.Threading
                 // waits on this run only.
                 threadEndedEvent.Reset();
 
+                // Create the context before the thread starts so IsRuning reports the run at once.
+                activeContext = new ThreadContext();
+
                 // Start execution of the internal thread.
                 activeThread = new Thread(ThreadProcessHandler);
                 // The thread is a foreground thread by default, so it keeps the process alive
@@ -260,16 +263,17 @@ namespace PrileRex.Core.Threading
         public void Stop(int timeout)
         {
             // Check instance is in running state.
-            if (!IsDisposed && IsRuning)
+            var context = activeContext;
+            if (!IsDisposed && context != null)
             {
                 // Validate cancellation and notify of cancellation event.
-                if (!activeContext.CancellationToken.IsCancellationRequested)
+                if (!context.CancellationToken.IsCancellationRequested)
                 {
                     // Invoke cancellation event notification.
-                    OnThreadCancel(activeContext);
+                    OnThreadCancel(context);
 
                     // Request internal cancellation.
-                    activeContext.Cancel();
+                    context.Cancel();
                 }
 
                 // Validate blocking process and wait for instance thread end.
@@ -293,7 +297,7 @@ namespace PrileRex.Core.Threading
                         {
                             // ThreadEnded is raised here because the aborted thread may not reach
                             // its own finally block; if it does, the handlers can run twice.
-                            OnThreadStop(activeContext);
+                            OnThreadStop(context);
                         }
                         catch { }
 
@@ -332,8 +336,8 @@ namespace PrileRex.Core.Threading
                 // Define the state of the internal process.
                 var onlyInitialised = false;
 
-                // Instantiate an active execution context.
-                activeContext = new ThreadContext();
+                // Use the execution context created by Start, or create one if none exists.
+                activeContext = activeContext ?? new ThreadContext();
 
                 // Notifies the starting thread of thread invocation.
                 threadStartedEvent.Set();
@@ -343,10 +347,6 @@ namespace PrileRex.Core.Threading
                 {
                     // Invoke startup method.
                     OnThreadStart(activeContext);
-
-                    // Invoke ThreadStarted event.
-                    if (!activeContext.CancellationToken.IsCancellationRequested)
-                        ThreadStarted?.Invoke(this, new ObservableThreadEventArgs(activeContext));
 
                     // Process looping logic.
                     if (!activeContext.CancellationToken.IsCancellationRequested)

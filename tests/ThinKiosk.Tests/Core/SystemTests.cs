@@ -77,6 +77,8 @@ namespace ThinKiosk.Tests.Core
         {
             using (var worker = new Worker())
             {
+                int started = 0;
+                worker.ThreadStarted += (sender, e) => Interlocked.Increment(ref started);
                 int ended = 0;
                 worker.ThreadEnded += (sender, e) => Interlocked.Increment(ref ended);
 
@@ -87,6 +89,7 @@ namespace ThinKiosk.Tests.Core
                 worker.Stop(true);
                 Assert.False(worker.IsRuning);
                 Assert.True(worker.Rounds > 0);
+                Assert.Equal(1, started);
                 Assert.Equal(1, ended);
             }
         }
