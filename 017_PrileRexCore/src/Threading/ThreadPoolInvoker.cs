@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Runtime.ExceptionServices;
 using System.Threading;
 
 namespace PrileRex.Core.Threading
@@ -83,6 +84,8 @@ namespace PrileRex.Core.Threading
                     // afterwards reads it without a barrier; two workers may both see the final
                     // count and both set the completion handle, which is harmless.
                     var completedCount = 0;
+                    // Holds the first exception thrown by a worker callback.
+                    ExceptionDispatchInfo failure = null;
 
                     // Initialise local variables
                     var listenLoopCount = 0;
@@ -91,7 +94,14 @@ namespace PrileRex.Core.Threading
                     var cb = new Action<ManualResetEvent, TUnknownItemType>((proxyEvent, proxyItem) =>
                     {
                         // Invoke the callback method with the argument.
-                        callback(proxyItem);
+                        try
+                        {
+                            callback(proxyItem);
+                        }
+                        catch (Exception ex)
+                        {
+                            Interlocked.CompareExchange(ref failure, ExceptionDispatchInfo.Capture(ex), null);
+                        }
 
                         // Notify the process of an iteration was completed.
                         Interlocked.Increment(ref completedCount);
@@ -137,6 +147,9 @@ namespace PrileRex.Core.Threading
 
                     // Wait for process to complete.
                     CompleteProcess(invokeHandles, completionHandle);
+
+                    // Surface the first worker exception, if any.
+                    failure?.Throw();
                 }
             }
         }
@@ -209,6 +222,8 @@ namespace PrileRex.Core.Threading
                     // completionHandle can be set before every dispatched item has returned; items
                     // already started keep running after the method returns.
                     var completedCount = 0;
+                    // Holds the first exception thrown by a worker callback.
+                    ExceptionDispatchInfo failure = null;
 
                     // Initialise local variables
                     var listenLoopCount = 0;
@@ -217,8 +232,15 @@ namespace PrileRex.Core.Threading
                     var cb = new Action<ManualResetEvent, TUnknownItemType>((proxyEvent, proxyItem) =>
                     {
                         // Invoke the callback method with the argument.
-                        if (!callback(proxyItem))
-                            exitFlag = true;
+                        try
+                        {
+                            if (!callback(proxyItem))
+                                exitFlag = true;
+                        }
+                        catch (Exception ex)
+                        {
+                            Interlocked.CompareExchange(ref failure, ExceptionDispatchInfo.Capture(ex), null);
+                        }
 
                         // Notify the process of an iteration was completed.
                         Interlocked.Increment(ref completedCount);
@@ -264,6 +286,9 @@ namespace PrileRex.Core.Threading
 
                     // Wait for process to complete.
                     CompleteProcess(invokeHandles, completionHandle);
+
+                    // Surface the first worker exception, if any.
+                    failure?.Throw();
                 }
             }
         }
@@ -329,6 +354,8 @@ namespace PrileRex.Core.Threading
                     // itemCount, so CompleteProcess waits until every dispatched item has
                     // returned.
                     var completedCount = 0;
+                    // Holds the first exception thrown by a worker callback.
+                    ExceptionDispatchInfo failure = null;
 
                     // Initialise local variables
                     var listenLoopCount = 0;
@@ -338,7 +365,14 @@ namespace PrileRex.Core.Threading
                     ((proxyEvent, proxyItem, proxyArgument) =>
                     {
                         // Invoke the callback method with the argument.
-                        callback(proxyItem, proxyArgument);
+                        try
+                        {
+                            callback(proxyItem, proxyArgument);
+                        }
+                        catch (Exception ex)
+                        {
+                            Interlocked.CompareExchange(ref failure, ExceptionDispatchInfo.Capture(ex), null);
+                        }
 
                         // Notify the process of an iteration was completed.
                         Interlocked.Increment(ref completedCount);
@@ -384,6 +418,9 @@ namespace PrileRex.Core.Threading
 
                     // Wait for process to complete.
                     CompleteProcess(invokeHandles, completionHandle);
+
+                    // Surface the first worker exception, if any.
+                    failure?.Throw();
                 }
             }
         }
@@ -457,6 +494,8 @@ namespace PrileRex.Core.Threading
                     // Completion is signalled either when all items finish or on the first false
                     // result, whichever comes first.
                     var completedCount = 0;
+                    // Holds the first exception thrown by a worker callback.
+                    ExceptionDispatchInfo failure = null;
 
                     // Initialise local variables
                     var listenLoopCount = 0;
@@ -466,8 +505,15 @@ namespace PrileRex.Core.Threading
                     ((proxyEvent, proxyItem, proxyArgument) =>
                     {
                         // Invoke the callback method with the argument.
-                        if (!callback(proxyItem, proxyArgument))
-                            exitFlag = true;
+                        try
+                        {
+                            if (!callback(proxyItem, proxyArgument))
+                                exitFlag = true;
+                        }
+                        catch (Exception ex)
+                        {
+                            Interlocked.CompareExchange(ref failure, ExceptionDispatchInfo.Capture(ex), null);
+                        }
 
                         // Notify the process of an iteration was completed.
                         Interlocked.Increment(ref completedCount);
@@ -513,6 +559,9 @@ namespace PrileRex.Core.Threading
 
                     // Wait for process to complete.
                     CompleteProcess(invokeHandles, completionHandle);
+
+                    // Surface the first worker exception, if any.
+                    failure?.Throw();
                 }
             }
         }

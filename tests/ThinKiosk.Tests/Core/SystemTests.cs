@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Threading;
+using System.Threading.Tasks;
 using Microsoft.Win32;
 using PrileRex.Core.Security;
 using PrileRex.Core.Threading;
@@ -53,6 +54,21 @@ namespace ThinKiosk.Tests.Core
             int sum = 0;
             ThreadPoolInvoker.Invoke(Enumerable.Range(1, 100), item => Interlocked.Add(ref sum, item), 4);
             Assert.Equal(5050, sum);
+
+            // A callback that throws on a worker thread ends the call with its exception once
+            // every item has been visited.
+            int visited = 0;
+            var run = Task.Run(() => ThreadPoolInvoker.Invoke(Enumerable.Range(1, 10), item =>
+            {
+                Interlocked.Increment(ref visited);
+                if (item == 5)
+                {
+                    throw new InvalidOperationException("item 5");
+                }
+            }, 4));
+            Assert.True(((IAsyncResult)run).AsyncWaitHandle.WaitOne(60000));
+            Assert.IsType<InvalidOperationException>(run.Exception?.InnerException);
+            Assert.Equal(10, visited);
         }
 
         private sealed class Worker : ObservableThread
