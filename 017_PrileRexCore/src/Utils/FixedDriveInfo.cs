@@ -78,7 +78,7 @@ namespace PrileRex.Core.Utils
                 // disk, so the queries are run once here rather than inside the loops.
                 ManagementObjectCollection ldmCollection = driveLetterDiskMapping.Get();
                 ManagementObjectCollection ddmCollection = diskModelDiskMapping.Get();
-                ManagementObjectCollection dtmCollection = driveTypeDiskMapping.Get();
+                ManagementObjectCollection dtmCollection = win8orNewer ? driveTypeDiskMapping.Get() : null;
 
                 foreach (DriveInfo drive in allDrives)
                 {
