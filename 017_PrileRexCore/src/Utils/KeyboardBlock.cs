@@ -159,13 +159,15 @@ namespace PrileRex.Core.Utils
                     }
                     else if (data.vkCode == 0xA2) // LCtrl
                     {
-                        // Any of the four handled messages other than WM_KEYUP marks the key as
-                        // held, so only WM_KEYUP clears the flag.
-                        lControlPressedFlag = msg != NativeMethods.WindowMessages.WM_KEYUP;
+                        // Either key-down message marks the key as held, and either key-up
+                        // message clears the flag.
+                        lControlPressedFlag = msg != NativeMethods.WindowMessages.WM_KEYUP &&
+                                              msg != NativeMethods.WindowMessages.WM_SYSKEYUP;
                     }
                     else if (data.vkCode == 0xA3) // RCtrl
                     {
-                        rControlPressedFlag = msg != NativeMethods.WindowMessages.WM_KEYUP;
+                        rControlPressedFlag = msg != NativeMethods.WindowMessages.WM_KEYUP &&
+                                              msg != NativeMethods.WindowMessages.WM_SYSKEYUP;
                     }
                     else if (data.vkCode == 0xA4) // LAlt
                     {
