@@ -17,7 +17,7 @@ namespace PrileRex.Core.VDS
         /// </summary>
         int GetPartitionProperties(
             ulong ullOffset,
-            VdsPartitionProp PartitionProp);
+            out VdsPartitionProp PartitionProp);
 
         int QueryPartitions(
             out VdsPartitionProp PartitionPropArray, 
