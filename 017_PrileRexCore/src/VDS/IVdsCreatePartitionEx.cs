@@ -3,13 +3,14 @@ using System.Runtime.InteropServices;
 namespace PrileRex.Core.VDS
 {
     /// <summary>
-    /// Without PreserveSig, a failing HRESULT from CreatePartitionEx surfaces as an exception.
+    /// With PreserveSig, a failing HRESULT from CreatePartitionEx is returned as the status code.
     /// </summary>
     [ComImport]
     [Guid("9882f547-cfc3-420b-9750-00dfbec50662")]
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     internal interface IVdsCreatePartitionEx
     {
+        [PreserveSig]
         int CreatePartitionEx(
             ulong ullOffset,
             ulong ullSize,
