@@ -139,9 +139,11 @@ namespace PrileRex.Device.Analytics
 				}
 				_isBusy = true;
 
-				var conn = new SQLiteConnection(_sqlconn_string);
+				using (var conn = new SQLiteConnection(_sqlconn_string))
+				{
 				conn.Open();
-				SQLiteCommand scmd = conn.CreateCommand();
+				using (SQLiteCommand scmd = conn.CreateCommand())
+				{
 
 				var sql = @"
 					INSERT INTO tsPingData (Timestamp, HostName, HostNameLabel, PingAvg, PingLoss)
@@ -158,6 +160,8 @@ namespace PrileRex.Device.Analytics
 					scmd.Parameters.AddWithValue("@PingAvg", results_ptr.avgMs);
 					scmd.Parameters.AddWithValue("@PingLoss", results_ptr.pktLoss);
 					await scmd.ExecuteNonQueryAsync();
+				}
+				}
 				}
 			}
 			catch (Exception ex)
@@ -187,9 +191,11 @@ namespace PrileRex.Device.Analytics
 					Thread.Sleep(1);					
 				}
 				_isBusy = true;
-				var conn = new SQLiteConnection(_sqlconn_string);
+				using (var conn = new SQLiteConnection(_sqlconn_string))
+				{
 				conn.Open();
-				SQLiteCommand scmd = conn.CreateCommand();
+				using (SQLiteCommand scmd = conn.CreateCommand())
+				{
 
 				var sql = @"
 							INSERT INTO tsPerfData (Timestamp, measurement, value)
@@ -202,6 +208,8 @@ namespace PrileRex.Device.Analytics
 					scmd.Parameters.AddWithValue("@measurement", item.Name);
 					scmd.Parameters.AddWithValue("@value", item.Sum);
 					await scmd.ExecuteNonQueryAsync();
+				}
+				}
 				}
 			}
 			catch (Exception ex)
