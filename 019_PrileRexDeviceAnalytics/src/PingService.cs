@@ -27,7 +27,6 @@ namespace PrileRex.Device.Analytics
 		public List<PingTarget> PingTargets { get; private set; }
 
 		public event EventHandler On_PingTargetsUpdated;
-		List<PingTaskResults> taskResults = new List<PingTaskResults>();
 
 		public PingService(DeviceAnalyticsConfiguration config, AppInsights appInsights, LocalStorage ls, ManualResetEvent manualResetEvent)
 		{
@@ -149,18 +148,18 @@ namespace PrileRex.Device.Analytics
 
 		public async Task RunAllPingTasks()
 		{
-			// One shared list is used per run. The parallel runners add to it under a lock.
-			taskResults.Clear();
+			// A new list is used for each run. The parallel runners add to it under a lock.
+			var results = new List<PingTaskResults>();
 			DateTimeOffset dto = DateTimeOffset.UtcNow;
 
 			var run_tasks = new List<Task>();
 			foreach (var target in PingTargets)
 			{
-				run_tasks.Add(Task.Run(() => { TaskPingRunner(target); }));
+				run_tasks.Add(Task.Run(() => { TaskPingRunner(target, results); }));
 			}
 			await Task.WhenAll(run_tasks);
 			DeviceAnalyticsService.Log(LogCat.Ping, "########  Ping Results ########", DALogLevel.Debug);
-			foreach (var ping in taskResults)
+			foreach (var ping in results)
 			{
 				DeviceAnalyticsService.Log(LogCat.Ping, $"Host: {ping.host} => Avg: {ping.avgMs} -> PktLost: {ping.pktLoss}", DALogLevel.Debug);
 
@@ -219,10 +218,10 @@ namespace PrileRex.Device.Analytics
 			_bitSendAi = !_bitSendAi; //alternate every other run
 
 			// Not awaited, so the storage write can still be running when this method returns.
-			_ls.AddPingResults(taskResults, dto);
+			_ls.AddPingResults(results, dto);
 		}
 
-		private void TaskPingRunner(PingTarget pt)
+		private void TaskPingRunner(PingTarget pt, List<PingTaskResults> taskResults)
 		{
 			var ptr = new PingTaskResults();
 			try
