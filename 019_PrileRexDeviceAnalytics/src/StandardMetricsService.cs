@@ -274,7 +274,17 @@ namespace PrileRex.Device.Analytics
             {
                 // For rate counters, the first NextValue call returns 0. Later calls cover the
                 // time since the previous call, which is roughly one timer interval.
-                float val = pd.PerformanceCounter.NextValue();
+                float val;
+                try
+                {
+                    val = pd.PerformanceCounter.NextValue();
+                }
+                catch (Exception ex)
+                {
+                    DeviceAnalyticsService.Log(LogCat.StdMetrics, ex.Message, DALogLevel.Error,
+                          MethodBase.GetCurrentMethod().Name);
+                    continue;
+                }
                 DeviceAnalyticsService.Log(LogCat.StdMetrics, $"Perf Counter : {pd.PerfCounter.Measurement} => {val}", DALogLevel.Debug,
                       MethodBase.GetCurrentMethod().Name);
 
