@@ -90,9 +90,11 @@ namespace PrileRex.Device.Analytics
             }
 
 
-            // The timer is disposed after its single firing.
+            // The timer is disposed after its single firing and replaced, so a later Start can arm it again.
             _timerStartupDelay.Enabled = false;
             _timerStartupDelay.Dispose();
+            _timerStartupDelay = new System.Timers.Timer() { Interval = _config.InetSpeedTest.Strategy1.DelaySec * 1000, AutoReset = false, Enabled = false };
+            _timerStartupDelay.Elapsed += On_TimerStartupDelayElapsed;
         }
 
         public void Start()

@@ -130,8 +130,14 @@ namespace ThinKiosk.Tests.Analytics
             {
                 _config.InetSpeedTest.Strategy1.DelaySec = 1;
                 _config.EnableSoftwareInventory = true;
-                new StartupUpService(_config, _ai, new ManualResetEvent(false), CancellationToken.None).Start();
+                var startup = new StartupUpService(_config, _ai, new ManualResetEvent(false), CancellationToken.None);
+                startup.Start();
                 WaitFor(() => _channel.Traces().Any(t => t.Message == "Analytics Test App [1.2.3] (PerMachine)"));
+
+                // Stopped and started again after the delay has fired: the inventory is sent again.
+                startup.Stop();
+                startup.Start();
+                WaitFor(() => _channel.Traces().Count(t => t.Message == "Analytics Test App [1.2.3] (PerMachine)") == 2);
             }
             finally
             {
