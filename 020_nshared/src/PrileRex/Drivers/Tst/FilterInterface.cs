@@ -546,12 +546,18 @@ namespace PrileRex.Drivers.Tst
 
                 SendMessage(BuildMessage(TSTComms.REQUEST.AddUpdateKey, new Tuple<Registry.Key>((key))));
 
-                // A key whose name is already cached, ignoring case, is not added again. Keys
-                // taken from FindKey were changed in place, so the cached entry already holds the
-                // update.
-                if (FindKey(key.KeyName, false) == null)
+                // A key whose name is already cached, ignoring case, takes the place of the cached
+                // entry instead of being added again. Keys taken from FindKey were changed in place,
+                // so for them the cached entry already holds the update.
+                int index = _keys.FindIndex(kn =>
+                    string.Equals(kn.KeyName, key.KeyName, StringComparison.OrdinalIgnoreCase));
+                if (index < 0)
                 {
                     _keys.Add(key);
+                }
+                else
+                {
+                    _keys[index] = key;
                 }
             }
         }
