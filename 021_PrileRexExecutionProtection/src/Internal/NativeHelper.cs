@@ -117,8 +117,8 @@ namespace PrileRex.ExecutionProtection.Internal
 
             if (bufferSize > 0)
             {
-              // The count from the sizing call is what callers use for progress; the second call
-              // may report a different number.
+              // The sizing call reports no entries; the count callers use for progress is taken
+              // from the second call.
               totalDrivers = (int)numberOfElements;
 
               // allocate buffer and query again
@@ -137,6 +137,8 @@ namespace PrileRex.ExecutionProtection.Internal
                   ref resumeHandle,
                   IntPtr.Zero))
               {
+                totalDrivers = (int)numberOfElements;
+
                 // define type of service
                 Type elementType = typeof(NativeMethods.ENUM_SERVICE_STATUS_PROCESS);
 
@@ -225,6 +227,8 @@ namespace PrileRex.ExecutionProtection.Internal
                   ref resumeHandle,
                   IntPtr.Zero))
               {
+                totalServices = (int)numberOfElements;
+
                 // define type of service
                 Type elementType = typeof(NativeMethods.ENUM_SERVICE_STATUS_PROCESS);
 

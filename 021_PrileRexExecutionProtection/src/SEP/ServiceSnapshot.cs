@@ -109,7 +109,7 @@ namespace PrileRex.ExecutionProtection.SEP
         // update progress if necessary
         if (updateAction != null)
         {
-          // itemCount is the count from the first enumeration call. For example, item 3 of 12
+          // itemCount is the count the enumeration reports. For example, item 3 of 12
           // gives 25. The clamp keeps the value within 0 to 100.
           int percent = (int)Math.Min(Math.Max((float)++itemIndex / (float)itemCount * 100.0f, 0.0f), 100.0f);
 
