@@ -161,7 +161,10 @@ namespace ThinKiosk.Init
                 // cleanup and any exit.
                 if (!userContext.IsStartupScan && !userContext.Instance.Window.Visible)
                 {
-                    userContext.Instance.Window.Close();
+                    userContext.Instance.Invoke(() =>
+                    {
+                        userContext.Instance.Window.Close();
+                    });
                 }
             }
         }
