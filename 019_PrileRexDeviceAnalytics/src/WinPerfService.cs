@@ -64,7 +64,16 @@ namespace PrileRex.Device.Analytics
             {
                 // A rate counter's first NextValue is 0, because it needs two samples to compute a
                 // rate.
-                float f = pd.PerformanceCounter.NextValue();
+                float f;
+                try
+                {
+                    f = pd.PerformanceCounter.NextValue();
+                }
+                catch (System.Exception ex)
+                {
+                    DeviceAnalyticsService.Log(LogCat.WinPerf, ex.Message, DALogLevel.Error);
+                    continue;
+                }
                 DeviceAnalyticsService.Log(LogCat.WinPerf, string.Format("Next Val for {0} -> {1}", pd.PerfCounter.Description, f), DALogLevel.Debug);
             }
         }
