@@ -12,7 +12,7 @@ namespace PrileRex.Core.VDS
     internal interface IVdsAdvancedDisk
     {
         /// <summary>
-        /// These members lack PreserveSig, so the runtime turns a failing HRESULT into an
+        /// Where a member lacks PreserveSig, the runtime turns a failing HRESULT into an
         /// exception.
         /// </summary>
         int GetPartitionProperties(
@@ -26,6 +26,7 @@ namespace PrileRex.Core.VDS
         /// <summary>
         /// The returned IVdsAsync must be waited on before the partition can be relied on.
         /// </summary>
+        [PreserveSig]
         int CreatePartition(
             ulong ullOffset,
             ulong ullSize,
