@@ -70,7 +70,7 @@ namespace PrileRex.Core.DecisionEngine
                         {
                             // An exception is recorded and counts as a non-match instead of
                             // stopping the other validators.
-                            context.Exceptions.Add(ex);
+                            context.AddException(ex);
                             lock (results)
                             {
                                 results.Add(false);
