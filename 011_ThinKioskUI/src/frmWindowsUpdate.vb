@@ -33,11 +33,16 @@ Friend Class frmWindowsUpdate
             If parentLocation.IsEmpty Then
                 StartPosition = FormStartPosition.CenterScreen
             Else
-                StartPosition = FormStartPosition.Manual
-                Dim formLocation = New Point
-                formLocation.X = parentLocation.X + ((Parent.Width - Width) / 2)
-                formLocation.Y = parentLocation.Y + (Parent.Height / 2)
-                Me.Location = formLocation
+                Dim parentForm As Control = If(Parent, ActiveForm)
+                If parentForm Is Nothing Then
+                    StartPosition = FormStartPosition.CenterParent
+                Else
+                    StartPosition = FormStartPosition.Manual
+                    Dim formLocation = New Point
+                    formLocation.X = parentLocation.X + ((parentForm.Width - Width) / 2)
+                    formLocation.Y = parentLocation.Y + (parentForm.Height / 2)
+                    Me.Location = formLocation
+                End If
             End If
         Else
             StartPosition = FormStartPosition.Manual
