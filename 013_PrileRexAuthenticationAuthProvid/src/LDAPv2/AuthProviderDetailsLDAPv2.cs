@@ -4,7 +4,7 @@ namespace PrileRex.Authentication.AuthProviderDetails.LDAPv2
 {
     /// <summary>
     /// Directory settings: the attribute mapping. The connection and the groups are in
-    /// AuthProviderDetailsLDAPv2.2.cs.
+    /// AuthProviderDetailsLDAPv2.Connection.cs.
     /// </summary>
     public partial class AuthProviderDetailsLDAPv2
     {
