@@ -7,7 +7,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Common
 {
-    // J003.1: Enter in the filter searches every registered source; the first result is selected,
+    // Enter in the filter searches every registered source; the first result is selected,
     // Next selects the following one, Close ends the search.
     public class QuickFindTests
     {

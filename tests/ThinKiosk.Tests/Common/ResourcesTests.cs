@@ -12,7 +12,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Common
 {
-    // J009: the unlock dialog accepts the profile's admin password; the wallpaper helper loads a
+    // The unlock dialog accepts the profile's admin password; the wallpaper helper loads a
     // custom wallpaper and falls back to the product's own when the file is missing.
     public class ResourcesTests
     {

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Common
 {
-    // J008.2: the shell's and Init's adapter check; this machine has no wireless adapter, so no
+    // The shell's and Init's adapter check; this machine has no wireless adapter, so no
     // radio is on and none is connected (and nothing fails on the way).
     public class WiFiHomeTests
     {

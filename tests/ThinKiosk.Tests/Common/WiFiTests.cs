@@ -3,7 +3,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Common
 {
-    // J008: on a machine without wireless adapters (this one) the status reports none, the adapter
+    // On a machine without wireless adapters (this one) the status reports none, the adapter
     // list says so, and there is nothing to disconnect.
     public class WiFiTests
     {

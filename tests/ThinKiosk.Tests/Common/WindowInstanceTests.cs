@@ -5,7 +5,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Common
 {
-    // J003.3: the form is created on its own thread with its own message loop, and exists when the
+    // The form is created on its own thread with its own message loop, and exists when the
     // constructor returns.
     public class WindowInstanceTests
     {

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // J016.6 Squiggles2 and J016.7 Squiggles3: what is encrypted comes back, what is hashed compares.
+    // Squiggles2 and Squiggles3: what is encrypted comes back, what is hashed compares.
     [Collection(CoreCollection.Name)]
     public class CryptoTests
     {

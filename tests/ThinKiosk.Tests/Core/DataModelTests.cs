@@ -6,7 +6,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // J016.2 enum metadata, J016.3 observable model, J016.4 wildcard compare.
+    // Enum metadata, observable model, wildcard compare.
     [Collection(CoreCollection.Name)]
     public class DataModelTests
     {

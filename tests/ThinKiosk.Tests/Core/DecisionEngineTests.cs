@@ -8,7 +8,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // J017.1: a graph built from a configuration of rules and conditions returns the action of the
+    // A graph built from a configuration of rules and conditions returns the action of the
     // rules that match its source.
     public enum LaunchCondition
     {

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // J017.3 licence files validate; J017.4 LicenseHandler refuses every key (the key decoder is
+    // Licence files validate; LicenseHandler refuses every key (the key decoder is
     // not in the tree) and licenses the DaaS end point in code.
     [Collection(CoreCollection.Name)]
     public class LicenseTests

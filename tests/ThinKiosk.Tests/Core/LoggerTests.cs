@@ -8,7 +8,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // J016.1: the logger writes CSV lines to its outputs; lines below the threshold wait in a
+    // The logger writes CSV lines to its outputs; lines below the threshold wait in a
     // backlog until a warning or worse arrives. Rule graphs log through ApplicationLog.
     [Collection(CoreCollection.Name)]
     public class LoggerTests : IDisposable

@@ -3,7 +3,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // J016.5: capability gating by product; product macros in text.
+    // Capability gating by product; product macros in text.
     [Collection(CoreCollection.Name)]
     public class ProductTests
     {

@@ -13,8 +13,8 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Core
 {
-    // Registry helpers (001, 002, 005, 011), J017.5 threading, J017.6 file details,
-    // J017.7 WOW64 redirection, J017.8 MSI products, J017.2 LDAP up to the directory server.
+    // Registry helpers (001, 002, 005, 011), threading, file details,
+    // WOW64 redirection, MSI products, LDAP up to the directory server.
     [Collection(CoreCollection.Name)]
     public class SystemTests
     {

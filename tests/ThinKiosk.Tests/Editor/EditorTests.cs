@@ -228,7 +228,7 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal("5", saved.ComputerSettings.RegistrySettings[0].ValueData);
         }
 
-        // J004.5: a search typed into the editor's box with the ThinKiosk page open highlights its matches there; clearing the box takes them away.
+        // A search typed into the editor's box with the ThinKiosk page open highlights its matches there; clearing the box takes them away.
         [Fact]
         public void SearchTypedWithThePageOpenHighlightsItsMatches()
         {

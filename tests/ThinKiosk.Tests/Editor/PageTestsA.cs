@@ -15,7 +15,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Editor
 {
-    // Pages J004.10-J004.30: each page shows a profile value, and a value set on its controls (or through its dialog) comes back from SaveProfile.
+    // Each page shows a profile value, and a value set on its controls (or through its dialog) comes back from SaveProfile.
     [Collection("Editor")]
     public class PageTestsA
     {

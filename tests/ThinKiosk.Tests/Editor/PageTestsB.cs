@@ -29,7 +29,7 @@ using Xunit;
 
 namespace ThinKiosk.Tests.Editor
 {
-    // Pages J004.31-J004.52: each is reached in the editor of its edition, shows a profile value, and what a user
+    // Each page is reached in the editor of its edition, shows a profile value, and what a user
     // sets on it comes back from the editor's SaveProfile; a page's own refusal of bad input is checked too.
     [Collection("Editor")]
     public class PageTestsB : IClassFixture<PageTestsB.Editors>

@@ -70,7 +70,7 @@ namespace ThinKiosk.Tests.Init
             }) { IsBackground = true }.Start();
         }
 
-        // J026.1: an admin logoff waits for the user's answer, and accepted ends at Windows' shutdown.exe (a host), as the lock screen's sign-out does;
+        // An admin logoff waits for the user's answer, and accepted ends at Windows' shutdown.exe (a host), as the lock screen's sign-out does;
         // with the device settings of the profile the service sends, the command runs without asking.
         [Fact]
         public void AdminLogoffWaitsForTheUsersAnswerUnlessTheProfileMakesItSilent()
@@ -109,7 +109,7 @@ namespace ThinKiosk.Tests.Init
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
         }
 
-        // J006.3: the warning names the product through its macros (a lock's is the designer's), the title is the designer's (remote control's own), the countdown accepts.
+        // The warning names the product through its macros (a lock's is the designer's), the title is the designer's (remote control's own), the countdown accepts.
         [Fact]
         public void AdminRequestDialogNamesTheProductAndAcceptsWhenTheCountdownEnds()
         {
@@ -138,7 +138,7 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J026.2: a profile load releases a start that waits for one, is ignored during the start, else goes to the policy broadcast (user32) before the restart request.
+        // A profile load releases a start that waits for one, is ignored during the start, else goes to the policy broadcast (user32) before the restart request.
         [Fact]
         public void ProfileLoadReleasesTheWaitingStartOrHasTheServiceRestartInit()
         {
@@ -160,7 +160,7 @@ namespace ThinKiosk.Tests.Init
             AppInit.MultipleProfileLoaded.Reset();
         }
 
-        // J026.5: close actions recorded while the shell runs are carried out once it ends (the sign-out up to Windows' shutdown.exe),
+        // Close actions recorded while the shell runs are carried out once it ends (the sign-out up to Windows' shutdown.exe),
         // the shell's end is signalled afresh for its next launch, the service's shutdown ends Init.
         [Fact]
         public void CloseActionsRunWhenTheShellEndsAndTheServiceShutdownEndsInit()
@@ -184,7 +184,7 @@ namespace ThinKiosk.Tests.Init
             AppInit.ThinKioskUIRunning = false;
         }
 
-        // J026.6 (and J026.12): SHOW_SECURE_DESKTOP starts the lock screen on a pipe Init hosts and passes on to the service; hiding it closes it.
+        // SHOW_SECURE_DESKTOP starts the lock screen on a pipe Init hosts and passes on to the service; hiding it closes it.
         [Fact]
         public void SecureDesktopRunsOnInitsPipeRelayedToTheServiceAndClosesWhenHidden()
         {
@@ -213,7 +213,7 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J026.7 and J026.8 (J006.7): the access-policy scan runs in its window; once the user closes it, the start-up checks go on with its result.
+        // The access-policy scan runs in its window; once the user closes it, the start-up checks go on with its result.
         [Fact]
         public void StartupChecksGoOnWithTheScanResultOnceTheScanWindowCloses()
         {
@@ -243,7 +243,7 @@ namespace ThinKiosk.Tests.Init
             APUserHandler.NotifyServiceScanComplete(ContinueAction.Continue);
         }
 
-        // J026.10: the session reinitializer's start-up message: the profile's title and text, No keeps the user.
+        // The session reinitializer's start-up message: the profile's title and text, No keeps the user.
         [Fact]
         public void SrwStartupMessageShowsTheLaunchTextAndNoDeclines()
         {
@@ -261,7 +261,7 @@ namespace ThinKiosk.Tests.Init
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
         }
 
-        // J006.1: while Init waits for the network the splash offers Cancel, which ends the wait; Wi-Fi opens the network picker.
+        // While Init waits for the network the splash offers Cancel, which ends the wait; Wi-Fi opens the network picker.
         [Fact]
         public void SplashCancelEndsInitsNetworkWaitAndWiFiOpensThePicker()
         {
@@ -385,7 +385,7 @@ namespace ThinKiosk.Tests.Init
             return false;
         }
 
-        // J026.7 with the service: a shell that runs when Init joins is running for Init; a repeat scan's Close closes it, and Init goes on once the service tells of its end.
+        // With the service: a shell that runs when Init joins is running for Init; a repeat scan's Close closes it, and Init goes on once the service tells of its end.
         [Fact]
         public void RepeatScanClosesTheShellThroughTheServiceAndInitGoesOnWhenItHasEnded()
         {
@@ -414,7 +414,7 @@ namespace ThinKiosk.Tests.Init
             Globals.TKProfile = TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
         }
 
-        // J026.5 and J006.5 with the service: the kiosk bar is no shell; a restart that the service carries out shows the modal
+        // With the service: the kiosk bar is no shell; a restart that the service carries out shows the modal
         // "Relaunching" panel until the new shell connects, well before its 15 s.
         [Fact]
         public void RestartShowsTheRelaunchPanelUntilTheNewShellConnects()
@@ -445,7 +445,7 @@ namespace ThinKiosk.Tests.Init
             AppInit.ThinKioskUIRunning = false;
         }
 
-        // J026 with the service and J010.5: the lock screen's Sign out that Init relays reaches Init's sign-out (Windows' shutdown.exe);
+        // With the service: the lock screen's Sign out that Init relays reaches Init's sign-out (Windows' shutdown.exe);
         // on a host with no Init it is answered not done.
         [Fact]
         public void LockScreenSignOutIsCarriedOutByInitAndNotDoneWithoutIt()
@@ -480,7 +480,7 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J026.3: remote control asks the user; declined, no offer is made; accepted, the invitation stops at Windows' msra (a host), reported as failed.
+        // Remote control asks the user; declined, no offer is made; accepted, the invitation stops at Windows' msra (a host), reported as failed.
         [Fact]
         public void RemoteControlAsksTheUserAndAcceptedRunsUpToRemoteAssistance()
         {
@@ -502,7 +502,7 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J026.4: after logon the Print Screen block and keyboard filter go on, stopping at user32's hook; closing turns them off and stops at user32's broadcast; keys are sent through user32.
+        // After logon the Print Screen block and keyboard filter go on, stopping at user32's hook; closing turns them off and stops at user32's broadcast; keys are sent through user32.
         [Fact]
         public void PostLogonFilterAndKeySequenceRunUpToUser32()
         {
@@ -518,7 +518,7 @@ namespace ThinKiosk.Tests.Init
             Assert.Contains(lines, l => l.StartsWith("PipeCallback") && l.Contains("SendMessageTimeout"));
         }
 
-        // J026.9: a service monitor report lists the services; with the Shutdown action the running shell is closed and Init waits for its end.
+        // A service monitor report lists the services; with the Shutdown action the running shell is closed and Init waits for its end.
         [Fact]
         public void SepMonitorReportClosesTheShellOnceTheUserHasSeenIt()
         {
@@ -567,7 +567,7 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J026.11: with no Explorer in the session the service is told and Explorer started from the Windows folder (a host, missing here); the service then hears the kiosk UI is starting.
+        // With no Explorer in the session the service is told and Explorer started from the Windows folder (a host, missing here); the service then hears the kiosk UI is starting.
         [Fact]
         public void ExplorerStartTellsTheServiceAndRunsUpToTheWindowsShell()
         {

@@ -23,7 +23,7 @@ namespace ThinKiosk.Tests.Init
     /// <summary>Init's start-up checks (026) as the machine service answers them.</summary>
     public class StartupCheckTests
     {
-        // J006.2: a restart the service says may wait is offered under the splash; left alone, the countdown's end defers it (DWUR to the service).
+        // A restart the service says may wait is offered under the splash; left alone, the countdown's end defers it (DWUR to the service).
         [Fact]
         public void WindowsUpdateRestartOfferedAtStartupIsDeferredWhenItsCountdownEnds()
         {
@@ -59,7 +59,7 @@ namespace ThinKiosk.Tests.Init
             }
         }
 
-        // J006.2: an answer ends the countdown, so an install the user chose is not deferred when the minute is up.
+        // An answer ends the countdown, so an install the user chose is not deferred when the minute is up.
         [Fact]
         public void InstallChosenBeforeTheCountdownEndsIsNotDeferredLater()
         {
@@ -76,7 +76,7 @@ namespace ThinKiosk.Tests.Init
             Assert.Equal(new[] { "install" }, events);
         }
 
-        // J006.4: the services the start-up check acted on are listed with their actions; the list closes itself as OK and the profile's action follows.
+        // The services the start-up check acted on are listed with their actions; the list closes itself as OK and the profile's action follows.
         [Fact]
         public void SepStartupNotificationsListTheServicesAndCloseThemselves()
         {

@@ -76,7 +76,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.3: the bar asks the host on the pipe named by its first argument for the profile
+        /// The bar asks the host on the pipe named by its first argument for the profile
         /// and takes its settings: with bar logging off, an earlier log is removed.
         /// </summary>
         [Fact]
@@ -93,7 +93,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.12: with bar logging on, the bar writes its log in the user's AppData, from the
+        /// With bar logging on, the bar writes its log in the user's AppData, from the
         /// profile it receives and the settings taken from it on.
         /// </summary>
         [Fact]
@@ -109,7 +109,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.12: the log that the program opens at its start is closed before a profile with
+        /// The log that the program opens at its start is closed before a profile with
         /// bar logging off removes it: neither the file nor an open handle to it is left.
         /// </summary>
         [Fact]

@@ -37,7 +37,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         static readonly Rectangle Screen1 = new Rectangle(0, 0, 1280, 1024);
 
         /// <summary>
-        /// J007.1: Select starts by looking for the Windows taskbars; the host's close-down ends
+        /// Select starts by looking for the Windows taskbars; the host's close-down ends
         /// the bar's loop (another command is refused), and the end restores the work areas.
         /// </summary>
         [Fact]
@@ -82,7 +82,7 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
-        /// <summary>J007.2: the watcher starts from the current monitor list.</summary>
+        /// <summary>The watcher starts from the current monitor list.</summary>
         [Fact]
         public void TheDisplayWatcherStartsFromTheMonitorList()
         {
@@ -94,7 +94,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.4: a bar's monitor starts only once the bar's start completes with the kiosk bar on,
+        /// A bar's monitor starts only once the bar's start completes with the kiosk bar on,
         /// and stops when the last bar goes.
         /// </summary>
         [Fact]
@@ -120,7 +120,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.5: the window manager hooks the shell through its window monitor; stopping empties
+        /// The window manager hooks the shell through its window monitor; stopping empties
         /// its three containers.
         /// </summary>
         [Fact]
@@ -138,7 +138,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.6: the bar's task buttons follow the windows the manager lists; a click selects
+        /// The bar's task buttons follow the windows the manager lists; a click selects
         /// the window; once the bar is gone its buttons no longer follow.
         /// </summary>
         [Fact]
@@ -170,7 +170,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.6: with previews on, a task button the pointer rests on opens its preview after
+        /// With previews on, a task button the pointer rests on opens its preview after
         /// the hover delay; one the pointer leaves before the delay ends opens none.
         /// </summary>
         [Fact]
@@ -208,7 +208,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.6: a window's flash makes its task button alternate between the flash colours and
+        /// A window's flash makes its task button alternate between the flash colours and
         /// its normal face; the click that selects the window stops the flash and gives the button
         /// its normal face back.
         /// </summary>
@@ -246,7 +246,7 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
-        /// <summary>J007.7: a tray instance's start takes over the notification area.</summary>
+        /// <summary>A tray instance's start takes over the notification area.</summary>
         [Fact]
         public void ATrayInstancesStartTakesOverTheNotificationArea()
         {
@@ -265,7 +265,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.8: a blocked balloon's owner is sent its timeout straight away; a shown one first
+        /// A blocked balloon's owner is sent its timeout straight away; a shown one first
         /// names its owner's program; the balloon window signals when shown and when its close
         /// button is clicked.
         /// </summary>
@@ -309,7 +309,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.8: a balloon nobody touches fades out after its 10 s on its own, and its owner is
+        /// A balloon nobody touches fades out after its 10 s on its own, and its owner is
         /// told it timed out.
         /// </summary>
         [Fact]
@@ -334,7 +334,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.8: hovering over a balloon that fades out by itself turns the fade back up to full
+        /// Hovering over a balloon that fades out by itself turns the fade back up to full
         /// opacity, and the balloon stays open.
         /// </summary>
         [Fact]
@@ -366,7 +366,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.7: the bar's tray shows the icons the tray list keeps as they are added, changed
+        /// The bar's tray shows the icons the tray list keeps as they are added, changed
         /// and removed; a click, and a key of the icon its owner focuses, go to the icon's owner,
         /// and none when the profile blocks it.
         /// </summary>
@@ -423,7 +423,7 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
-        /// <summary>J007.9: clicking the bar's clock opens the calendar above it, unless blocked.</summary>
+        /// <summary>Clicking the bar's clock opens the calendar above it, unless blocked.</summary>
         [Fact]
         public void TheClockOpensTheCalendarUnlessTheProfileBlocksIt()
         {
@@ -459,7 +459,7 @@ namespace ThinKiosk.Tests.KioskBarCore
             });
         }
 
-        /// <summary>J007.10: the tray's keyboard icon starts from the installed layouts.</summary>
+        /// <summary>The tray's keyboard icon starts from the installed layouts.</summary>
         [Fact]
         public void TheKeyboardLayoutIconStartsFromTheInstalledLayouts()
         {
@@ -473,7 +473,7 @@ namespace ThinKiosk.Tests.KioskBarCore
         }
 
         /// <summary>
-        /// J007.11: the profile's theme picks the skin, and its wallpaper fills the kiosk
+        /// The profile's theme picks the skin, and its wallpaper fills the kiosk
         /// background window.
         /// </summary>
         [Fact]

@@ -142,7 +142,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             Assert.False(CommandLineHelper.IsKnownValue("CacheSize=1=2"));
         }
 
-        // J010.2: the profile and the user come from the host; the host's close ends the lock screen unlocked not.
+        // The profile and the user come from the host; the host's close ends the lock screen unlocked not.
         [Fact]
         public void LockScreenTakesItsUserFromTheHostAndClosesWhenTheHostSaysSo()
         {
@@ -161,7 +161,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             }
         }
 
-        // J010.3: the profile's lock-screen power options become the power buttons; a pick goes to the host.
+        // The profile's lock-screen power options become the power buttons; a pick goes to the host.
         [Fact]
         public void ProfileLockScreenSettingsGiveThePowerOptionsCarriedOutByTheHost()
         {
@@ -183,7 +183,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             }
         }
 
-        // J010.4: the LDAP password is checked by the host: a wrong one is refused, the right one unlocks.
+        // The LDAP password is checked by the host: a wrong one is refused, the right one unlocks.
         [Fact]
         public void LdapPasswordCheckedByTheHostUnlocksOnlyWhenRight()
         {
@@ -209,7 +209,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             }
         }
 
-        // J010.5: Azure or Okta: the provider's sign-in runs in the web sign-in window, whose address line takes no
+        // Azure or Okta: the provider's sign-in runs in the web sign-in window, whose address line takes no
         // typing (only the provider's pages are offered); only the session's user unlocks.
         [Fact]
         public void WebSignInUnlocksForTheSessionsUserOnly()
@@ -256,7 +256,7 @@ namespace ThinKiosk.Tests.SecureDesktop
             }
         }
 
-        // J010.6: the panel is drawn, the password box shows its hint while empty, a button under the mouse is framed.
+        // The panel is drawn, the password box shows its hint while empty, a button under the mouse is framed.
         [Fact]
         public void PanelHintAndButtonFrameFollowTheUser()
         {

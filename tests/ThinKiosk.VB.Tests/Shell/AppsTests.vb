@@ -14,7 +14,7 @@ Imports ThinKiosk.UI
 
 Namespace Shell
 
-    ' The Apps tab's tiles and favourite buttons (J011.10-J011.17), built by the window's own load
+    ' The Apps tab's tiles and favourite buttons, built by the window's own load
     ' from a profile. Its programs are scripts in a folder of the test that write down how they
     ' were started; the folder is %APPSDIR% to the profile.
     <Collection("ShellWindow")>
@@ -119,7 +119,7 @@ Namespace Shell
                    End Sub
         End Function
 
-        ' J011.10: a program tile starts its program with the variables in its path and command line
+        ' A program tile starts its program with the variables in its path and command line
         ' expanded, and an auto-relaunch program is tracked with its tile.
         <Fact>
         Public Sub ProgramTileStartsTheProgramWithExpandedVariablesAndTracksIt()
@@ -133,7 +133,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.11: a Horizon file tile without its own sign-in asks for credentials; the connection
+        ' A Horizon file tile without its own sign-in asks for credentials; the connection
         ' file gets them and the Horizon client (found on the profile's client path) opens it.
         <Fact>
         Public Sub ConnectionFileTileAsksForCredentialsWritesTheFileAndOpensIt()
@@ -150,7 +150,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.12: a drive tile maps its share (mpr.dll's WNetAddConnection2, a Windows host: the
+        ' A drive tile maps its share (mpr.dll's WNetAddConnection2, a Windows host: the
         ' mapping fails here); refused with the user's own credentials, it asks for others and tries
         ' again, then reports the share it was clicked for.
         <Fact>
@@ -164,7 +164,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.13: a site tile opens its site in the browser tab (behind the licence check). A
+        ' A site tile opens its site in the browser tab (behind the licence check). A
         ' default-browser site is handed to the system's association for addresses (a Windows host:
         ' under Mono the start finds no program); popups: BrowserTests.
         <Fact>
@@ -182,7 +182,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.14: a program on the ribbon starts from its button; a drive in the admin menu is
+        ' A program on the ribbon starts from its button; a drive in the admin menu is
         ' mapped from its button (up to mpr.dll, as its tile).
         <Fact>
         Public Sub RibbonFavouritesStartTheirProgramAndMapTheirDrive()
@@ -200,7 +200,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.15: the first tick of the window's timer starts the auto-launch program; when it
+        ' The first tick of the window's timer starts the auto-launch program; when it
         ' ends, a later tick starts it again.
         <Fact>
         Public Sub FirstTickAutoLaunchesAndAnEndedProgramIsRelaunched()
@@ -215,7 +215,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.16: Ctrl+F opens quick find; a search lists the tile and the site that match, and
+        ' Ctrl+F opens quick find; a search lists the tile and the site that match, and
         ' activating the tile starts its program.
         <Fact>
         Public Sub QuickFindFindsTilesAndSitesAndOpensATile()
@@ -245,7 +245,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.17: resizing the window sets the tile rows for the width and keeps quick find at the
+        ' Resizing the window sets the tile rows for the width and keeps quick find at the
         ' tile control's top right.
         <Fact>
         Public Sub ResizeSetsTileRowsAndPlacesQuickFind()

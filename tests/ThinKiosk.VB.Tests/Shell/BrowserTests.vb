@@ -123,7 +123,7 @@ Namespace Shell
             Return browser.Controls.OfType(Of TextBox)().Single(Function(t) t.Multiline).Text
         End Function
 
-        ' J011.27: home on start; a site button opens its popup, whose blocked address shows the profile's
+        ' Home on start; a site button opens its popup, whose blocked address shows the profile's
         ' page; the choice is logged; the main browser keeps the filter's rule order.
         <Fact>
         Public Sub BrowserGoesHomeOpensSitesAndShowsTheProfilesBlockedPage()
@@ -149,7 +149,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.28: a later launch's URL opens in the browser tab, only behind the licence check.
+        ' A later launch's URL opens in the browser tab, only behind the licence check.
         <Fact>
         Public Sub ALaterLaunchsUrlOpensInTheBrowserTab()
             Using f = NewWindow()
@@ -167,7 +167,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.29: the logoff API logs the web interface off: the browser goes back to the logon page of
+        ' The logoff API logs the web interface off: the browser goes back to the logon page of
         ' the site it is on; with AlwaysRedirectHomePage to the home page; with
         ' DontRedirectLogoffToLogonPage it stays on the page.
         <Fact>
@@ -278,7 +278,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.30: unlocking relaxes the browser tab's settings, locking restores the profile's.
+        ' Unlocking relaxes the browser tab's settings, locking restores the profile's.
         <Fact>
         Public Sub UnlockRelaxesAndLockRestoresTheBrowserSettings()
             Using f = NewWindow()
@@ -292,7 +292,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.31: the status bar buttons switch the tabs, each showing the other's button.
+        ' The status bar buttons switch the tabs, each showing the other's button.
         <Fact>
         Public Sub TabButtonsSwitchBetweenAppsAndBrowser()
             Using f = NewWindow()

@@ -11,7 +11,7 @@ Imports ThinKiosk.UI
 
 Namespace Shell
 
-    ' The Apps tab's broker connectors (J011.18-J011.25, J011.55), against the broker stand-in on
+    ' The Apps tab's broker connectors, against the broker stand-in on
     ' 127.0.0.1: an RD Web feed, a StoreFront store, a Horizon connection server and the RDmi feed
     ' discovery. Each test begins behind the licence check.
     <Collection("ShellWindow")>
@@ -145,7 +145,7 @@ Namespace Shell
             End Try
         End Function
 
-        ' J011.18: the user logs on to an RD Web feed; its desktops and apps become tiles, the user is
+        ' The user logs on to an RD Web feed; its desktops and apps become tiles, the user is
         ' shown and the service told.
         <Fact>
         Public Sub RdWebLogonListsTheFeedAsTiles()
@@ -160,7 +160,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.18: a StoreFront logon lists the store's resources and reports the sign-in answer's
+        ' A StoreFront logon lists the store's resources and reports the sign-in answer's
         ' days to password expiry.
         <Fact>
         Public Sub StoreFrontLogonListsTheStoreAndReportsThePasswordExpiry()
@@ -173,7 +173,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.18, J011.19: a Horizon logon lists the connection server's launch items; a desktop
+        ' A Horizon logon lists the connection server's launch items; a desktop
         ' tile starts the View client (a Windows host, found where its installer registers it) with
         ' the server, the desktop, the user and the profile's USB option. Its launch dialog reads whole
         ' what it launches and what it waits for (the empty resource-name label in their row takes no room).
@@ -215,7 +215,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.18: an RDmi logon signs the user in on the web (at the identity provider the setting names,
+        ' An RDmi logon signs the user in on the web (at the identity provider the setting names,
         ' which the workspace trusts): the workspace the discovery names for the token's user is listed and
         ' its publisher kept for the remote-desktop client.
         <Fact>
@@ -313,7 +313,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.19, J011.55: a click on a feed app gets its .rdp file from the broker, completes it
+        ' A click on a feed app gets its .rdp file from the broker, completes it
         ' with the user's name and starts the remote-desktop client (a Windows host) on it.
         <Fact>
         Public Sub TileClickWritesTheConnectionFileAndStartsTheClient()
@@ -331,7 +331,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.20: Restart on a StoreFront desktop powers its machine off, then launches it again;
+        ' Restart on a StoreFront desktop powers its machine off, then launches it again;
         ' the broker answers "starting" once, the launch waits and tries again.
         <Fact>
         Public Sub RestartPowersTheDesktopOffAndRelaunchesIt()
@@ -352,7 +352,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.21: Refresh lists the resources again; a launched app now has a session to reconnect.
+        ' Refresh lists the resources again; a launched app now has a session to reconnect.
         <Fact>
         Public Sub RefreshReloadsTheTiles()
             Using f = NewWindow(rds:=False)
@@ -369,7 +369,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.22: logoff clears the tiles, tells the service and offers the logon again.
+        ' Logoff clears the tiles, tells the service and offers the logon again.
         <Fact>
         Public Sub LogoffClearsTheTilesAndTellsTheService()
             Using f = NewWindow()
@@ -384,7 +384,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.25: the logoff interval ends the connector session (the logoff button) and shows
+        ' The logoff interval ends the connector session (the logoff button) and shows
         ' the logon again.
         <Fact>
         Public Sub LogoffIntervalLogsTheConnectorOff()
@@ -406,7 +406,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.23: Change password (prefilled from the connector session) asks the directory
+        ' Change password (prefilled from the connector session) asks the directory
         ' (Ldap.ChangeUserADPassword, an LDAP host: none here), shows its answer and tells the
         ' service; the session stays as it was.
         <Fact>
@@ -441,7 +441,7 @@ Namespace Shell
             End Using
         End Sub
 
-        ' J011.26, J011.25: a remote client starting hides the shell and, as configured, starts the
+        ' A remote client starting hides the shell and, as configured, starts the
         ' connector logoff; when the last one ends the shell shows again and the connection files
         ' are scrubbed.
         <Fact>
@@ -515,7 +515,7 @@ Namespace Shell
             Loop
         End Sub
 
-        ' J011.24: Subscribe ends the running client, subscribes through it and logs on again with
+        ' Subscribe ends the running client, subscribes through it and logs on again with
         ' the Windows session (which the broker refuses: no password); Unsubscribe resets the client,
         ' offers Subscribe and lists the resources again.
         <Fact>

@@ -5,7 +5,7 @@ Imports ThinKiosk.UI
 
 Namespace Shell
 
-    ' J011.59: the policy groups, checked at the window's first show (behind the licence check).
+    ' The policy groups, checked at the window's first show (behind the licence check).
     <Collection("ShellWindow")>
     Public Class GroupTests
 
