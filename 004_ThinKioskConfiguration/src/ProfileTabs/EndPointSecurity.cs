@@ -229,7 +229,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
             {
                 // Turning the filter off discards the typed size and stores the minimum size of
                 // 100 MB.
-                tkProfile.EndPointSecurity.WriteFilter.Enabled = new ValueBool<uint>(false, 100);
+                tkProfile.EndPointSecurity.WriteFilter.Enabled = new ValueBool<uint>(false, MinWriteFilterSizeMB);
             }
         }
 

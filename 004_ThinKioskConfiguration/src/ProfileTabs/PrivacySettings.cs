@@ -47,7 +47,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
 
             // The reset button goes in the row after the last setting. With 5 settings its top is
             // 30 + 30*5 + 2 = 182.
-            ButtonResetAll.Location = new Point(DefaultButtonLeft, GetControlTop(rc) + 2);
+            ButtonResetAll.Location = new Point(DefaultButtonLeft, GetControlTop(rc) + DefaultButtonSpace);
             ButtonResetAll.TabIndex = GetTabIndex(rc);
 
             // The frame and the tab grow with the number of settings. The button top plus 38

@@ -139,23 +139,23 @@ internal class CalendarWindow : XtraForm
 
         if (windowAnchor.HasFlag(AnchorStyles.Left))
         {
-            x = parentWindow.Left + 6;
+            x = parentWindow.Left + DefaultScreenBorder;
         }
         else if (windowAnchor.HasFlag(AnchorStyles.Right))
         {
             // Right anchor lines the window's right edge up 6 pixels inside the parent's right
             // edge.
-            x = parentWindow.Left + (parentWindow.Width - 6 - newX);
+            x = parentWindow.Left + (parentWindow.Width - DefaultScreenBorder - newX);
         }
 
         if (windowAnchor.HasFlag(AnchorStyles.Top))
         {
             // Top anchor puts the window fully above the parent with a 6-pixel gap.
-            y = parentWindow.Top - 6 - newY;
+            y = parentWindow.Top - DefaultScreenBorder - newY;
         }
         else if (windowAnchor.HasFlag(AnchorStyles.Bottom))
         {
-            y = parentWindow.Top + parentWindow.Height + 6;
+            y = parentWindow.Top + parentWindow.Height + DefaultScreenBorder;
         }
 
         BaseCalendar.Location = new Point(10, PanelBase.Height + 6);
