@@ -54,7 +54,7 @@ namespace PrileRex.Core.Utils
                     string[] ownerInfo = new string[2];
                     // GetOwner fills the array in place, with the user at index 0 and the domain
                     // at index 1.
-                    obj.InvokeMethod("GetOwner", (object[])ownerInfo);
+                    obj.InvokeMethod("GetOwner", ownerInfo);
                     string sProcessName = (string)obj["Name"];
                     User = ownerInfo[0];
                     if (User == null)
@@ -63,7 +63,7 @@ namespace PrileRex.Core.Utils
                     if (Domain == null)
                         Domain = string.Empty;
                     string[] Sids = new string[1];
-                    obj.InvokeMethod("GetOwnerSid", (object[])Sids);
+                    obj.InvokeMethod("GetOwnerSid", Sids);
                     // If GetOwnerSid leaves the slot unset, null is returned instead of "".
                     Sid = Sids[0];
                     return Sid;

@@ -11,7 +11,7 @@ namespace nshared.Serialization {
     /// takes 1, 64-bit values take 8, all with no padding or alignment between fields.
     /// </summary>
     public class BasicTypesSerializer : Serializer {
-        public static uint SizeOf(Boolean v) => (uint)4;
+        public static uint SizeOf(Boolean v) => 4;
         /// <summary>
         /// A bool is written as a full Int32 (1 or 0) so it matches a 4-byte boolean on the native
         /// side; reading treats any nonzero value as true.
@@ -27,7 +27,7 @@ namespace nshared.Serialization {
             offset += SizeOf(v);
         }
 
-        public static uint SizeOf(Byte v) => (uint)1;
+        public static uint SizeOf(Byte v) => 1;
         public static void Write(IntPtr buffer, uint size, ref uint offset, Byte v) {
             Message.Check(size, offset, SizeOf(v));
             Marshal.WriteByte(buffer, (int)offset, v);
@@ -39,7 +39,7 @@ namespace nshared.Serialization {
             offset += SizeOf(v);
         }
 
-        public static uint SizeOf(Int32 v) => (uint)4;
+        public static uint SizeOf(Int32 v) => 4;
         public static void Write(IntPtr buffer, uint size, ref uint offset, Int32 v) {
             Message.Check(size, offset, SizeOf(v));
             Marshal.WriteInt32(buffer, (int)offset, v);
@@ -51,7 +51,7 @@ namespace nshared.Serialization {
             offset += SizeOf(v);
         }
 
-        public static uint SizeOf(uint v) => (uint)4;
+        public static uint SizeOf(uint v) => 4;
         /// <summary>
         /// Unsigned values reuse the signed path by reinterpreting bits, so uint.MaxValue is
         /// written as -1 and read back unchanged.
@@ -59,7 +59,7 @@ namespace nshared.Serialization {
         public static void Write(IntPtr buffer, uint size, ref uint offset, uint v) { Write(buffer, size, ref offset, (Int32)v); }
         public static void Read(IntPtr buffer, uint size, ref uint offset, out uint v) { Int32 v1; Read(buffer, size, ref offset, out v1); v = (uint)v1; }
 
-        public static uint SizeOf(Int64 v) => (uint)8;
+        public static uint SizeOf(Int64 v) => 8;
         public static void Write(IntPtr buffer, uint size, ref uint offset, Int64 v) {
             Message.Check(size, offset, SizeOf(v));
             Marshal.WriteInt64(buffer, (int)offset, v);
@@ -71,7 +71,7 @@ namespace nshared.Serialization {
             offset += SizeOf(v);
         }
 
-        public static uint SizeOf(ulong v) => (uint)8;
+        public static uint SizeOf(ulong v) => 8;
         public static void Write(IntPtr buffer, uint size, ref uint offset, ulong v) { Write(buffer, size, ref offset, (Int64)v); }
         public static void Read(IntPtr buffer, uint size, ref uint offset, out ulong v) { Int64 v1; Read(buffer, size, ref offset, out v1); v = (ulong)v1; }
 

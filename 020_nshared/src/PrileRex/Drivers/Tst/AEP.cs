@@ -25,7 +25,7 @@ namespace PrileRex.Drivers.Tst {
     /// underlying type is 64-bit would lose its upper bits here.
     /// </summary>
     class FlagsSerializer : Serializer {
-        internal static uint SizeOf(ProcessAccessFlags v) => (uint)4;
+        internal static uint SizeOf(ProcessAccessFlags v) => 4;
         internal static void Write(IntPtr buffer, uint size, ref uint offset, ProcessAccessFlags v) { BasicTypesSerializer.Write(buffer, size, ref offset, (uint)v); }
         /// <summary>
         /// The cast does not validate the value, so any value received is kept as it is, even one
@@ -33,19 +33,19 @@ namespace PrileRex.Drivers.Tst {
         /// </summary>
         internal static void Read(IntPtr buffer, uint size, ref uint offset, out ProcessAccessFlags v) { BasicTypesSerializer.Read(buffer, size, ref offset, out uint vv); v = (ProcessAccessFlags)vv; }
 
-        internal static uint SizeOf(ThreadAccessFlags v) => (uint)4;
+        internal static uint SizeOf(ThreadAccessFlags v) => 4;
         internal static void Write(IntPtr buffer, uint size, ref uint offset, ThreadAccessFlags v) { BasicTypesSerializer.Write(buffer, size, ref offset, (uint)v); }
         internal static void Read(IntPtr buffer, uint size, ref uint offset, out ThreadAccessFlags v) { BasicTypesSerializer.Read(buffer, size, ref offset, out uint vv); v = (ThreadAccessFlags)vv; }
 
-        internal static uint SizeOf(DPAccessFlags v) => (uint)4;
+        internal static uint SizeOf(DPAccessFlags v) => 4;
         internal static void Write(IntPtr buffer, uint size, ref uint offset, DPAccessFlags v) { BasicTypesSerializer.Write(buffer, size, ref offset, (uint)v); }
         internal static void Read(IntPtr buffer, uint size, ref uint offset, out DPAccessFlags v) { BasicTypesSerializer.Read(buffer, size, ref offset, out uint vv); v = (DPAccessFlags)vv; }
 
-        internal static uint SizeOf(LogLevel v) => (uint)4;
+        internal static uint SizeOf(LogLevel v) => 4;
         internal static void Write(IntPtr buffer, uint size, ref uint offset, LogLevel v) { BasicTypesSerializer.Write(buffer, size, ref offset, (uint)v); }
         internal static void Read(IntPtr buffer, uint size, ref uint offset, out LogLevel v) { BasicTypesSerializer.Read(buffer, size, ref offset, out uint vv); v = (LogLevel)vv; }
 
-        internal static uint SizeOf(LogTopic v) => (uint)4;
+        internal static uint SizeOf(LogTopic v) => 4;
         internal static void Write(IntPtr buffer, uint size, ref uint offset, LogTopic v) { BasicTypesSerializer.Write(buffer, size, ref offset, (uint)v); }
         internal static void Read(IntPtr buffer, uint size, ref uint offset, out LogTopic v) { BasicTypesSerializer.Read(buffer, size, ref offset, out uint vv); v = (LogTopic)vv; }
 
