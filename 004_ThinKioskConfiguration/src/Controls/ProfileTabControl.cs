@@ -258,9 +258,9 @@ namespace ThinKiosk.Configuration.Controls
                 }
 
                 // Controls other than radio groups are matched on their Text.
-                string text2 = control.Text.ToLowerInvariant();
-                if (!string.IsNullOrWhiteSpace(text) && !string.IsNullOrWhiteSpace(text2)
-                    && (text.Contains(text2) || text2.Contains(text)))
+                string controlText = control.Text.ToLowerInvariant();
+                if (!string.IsNullOrWhiteSpace(text) && !string.IsNullOrWhiteSpace(controlText)
+                    && (text.Contains(controlText) || controlText.Contains(text)))
                 {
                     control.BackColor = Color.Gold;
                     result |= true;
