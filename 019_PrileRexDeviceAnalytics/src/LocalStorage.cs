@@ -127,14 +127,14 @@ namespace PrileRex.Device.Analytics
 			DeviceAnalyticsService.Log(LogCat.Storage, $"Adding {results.Count} Ping results to local storage", DALogLevel.Information);
 			try
 			{
-				var busyTocervalMs = 0;
+				var busyWaitedMs = 0;
 				while (_isBusy)
 				{
-					if (busyTocervalMs > _isBusyTimeoutMs)
+					if (busyWaitedMs > _isBusyTimeoutMs)
 						throw new Exception("Busy Wait Exceeded");
 
 					_isBusyCounter++;
-					busyTocervalMs++;
+					busyWaitedMs++;
 					Thread.Sleep(1);
 				}
 				_isBusy = true;
@@ -180,14 +180,14 @@ namespace PrileRex.Device.Analytics
 			DeviceAnalyticsService.Log(LogCat.Storage, $"Adding {metrics.Count} Perf metric results to local storage", DALogLevel.Information);
 			try
 			{
-				var busyTocervalMs = 0;
+				var busyWaitedMs = 0;
 				while (_isBusy)
 				{
-					if (busyTocervalMs > _isBusyTimeoutMs)
+					if (busyWaitedMs > _isBusyTimeoutMs)
 						throw new Exception("Busy Wait Exceeded");
 
 					_isBusyCounter++;
-					busyTocervalMs++;
+					busyWaitedMs++;
 					Thread.Sleep(1);					
 				}
 				_isBusy = true;
@@ -224,14 +224,14 @@ namespace PrileRex.Device.Analytics
 		{
 			try
 			{
-				var busyTocervalMs = 0;
+				var busyWaitedMs = 0;
 				while (_isBusy)
 				{
-					if (busyTocervalMs > _isBusyTimeoutMs)
+					if (busyWaitedMs > _isBusyTimeoutMs)
 						throw new Exception("Busy Wait Exceeded");
 
 					_isBusyCounter++;
-					busyTocervalMs++;
+					busyWaitedMs++;
 					Thread.Sleep(1);
 				}
 				_isBusy = true;
