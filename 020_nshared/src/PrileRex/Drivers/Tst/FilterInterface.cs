@@ -491,7 +491,7 @@ namespace PrileRex.Drivers.Tst
         private (IntPtr, int) BuildMessage(TSTComms.REQUEST type, ITuple message = null)
         {
             IntPtr inputBuffer = IntPtr.Zero;
-            var inputSize = (uint) messageSerializer.SizeOf(message);
+            var inputSize = messageSerializer.SizeOf(message);
             IntPtr messageIdPtr = IntPtr.Zero;
             uint messageSize = 0;
 
@@ -513,7 +513,7 @@ namespace PrileRex.Drivers.Tst
         private int BuildReply(ulong messageId, ITuple message, ref IntPtr outputBuffer, ref uint outputSize)
         {
             IntPtr inputPtr = IntPtr.Zero;
-            var inputSize = (uint) messageSerializer.SizeOf(message);
+            var inputSize = messageSerializer.SizeOf(message);
 
             if (!Comms.ReplyCreate(messageId, inputSize, ref inputPtr, ref outputBuffer, ref outputSize))
             {
