@@ -374,16 +374,16 @@ Public Class ActiveSetupWorker
         End If
 
 
+        Dim keys As RegistryKey = Nothing
+        Dim akey2 As RegistryKey = Nothing
         Try
 
 
-            Dim keys As RegistryKey
             ' Entries are listed from the user's hive, but their details are read from the machine
-            ' hive under the same path. A missing key throws, and the empty Catch ends this pass.
+            ' hive under the same path. A missing key throws, and the Catch logs it and ends this pass.
             keys = My.Computer.Registry.CurrentUser.OpenSubKey(apath)
             For Each akey As String In keys.GetSubKeyNames()
 
-                Dim akey2 As RegistryKey
                 ' The key is opened writable because the async value is deleted below.
                 akey2 = keys.OpenSubKey(akey, True)
                 Dim anasyncvalue = akey2.GetValue("async", Nothing)
@@ -420,11 +420,15 @@ Public Class ActiveSetupWorker
                         End If
                     End If
                     OwnerForm.Setprog(akeycpnt)
-                    stubpath = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\" & apath & "\" & akey, "stubpath", Nothing)
+                    Dim stubpath As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\" & apath & "\" & akey, "stubpath", Nothing)
                     If Not stubpath = Nothing Then
                         ' Wait=True with timeout -1 blocks until the stub exits. A stub that hangs
                         ' stalls this pass and the handover.
-                        Shell(stubpath, AppWinStyle.NormalFocus, True, -1)
+                        Try
+                            Shell(stubpath, AppWinStyle.NormalFocus, True, -1)
+                        Catch ex As Exception
+                            ActiveSetup.writedebug("exception running stubpath for " & akey & ": " & ex.Message)
+                        End Try
                     End If
 
                     ' The flag is cleared even when there was no stubpath.
@@ -434,8 +438,11 @@ Public Class ActiveSetupWorker
             Next
 
             keys.Close()
-        Catch
-
+        Catch ex As Exception
+            ActiveSetup.writedebug("exception reading active setup entries: " & ex.Message)
+        Finally
+            If akey2 IsNot Nothing Then akey2.Close()
+            If keys IsNot Nothing Then keys.Close()
         End Try
 
     End Sub
