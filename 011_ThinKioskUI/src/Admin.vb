@@ -14,7 +14,7 @@ Class Admin
     End Function
 
     Public Shared Function isadmin() As Boolean
-        Dim wi As WindowsIdentity = WindowsIdentity.GetCurrent()
+        Using wi As WindowsIdentity = WindowsIdentity.GetCurrent()
         If wi Is Nothing Then Throw New InvalidOperationException("Couldn't get the current user identity")
 
         ' Check for the local well-known admin group
@@ -58,6 +58,7 @@ Class Admin
             ' Freed in Finally so the throw on a failed call does not leak the buffer.
             If pTokenType <> IntPtr.Zero Then Marshal.FreeHGlobal(pTokenType)
         End Try
+        End Using
     End Function
 
     <DllImport("advapi32.dll", SetLastError:=True)>
