@@ -378,6 +378,7 @@ Friend NotInheritable Class AudioHelper
             End If
 
             hostWindow.beiVolume.Enabled = Not isMuted
+            hostWindow.bbiStatusSound.Enabled = Not isMuted
 
             If isMuted Then
                 ' These image indices must match the ones used in SyncControlsToSelectedDevice.
