@@ -66,15 +66,17 @@ Friend Class BrowserCode
 
     Private Shared Function FormatTextForSource(ByVal text As String, ByVal url As String, ByVal source As Web.Controls.UrlBlockedSourceEvent) As String
         Dim index As Integer = -1
+        Dim start As Integer = 0
         ' Every %URL% is replaced, in any letter case, and 5 is the token's length. For example,
         ' "Go %url% now" with url x becomes "Go x now".
         text = text.Trim()
 
         Do
-            index = text.IndexOf("%URL%", System.StringComparison.CurrentCultureIgnoreCase)
+            index = text.IndexOf("%URL%", start, System.StringComparison.CurrentCultureIgnoreCase)
 
             If index >= 0 Then
                 text = text.Substring(0, index) + url + text.Substring(index + 5)
+                start = index + Len(url)
             End If
 
         Loop While index >= 0
