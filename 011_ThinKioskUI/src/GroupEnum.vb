@@ -17,7 +17,7 @@ Module GroupEnum
             Using identity = System.Security.Principal.WindowsIdentity.GetCurrent()
                 Dim principal As New System.Security.Principal.WindowsPrincipal(identity)
 
-                Dim groups = System.Security.Principal.WindowsIdentity.GetCurrent()
+                Dim groups = identity
 
                 For Each group_sid As System.Security.Principal.SecurityIdentifier In groups.Groups
                     If group_sid Is Nothing Then Continue For
