@@ -12,8 +12,9 @@ Module Misc
 
     Public Function AmIaDomainMemberWMI()
         Dim MembershipQuery = New System.Management.SelectQuery("SELECT * FROM Win32_ComputerSystem")
-        Dim computerSearcher As New System.Management.ManagementObjectSearcher(MembershipQuery)
-        For Each computer In computerSearcher.Get
+        Using computerSearcher As New System.Management.ManagementObjectSearcher(MembershipQuery)
+        Using results = computerSearcher.Get
+        For Each computer In results
             Try
                 Dim membership As String = computer.Properties("DomainRole").Value.ToString
                 ' DomainRole 0 and 2 are the standalone workstation and standalone server roles.
@@ -31,6 +32,8 @@ Module Misc
             ' Only the first Win32_ComputerSystem instance is examined.
             Exit Function
         Next
+        End Using
+        End Using
 
         AmIaDomainMemberWMI = True
     End Function
@@ -112,12 +115,13 @@ Module Misc
         Dim bmpScreenCapture As New Bitmap(ntScreenSize.X + Math.Abs(ntDrawingRec.X),
                                            ntScreenSize.Y + Math.Abs(ntDrawingRec.Y))
 
-        Dim g As Graphics = Graphics.FromImage(bmpScreenCapture)
+        Using g As Graphics = Graphics.FromImage(bmpScreenCapture)
         g.CopyFromScreen(ntDrawingRec.X,
                          ntDrawingRec.Y,
                          0, 0,
                          New Size(ntScreenSize.X + Math.Abs(ntDrawingRec.X),
                                   ntScreenSize.Y + Math.Abs(ntDrawingRec.Y)))
+        End Using
         Return bmpScreenCapture
 
     End Function
@@ -256,7 +260,7 @@ Module Misc
                     Exit Function
                 Else
 
-                    workspace = workspace.Replace("hkey_local_machine\software\wow6432node", "hkey_local_machine\software")
+                    workspace = Replace(workspace, "hkey_local_machine\software\wow6432node", "hkey_local_machine\software", 1, -1, CompareMethod.Text)
                     ExpandVariables = workspace
                     Exit Function
                 End If
