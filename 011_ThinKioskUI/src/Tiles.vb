@@ -219,10 +219,10 @@ Module Tiles
 
                 Dim ti As TileItem = LayoutTile(appshortcut.Name)
 
-                ' The image is stored under the path and read straight back by that key for the
-                ' tile.
+                ' The image is stored under the path, and the tile takes the image just added by
+                ' its index.
                 frmwindow.icTiles.AddImage(appicon, applicationpath)
-                ti.Image = DevExpress.Utils.ImageCollection.GetImageListImage(frmwindow.icTiles, applicationpath)
+                ti.Image = DevExpress.Utils.ImageCollection.GetImageListImage(frmwindow.icTiles, frmwindow.icTiles.Images.Count - 1)
                 ti.Tag = appshortcut
                 If appshortcut.Hide Then
                     ti.Visible = False
