@@ -142,10 +142,16 @@ Friend Class frmChangePwd
         ' The directory call runs off the UI thread so the marquee keeps animating. The bw* fields
         ' are written inside the task and read only after the Await has resumed on the form's
         ' thread.
+        Dim username As String = teusername.Text
+        Dim curpassword As String = tecurpassword.Text
+        Dim newpassword As String = tenewpassword.Text
+        ' The domain the box shows: the one picked from the profile's list, or with none listed the
+        ' one the caller filled in.
+        Dim domain As String = cbeDomain.Text
         Await Task.Factory.StartNew(Sub()
                                         Try
 
-                                            bwresult = PrileRex.Core.Security.Ldap.ChangeUserADPassword(teusername.Text, tecurpassword.Text, tenewpassword.Text, Common.Globals.TKProfile.Applications.LDAPIntegration.Username, Common.Globals.TKProfile.Applications.LDAPIntegration.Password, bwresultextended, bwresultextendedcode, CStr(cbeDomain.Properties.Items(cbeDomain.SelectedIndex)), Common.Globals.TKProfile.Applications.LDAPIntegration.Secure)
+                                            bwresult = PrileRex.Core.Security.Ldap.ChangeUserADPassword(username, curpassword, newpassword, Common.Globals.TKProfile.Applications.LDAPIntegration.Username, Common.Globals.TKProfile.Applications.LDAPIntegration.Password, bwresultextended, bwresultextendedcode, domain, Common.Globals.TKProfile.Applications.LDAPIntegration.Secure)
 
                                         Catch ex As Exception
                                             bwresult = False
@@ -164,7 +170,7 @@ Friend Class frmChangePwd
         v.i1 = IPCCommand.PasswordChange
 
         v.s1 = teusername.Text
-        v.s2 = CStr(cbeDomain.Properties.Items(cbeDomain.SelectedIndex))
+        v.s2 = domain
 
         If bwresult Then
 
