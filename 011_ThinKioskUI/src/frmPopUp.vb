@@ -87,8 +87,10 @@ Friend Class frmPopUp
 
     Private Sub frmPopUp_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
-            RegistryHandler.SetValue.SetIntValue(False, "Software\ThinKiosk", "Popupheight", Me.Height)
-            RegistryHandler.SetValue.SetIntValue(False, "Software\ThinKiosk", "Popupwidth", Me.Width)
+            If Me.WindowState <> FormWindowState.Minimized Then
+                RegistryHandler.SetValue.SetIntValue(False, "Software\ThinKiosk", "Popupheight", Me.Height)
+                RegistryHandler.SetValue.SetIntValue(False, "Software\ThinKiosk", "Popupwidth", Me.Width)
+            End If
             If Me.WindowState = FormWindowState.Maximized Then
                 RegistryHandler.SetValue.SetIntValue(False, "Software\ThinKiosk", "Popupismaximised", 1)
             Else
