@@ -88,9 +88,8 @@ Friend Class frmReceiverReconnect
 
                 ' Only the first icon is used. Each ResourceId's image is added once, so resources
                 ' with the same id share it.
-                ico = Image.FromStream(New IO.MemoryStream(res.Icons(0).ImageData))
-
                 If Me.icIcons.Images(res.ResourceId.ToString) Is Nothing Then
+                    ico = Image.FromStream(New IO.MemoryStream(res.Icons(0).ImageData))
                     Me.icIcons.AddImage(ico, res.ResourceId.ToString)
                 End If
             End If
