@@ -97,8 +97,7 @@ Partial Friend Class frmWindow
 						Exit Select
 					End If
 					'Get the icon to place on the dialog
-					Dim dialogicon As Icon = Icon.FromHandle(CType(ImageHandler.ResizeImage(CType(CType(sender, DevExpress.XtraEditors.TileItem).Image, Bitmap), New Size With {.Width = 16, .Height = 16}, True), Bitmap).GetHicon)
-					Using loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
+					Using dialogicon As Icon = CreateDialogIcon(xtratile.Image), loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
 						If loginform.ShowDialog = DialogResult.OK Then
 							LoginHandler(app, loginform.Username, loginform.Password, loginform.Domain)
 						Else
@@ -140,9 +139,9 @@ Partial Friend Class frmWindow
 								Try
 									For Each i As String In app.ConnectionFile
 										If i.ToLowerInvariant.StartsWith("full address:s") Then
-											' The hostname is the last colon-separated segment,
+											' The hostname is the third colon-separated segment,
 											' so "full address:s:server01" gives "server01".
-											Dim hostname As String = (i.Split(New Char() {":"c}))(i.Split(New Char() {":"c}).Length - 1)
+											Dim hostname As String = (i.Split(New Char() {":"c}))(2)
 											Try
 												' The value is written only when it differs. If the
 												' read throws, for example because the value does
@@ -185,8 +184,7 @@ Partial Friend Class frmWindow
 						Exit Select
 					End If
 					'Get the icon to place on the dialog
-					Dim dialogicon As Icon = Icon.FromHandle(CType(ImageHandler.ResizeImage(CType(CType(sender, DevExpress.XtraEditors.TileItem).Image, Bitmap), New Size With {.Width = 16, .Height = 16}, True), Bitmap).GetHicon)
-					Using loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
+					Using dialogicon As Icon = CreateDialogIcon(xtratile.Image), loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
 						If domaininfile Then
 							Writelog("Placing domain name into dialog", 3)
 							loginform.AddDomain(localdomain)
@@ -245,8 +243,7 @@ Partial Friend Class frmWindow
 						Exit Select
 					End If
 					'Get the icon to place on the dialog
-					Dim dialogicon As Icon = Icon.FromHandle(CType(ImageHandler.ResizeImage(CType(CType(sender, DevExpress.XtraEditors.TileItem).Image, Bitmap), New Size With {.Width = 16, .Height = 16}, True), Bitmap).GetHicon)
-					Using loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
+					Using dialogicon As Icon = CreateDialogIcon(xtratile.Image), loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
 						If loginform.ShowDialog = DialogResult.OK Then
 							LoginHandler(app, loginform.Username, loginform.Password, loginform.Domain)
 						Else
@@ -285,8 +282,7 @@ Partial Friend Class frmWindow
 					End If
 				Case Profile.LocalApplicationType.HostedApp
 
-					Dim dialogicon As Icon = Icon.FromHandle(CType(ImageHandler.ResizeImage(CType(CType(sender, DevExpress.XtraEditors.TileItem).Image, Bitmap), New Size With {.Width = 16, .Height = 16}, True), Bitmap).GetHicon)
-					Using loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
+					Using dialogicon As Icon = CreateDialogIcon(xtratile.Image), loginform As New frmConnectorLogin With {.Text = "Launching: " & app.Name, .Icon = dialogicon}
 						b.s2 = app.UNCPath
 						Try
 							' Drive mapping errors are only logged, so the log record is still
@@ -313,6 +309,27 @@ Partial Friend Class frmWindow
 			Cursor.Current = Cursors.Default
 		End Try
 	End Sub
+
+	<System.Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="DestroyIcon")>
+	Private Shared Function DestroyDialogIconHandle(ByVal hIcon As IntPtr) As Boolean
+	End Function
+
+	Private Function CreateDialogIcon(ByVal source As Image) As Icon
+		Dim bmp As Bitmap = CType(ImageHandler.ResizeImage(CType(source, Bitmap), New Size With {.Width = 16, .Height = 16}, True), Bitmap)
+		Try
+			Dim hIcon As IntPtr = bmp.GetHicon
+			Try
+				Using tmp As Icon = Icon.FromHandle(hIcon)
+					Return CType(tmp.Clone, Icon)
+				End Using
+			Finally
+				' DestroyIcon is user32's: where no user32 exists (Mono) the handle is left to the bitmap's library.
+				Try : DestroyDialogIconHandle(hIcon) : Catch ex As EntryPointNotFoundException : End Try
+			End Try
+		Finally
+			If Not ReferenceEquals(bmp, source) Then bmp.Dispose()
+		End Try
+	End Function
 
 	Public Sub webBrowserControl_LinkSelected(sender As Object, e As LinkSelectedEventArgs) Handles webBrowserControl.LinkSelected
 		Try
