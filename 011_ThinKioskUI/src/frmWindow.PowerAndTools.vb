@@ -498,8 +498,10 @@ Partial Friend Class frmWindow
             Try
                 ' FileShare.ReadWrite lets the log be read while another handle still has it open
                 ' for writing.
-                Dim r As New System.IO.StreamReader(New System.IO.FileStream(machinelogpath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-                Dim _FileContents As String = r.ReadToEnd
+                Dim _FileContents As String
+                Using r As New System.IO.StreamReader(New System.IO.FileStream(machinelogpath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                    _FileContents = r.ReadToEnd
+                End Using
                 Dim frmPV As New frmProfileViewer(Language.Strings.LogViewerTitle, _FileContents)
                 frmPV.Icon = Drawing.Icon.ExtractAssociatedIcon("c:\windows\notepad.exe")
                 frmPV.ShowDialog()
