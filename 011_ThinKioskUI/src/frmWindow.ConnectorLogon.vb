@@ -181,9 +181,9 @@ Partial Class frmWindow
                         ' The credentials are copied before _connectorCredentials is cleared, so
                         ' the change-password form can still be prefilled with them.
                         Dim lu, lp, ld As String
-                        lu = _connectorCredentials.username
-                        lp = _connectorCredentials.password
-                        ld = _connectorCredentials.domain
+                        lu = _connectorCredentials?.username
+                        lp = _connectorCredentials?.password
+                        ld = _connectorCredentials?.domain
                         _connectorCredentials = Nothing
                         ' A failed logon has ended an earlier one's connectors: the shell logs that one off too.
                         If _connectorLoggedOn Then ConnectorLogoff() Else _thinkioskConector.Logout()
@@ -260,12 +260,14 @@ Partial Class frmWindow
             If _thinkioskConector.AuthenticationFailedReason = AuthFailedReason.PasswordExpired Or _thinkioskConector.AuthenticationFailedReason = AuthFailedReason.PasswordMustChange Then
                 If TKProfile.Applications.LDAPIntegration.Enabled And ValidateLDAPSettings() Then
                     Dim pwreset As New frmChangePwd
-                    pwreset.teusername.Text = _connectorCredentials.username
-                    pwreset.tecurpassword.Text = _connectorCredentials.password
+                    pwreset.teusername.Text = _connectorCredentials?.username
+                    pwreset.tecurpassword.Text = _connectorCredentials?.password
                     pwreset.ShowDialog()
                     If pwreset.changed Then
                         If TKProfile.Applications.LDAPIntegration.RetryLoginAfterPasswordChange Then
-                            ConnectorDoLogon(New Variables.LogonAPIObject(pwreset.teusername.Text, pwreset.tenewpassword.Text, _connectorCredentials.domain))
+                            _thinkioskConector.Logout()
+                            ConnectorDoLogon(New Variables.LogonAPIObject(pwreset.teusername.Text, pwreset.tenewpassword.Text, _connectorCredentials?.domain))
+                            Exit Sub
                         End If
 
                     End If
