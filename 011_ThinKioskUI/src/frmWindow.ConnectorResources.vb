@@ -512,7 +512,7 @@ Rechecklist:
                                                      tries += 1
                                                      If lastpass Then
                                                          Writelog("Lastpass support enabled for this connection - Adding " & CredentialProviderServer.LastPassTimeout() & " seconds for lastpass extension load time.", 5)
-                                                         Thread.Sleep(CredentialProviderServer.LastPassTimeout())
+                                                         Thread.Sleep(CredentialProviderServer.LastPassTimeout() * 1000)
                                                      End If
                                                      ' Under lastpass, and on the first pass when
                                                      ' skipfirst is set, the screen lock test is
