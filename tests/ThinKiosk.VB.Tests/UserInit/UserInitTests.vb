@@ -95,6 +95,42 @@ Namespace UserInit
         End Sub
 
         ''' <summary>
+        ''' An entry whose stub cannot start (its program is missing) does not stop the entries after
+        ''' it in the same pass: they still run.
+        ''' </summary>
+        <Fact>
+        Public Sub ActiveSetupGoesOnPastAStubThatCannotStart()
+            Dim ids = Enumerable.Range(0, 3).Select(Function(i) "{" & Guid.NewGuid().ToString() & "}").ToList()
+            ' The pass takes the user's entries in the registry's order: the first of them gets the missing program.
+            For Each id In ids
+                Registry.CurrentUser.CreateSubKey(Components & "\" & id).Close()
+            Next
+            Dim missing As String
+            Using user = Registry.CurrentUser.OpenSubKey(Components)
+                missing = user.GetSubKeyNames().First(Function(n) ids.Contains(n))
+            End Using
+            For Each id In ids
+                Using k = Registry.LocalMachine.CreateSubKey(Components & "\" & id)
+                    k.SetValue("stubpath", If(id = missing, Path.Combine(_dir, "setup", "setup.exe"), "touch " & Path.Combine(_dir, id)))
+                    k.SetValue("Version", "1,0")
+                End Using
+            Next
+            SetActiveSetup(1)
+            Try
+                RunProgram("")
+                For Each id In ids.Where(Function(i) i <> missing)
+                    Assert.True(File.Exists(Path.Combine(_dir, id)), id & " did not run")
+                Next
+            Finally
+                SetActiveSetup(0)
+                For Each id In ids
+                    Registry.LocalMachine.DeleteSubKeyTree(Components & "\" & id, False)
+                    Registry.CurrentUser.DeleteSubKeyTree(Components & "\" & id, False)
+                Next
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' Active Setup off: ie4uinit is looked for (absent here, so the flag stays unset for the
         ''' next sign-in); meanwhile a user's close is refused and safeclose ends the program.
         ''' </summary>
