@@ -8,9 +8,10 @@ Class Admin
     ''' Checks the Administrators role of the current token only, with no UAC elevation check.
     ''' </summary>
     Public Shared Function HasAdmin() As Boolean
-        Dim identity As WindowsIdentity = WindowsIdentity.GetCurrent()
-        Dim principal As WindowsPrincipal = New WindowsPrincipal(identity)
-        Return principal.IsInRole(WindowsBuiltInRole.Administrator)
+        Using identity As WindowsIdentity = WindowsIdentity.GetCurrent()
+            Dim principal As WindowsPrincipal = New WindowsPrincipal(identity)
+            Return principal.IsInRole(WindowsBuiltInRole.Administrator)
+        End Using
     End Function
 
     Public Shared Function isadmin() As Boolean
