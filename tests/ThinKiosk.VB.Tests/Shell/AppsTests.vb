@@ -150,6 +150,50 @@ Namespace Shell
             End Using
         End Sub
 
+        ' An RDP file that holds its user, password and domain goes straight to the client (where
+        ' the profile keeps credentials); first the certificate prompt is turned off for the file's
+        ' host, named without the port that follows it.
+        <Fact>
+        Public Sub RdpFileWithCredentialsTurnsOffTheCertPromptForItsHost()
+            Const devices = "Software\Microsoft\Terminal Server Client\LocalDevices"
+            Dim p = AppsProfile(New LocalApplication With {.Type = LocalApplicationType.RDPFile, .Name = "Desk", .ConnectionFile = New List(Of String) From {"full address:s:rdp.corp.test:3389", "username:s:ann", "domain:s:CORP", "password 51:b:0102"}})
+            p.Applications.LoginOptions.DontScrubCredentials = True
+            Try
+                Using f = NewWindow(p)
+                    Tile(f.tgApps, "Desk").PerformItemClick()
+
+                    Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(devices)
+                        Assert.Equal(99999999, CInt(key.GetValue("rdp.corp.test", 0)))
+                        Assert.Null(key.GetValue("3389"))
+                    End Using
+                    Assert.Contains(_sent, Function(d) d.Command = Log AndAlso d.i1 = 28 AndAlso d.s2 = "RDP File")
+                End Using
+            Finally
+                Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(devices, False)
+            End Try
+        End Sub
+
+        ' Two tools of one program, each with its own icon file, show each its own icon.
+        <Fact>
+        Public Sub ToolsOfOneProgramShowTheirOwnIcons()
+            Dim iconFile = Function(name As String, colour As Color)
+                               Dim saved = Path.Combine(_dir, name)
+                               Using b As New Bitmap(32, 32), s = File.Create(saved)
+                                   Using g = Graphics.FromImage(b)
+                                       g.Clear(colour)
+                                   End Using
+                                   Icon.FromHandle(b.GetHicon()).Save(s)
+                               End Using
+                               Return saved
+                           End Function
+            Dim tool = Program("tool.sh")
+            Using f = NewWindow(AppsProfile(New LocalApplication With {.Type = LocalApplicationType.Local, .Name = "Red", .ApplicationPath = tool, .CustomIcon = iconFile("red.ico", Color.Red)},
+                                            New LocalApplication With {.Type = LocalApplicationType.Local, .Name = "Blue", .ApplicationPath = tool, .CustomIcon = iconFile("blue.ico", Color.Blue)}))
+                Assert.Equal(Color.Red.ToArgb(), CType(Tile(f.tgApps, "Red").Image, Bitmap).GetPixel(16, 16).ToArgb())
+                Assert.Equal(Color.Blue.ToArgb(), CType(Tile(f.tgApps, "Blue").Image, Bitmap).GetPixel(16, 16).ToArgb())
+            End Using
+        End Sub
+
         ' A drive tile maps its share (mpr.dll's WNetAddConnection2, a Windows host: the
         ' mapping fails here); refused with the user's own credentials, it asks for others and tries
         ' again, then reports the share it was clicked for.
