@@ -408,22 +408,27 @@ Namespace Shell
 
         ' Change password (prefilled from the connector session) asks the directory
         ' (Ldap.ChangeUserADPassword, an LDAP host: none here), shows its answer and tells the
-        ' service; the session stays as it was.
-        <Fact>
-        Public Sub ChangePasswordAsksTheDirectoryAndReportsTheResult()
+        ' service with the domain the form shows; the session stays as it was. With no domain in
+        ' the profile none is listed to pick, and the change still goes on.
+        <Theory>
+        <InlineData("CORP")>
+        <InlineData(Nothing)>
+        Public Sub ChangePasswordAsksTheDirectoryAndReportsTheResult(domain As String)
             Using f = NewWindow(rds:=False)
-                Globals.TKProfile.Applications.LDAPIntegration.Domains.Add("CORP")
+                If domain IsNot Nothing Then Globals.TKProfile.Applications.LDAPIntegration.Domains.Add(domain)
                 LogOn(f)
-                Dim user As String = Nothing, messages As New List(Of String)
+                Dim user As String = Nothing, shown As String = Nothing, messages As New List(Of String)
                 Drive(f, AddressOf f.bbiChgPwd.PerformClick,
                       Sub(form)
                           Dim change = TryCast(form, frmChangePwd)
                           If change IsNot Nothing AndAlso user Is Nothing Then
                               user = change.teusername.Text
+                              shown = change.cbeDomain.Text
                               change.tecurpassword.Text = "Kiosk-1"
                               change.tenewpassword.Text = "Kiosk-9"
                               change.tenewpassword2.Text = "Kiosk-9"
-                              change.sbOk.PerformClick()
+                              ' Clicked after this tick: a box the click shows at once is answered by the next ticks.
+                              change.BeginInvoke(New MethodInvoker(AddressOf change.sbOk.PerformClick))
                           ElseIf change IsNot Nothing AndAlso messages.Count > 0 Then
                               change.Close()
                           ElseIf form.GetType().Name.Contains("MessageBox") Then
@@ -436,6 +441,7 @@ Namespace Shell
                 Assert.Single(messages)
                 Dim result = _sent.Single(Function(d) d.Command = RunActionComplete)
                 Assert.Equal("ann", result.s1)
+                Assert.Equal(shown, result.s2)
                 Assert.NotEqual("Success", result.s3)
                 Assert.NotEmpty(f.tgResources.Items)
             End Using
