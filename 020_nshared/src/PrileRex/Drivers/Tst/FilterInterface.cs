@@ -72,28 +72,28 @@ namespace PrileRex.Drivers.Tst
             string errorString = "";
             switch (error)
             {
-                case 1:
+                case Comms.COMMS_ERROR_FLTGETMESSAGE:
                     errorString = "COMMS_ERROR_FLTGETMESSAGE";
                     break;
-                case 2:
+                case Comms.COMMS_ERROR_GETOVERLAPPEDRESULT:
                     errorString = "COMMS_ERROR_GETOVERLAPPEDRESULT";
                     break;
-                case 3:
+                case Comms.COMMS_ERROR_NOT_ENOUGH_BYTES:
                     errorString = "COMMS_ERROR_NOT_ENOUGH_BYTES";
                     break;
-                case 4:
+                case Comms.COMMS_ERROR_SIZE_MISMATCH:
                     errorString = "COMMS_ERROR_SIZE_MISMATCH";
                     break;
-                case 5:
+                case Comms.COMMS_ERROR_ALLOCATING_MEMORY:
                     errorString = "COMMS_ERROR_ALLOCATING_MEMORY";
                     break;
-                case 6:
+                case Comms.COMMS_ERROR_CREATING_DATA_EVENT:
                     errorString = "COMMS_ERROR_CREATING_DATA_EVENT";
                     break;
-                case 7:
+                case Comms.COMMS_ERROR_HEADER_MISMATCH:
                     errorString = "COMMS_ERROR_HEADER_MISMATCH";
                     break;
-                case 8:
+                case Comms.COMMS_ERROR_REPLY_FAILED:
                     errorString = "COMMS_ERROR_REPLY_FAILED";
                     break;
                 default:
