@@ -780,7 +780,7 @@ namespace ThinKiosk.Configuration.Dialogs
                         {
                             // Profiles above version 6 are refused. badVersion only decides which
                             // message the caller shows when no pages were found.
-                            if (inputProfile.ProfileVersion <= 6)
+                            if (inputProfile.ProfileVersion <= TKProfile.CurrentProfileVersion)
                             {
                                 foreach (var item in profileTabsDictionary)
                                 {
