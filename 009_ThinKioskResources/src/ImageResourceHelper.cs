@@ -218,7 +218,7 @@ namespace ThinKiosk.Resources
             message =  Macros.ExpandMacros(message);
             title = Macros.ExpandMacros(title);
 
-           var result = XtraMessageBox.Show(message, title, MessageBoxButtons.OK, severityIcon, MessageBoxDefaultButton.Button1);
+            XtraMessageBox.Show(message, title, MessageBoxButtons.OK, severityIcon, MessageBoxDefaultButton.Button1);
         }
     }
 }

@@ -75,7 +75,6 @@ Partial Friend Class frmWindow
                     ' part after it is not used in this loop.
                     If s Like "*=*" Then
                         cmdSwitch = s.Split(CChar("="))(0)
-                        Dim switchCmd = s.Split(CChar("="))(1)
                     Else
                         cmdSwitch = s
                     End If
@@ -161,7 +160,6 @@ Partial Friend Class frmWindow
             Try
                 If s Like "*=*" Then
                     cmdSwitch = s.Split(CChar("="))(0)
-                    Dim switchCmd = s.Split(CChar("="))(1)
                 Else
                     cmdSwitch = s
                 End If
@@ -342,8 +340,7 @@ Partial Friend Class frmWindow
             data.Command = [Shared].Comms.IPCCommand.GetCurrentPatchData
             If ProcessComms.ServiceComms.ClientSend2WithResult(data, 0) Then
                 If Not String.IsNullOrEmpty(data.s1) Then
-                    Dim res = Newtonsoft.Json.JsonConvert.DeserializeObject(Of ClientResponse.PatchingDataThinKiosk)(data.s1)
-                    Return res
+                    Return Newtonsoft.Json.JsonConvert.DeserializeObject(Of ClientResponse.PatchingDataThinKiosk)(data.s1)
                 End If
             End If
 

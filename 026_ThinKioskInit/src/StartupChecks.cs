@@ -450,8 +450,7 @@ namespace ThinKiosk.Init
                 {
                     if (!string.IsNullOrEmpty(ipcData.s1))
                     {
-                        PatchingDataThinKiosk patchData = JsonConvert.DeserializeObject<PatchingDataThinKiosk>(ipcData.s1);
-                        return patchData;
+                        return JsonConvert.DeserializeObject<PatchingDataThinKiosk>(ipcData.s1);
                     }
                 }
             }

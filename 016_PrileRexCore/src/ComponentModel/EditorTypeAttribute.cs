@@ -151,7 +151,7 @@ namespace PrileRex.Core.ComponentModel
                 {
                     // Any other value counts as Integer if its invariant text parses as a long;
                     // for example 3.0 fails and 42 passes.
-                    return long.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out long value2);
+                    return long.TryParse(Convert.ToString(value, CultureInfo.InvariantCulture), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out long _);
                 }
                 catch { }
             }
@@ -160,7 +160,7 @@ namespace PrileRex.Core.ComponentModel
                 try
                 {
                     // NumberStyles.Any also accepts currency symbols and thousands separators.
-                    return double.TryParse(Convert.ToString(value), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out double value2);
+                    return double.TryParse(Convert.ToString(value), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out double _);
                 }
                 catch { }
             }
