@@ -74,7 +74,7 @@ Partial Friend Class frmWindow
                     ' The switch is the text before the first "=", so "-p=x=y" gives "-p". The
                     ' part after it is not used in this loop.
                     If s Like "*=*" Then
-                        cmdSwitch = s.Split(CChar("="))(0)
+                        cmdSwitch = s.Split("="c)(0)
                     Else
                         cmdSwitch = s
                     End If
@@ -159,7 +159,7 @@ Partial Friend Class frmWindow
 
             Try
                 If s Like "*=*" Then
-                    cmdSwitch = s.Split(CChar("="))(0)
+                    cmdSwitch = s.Split("="c)(0)
                 Else
                     cmdSwitch = s
                 End If

@@ -162,7 +162,7 @@ namespace ThinKiosk.Configuration.ProfileTabs
         public override IEnumerable<(object, string)> GetExportableItems(Type type)
         {
             if (type == typeof(PrileRex.Core.DecisionEngine.Configuration.Rule<TConditionType, TActionType>))
-                return tlRules.Nodes.Select((item) => ((object)item[0], ((PrileRex.Core.DecisionEngine.Configuration.Rule<TConditionType, TActionType>)item[0]).Name));
+                return tlRules.Nodes.Select((item) => (item[0], ((PrileRex.Core.DecisionEngine.Configuration.Rule<TConditionType, TActionType>)item[0]).Name));
 
             // Any type other than this rule type yields no exportable items.
             return new ValueTuple<object, string>[0];

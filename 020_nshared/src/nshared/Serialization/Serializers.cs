@@ -104,7 +104,7 @@ namespace nshared.Serialization {
             Read(buffer, size, ref offset, out uint len);
             // This stops sizeof(char)*(len+1) from wrapping around; a length that large is clamped
             // to uint.MaxValue so Check always rejects it.
-            uint bytes = len < uint.MaxValue / sizeof(char) ? (uint)(sizeof(char) * (len + 1)) : uint.MaxValue;
+            uint bytes = len < uint.MaxValue / sizeof(char) ? sizeof(char) * (len + 1) : uint.MaxValue;
             Message.Check(size, offset, len > 0 ? bytes : 0);
             if (len > 0) {
                 v = Marshal.PtrToStringUni(buffer + (int)offset, (int)len);
