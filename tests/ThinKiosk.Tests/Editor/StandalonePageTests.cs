@@ -17,9 +17,9 @@ namespace ThinKiosk.Tests.Editor
 {
     // Each page shows a profile value, and a value set on its controls (or through its dialog) comes back from SaveProfile.
     [Collection("Editor")]
-    public class PageTestsA
+    public class StandalonePageTests
     {
-        public PageTestsA() => ProductManager.SetProduct(ProductType.ThinKiosk);
+        public StandalonePageTests() => ProductManager.SetProduct(ProductType.ThinKiosk);
 
         static TKProfile Default() => TKProfile.CreateDefaultProfile(ProductType.ThinKiosk);
 

@@ -32,7 +32,7 @@ namespace ThinKiosk.Tests.Editor
     // Each page is reached in the editor of its edition, shows a profile value, and what a user
     // sets on it comes back from the editor's SaveProfile; a page's own refusal of bad input is checked too.
     [Collection("Editor")]
-    public class PageTestsB : IClassFixture<PageTestsB.Editors>
+    public class EditorPageTests : IClassFixture<EditorPageTests.Editors>
     {
         // One shown editor per edition for the whole class (building one takes seconds); a test run on another thread
         // gets its own, as WinForms controls belong to the thread that made them.
@@ -65,7 +65,7 @@ namespace ThinKiosk.Tests.Editor
 
         static Editors editors;
 
-        public PageTestsB(Editors fixture) => editors = fixture;
+        public EditorPageTests(Editors fixture) => editors = fixture;
 
         static TKProfile Saveable()
         {
