@@ -117,13 +117,10 @@ namespace PrileRex.Drivers.Tst
             {
                 var (logLevel, logTopics, logMessageBytes) =
                     messageSerializer.Deserialize<uint, uint, byte[]>(inputBuffer, inputSize);
-                var logLvl = logLevel;
-                var logTopic = logTopics;
-                var logMessage = logMessageBytes;
                 // On .NET Framework, Encoding.Default is the system ANSI code page, so the bytes
                 // are decoded with that code page.
-                string str = Encoding.Default.GetString(logMessage);
-                this._logCallback(logLvl, logTopic, str);
+                string str = Encoding.Default.GetString(logMessageBytes);
+                this._logCallback(logLevel, logTopics, str);
             }
             catch (Exception ex)
             {
@@ -140,28 +137,21 @@ namespace PrileRex.Drivers.Tst
             {
                 var (processId, threadId, attributes, exitCode, processTemplate, processImage) =
                     messageSerializer.Deserialize<uint, uint, uint, uint, string, string>(inputBuffer, inputSize);
-                
-                var id1 = processId;
-                var id2 = threadId;
-                var i = attributes;
-                var exitC = exitCode;
-                var number = processTemplate;
-                var filePath = processImage;
                 // Bit 0 of attributes marks a create event. The low four bits of exitCode are
                 // separate switches. For example, exitCode 5 (binary 0101) gives isUser and
                 // isLaunchProt true, and isBackup and isWow64 false.
-                var isCreate = (i & 1U) > 0U;
-                var isUser = (exitC & 1U) > 0U;
-                var isBackup = (exitC & 2U) > 0U;
-                var isLaunchProt = (exitC & 4U) > 0U;
-                var isWow64 = (exitC & 8U) > 0U;
+                var isCreate = (attributes & 1U) > 0U;
+                var isUser = (exitCode & 1U) > 0U;
+                var isBackup = (exitCode & 2U) > 0U;
+                var isLaunchProt = (exitCode & 4U) > 0U;
+                var isWow64 = (exitCode & 8U) > 0U;
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> AEP HANDLER 1 ({messageId}): {id1} : {id2} : {isCreate} : {isWow64} : {isUser} : {isBackup} : {isLaunchProt} : {number} : {filePath}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> AEP HANDLER 1 ({messageId}): {processId} : {threadId} : {isCreate} : {isWow64} : {isUser} : {isBackup} : {isLaunchProt} : {processTemplate} : {processImage}",
                     _lc, "OnAepQuery");
-                var AEPResult = this._aepCallback(id1, id2, isCreate, isWow64, isUser, isBackup, isLaunchProt, number,
-                    filePath);
+                var AEPResult = this._aepCallback(processId, threadId, isCreate, isWow64, isUser, isBackup, isLaunchProt, processTemplate,
+                    processImage);
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> AEP HANDLER 2 ({messageId}): {id1} : {id2} : {isCreate} : {isWow64} : {isUser} : {isBackup} : {isLaunchProt} : {number} : {filePath}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> AEP HANDLER 2 ({messageId}): {processId} : {threadId} : {isCreate} : {isWow64} : {isUser} : {isBackup} : {isLaunchProt} : {processTemplate} : {processImage}",
                     _lc, "OnAepQuery");
                 // An eight-item ValueTuple keeps its eighth item in a nested ValueTuple, so
                 // SAAccessFlags is wrapped that way. The serializer writes the fields in this
@@ -201,14 +191,12 @@ namespace PrileRex.Drivers.Tst
             {
                 var (processId, processFile) =
                     messageSerializer.Deserialize<uint, string>(inputBuffer, inputSize);
-                var processId1 = processId;
-                var processFile1 = processFile;
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> AMP HANDLER 1 ({messageId}): {processId1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> AMP HANDLER 1 ({messageId}): {processId} : {processFile}",
                     _lc, "OnAmpQuery");
-                this._ampCallback(processId1, processFile1);
+                this._ampCallback(processId, processFile);
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> AMP HANDLER 2 ({messageId}): {processId1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> AMP HANDLER 2 ({messageId}): {processId} : {processFile}",
                     _lc, "OnAmpQuery");
             }
             catch (Exception ex)
@@ -228,14 +216,12 @@ namespace PrileRex.Drivers.Tst
             {
                 var (processId, processFile) =
                     messageSerializer.Deserialize<uint, string>(inputBuffer, inputSize);
-                var processId1 = processId;
-                var processFile1 = processFile;
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> DUALPERSONA HANDLER 1 ({messageId}): {processId1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> DUALPERSONA HANDLER 1 ({messageId}): {processId} : {processFile}",
                     _lc, "OnDualPersonaQuery");
-                var dpAccessFlags = this._dpCallback(processId1, processFile1);
+                var dpAccessFlags = this._dpCallback(processId, processFile);
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> DUALPERSONA HANDLER 2 ({messageId}): {processId1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> DUALPERSONA HANDLER 2 ({messageId}): {processId} : {processFile}",
                     _lc, "OnDualPersonaQuery");
                 return this.BuildReply(messageId, new Tuple<uint>((uint)dpAccessFlags), ref outputBuffer,
                     ref outputSize);
@@ -259,14 +245,12 @@ namespace PrileRex.Drivers.Tst
             {
                 var (processId, dllPath) =
                     messageSerializer.Deserialize<uint, string>(inputBuffer, inputSize);
-                var processId1 = processId;
-                var dllPath1 = dllPath;
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> INJECTION HANDLER 1 ({messageId}): {processId1} : {dllPath1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> INJECTION HANDLER 1 ({messageId}): {processId} : {dllPath}",
                     _lc, "OnInjectionQuery");
-                var isInject = this._injectionCallback(processId1, dllPath1);
+                var isInject = this._injectionCallback(processId, dllPath);
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> INJECTION HANDLER 2 ({messageId}): {processId1} : {dllPath1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> INJECTION HANDLER 2 ({messageId}): {processId} : {dllPath}",
                     _lc, "OnInjectionQuery");
                 return this.BuildReply(messageId, new Tuple<bool>(isInject), ref outputBuffer, ref outputSize);
             }
@@ -289,16 +273,14 @@ namespace PrileRex.Drivers.Tst
             {
                 var (tableType, processFile) =
                     messageSerializer.Deserialize<uint, string>(inputBuffer, inputSize);
-                var tableType1 = tableType;
-                var processFile1 = processFile;
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> SCP HANDLER 1 ({messageId}): {tableType1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> SCP HANDLER 1 ({messageId}): {tableType} : {processFile}",
                     _lc, "OnScpQuery");
                 // The cast does no range check, so a value with no named member passes through as
                 // an unnamed ScpTableType.
-                var isAccess = this._scpCallback((ScpTableType)tableType1, processFile1);
+                var isAccess = this._scpCallback((ScpTableType)tableType, processFile);
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> SCP HANDLER 2 ({messageId}): {tableType1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> SCP HANDLER 2 ({messageId}): {tableType} : {processFile}",
                     _lc, "OnScpQuery");
                 return this.BuildReply(messageId, new Tuple<bool>(isAccess), ref outputBuffer, ref outputSize);
             }
@@ -319,14 +301,12 @@ namespace PrileRex.Drivers.Tst
             {
                 var (processId, processFile) =
                     messageSerializer.Deserialize<uint, string>(inputBuffer, inputSize);
-                var processId1 = processId;
-                var processFile1 = processFile;
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> SECUREAPPS HANDLER 1 ({messageId}): {processId1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> SECUREAPPS HANDLER 1 ({messageId}): {processId} : {processFile}",
                     _lc, "OnSecureAppsQuery");
-                var saAccessFlags = this._saCallback(processId1, processFile1);
+                var saAccessFlags = this._saCallback(processId, processFile);
                 Logger.CLogger.Log(
-                    $"<{Thread.CurrentThread.ManagedThreadId}> SECUREAPPS HANDLER 2 ({messageId}): {processId1} : {processFile1}",
+                    $"<{Thread.CurrentThread.ManagedThreadId}> SECUREAPPS HANDLER 2 ({messageId}): {processId} : {processFile}",
                     _lc, "OnSecureAppsQuery");
                 return this.BuildReply(messageId, new Tuple<uint>((uint)saAccessFlags), ref outputBuffer,
                     ref outputSize);
