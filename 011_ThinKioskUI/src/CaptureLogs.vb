@@ -26,7 +26,7 @@ Module CaptureLogs
                 IO.Directory.CreateDirectory(templocation)
 
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorGatherFilesDIR & " " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorGatherFilesDIR & " " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
             End Try
 
@@ -70,7 +70,7 @@ Module CaptureLogs
                 IO.File.WriteAllLines(templocation & "\debugwindow.txt", DebugWindowContents)
 
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.DebugSaveError & " " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.DebugSaveError & " " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
             End Try
 
@@ -104,7 +104,7 @@ Module CaptureLogs
             Try
                 IO.File.Copy(Environ("localappdata") & "\PrileRex\MagicFilter\Debug\Debug.log", templocation & "\magicfilter.log", True)
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorMagicFilterLog & " " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorMagicFilterLog & " " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
 
             End Try
@@ -116,7 +116,7 @@ Module CaptureLogs
             Try
                 IO.File.Copy(Environ("appdata") & "\prilerex\thinkiosk\trace.txt", templocation & "\SysTrace.txt", True)
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitSaveTrace & " " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitSaveTrace & " " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
 
             End Try
@@ -127,7 +127,7 @@ Module CaptureLogs
             Try
                 IO.File.Copy(Environ("appdata") & "\prilerex\thinkiosk\trace1.txt", templocation & "\SysTrace1.txt", True)
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitSaveTrace & "(1)" & " " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitSaveTrace & "(1)" & " " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
 
             End Try
@@ -161,7 +161,7 @@ Module CaptureLogs
 
 
         Catch ex As Exception
-            Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorSaveSysDetails & " " & ex.Message, 1)
+            Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorSaveSysDetails & " " & ex.Message, DialogTypeEnum.MSGBoxError)
             Return False
 
         End Try
@@ -169,7 +169,7 @@ Module CaptureLogs
         Try
             IO.File.WriteAllText(templocation & "\LocalProfile.json", Profile.TKProfile.Export(Common.Globals.TKProfile))
         Catch ex As Exception
-            Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCopyProfile & " " & ex.Message, 1)
+            Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCopyProfile & " " & ex.Message, DialogTypeEnum.MSGBoxError)
             Return False
 
         End Try
@@ -179,7 +179,7 @@ Module CaptureLogs
             Try
                 IO.File.Copy(Environ("appdata") & "\prilerex\thinkiosk\activesetup.txt", templocation & "\Sysactivesetup.txt", True)
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitActivesetup & " " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitActivesetup & " " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
             End Try
 
@@ -189,7 +189,7 @@ Module CaptureLogs
             Try
                 IO.File.Copy(Environ("appdata") & "\prilerex\thinkiosk\activesetup1.txt", templocation & "\Sysactivesetup1.txt", True)
             Catch ex As Exception
-                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitActivesetup & "(1) " & ex.Message, 1)
+                Misc.RaiseMsgBox("ThinKiosk", Language.Strings.ErrorCommitActivesetup & "(1) " & ex.Message, DialogTypeEnum.MSGBoxError)
                 Return False
             End Try
 

@@ -125,7 +125,7 @@ Module ProcessPolicy
             ' ConnectionURI or it is removed, after a message to the user.
             If Not c.Type = 4 Then
                 If c.Primary.ConnectionURI.Length = 0 Then
-                    Misc.RaiseMsgBox("ThinKiosk Configuration", "An error was detected in your configuration, you have configured the Connector '" & c.Primary.Name & "' with no valid url. The Connector will be disabled.", 2)
+                    Misc.RaiseMsgBox("ThinKiosk Configuration", "An error was detected in your configuration, you have configured the Connector '" & c.Primary.Name & "' with no valid url. The Connector will be disabled.", DialogTypeEnum.MSGBoxWarning)
                     connectorstoremove.Add(c)
                 End If
             End If

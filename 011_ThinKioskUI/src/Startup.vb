@@ -389,7 +389,7 @@ Module Startup
             Try
                 Web.WebManager.DefaultConfiguration = Web.BrowserConfiguration.FromProfile(Globals.TKProfile, Globals.IsEnterpriseLicensed)
             Catch ex As Exception
-                Misc.RaiseMsgBox("%PRODUCT_NAME%", Language.Strings.UrlFilteringLoadError, 2)
+                Misc.RaiseMsgBox("%PRODUCT_NAME%", Language.Strings.UrlFilteringLoadError, DialogTypeEnum.MSGBoxWarning)
             End Try
         End If
 

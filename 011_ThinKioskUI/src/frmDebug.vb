@@ -93,7 +93,7 @@ Friend Class frmDebug
             File.WriteAllLines(sfd.FileName, logLines)
 
         Catch ex As Exception
-            RaiseMsgBox("ThinKiosk", Resources.Language.Strings.DebugSaveError & " " & ex.Message, 1)
+            RaiseMsgBox("ThinKiosk", Resources.Language.Strings.DebugSaveError & " " & ex.Message, DialogTypeEnum.MSGBoxError)
 
         End Try
 

@@ -95,7 +95,7 @@ Partial Friend Class frmWindow
                     ' The edited file is handed to the service over the pipe, which replaces the
                     ' profile. A False result means the service did not accept it.
                     If Not ProcessComms.ServiceComms.ClientSend2(New IPCData With {.Command = [Shared].Comms.IPCCommand.ReplaceProfileFile, .s1 = newform.ProfileFileName}, 0) Then
-                        RaiseMsgBox("ThinKiosk", String.Format("{0} - new profile file does not exist: {1}", Resources.Language.Strings.Couldnotsaveprofile, newform.ProfileFileName), 2)
+                        RaiseMsgBox("ThinKiosk", String.Format("{0} - new profile file does not exist: {1}", Resources.Language.Strings.Couldnotsaveprofile, newform.ProfileFileName), DialogTypeEnum.MSGBoxWarning)
                     End If
                 Catch ex As Exception
 
@@ -600,7 +600,7 @@ Partial Friend Class frmWindow
                 AllowedToClose = True
                 Me.Close()
             Else
-                RaiseMsgBox("ThinKiosk", "Task Cancelled, failed to disable auto logon", 1)
+                RaiseMsgBox("ThinKiosk", "Task Cancelled, failed to disable auto logon", DialogTypeEnum.MSGBoxError)
             End If
         End If
     End Sub
