@@ -176,7 +176,7 @@ Friend Class frmChangePwd
 
             v.s3 = "Success"
 
-            Misc.RaiseMsgBox(Language.Strings.PasswordChangeResult, ThinKiosk.Resources.Language.Strings.PasswordChangeSuccess, 3)
+            Misc.RaiseMsgBox(Language.Strings.PasswordChangeResult, ThinKiosk.Resources.Language.Strings.PasswordChangeSuccess, DialogTypeEnum.MSGBoxInformation)
             ' Callers read this flag after the form closes. It is set only on success.
             changed = True
             Me.Close()
@@ -186,10 +186,10 @@ Friend Class frmChangePwd
             ' password boxes and shows the returned message.
             If bwresultextendedcode = "CONSTRAINT" Then
                 v.s3 = Language.Strings.PasswordChangeViolation
-                Misc.RaiseMsgBox(Language.Strings.PasswordChangeFail, ThinKiosk.Resources.Language.Strings.PasswordChangeViolation, 1)
+                Misc.RaiseMsgBox(Language.Strings.PasswordChangeFail, ThinKiosk.Resources.Language.Strings.PasswordChangeViolation, DialogTypeEnum.MSGBoxError)
             Else
                 v.s3 = bwresultextended
-                Misc.RaiseMsgBox(Language.Strings.PasswordChangeFail, bwresultextended, 1)
+                Misc.RaiseMsgBox(Language.Strings.PasswordChangeFail, bwresultextended, DialogTypeEnum.MSGBoxError)
                 tecurpassword.Text = ""
                 tenewpassword.Text = ""
                 tenewpassword2.Text = ""

@@ -506,10 +506,10 @@ Partial Friend Class frmWindow
                 frmPV.Icon = Drawing.Icon.ExtractAssociatedIcon("c:\windows\notepad.exe")
                 frmPV.ShowDialog()
             Catch ex As Exception
-                Misc.RaiseMsgBox(Language.Strings.LogViewerTitle, Language.Strings.LogViewerErrReading & ex.Message, 1)
+                Misc.RaiseMsgBox(Language.Strings.LogViewerTitle, Language.Strings.LogViewerErrReading & ex.Message, DialogTypeEnum.MSGBoxError)
             End Try
         Else
-            Misc.RaiseMsgBox(Language.Strings.LogViewerTitle, Language.Strings.LogViewerErrReading, 2)
+            Misc.RaiseMsgBox(Language.Strings.LogViewerTitle, Language.Strings.LogViewerErrReading, DialogTypeEnum.MSGBoxWarning)
         End If
     End Sub
 
