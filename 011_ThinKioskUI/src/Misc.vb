@@ -65,9 +65,9 @@ Module Misc
 #End Region
 
     Public Function getprocessname()
-        Dim satians = Process.GetCurrentProcess.MainModule.FileName.Split("\")
+        Dim pathParts = Process.GetCurrentProcess.MainModule.FileName.Split("\")
         ' Keeps the text after the last backslash, so "C:\apps\app.exe" gives "app.exe".
-        Return satians(satians.Length - 1)
+        Return pathParts(pathParts.Length - 1)
     End Function
 
     Public Sub RaiseMsgBox(title As String, message As String, Optional severity As Integer = 1)
