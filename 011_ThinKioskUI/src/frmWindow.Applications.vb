@@ -197,17 +197,17 @@ Partial Friend Class frmWindow
 					End Using
 				Case Profile.LocalApplicationType.HorizonFile
 					b.s2 = "HORIZON File"
-					Dim horizonpassthroughfaoundi As Boolean = False
+					Dim horizonpassthroughfound As Boolean = False
 					For Each s As String In app.ConnectionFile
 						If s.ToLowerInvariant.StartsWith("-loginascurrentuser") Then
-							horizonpassthroughfaoundi = True
+							horizonpassthroughfound = True
 							Exit For
 						End If
 					Next
 
 					' Horizon authenticates by itself if the file asks for the current user or
 					' the profile lets Horizon handle authentication.
-					If horizonpassthroughfaoundi Or Globals.TKProfile.Applications.VDIConnectors.LetHorizonHandleAuth Then
+					If horizonpassthroughfound Or Globals.TKProfile.Applications.VDIConnectors.LetHorizonHandleAuth Then
 						'we can pass through
 						If Not My.Computer.FileSystem.DirectoryExists(ConnectionFileLocation) Then
 							My.Computer.FileSystem.CreateDirectory(ConnectionFileLocation)
@@ -408,8 +408,8 @@ Partial Friend Class frmWindow
 			' The built-in display dialog needs both the profile option and an enterprise
 			' licence. Otherwise the control panel applet opens.
 			If Globals.TKProfile.Appearance.RibbonStatusBar.UseThinKioskDisplaySettings And IsEnterpriseLicensed Then
-				Dim xx As New Display.ChangeDisplaySettings()
-				xx.ShowDialog()
+				Dim displaySettings As New Display.ChangeDisplaySettings()
+				displaySettings.ShowDialog()
 				Return
 			End If
 			'not using custom code for display changes, launching control panel
