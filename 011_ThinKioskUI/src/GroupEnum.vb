@@ -17,9 +17,7 @@ Module GroupEnum
             Using identity = System.Security.Principal.WindowsIdentity.GetCurrent()
                 Dim principal As New System.Security.Principal.WindowsPrincipal(identity)
 
-                Dim groups = identity
-
-                For Each group_sid As System.Security.Principal.SecurityIdentifier In groups.Groups
+                For Each group_sid As System.Security.Principal.SecurityIdentifier In identity.Groups
                     If group_sid Is Nothing Then Continue For
                     ' Each SID is translated separately, so a group that cannot be resolved is
                     ' logged and skipped without stopping the rest.
