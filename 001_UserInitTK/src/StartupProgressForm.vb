@@ -350,7 +350,6 @@ End Class
 
 
 Public Class ActiveSetupWorker
-    Public Shared stubpath As String
     Private architecture As String
     Private Delay As Boolean
     Public Shared OwnerForm As StartupProgressForm
