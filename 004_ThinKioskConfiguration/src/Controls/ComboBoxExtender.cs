@@ -14,6 +14,10 @@ namespace ThinKiosk.Configuration.Controls
     /// </summary>
     static class ComboBoxExtender
     {
+        // The product each combo was last loaded for, so that reading and selecting expand the
+        // descriptions as loading did.
+        private static readonly System.Runtime.CompilerServices.ConditionalWeakTable<ComboBoxEdit, object> loadedProducts = new System.Runtime.CompilerServices.ConditionalWeakTable<ComboBoxEdit, object>();
+
         /// <summary>
         /// Load a Category into the combo box based on an enumerator, Enums must have a corisponding attributes
         /// </summary>
@@ -111,6 +115,8 @@ namespace ThinKiosk.Configuration.Controls
             where TUnknownType : struct
         {
             control.Properties.Items.Clear();
+            loadedProducts.Remove(control);
+            loadedProducts.Add(control, product);
             // Passing conditionalValues lets the visible set depend on the caller, and a null
             // value keeps the plain visibility rules.
             IEnumerable<TUnknownType> enumValues = typeof(TUnknownType).GetVisibleValues<TUnknownType>(conditionalValues);
@@ -163,9 +169,7 @@ namespace ThinKiosk.Configuration.Controls
                 string controlValue = (string)control.SelectedItem;
                 foreach (TUnknownType enumValue in typeof(TUnknownType).GetEnumValues())
                 {
-                    // Matching uses ExpandMacros without a product while loading used the product,
-                    // so a description whose expansion depends on the product may never match.
-                    if (controlValue.Equals(enumValue.GetDescription().ExpandMacros(), System.StringComparison.OrdinalIgnoreCase))
+                    if (controlValue.Equals(control.ExpandAsLoaded(enumValue.GetDescription()), System.StringComparison.OrdinalIgnoreCase))
                     {
                         return enumValue;
                     }
@@ -213,7 +217,7 @@ namespace ThinKiosk.Configuration.Controls
         public static void SetValue<TUnknownType>(this ComboBoxEdit control, TUnknownType value)
             where TUnknownType : struct
         {
-            string description = value.GetDescription().ExpandMacros();
+            string description = control.ExpandAsLoaded(value.GetDescription());
             for (int i = 0; i < control.Properties.Items.Count; i++)
             {
                 // If no item matches, the selection is left unchanged.
@@ -255,7 +259,7 @@ namespace ThinKiosk.Configuration.Controls
                 // is ignored and false is returned.
                 if (attribute.Value is TUnknownType defaultValue)
                 {
-                    string description = defaultValue.GetDescription().ExpandMacros();
+                    string description = control.ExpandAsLoaded(defaultValue.GetDescription());
                     for (int i = 0; i < control.Properties.Items.Count; i++)
                     {
                         if (description.Equals((string)control.Properties.Items[i], System.StringComparison.OrdinalIgnoreCase) == true)
@@ -285,6 +289,15 @@ namespace ThinKiosk.Configuration.Controls
                 }
             }
             return false;
+        }
+
+        /// <summary>
+        /// Expands a description for the product the combo was loaded for, or for the current
+        /// product if it was not loaded from an enum
+        /// </summary>
+        private static string ExpandAsLoaded(this ComboBoxEdit control, string description)
+        {
+            return loadedProducts.TryGetValue(control, out object product) ? Macros.ExpandMacros(description, (ProductType)product) : description.ExpandMacros();
         }
 
         /// <summary>

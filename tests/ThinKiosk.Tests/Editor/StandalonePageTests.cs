@@ -461,6 +461,29 @@ namespace ThinKiosk.Tests.Editor
             Assert.Equal(30, saved.AccessPolicies.RepeatInterval.Data);
         }
 
+        // A ThinKiosk host shows the page for Secure Remote Worker: the rule's "Close %PROD_NAME%" action is shown and
+        // read back in that edition's wording.
+        [Fact]
+        public void RuleActionNamedForTheEditorsEditionIsKept()
+        {
+            var profile = Default();
+            profile.AccessPolicies.Enabled = true;
+            profile.AccessPolicies.Rules.Add(new Rule<ThinKiosk.Configuration.AccessPolicies.APConditionType, ContinueAction>
+            {
+                Name = "Office only",
+                Action = ContinueAction.Close,
+                Conditions = new List<Condition<ThinKiosk.Configuration.AccessPolicies.APConditionType>> { new Condition<ThinKiosk.Configuration.AccessPolicies.APConditionType> { Type = ThinKiosk.Configuration.AccessPolicies.APConditionType.PublicIPAddress, Data = "1.2.3.4", Enabled = true } },
+                CustomData = Newtonsoft.Json.JsonConvert.SerializeObject(new ThinKiosk.Configuration.AccessPolicies.APAdditionalData { IsStartup = true, UserMessage = "Connect from the office" }),
+            });
+            var saved = RoundTrip(new ThinKiosk.Configuration.ProfileTabs.AccessPolicies(ProductType.SecureRemoteWorker), profile, page =>
+            {
+                C<DevExpress.XtraTreeList.TreeList>(page, "tlRules").Nodes[0].Selected = true;
+                Dialogs(() => Menu(page, "tsmiRulesEdit"), f => { C<TextEdit>(f, "teRuleName").Text = "Office hours"; Click(f, "sbOK"); });
+            });
+            var rule = saved.AccessPolicies.Rules.Single();
+            Assert.Equal(("Office hours", ContinueAction.Close), (rule.Name, rule.Action));
+        }
+
         [Fact]
         public void APNetworkSavesACustomDownloadServerAndIPMaskAndRefusesAnEmptyServer()
         {
