@@ -42,8 +42,8 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
         /// </summary>
         private readonly List<IntPtr> appXRetryList = new List<IntPtr>();
         /// <summary>
-        /// Only touched from the queue worker and the enqueueing thread; the loop relies on a
-        /// single worker running at a time.
+        /// Only touched from the queue worker and the enqueueing thread, under a lock on the queue;
+        /// the loop relies on a single worker running at a time.
         /// </summary>
         private readonly Queue<Action> eventQueue = new Queue<Action>(2048);
         private volatile bool isProcessingEvents = false;
@@ -504,32 +504,43 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
             /*
              * We adopt a simple queue structure to serialize all incoming events on a single worker task
              */
-            eventQueue.Enqueue(action);
-
-            if (!isProcessingEvents)
+            bool startWorker;
+            lock (eventQueue)
             {
+                eventQueue.Enqueue(action);
+                startWorker = !isProcessingEvents;
                 isProcessingEvents = true;
+            }
 
+            if (startWorker)
+            {
                 _ = Task.Run(() =>
                 {
                     // An exception in one action is logged and the loop moves on, so later events
                     // are still delivered.
-                    while (eventQueue.Count > 0)
+                    while (true)
                     {
                         try
                         {
-                            if (eventQueue.Count > 0)
+                            Action queueCommand;
+                            // The empty check and the flag's reset are one step under the lock, so an
+                            // action enqueued meanwhile is either dequeued here or starts a new worker.
+                            lock (eventQueue)
                             {
-                                var queueCommand = eventQueue.Dequeue();
-                                queueCommand?.Invoke();
+                                if (eventQueue.Count == 0)
+                                {
+                                    isProcessingEvents = false;
+                                    break;
+                                }
+                                queueCommand = eventQueue.Dequeue();
                             }
+                            queueCommand?.Invoke();
                         }
                         catch (Exception ex)
                         {
                             DebugHelper.WriteLog("Error while processing task monitor action queue", ex, nameof(QueueEventAction));
                         }
                     }
-                    isProcessingEvents = false;
                 });
             }
         }
