@@ -68,9 +68,19 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
 
         /// <summary>
         /// Before the monitor thread has started, or after it stops, this falls back to a fresh
-        /// enumeration of all windows.
+        /// enumeration of all windows. The list is handed out as a copy taken under its lock, so
+        /// enumerating it never meets the monitor's own changes.
         /// </summary>
-        public IEnumerable<WindowHandle> ActiveHandles => useActiveHandlesList ? activeHandlesList : WindowHandle.GetAllWindows();
+        public IEnumerable<WindowHandle> ActiveHandles
+        {
+            get
+            {
+                lock (activeHandlesList)
+                {
+                    return useActiveHandlesList ? activeHandlesList.ToArray() : WindowHandle.GetAllWindows();
+                }
+            }
+        }
 
         public event EventHandler<WindowMonitorEventArgs> WindowCreate;
 
@@ -151,10 +161,16 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
 
             // Seeds the list with windows already open and raises create and show for each, so
             // subscribers start from the same picture as a newly created window would give.
-            activeHandlesList.Clear();
+            lock (activeHandlesList)
+            {
+                activeHandlesList.Clear();
+            }
             foreach (var handle in WindowHandle.GetAllWindows())
             {
-                activeHandlesList.Add(handle);
+                lock (activeHandlesList)
+                {
+                    activeHandlesList.Add(handle);
+                }
                 WindowCreate?.Invoke(this, new WindowMonitorEventArgs(handle));
                 WindowShow?.Invoke(this, new WindowMonitorEventArgs(handle));
             }
@@ -171,8 +187,11 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
 
             // Switched off before clearing so readers fall back to live enumeration rather than
             // seeing an empty list.
-            useActiveHandlesList = false;
-            activeHandlesList.Clear();
+            lock (activeHandlesList)
+            {
+                useActiveHandlesList = false;
+                activeHandlesList.Clear();
+            }
 
             // Each handle is zeroed after unhooking so a restart of the thread sets the hooks
             // again.
@@ -448,7 +467,10 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
                         DebugHelper.Trace("Window monitor: removing handle from list (handle = 0x" + handleInformation.Handle.ToString("X") + ")", 
                                           nameof(ProcessWindowDestroyEvent));
 
-                        activeHandlesList.Remove(handleInformation);
+                        lock (activeHandlesList)
+                        {
+                            activeHandlesList.Remove(handleInformation);
+                        }
                         WindowDestroy?.Invoke(this, new WindowMonitorEventArgs(handleInformation));
                     }
                 }
@@ -462,12 +484,23 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
         private bool TryCreateWindow(IntPtr hWnd, out WindowHandle handle)
         {
             bool windowExists = false;
-            int index = activeHandlesList.FindIndex(item => item.Handle == hWnd);
+            int index;
             handle = null;
+
+            // The search and the read are one step under the lock, so a restart's clear cannot
+            // fall between them.
+            lock (activeHandlesList)
+            {
+                index = activeHandlesList.FindIndex(item => item.Handle == hWnd);
+
+                if (index >= 0)
+                {
+                    handle = activeHandlesList[index];
+                }
+            }
 
             if (index >= 0)
             {
-                handle = activeHandlesList[index];
                 windowExists = true;
             }
             else
@@ -478,7 +511,10 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
                     windowExists = true;
 
                     DebugHelper.Trace("Window monitor: adding to handles list", nameof(TryCreateWindow));
-                    activeHandlesList.Add(handle);
+                    lock (activeHandlesList)
+                    {
+                        activeHandlesList.Add(handle);
+                    }
 
                     WindowCreate?.Invoke(this, new WindowMonitorEventArgs(handle));
                 }
@@ -492,7 +528,10 @@ namespace ThinKiosk.KioskBar.Core.Shell.Windows
         {
             // Also matches on the appX handle, so events from the hosted core window resolve to
             // its frame entry.
-            return activeHandlesList.FirstOrDefault(item => (item.Handle == hWnd) || ((item.AppXHandle != IntPtr.Zero) && (item.AppXHandle == hWnd)));
+            lock (activeHandlesList)
+            {
+                return activeHandlesList.FirstOrDefault(item => (item.Handle == hWnd) || ((item.AppXHandle != IntPtr.Zero) && (item.AppXHandle == hWnd)));
+            }
         }
 
         /// <summary>
