@@ -296,9 +296,10 @@ Partial Friend Class frmWindow
 			ProcessComms.ServiceComms.ClientSend2(b)
 		Catch ex As Exception
 			Cursor.Current = Cursors.Default
-			' This one Win32 error code gets its own message and skips the general error box.
+			' This one Win32 error code (access denied, as for a blocked start) gets its own
+			' message and skips the general error box.
 			If TypeOf ex Is Win32Exception Then
-				If (DirectCast(ex, Win32Exception)).ErrorCode = -2147467259 Then
+				If (DirectCast(ex, Win32Exception)).NativeErrorCode = 5 Then
 					Misc.RaiseMsgBox(Language.Strings.AEPErrorTitle, Language.Strings.AEPErrorMessage)
 					Return
 				End If

@@ -133,6 +133,21 @@ Namespace Shell
             End Using
         End Sub
 
+        ' A program that is gone when its tile is clicked shows the general error, not the
+        ' blocked-program message that only a start refused with access denied gets.
+        <Fact>
+        Public Sub ProgramTileThatCannotStartShowsTheRealError()
+            Using f = NewWindow(AppsProfile(New LocalApplication With {.Type = LocalApplicationType.Local, .Name = "Gone", .ApplicationPath = Program("gone.sh")}))
+                File.Delete(Path.Combine(_dir, "gone.sh")) ' removed after the tile was built
+                Dim boxes As New List(Of String)
+                HomeTests.Drive(f, AddressOf Tile(f.tgApps, "Gone").PerformItemClick, Sub(form)
+                                                                                        boxes.Add(form.Text)
+                                                                                        form.Close()
+                                                                                    End Sub)
+                Assert.Equal({ThinKiosk.Resources.Language.Strings.GeneralErrorTitle}, boxes)
+            End Using
+        End Sub
+
         ' A Horizon file tile without its own sign-in asks for credentials; the connection
         ' file gets them and the Horizon client (found on the profile's client path) opens it.
         <Fact>
