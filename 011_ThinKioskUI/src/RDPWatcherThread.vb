@@ -62,9 +62,10 @@ Class RDPWatcherThread
 
         Dim running As Boolean = True
         Dim remoteappmainwindowtitle As Integer = 0
+        Dim initiatedprocess As Integer = 0
 
         ' The loop ends only when no process named mstsc exists at all, not just the child of
-        ' threadid.
+        ' threadid. It looks again once a second, and logs each child's desktop once.
         While running
 
             If Process.GetProcessesByName("mstsc").Length = 0 Then
@@ -85,18 +86,20 @@ Class RDPWatcherThread
                     End If
                 Next
 
-                If hasprocess = True Then
+                If hasprocess = True AndAlso remoteappmainwindowtitle <> initiatedprocess Then
                     ' Polls once a second until the child's main window title differs from
                     ' windowtitle. If the child exits first, GetProcessById throws and the
                     ' exception leaves go and the constructor.
                     While True
                         If Process.GetProcessById(remoteappmainwindowtitle).MainWindowTitle <> windowtitle Then
                             Misc.Writelog("Desktop was initiated", 3)
+                            initiatedprocess = remoteappmainwindowtitle
                             Exit While
                         End If
                         Threading.Thread.Sleep(1000)
                     End While
                 End If
+                Threading.Thread.Sleep(1000)
             End If
         End While
     End Sub
