@@ -291,7 +291,7 @@ namespace PrileRex.Core.Logging
             try
             {
                 // Performance improvement, DO NOT EVEN build the TraceIt message if it it not necessary
-                if (_tracingEnabled || _fileTracingEnabled || _consoleTracingEnabled)
+                if (_tracingEnabled || _fileTracingEnabled || _consoleTracingEnabled || _logCallback != null)
                 {
                     DateTime dtTimestamp = DateTime.UtcNow;
                     // UTC with millisecond precision; a colon, not a dot, separates seconds from

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text.RegularExpressions;
@@ -87,6 +88,19 @@ namespace ThinKiosk.Tests.Core
                 Assert.True(lines.Length == 51 && lines[50].EndsWith("gave up") && whole == 50,
                     $"Round {round}: the error and the 50 lines before it, each whole and once, were to be flushed; the file held {lines.Length} lines, {whole} of the first 50 whole and different, the last \"{lines.LastOrDefault()}\"");
             }
+        }
+
+        [Fact]
+        public void CallbackAloneGetsTheLines()
+        {
+            // No trace, console or file output: the callback is the only one.
+            var got = new List<string>();
+            var logger = new Logger();
+            logger.EnableCallback((time, pid, tid, product, severity, category, method, message) => got.Add(severity + " " + message));
+
+            logger.Log("gave up", LoggingSeverity.Error);
+
+            Assert.Equal(new[] { "Error gave up" }, got);
         }
 
         [Fact]
