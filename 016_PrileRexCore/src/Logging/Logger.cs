@@ -34,7 +34,8 @@ namespace PrileRex.Core.Logging
         private bool _stackTraceEnabled;
         private LoggingSeverity _tracingSeverity;
         private LoggingSeverity _defaultLogSeverity;
-        private Queue<string> _backlogQueue = new Queue<string>();
+        // Each backlogged line keeps what the callback is handed for it.
+        private Queue<(string Line, DateTime Time, int Tid, LoggingSeverity Severity, string Category, string Method, string Message)> _backlogQueue = new Queue<(string, DateTime, int, LoggingSeverity, string, string, string)>();
 
         private int _stackOffset;
         private StreamWriter _sw;
@@ -374,7 +375,7 @@ namespace PrileRex.Core.Logging
                             {
                                 _backlogQueue.Dequeue();
                             }
-                            _backlogQueue.Enqueue(logMessage);
+                            _backlogQueue.Enqueue((logMessage, dtTimestamp, Thread.CurrentThread.ManagedThreadId, severity, category, sMethod, message));
                         }
                     }
 
@@ -391,7 +392,8 @@ namespace PrileRex.Core.Logging
                                 {
                                     try
                                     {
-                                        string backlogMsg = _backlogQueue.Dequeue();
+                                        var backlog = _backlogQueue.Dequeue();
+                                        string backlogMsg = backlog.Line;
 
                                         // Write the message on Trace
                                         if (_tracingEnabled)
@@ -412,7 +414,7 @@ namespace PrileRex.Core.Logging
                                         }
 
                                         //Callback
-                                        _logCallback?.Invoke(dtTimestamp, _pid, Thread.CurrentThread.ManagedThreadId, _productName, severity, category, sMethod, message);
+                                        _logCallback?.Invoke(backlog.Time, _pid, backlog.Tid, _productName, backlog.Severity, backlog.Category, backlog.Method, backlog.Message);
                                     }
                                     catch
                                     {

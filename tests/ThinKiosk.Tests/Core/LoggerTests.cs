@@ -93,14 +93,16 @@ namespace ThinKiosk.Tests.Core
         [Fact]
         public void CallbackAloneGetsTheLines()
         {
-            // No trace, console or file output: the callback is the only one.
+            // No trace, console or file output: the callback is the only one, and it gets the
+            // backlog too.
             var got = new List<string>();
             var logger = new Logger();
             logger.EnableCallback((time, pid, tid, product, severity, category, method, message) => got.Add(severity + " " + message));
 
-            logger.Log("gave up", LoggingSeverity.Error);
+            logger.Log("step one");                               // Information: backlogged
+            logger.Log("gave up", LoggingSeverity.Error);         // flushes the backlog first
 
-            Assert.Equal(new[] { "Error gave up" }, got);
+            Assert.Equal(new[] { LoggingSeverity.Information + " step one", LoggingSeverity.Error + " gave up" }, got);
         }
 
         [Fact]
