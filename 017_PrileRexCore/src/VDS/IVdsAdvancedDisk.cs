@@ -1,3 +1,4 @@
+using System;
 using System.Runtime.InteropServices;
 
 namespace PrileRex.Core.VDS
@@ -19,8 +20,12 @@ namespace PrileRex.Core.VDS
             ulong ullOffset,
             out VdsPartitionProp PartitionProp);
 
+        /// <summary>
+        /// The native side allocates the array of NumberOfPartitions partition entries and hands
+        /// back its pointer; the caller reads the entries and frees it with Marshal.FreeCoTaskMem.
+        /// </summary>
         int QueryPartitions(
-            out VdsPartitionProp PartitionPropArray, 
+            out IntPtr PartitionPropArray, 
             out int NumberOfPartitions);
 
         /// <summary>
