@@ -536,6 +536,14 @@ namespace PrileRex.Core.Internal
         public static extern bool CryptCATCatalogInfoFromContext(IntPtr hCatInfo, out CATALOG_INFO psCatInfo, uint dwFlags);
 
         [DllImport("wintrust.dll", SetLastError = true)]
+        [return: MarshalAs(UnmanagedType.Bool)]
+        public static extern bool CryptCATAdminReleaseCatalogContext(IntPtr hCatAdmin, IntPtr hCatInfo, uint dwFlags);
+
+        [DllImport("wintrust.dll", SetLastError = true)]
+        [return: MarshalAs(UnmanagedType.Bool)]
+        public static extern bool CryptCATAdminReleaseContext(IntPtr hCatAdmin, uint dwFlags);
+
+        [DllImport("wintrust.dll", SetLastError = true)]
         public static extern IntPtr WTHelperProvDataFromStateData(IntPtr hStateData);
 
         [DllImport("wintrust.dll", SetLastError = true)]

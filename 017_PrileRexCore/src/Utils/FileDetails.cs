@@ -235,6 +235,8 @@ namespace PrileRex.Core.Utils
         private void LegacyVerifyCertificate()
         {
             var trustData = new WinTrustData2() { StateData = IntPtr.Zero };
+            var catalog = IntPtr.Zero;
+            var catInfoContext = IntPtr.Zero;
             try
             {
                 certificatesList = new List<CertInfo>();
@@ -283,7 +285,7 @@ namespace PrileRex.Core.Utils
 
                 if (certResult == CertVerifyResult.FileNotSigned)
                 {
-                    if (CryptCATAdminAcquireContext(out var catalog, CRYPTO_CAT_CONTEXT_GUID, 0) == true)
+                    if (CryptCATAdminAcquireContext(out catalog, CRYPTO_CAT_CONTEXT_GUID, 0) == true)
                     {
                         using (FileStream fileStream = File.Open(FileName, FileMode.Open, FileAccess.Read, FileShare.Read))
                         {
@@ -301,7 +303,7 @@ namespace PrileRex.Core.Utils
                                         tag += hash[i].ToString("X2");
                                     }
 
-                                    var catInfoContext = CryptCATAdminEnumCatalogFromHash(catalog, hash, length, 0, IntPtr.Zero);
+                                    catInfoContext = CryptCATAdminEnumCatalogFromHash(catalog, hash, length, 0, IntPtr.Zero);
                                     if (catInfoContext != IntPtr.Zero)
                                     {
                                         var catInfo = new CATALOG_INFO();
@@ -422,6 +424,14 @@ namespace PrileRex.Core.Utils
                     {
                         trustData.StateAction = WinTrustDataStateAction.Close;
                         WinVerifyTrust(IntPtr.Zero, WINTRUST_ACTION_GENERIC_VERIFY_V2, ref trustData);
+                    }
+                    if (catInfoContext != IntPtr.Zero)
+                    {
+                        CryptCATAdminReleaseCatalogContext(catalog, catInfoContext, 0);
+                    }
+                    if (catalog != IntPtr.Zero)
+                    {
+                        CryptCATAdminReleaseContext(catalog, 0);
                     }
                 }
                 catch
@@ -656,9 +666,10 @@ namespace PrileRex.Core.Utils
             var result = CertVerifyResult.FileNotSigned;
             var winTrustData = new WinTrustData3 { StateData = IntPtr.Zero };
             var hash = IntPtr.Zero;
+            var catalog = IntPtr.Zero;
+            var pCatNode = IntPtr.Zero;
             try
             {
-                IntPtr catalog;
                 var wintrustDriverActionVerify = new Guid("f750e6c3-38ee-11d1-85e5-00c04fc295ee");
                 if (CryptCATAdminAcquireContext(out catalog, wintrustDriverActionVerify, 0) == true)
                 {
@@ -678,7 +689,7 @@ namespace PrileRex.Core.Utils
                                     hashString += hashBytes[i].ToString("X2");
                                 }
 
-                                var pCatNode = CryptCATAdminEnumCatalogFromHash(catalog, hashBytes, length, 0, IntPtr.Zero);
+                                pCatNode = CryptCATAdminEnumCatalogFromHash(catalog, hashBytes, length, 0, IntPtr.Zero);
                                 if (pCatNode != IntPtr.Zero)
                                 {
                                     CATALOG_INFO catalogInfo = new CATALOG_INFO();
@@ -713,6 +724,14 @@ namespace PrileRex.Core.Utils
                 if (hash != IntPtr.Zero)
                 {
                     System.Runtime.InteropServices.Marshal.FreeHGlobal(hash);
+                }
+                if (pCatNode != IntPtr.Zero)
+                {
+                    CryptCATAdminReleaseCatalogContext(catalog, pCatNode, 0);
+                }
+                if (catalog != IntPtr.Zero)
+                {
+                    CryptCATAdminReleaseContext(catalog, 0);
                 }
             }
             return result;
