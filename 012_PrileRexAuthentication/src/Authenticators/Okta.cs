@@ -137,7 +137,7 @@ namespace PrileRex.Authentication.Authenticators
         {
             if (args.Url == OAuthFlowParameters.First(elm => elm.Key.Equals("redirect_uri")).Value[0])
             {
-                bool found = false;
+                bool found = false, stateMatch = false;
 
                 foreach (var param in args.PostData)
                 {
@@ -146,9 +146,12 @@ namespace PrileRex.Authentication.Authenticators
                         args.NamedValues["AuthCode"] = param.Substring(5);
                         found = true;
                     }
+
+                    if (param.StartsWith("state=", StringComparison.OrdinalIgnoreCase))
+                        stateMatch = Uri.UnescapeDataString(param.Substring(6)) == State;
                 }
 
-                args.Result = found ? WebAuthResult.Close : WebAuthResult.Cancel;
+                args.Result = found && stateMatch ? WebAuthResult.Close : WebAuthResult.Cancel;
             }
         }
 

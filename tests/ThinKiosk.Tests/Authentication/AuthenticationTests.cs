@@ -117,6 +117,12 @@ namespace ThinKiosk.Tests.Authentication
         }
 
         [Fact]
+        public void OktaSignInRefusesForeignState()
+        {
+            Assert.False(Auth.SignIn(Auth.Okta(_idp), new TestBrowser { ForgedState = "forged" }).ok);
+        }
+
+        [Fact]
         public void OktaValidationRefusesExpiredTokenAndOtherKey()
         {
             var profile = Auth.Okta(_idp);
