@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Net;
 using System.Net.Http;
+using System.Net.Http.Headers;
 using System.Security.Cryptography;
 using System.Text;
 using System.Text.Json;
@@ -36,7 +37,10 @@ namespace PrileRex.Authentication.Authenticators
             }
 
             AddOAuthFlowParameter("prompt", new string[] { "login", "login" });
-            AddOAuthFlowParameter("client_secret", new string[] { clientSecret, "token" });
+            if (_tokenAuthMethod == PingAuthorizationMethod.ClientSecretBasic)
+                AddOAuthFlowParameter("Authorization", new string[] { Convert.ToBase64String(Encoding.UTF8.GetBytes($"{clientId}:{clientSecret}")), "token" });
+            else
+                AddOAuthFlowParameter("client_secret", new string[] { clientSecret, "token" });
             AddOAuthFlowParameter("nonce", new string[] { CreateNonce(), "common" });
             UpdateOAuthFlowParameter("scope", new string[] { scopes, "common" });
             UpdateOAuthFlowParameter("response_mode", new string[] { "form_post", "common" });
@@ -151,6 +155,9 @@ namespace PrileRex.Authentication.Authenticators
 
         private HttpResponseMessage PostTokenEndpoint(HttpClient httpClient, List<string> includedFragmentsType, List<string> excludedFragmentsNames)
         {
+            if (OAuthFlowParameters.ContainsKey("Authorization"))
+                httpClient.DefaultRequestHeaders.Authorization = new AuthenticationHeaderValue("Basic", OAuthFlowParameters["Authorization"][0]);
+
             return httpClient.PostAsync(OAuthFlowParameters.First(elm => elm.Key.Equals("tokenUri")).Value[0],
                 new FormUrlEncodedContent(
                         OAuthFlowParameters.Where(elm => includedFragmentsType.Any(incFrag => incFrag.Equals(elm.Value[1])))
