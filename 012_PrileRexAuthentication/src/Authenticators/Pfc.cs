@@ -128,15 +128,23 @@ namespace PrileRex.Authentication.Authenticators
         private void WebAuthDialogCallback(WebAuthCallbackArgs args)
         {
             bool valid = false;
+            // With response_mode form_post the code and state come as posted fields, read here with the URL's query.
+            string response = string.Join("&", new[] { args.Url }.Concat(args.PostData));
 
             if (args.Url.Contains(OAuthFlowParameters.First(elm => elm.Key.Equals("redirect_uri")).Value[0]))
             {
-                if (args.Url.Contains("code="))
+                if (response.Contains("code="))
                 {
-                    string code = args.Url.Substring(args.Url.IndexOf("code=")+5);
+                    string code = response.Substring(response.IndexOf("code=")+5);
                     int ampIndex = code.IndexOf('&');
                     args.NamedValues["AuthCode"] = ampIndex >= 0 ? code.Substring(0, ampIndex) : code;
                     valid = true;
+
+                    if (response.Contains("state="))
+                    {
+                        string state = response.Substring(response.IndexOf("state=") + 6);
+                        args.NamedValues["State"] = Uri.UnescapeDataString(state.IndexOf('&') >= 0 ? state.Substring(0, state.IndexOf('&')) : state);
+                    }
 
                     args.Result = valid ? WebAuthResult.Close : WebAuthResult.Cancel;
                 }
