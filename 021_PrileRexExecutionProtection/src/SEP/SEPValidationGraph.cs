@@ -121,9 +121,9 @@ namespace PrileRex.ExecutionProtection.SEP
         /// </summary>
         public bool IsLogout { get; set; }
         /// <summary>
-        /// If rule evaluation throws, the service is force-stopped rather than allowed.
+        /// If rule evaluation throws, the service is allowed rather than stopped.
         /// </summary>
-        public override SEPRuleAction ExceptionAction => SEPRuleAction.ForceStop;
+        public override SEPRuleAction ExceptionAction => SEPRuleAction.Ignore;
 
         #endregion
         #region Methods

@@ -99,6 +99,13 @@ namespace ThinKiosk.Tests.ExecutionProtection
                 Rule(SEPRuleAction.Stop, SEPConditionType.ServiceName, ConditionOperator.Is, "othersvc")));
         }
 
+        [Fact]
+        public void ServiceWhoseRuleThrowsIsLeftRunning()
+        {
+            Assert.Equal(SEPRuleAction.Ignore, ValidateService(SEPGraphType.Startup, SEPRuleAction.Ignore,
+                Rule(SEPRuleAction.ForceStop, SEPConditionType.ServiceName, ConditionOperator.RegExpression, "[")));
+        }
+
         [Theory]
         [InlineData(SEPRuleAction.Stop, SEPRuleAction.NotifyStop, SEPRuleAction.StopNotify)]
         [InlineData(SEPRuleAction.Stop, SEPRuleAction.ForceRestart, SEPRuleAction.ForceRestart)]
