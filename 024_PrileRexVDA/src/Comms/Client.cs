@@ -84,16 +84,24 @@ namespace PrileRex.VDA.Comms
                 try
                 {
                     pipeServer.EndWaitForConnection(iar);
-
-                    // The next listener must be up before this one is served, or callers would
-                    // find no instance to connect to.
-                    Listen();
                 }
                 catch
                 {
                     // If accepting fails, the chain stops and no further connections are taken
                     // until Listen is called again.
                     return;
+                }
+
+                try
+                {
+                    // The next listener must be up before this one is served, or callers would
+                    // find no instance to connect to.
+                    Listen();
+                }
+                catch
+                {
+                    // All ten instances are in use: this connection is still served, and
+                    // listening starts again once it is done.
                 }
 
                 new Thread(() =>
@@ -192,6 +200,10 @@ namespace PrileRex.VDA.Comms
                         pipeServer.Dispose();
                     }
                     catch { pipeServer.Dispose(); }
+
+                    // No newer listener was created, and Close was not called since.
+                    if (_pipeServer == pipeServer)
+                        Listen();
                 }).Start();
             }
         }

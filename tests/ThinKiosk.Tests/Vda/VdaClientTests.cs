@@ -1,8 +1,10 @@
 using System;
 using System.IO;
 using System.IO.Pipes;
+using System.Linq;
 using System.Security.Cryptography;
 using System.Text;
+using System.Threading.Tasks;
 using Newtonsoft.Json;
 using PrileRex.Core.Products;
 using PrileRex.Core.Security;
@@ -101,6 +103,24 @@ namespace ThinKiosk.Tests.Vda
 
             Assert.Equal("", Send(request));
             Assert.Equal(ResponseStatus.Success, Ask(RequestType.GetFixedData).Status);
+        }
+
+        [Fact]
+        public void ConnectionTakingTheLastInstanceIsServedAndTheServerListensAgain()
+        {
+            var held = Enumerable.Range(0, 9).Select(i => new NamedPipeClientStream(".", "ThinKioskVDClient", PipeDirection.InOut)).ToList();
+            held.ForEach(pipe => pipe.Connect(60000));
+            try
+            {
+                // the tenth instance, then the listener that follows once it is done
+                for (var i = 0; i < 2; i++)
+                {
+                    var answer = Task.Run(() => Ask(RequestType.GetFixedData));
+                    Assert.True(answer.Wait(30000));
+                    Assert.Equal(ResponseStatus.Success, answer.Result.Status);
+                }
+            }
+            finally { held.ForEach(pipe => pipe.Dispose()); }
         }
     }
 }
