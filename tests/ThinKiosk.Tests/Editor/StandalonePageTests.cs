@@ -425,8 +425,8 @@ namespace ThinKiosk.Tests.Editor
             Assert.False(filtering.GetProfileValidators().Single().Validator(saved));
         }
 
-        [Fact]
-        public void AccessPoliciesEditsARuleMessageInItsRuleEditor()
+        // A profile with Access Policies on and one rule, "Office only", that closes outside 1.2.3.4.
+        static TKProfile OfficeOnlyProfile()
         {
             var profile = Default();
             profile.AccessPolicies.Enabled = true;
@@ -438,6 +438,13 @@ namespace ThinKiosk.Tests.Editor
                 Conditions = new List<Condition<ThinKiosk.Configuration.AccessPolicies.APConditionType>> { new Condition<ThinKiosk.Configuration.AccessPolicies.APConditionType> { Type = ThinKiosk.Configuration.AccessPolicies.APConditionType.PublicIPAddress, Data = "1.2.3.4", Enabled = true } },
                 CustomData = Newtonsoft.Json.JsonConvert.SerializeObject(new ThinKiosk.Configuration.AccessPolicies.APAdditionalData { IsStartup = true, UserMessage = "old" }),
             });
+            return profile;
+        }
+
+        [Fact]
+        public void AccessPoliciesEditsARuleMessageInItsRuleEditor()
+        {
+            var profile = OfficeOnlyProfile();
             var saved = RoundTrip(new ThinKiosk.Configuration.ProfileTabs.AccessPolicies(ProductType.ThinKiosk), profile, page =>
             {
                 C<DevExpress.XtraTreeList.TreeList>(page, "tlRules").Nodes[0].Selected = true;
@@ -466,15 +473,7 @@ namespace ThinKiosk.Tests.Editor
         [Fact]
         public void RuleActionNamedForTheEditorsEditionIsKept()
         {
-            var profile = Default();
-            profile.AccessPolicies.Enabled = true;
-            profile.AccessPolicies.Rules.Add(new Rule<ThinKiosk.Configuration.AccessPolicies.APConditionType, ContinueAction>
-            {
-                Name = "Office only",
-                Action = ContinueAction.Close,
-                Conditions = new List<Condition<ThinKiosk.Configuration.AccessPolicies.APConditionType>> { new Condition<ThinKiosk.Configuration.AccessPolicies.APConditionType> { Type = ThinKiosk.Configuration.AccessPolicies.APConditionType.PublicIPAddress, Data = "1.2.3.4", Enabled = true } },
-                CustomData = Newtonsoft.Json.JsonConvert.SerializeObject(new ThinKiosk.Configuration.AccessPolicies.APAdditionalData { IsStartup = true, UserMessage = "Connect from the office" }),
-            });
+            var profile = OfficeOnlyProfile();
             var saved = RoundTrip(new ThinKiosk.Configuration.ProfileTabs.AccessPolicies(ProductType.SecureRemoteWorker), profile, page =>
             {
                 C<DevExpress.XtraTreeList.TreeList>(page, "tlRules").Nodes[0].Selected = true;
